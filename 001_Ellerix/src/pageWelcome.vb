@@ -1,0 +1,8 @@
+''' <summary>
+''' Header, welcome text and next page (pageSetupType) are all set in InitializeComponent.
+''' </summary>
+Public Class pageWelcome
+    Dim _nextPage As ctlPageTemplate
+
+
+End Class

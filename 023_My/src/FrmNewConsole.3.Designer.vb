@@ -1,0 +1,55 @@
+Partial Class FrmNewConsole
+    Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
+
+    Friend WithEvents ViewLogToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents RestartToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+    Friend WithEvents PauseMigrationToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
+    Friend WithEvents RefreshAllViewsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents LaunchWindowsEventViewerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents UltraToolTipManager1 As Infragistics.Win.UltraWinToolTip.UltraToolTipManager
+    Friend WithEvents TSRemoveFromMigrationToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents BGWStats As ComponentModel.BackgroundWorker
+    Friend WithEvents KryptonPalette As ComponentFactory.Krypton.Toolkit.KryptonPalette
+    Friend WithEvents statCPU As ToolStripStatusLabel
+    Friend WithEvents OpenLogsDirectoryToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents MsgPerSec As ComponentModel.BackgroundWorker
+    Friend WithEvents CancelMigrationToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpenSummaryToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents RestartcompletedMailboxToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents UltraLabel1 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents Stats_GBPerHr As ComponentFactory.Krypton.Toolkit.KryptonHeader
+    Friend WithEvents stats_MsgMig As ComponentFactory.Krypton.Toolkit.KryptonHeader
+    Friend WithEvents stats_MBMig As ComponentFactory.Krypton.Toolkit.KryptonHeader
+    Friend WithEvents MessagePerSec As CtlMessagePerSec
+    Friend WithEvents kbitspersec As CtlMessagePerSec
+    Friend WithEvents BeginsecondStagePassToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemBeginsecondstagepass As ToolStripMenuItem
+    Friend WithEvents MemCommitChr As ComponentFactory.Krypton.Toolkit.KryptonHeader
+    Friend WithEvents memorypercentTotal As ComponentFactory.Krypton.Toolkit.KryptonHeader
+    Friend WithEvents BGWUserProgress As ComponentModel.BackgroundWorker
+    Friend WithEvents BgwUserActiveMsgAndTimeCalcs As ComponentModel.BackgroundWorker
+    Friend WithEvents ReportsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents MigrationBatchDetailReportToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents BGWCCloud As System.ComponentModel.BackgroundWorker
+    Friend WithEvents ToolStripStatusLabel2 As ToolStripStatusLabel
+    Friend WithEvents Splitter2 As Splitter
+    Friend WithEvents UserProps As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+    Friend WithEvents UserProps_DisplayName As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents UserProps_TotalSize As Label
+    Friend WithEvents UserProps_SkipCount As Label
+    Friend WithEvents UserProps_TotalItems As Label
+    Friend WithEvents UserProps_Status As Label
+    Friend WithEvents UserProps_CompletedTime As Label
+    Friend WithEvents UserProps_IsDryRun As Label
+    Friend WithEvents UserProps_TargetMailboxStore As Label
+    Friend WithEvents UserProps_StartTime As Label
+End Class

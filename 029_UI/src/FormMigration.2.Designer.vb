@@ -1,0 +1,55 @@
+Partial Class FormMigration
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkMigFoldersAndData As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkMigDelegates As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkMigSendOnBehalfOF As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkMigRules As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkDoNotMigOverMSGSize As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblMigrateMailboxFolder As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMailboxRules As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMailboxDelegates As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigrateOnBehalfOfRights As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblDoNotMigrateOverSpecifiedSize As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel55 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel56 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents tabTargetProperties As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage4 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents pageADProperties As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl18 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents chkMigADDisplayProps As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents grpSettings As Infragistics.Win.Misc.UltraExpandableGroupBox
+    Friend WithEvents SettingsGroupBox As Infragistics.Win.Misc.UltraExpandableGroupBoxPanel
+    Friend WithEvents UltraLabel6 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents txtSettingsFileLocation As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents cboSourceExchangeVersion As System.Windows.Forms.ComboBox
+    Friend WithEvents grpSourceInfo As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents grpTargetInfo As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents cbotargetExchangeVersion As System.Windows.Forms.ComboBox
+    Friend WithEvents UltraLabel32 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkIntraOrgMigration As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkAlwaysUseSettings As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraLabel2 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraPictureBox1 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents grpCreationOptions As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents chkAddContactoDLs As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkHideContactObject As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkDelivertoSourceAndForward As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents grpContactCreation As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents txtContactCreateoption As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents rdoContactCreationOptions As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents UltraLabel30 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butAdvancedOptions_CRs As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraPictureBox6 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents butBrowseForContactLocation As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraPictureBox7 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents UltraPictureBox9 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents UltraGroupBox12 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents lstvSourceSelectionsLV As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents cboGroupRecipSelectionsBy As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents butReportSourceObjects As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butImportSourceObjectsFromCVS As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butBrowseForSourceObjects As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butLoadSourceObjectsFromSavedSelections As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnUnmatchSelected As Infragistics.Win.Misc.UltraButton
+End Class

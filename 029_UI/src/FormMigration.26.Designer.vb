@@ -1,0 +1,57 @@
+Partial Public Class FormMigration
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ButAutoAssignExchangeDatabase As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents BtnMarkASVIP As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblCoexistanceNameSapce As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents chkProvisionandpause As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnManageSourceCASExclusions As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents btnManageTargetCASExclusions As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents lblSourceCASExclusionsExist As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblTargetCASExclusionsExist As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents pageMigrationOptionsCASExclusions As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents tabsReviewAndMigrate As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage7 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents pageReview As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents pageConnectTestResults As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblFailedDatabases As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel89 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel91 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkMigrateSendAs As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lvServerConnectionTestResults As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents UltraLabel93 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lvDatabaseConnectionTestResults As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents lblFailedServersWarning As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblFailedServers As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents btnStartMigration As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents lblMapiWait As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents btnCancelTests As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents picWaitTests As PictureBox
+    Friend WithEvents grpMode As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents rdoCoexistenceMode As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents lblClearPostMailboxScriptValues As LinkLabel
+    Friend WithEvents lblClearPreMailboxScriptValues As LinkLabel
+    Friend WithEvents UltraTabPageControl7 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblClearPreBatchScriptValues As LinkLabel
+    Friend WithEvents Label11 As Label
+    Friend WithEvents UltraLabel90 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butprebatchscriptfile As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtprebatchScriptParameters As EllerixOptionsSet
+    Friend WithEvents txtprebatchscriptEngine As EllerixOptionsSet
+    Friend WithEvents txtprebatchscriptScriptFile As EllerixOptionsSet
+    Friend WithEvents chkrunprebatchscript As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents BgwOffice365UserCollection As System.ComponentModel.BackgroundWorker
+    Friend WithEvents LinkLabel4 As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblShowOffice365Domains As LinkLabel
+    Friend WithEvents picCloudAni As PictureBox
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents cmdApplyOffice365SAChanges As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblCreatingSAs As Infragistics.Win.Misc.UltraLabel
+End Class

@@ -1,0 +1,50 @@
+Partial Class FormMigration
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents butReportMatched As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butCreateADAccountForSelected As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butBrowseForMatch As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblRecipisSelectedforMig As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butSaveSourceAndTargetSelections As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butSetTargetStoreforSelected As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butReportMailStore As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents exbrADOptions As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl1 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraExplorerBarContainerControl2 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents txtLoginScript As EllerixOptionsSet
+    Friend WithEvents txtProfilePath As EllerixOptionsSet
+    Friend WithEvents UltraLabel61 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraTabPageControl9 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraExplorerBar2 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl4 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraLabel64 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkDisableUMUsers As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblUMOptions As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents txtUMExtension As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents chkGenerateUMExtension As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents rdoUMPhoneValue As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents chkAssignUMMailboxExtension As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents butUMMailBoxPolicy As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtUMMailBoxPolicy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents chkEnableUMUsers As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkExtensionLogFile As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraTabPageControl17 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraExplorerBar3 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl5 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents lblExchange2007ActiveSync As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraPictureBox10 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents chkDisableActiveSyncSupport As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkAssignActiveSyncMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblActiveSyncMailBoxPolicy As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkEnableActiveSyncSupport As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents butActiveSyncMailBoxPolicy As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtActiveSyncMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents UltraExplorerBarContainerControl6 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraLabel69 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkDisableMRMMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents butMRMMailboxPolicy As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtMRMMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents lblMRMMailboxPolicy As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkEnableMRMMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblMRM As Infragistics.Win.Misc.UltraLabel
+End Class

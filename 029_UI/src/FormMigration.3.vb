@@ -1,0 +1,258 @@
+#Region "Imports"
+
+Imports ADObjectBrowser
+Imports System.ServiceProcess
+
+Imports Modioti
+Imports System.Xml.Serialization
+Imports PowershellScriptingConfigurator
+Imports Microsoft.Office.Interop
+Imports System.Security.Permissions
+Imports System.globalization
+Imports Migration.Common
+Imports SolutionSettingsManager
+Imports PSProxyClient
+Imports System.Diagnostics
+Imports System.ComponentModel
+Imports Infragistics.Win
+Imports Infragistics.Win.UltraWinTabControl
+Imports Infragistics.Win.UltraWinTree
+Imports UI.ConfigSettingsManager
+Imports System.Security.AccessControl
+Imports System.DirectoryServices.AccountManagement
+Imports Microsoft.Win32
+
+Imports PSGraph
+Imports System.Windows.Forms
+
+Imports PictureBox = System.Windows.Forms.PictureBox
+Imports DevExpress.XtraReports.UI
+Imports ContactsProcessor
+Imports CalendarProcessor
+Imports AppointmentsProcessor
+Imports TasksProcessor
+Imports NotesProcessor
+Imports NoteProcessor
+Imports MigrationSupport
+
+#End Region
+Partial Public Class FormMigration
+
+
+    Inherits System.Windows.Forms.Form
+
+
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponentPart18()
+        CType(Me.ExchangeRecipientLimit, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.txtReceipientLimit, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.grpReceivingMessageSizeLimit, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpReceivingMessageSizeLimit.ResumeLayout(False)
+        Me.grpReceivingMessageSizeLimit.PerformLayout()
+        CType(Me.ReceivingMessageSizeLimit, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.txtReceivingMessageSizeLimit, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraExplorerBarContainerControl8.ResumeLayout(False)
+        Me.UltraExplorerBarContainerControl4.ResumeLayout(False)
+        Me.UltraExplorerBarContainerControl4.PerformLayout()
+        CType(Me.txtUMMailBoxPolicy, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.txtUMExtension, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.rdoUMPhoneValue, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraExplorerBarContainerControl5.ResumeLayout(False)
+        Me.UltraExplorerBarContainerControl5.PerformLayout()
+        CType(Me.txtActiveSyncMailboxPolicy, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraExplorerBarContainerControl6.ResumeLayout(False)
+        Me.UltraExplorerBarContainerControl6.PerformLayout()
+        CType(Me.txtMRMMailboxPolicy, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl7.ResumeLayout(False)
+        Me.UltraTabPageControl7.PerformLayout()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl23.ResumeLayout(False)
+        CType(Me.UltraGroupBox19, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox19.ResumeLayout(False)
+        Me.UltraGroupBox19.PerformLayout()
+        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl24.ResumeLayout(False)
+        CType(Me.UltraGroupBox20, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox20.ResumeLayout(False)
+        Me.UltraGroupBox20.PerformLayout()
+        CType(Me.PictureBox4, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl25.ResumeLayout(False)
+        CType(Me.UltraGroupBox21, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox21.ResumeLayout(False)
+        Me.UltraTabPageControl21.ResumeLayout(False)
+        Me.UltraTabPageControl21.PerformLayout()
+        CType(Me.grpMode, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpMode.ResumeLayout(False)
+        CType(Me.rdoCoexistenceMode, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.grpCreationOptions, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpCreationOptions.ResumeLayout(False)
+        Me.grpCreationOptions.PerformLayout()
+        CType(Me.rdoCoexistoptions, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.grpContactCreation, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpContactCreation.ResumeLayout(False)
+        Me.grpContactCreation.PerformLayout()
+        CType(Me.txtContactCreateoption, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.rdoContactCreationOptions, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl27.ResumeLayout(False)
+        Me.pageMatchedRecipients.ResumeLayout(False)
+        CType(Me.lstvMatchedRecipientsLV, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl15.ResumeLayout(False)
+        CType(Me.lstvUnmatchedRecipients, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageADProperties.ResumeLayout(False)
+        CType(Me.exbrADOptions, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.exbrADOptions.ResumeLayout(False)
+        Me.exbrADOptions.PerformLayout()
+        Me.UltraTabPageControl18.ResumeLayout(False)
+        CType(Me.UltraExplorerBar4, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraExplorerBar4.ResumeLayout(False)
+        Me.UltraTabPageControl9.ResumeLayout(False)
+        CType(Me.UltraExplorerBar2, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraExplorerBar2.ResumeLayout(False)
+        Me.UltraTabPageControl17.ResumeLayout(False)
+        CType(Me.UltraExplorerBar3, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraExplorerBar3.ResumeLayout(False)
+        Me.pageGeneralMigrationOptions.ResumeLayout(False)
+        Me.pageGeneralMigrationOptions.PerformLayout()
+        Me.gbExchange2010MailboxType.ResumeLayout(False)
+        Me.pageMailboxOwnership.ResumeLayout(False)
+        Me.pageMailboxOwnership.PerformLayout()
+        Me.UltraTabPageControl22.ResumeLayout(False)
+        Me.UltraTabPageControl22.PerformLayout()
+        CType(Me.UltraTabControl4, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabControl4.ResumeLayout(False)
+        CType(Me.grpScriptingTargetLevel.Panel, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScriptingTargetLevel.Panel.ResumeLayout(False)
+        CType(Me.grpScriptingTargetLevel, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScriptingTargetLevel.ResumeLayout(False)
+        CType(Me.cboScriptingTargetLevel, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.grpScriptingSourceLevel.Panel, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScriptingSourceLevel.Panel.ResumeLayout(False)
+        CType(Me.grpScriptingSourceLevel, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScriptingSourceLevel.ResumeLayout(False)
+        CType(Me.cboScriptingSourceLevel, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl1.ResumeLayout(False)
+        CType(Me.TotalMigrationProcesses, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl2.ResumeLayout(False)
+        CType(Me.gbDryRun, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.gbDryRun.ResumeLayout(False)
+        Me.tabPageSharePoint.ResumeLayout(False)
+        Me.tabPageSharePoint.PerformLayout()
+        CType(Me.UltraGroupBox5, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox5.ResumeLayout(False)
+        Me.UltraTabPageControl4.ResumeLayout(False)
+        Me.UltraTabPageControl4.PerformLayout()
+        Me.UltraTabPageControl26.ResumeLayout(False)
+        Me.tabPageNotificationSettings.ResumeLayout(False)
+        Me.tabPageNotificationSettings.PerformLayout()
+        CType(Me.NumNotifyEveryXMins, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTabPageControl6.ResumeLayout(False)
+        Me.UltraTabPageControl6.PerformLayout()
+        CType(Me.rdoMigStartTime, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageReview.ResumeLayout(False)
+        CType(Me.UltraGroupBox9, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox9.ResumeLayout(False)
+        Me.UltraGroupBox9.PerformLayout()
+        CType(Me.picWaitTests, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageConnectTestResults.ResumeLayout(False)
+        CType(Me.lvDatabaseConnectionTestResults, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.lvServerConnectionTestResults, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageWelcome.ResumeLayout(False)
+        CType(Me.PictureBox6, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.grpSettings, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpSettings.ResumeLayout(False)
+        Me.SettingsGroupBox.ResumeLayout(False)
+        Me.SettingsGroupBox.PerformLayout()
+        CType(Me.txtSettingsFileLocation, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pagePlatformSelections.ResumeLayout(False)
+        Me.pagePlatformSelections.PerformLayout()
+        CType(Me.grpSourceInfo, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpSourceInfo.ResumeLayout(False)
+        CType(Me.grpTargetInfo, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpTargetInfo.ResumeLayout(False)
+        Me.grpTargetInfo.PerformLayout()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageSourceEnvironment.ResumeLayout(False)
+        Me.pageSourceEnvironment.PerformLayout()
+        Me.tabsSourceCreds.ResumeLayout(False)
+        Me.pageCredsSourceLDAP.ResumeLayout(False)
+        Me.pageCredsSourceLDAP.PerformLayout()
+        Me.pageCredsSourceMapi.ResumeLayout(False)
+        Me.pageCredsSourceMapi.PerformLayout()
+        Me.pageCredsSourceOffice365.ResumeLayout(False)
+        Me.pageCredsSourceOffice365.PerformLayout()
+        Me.pageTargetEnvironment.ResumeLayout(False)
+        Me.pageTargetEnvironment.PerformLayout()
+        Me.tabsTargetCreds.ResumeLayout(False)
+        Me.pageCredsTargetLDAP.ResumeLayout(False)
+        Me.pageCredsTargetLDAP.PerformLayout()
+        Me.pageCredsTargetMapi.ResumeLayout(False)
+        Me.pageCredsTargetMapi.PerformLayout()
+        Me.pageCredsTargetOffice365.ResumeLayout(False)
+        Me.pageCredsTargetOffice365.PerformLayout()
+        Me.pageCoexistence.ResumeLayout(False)
+        Me.pageCoexistence.PerformLayout()
+        CType(Me.UltraTab_Coexistence, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTab_Coexistence.ResumeLayout(False)
+        Me.pageSourceSelections.ResumeLayout(False)
+        Me.pageSourceSelections.PerformLayout()
+        CType(Me.UltraGroupBox12, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox12.ResumeLayout(False)
+        Me.UltraGroupBox12.PerformLayout()
+        CType(Me.lstvSourceSelectionsLV, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.cboGroupRecipSelectionsBy, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageTargetMatching.ResumeLayout(False)
+        Me.pageTargetMatching.PerformLayout()
+        CType(Me.cboUnmatched, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.cboMatching, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.tabMatchedRecipients, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabMatchedRecipients.ResumeLayout(False)
+        Me.pageStoreAssignments.ResumeLayout(False)
+        Me.pageStoreAssignments.PerformLayout()
+        CType(Me.lstvMailStoreAssigments, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ContextMenuStorageGroup.ResumeLayout(False)
+        CType(Me.cboGroupByMailStore, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageMailDataOptions.ResumeLayout(False)
+        Me.pageMailDataOptions.PerformLayout()
+        CType(Me.txtMessageDays, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.txtMessageSize, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageTargetProperties.ResumeLayout(False)
+        CType(Me.tabTargetProperties, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabTargetProperties.ResumeLayout(False)
+        Me.pageMigrationOptions.ResumeLayout(False)
+        CType(Me.UltraGroupBox18, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox18.ResumeLayout(False)
+        CType(Me.MigOptions, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.MigOptions.ResumeLayout(False)
+        Me.pageProfileManager.ResumeLayout(False)
+        CType(Me.UltraGroupBox4, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox4.ResumeLayout(False)
+        CType(Me.grpClientProfileProvisioning, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpClientProfileProvisioning.ResumeLayout(False)
+        Me.grpClientProfileProvisioning.PerformLayout()
+        CType(Me.txtCasArrayName, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.txtProfileControlFileLocation, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pageLast.ResumeLayout(False)
+        CType(Me.tabsReviewAndMigrate, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabsReviewAndMigrate.ResumeLayout(False)
+        CType(Me.picCloudAni, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UltraGroupBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UltraTab_Wizard, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraTab_Wizard.ResumeLayout(False)
+        Me.UltraTabSharedControlsPage1.ResumeLayout(False)
+        CType(Me.UltraGroupBox11, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox11.ResumeLayout(False)
+        Me.UltraGroupBox11.PerformLayout()
+        CType(Me.UltraBar_MigSteps, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UltraGroupBox2, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UltraGroupBox2.ResumeLayout(False)
+        Me.UltraGroupBox2.PerformLayout()
+        CType(Me.KryptonPanel1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.KryptonPanel1.ResumeLayout(False)
+        CType(Me.PictureBox5, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ConfigSettingsManager1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class FormMigration
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents butPreScriptBrowseFile As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkWaitForPreScripting As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraLabel81 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butBrowsePostScriptFile As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkWaitforPostScript As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents txtPostScriptParameters As EllerixOptionsSet
+    Friend WithEvents txtPostScriptEngine As EllerixOptionsSet
+    Friend WithEvents txtPostScriptFile As EllerixOptionsSet
+    Friend WithEvents UltraLabel82 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butBrowseFinalizeScriptFile As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkWaitforFinalizeScript As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents txtFinalizeScriptParameters As EllerixOptionsSet
+    Friend WithEvents txtFinalizeScriptEngine As EllerixOptionsSet
+    Friend WithEvents txtFinalizeScriptFile As EllerixOptionsSet
+    Friend WithEvents UltraLabel83 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraTabPageControl26 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents cboDefaultLanguage As System.Windows.Forms.ComboBox
+    Friend WithEvents UltraLabel84 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraPictureBox13 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents MainUIToolTipManager As Infragistics.Win.UltraWinToolTip.UltraToolTipManager
+    Friend WithEvents butLanguageMap As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkInstallPerformanceCounters As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents grpClientProfileProvisioning As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents chkUseProfileManager As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraLabel87 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butBrowseforProfileControlLocation As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkShutDownOutlookClient As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkHideProfileManagerUI As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkRunCleanReminderSwitch As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkRunFreeBusySwitch As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents txtProfileControlFileLocation As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents UltraLabel86 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents btnBrowseforSettingsFile As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butRemoveSelected As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents ConfigSettingsManager1 As Ellerix.TORRADORConfigSettingsManager.ConfigSettingsManager
+    Friend WithEvents btnSaveMigrationPackage As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butPostShowParameters As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butFinalizeScriptParameter As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butReprovisionMailbox As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cboMatching As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents cboUnmatched As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents butPreShowParameters As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkUseSettingsFile As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents SendingMessageSizeLimitOption As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents ReceivingMessageSizeLimit As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents ExchangeRecipientLimit As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents ExchangeStorageLimits As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents UltraGroupBox3 As Infragistics.Win.Misc.UltraGroupBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class FormMigration
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblDoNotMigrateOlderMessage As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkDoNotMigOverMSGDays As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnFindMatch As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnConfigureBackgroundMigrator As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblBackgroundMIgrator As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkUseBackgroundMigrator As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblPowerShell As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblpowershell2010 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents KryptonManager1 As ComponentFactory.Krypton.Toolkit.KryptonManager
+    Friend WithEvents KryptonPanel1 As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Friend WithEvents butFinalizeRemoveParameters As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butExportUnmatched As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents SFD_Tab As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents lblSelectedSize As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents lblMigStart_Environ As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_CopyFiles As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_StartTime As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents pbjobstart As Infragistics.Win.UltraWinProgressBar.UltraProgressBar
+    Friend WithEvents UltraPictureBox3 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents lblMigStart_Environ_Deatil As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_StartTime_Deatil As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_StartTime_ButGoNow As System.Windows.Forms.Button
+    Friend WithEvents lblMigStart_StartTime_ButCancel As System.Windows.Forms.Button
+    Friend WithEvents UltraGroupBox11 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents butBack As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnNext As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents KryptonPalette As ComponentFactory.Krypton.Toolkit.KryptonPalette
+    Friend WithEvents lblSourceSelections As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents pbarSourceSelections As Infragistics.Win.UltraWinProgressBar.UltraProgressBar
+    Friend WithEvents btnConfigureROHSource As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents chkUseROHforSource As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnConfigureROHTarget As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents chkUseROHforTarget As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkNoLDAP_Source As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkNoLDAP_Target As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnPickSourceFromAB As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnPickFromPasswordList As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnImportFromEmailList As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraTabPageControl1 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblPerformance As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents TotalMigrationProcesses As NumericUpDown
+    Friend WithEvents UltraLabel21 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents ChkUseFileBackingforDupeTables As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraLabel20 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents cboTargetmailboxtype As ComboBox
+    Friend WithEvents gbExchange2010MailboxType As GroupBox
+    Friend WithEvents lblMailboxTypeEx2010 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblDryRun As Label
+    Friend WithEvents lbltotalInstalledProcessors As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel39 As Infragistics.Win.Misc.UltraLabel
+End Class

@@ -1,0 +1,54 @@
+Partial Public Class FormMigrationLight
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ButAutoAssignExchangeDatabase As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnManageSourceCASExclusions As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents btnManageTargetCASExclusions As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents lblSourceCASExclusionsExist As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblTargetCASExclusionsExist As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents pageMigrationOptionsCASExclusions As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents tabsReviewAndMigrate As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage7 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents pageReview As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents pageConnectTestResults As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblFailedDatabases As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel89 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lvServerConnectionTestResults As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents UltraLabel93 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lvDatabaseConnectionTestResults As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents lblFailedServersWarning As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblFailedServers As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents btnStartMigration As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents lblMapiWait As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents btnCancelTests As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents picWaitTests As System.Windows.Forms.PictureBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents lblClearPostMailboxScriptValues As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblClearPreMailboxScriptValues As System.Windows.Forms.LinkLabel
+    Friend WithEvents UltraTabPageControl7 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblClearPreBatchScriptValues As System.Windows.Forms.LinkLabel
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents UltraLabel90 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butprebatchscriptfile As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtprebatchScriptParameters As EllerixOptionsSet
+    Friend WithEvents txtprebatchscriptEngine As EllerixOptionsSet
+    Friend WithEvents txtprebatchscriptScriptFile As EllerixOptionsSet
+    Friend WithEvents chkrunprebatchscript As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents BgwOffice365UserCollection As System.ComponentModel.BackgroundWorker
+    Friend WithEvents picCloudAni As PictureBox
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents lblO365TotalServiceAccounts As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblO365Status As ComponentFactory.Krypton.Toolkit.KryptonLinkLabel
+    Private WithEvents tabsSourceCreds As Windows.Forms.TabControl
+    Friend WithEvents pageCredsSourceLDAP As Windows.Forms.TabPage
+    Friend WithEvents credsSourceAD As Ellerix.Components.ADCredentialSelector
+    Friend WithEvents pageCredsSourceMapi As Windows.Forms.TabPage
+    Friend WithEvents credsSourceMAPI As Ellerix.Components.ADCredentialSelector
+    Private WithEvents lblActiveDirectoryCredentials As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel1 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents tabsTargetCreds As Windows.Forms.TabControl
+End Class

@@ -1,0 +1,52 @@
+Partial Class FormMigrationLight
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkMigRules As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkDoNotMigOverMSGSize As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblMigrateMailboxFolder As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMailboxRules As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMailboxDelegates As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigrateOnBehalfOfRights As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblDoNotMigrateOverSpecifiedSize As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel55 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel56 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents tabTargetProperties As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage4 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents pageADProperties As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl18 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents chkMigADDisplayProps As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents cboSourceExchangeVersion As System.Windows.Forms.ComboBox
+    Friend WithEvents grpSourceInfo As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents grpTargetInfo As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents cbotargetExchangeVersion As System.Windows.Forms.ComboBox
+    Friend WithEvents UltraLabel32 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel2 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraPictureBox1 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents UltraPictureBox6 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents UltraPictureBox7 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents UltraPictureBox9 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents UltraGroupBox12 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents lstvSourceSelectionsLV As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents cboGroupRecipSelectionsBy As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents butReportSourceObjects As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butImportSourceObjectsFromCVS As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butBrowseForSourceObjects As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butLoadSourceObjectsFromSavedSelections As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnUnmatchSelected As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butReportMatched As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butBrowseForMatch As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblRecipisSelectedforMig As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents butSaveSourceAndTargetSelections As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butSetTargetStoreforSelected As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butReportMailStore As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents exbrADOptions As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl1 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraExplorerBarContainerControl2 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents txtLoginScript As EllerixOptionsSet
+    Friend WithEvents txtProfilePath As EllerixOptionsSet
+    Friend WithEvents UltraLabel61 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraTabPageControl9 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraExplorerBar2 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl4 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraLabel64 As Infragistics.Win.Misc.UltraLabel
+End Class

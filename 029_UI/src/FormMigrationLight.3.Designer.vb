@@ -1,0 +1,53 @@
+Partial Class FormMigrationLight
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkDisableUMUsers As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblUMOptions As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents txtUMExtension As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents chkGenerateUMExtension As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents rdoUMPhoneValue As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents chkAssignUMMailboxExtension As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents butUMMailBoxPolicy As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtUMMailBoxPolicy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents chkEnableUMUsers As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkExtensionLogFile As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraTabPageControl17 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraExplorerBar3 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl5 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents lblExchange2007ActiveSync As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraPictureBox10 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents chkDisableActiveSyncSupport As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkAssignActiveSyncMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblActiveSyncMailBoxPolicy As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkEnableActiveSyncSupport As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents butActiveSyncMailBoxPolicy As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtActiveSyncMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents UltraExplorerBarContainerControl6 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraLabel69 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkDisableMRMMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents butMRMMailboxPolicy As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtMRMMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents lblMRMMailboxPolicy As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkEnableMRMMailboxPolicy As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblMRM As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraExplorerBar4 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar
+    Friend WithEvents UltraExplorerBarContainerControl7 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents UltraExplorerBarContainerControl8 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
+    Friend WithEvents grpMessageSizeLimit As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents UltraLabel17 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkDonotAllowOutOfOfficeMessage As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents grpReceivingMessageSizeLimit As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents txtReceivingMessageSizeLimit As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents txtMessageSizeLimit As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents grpStorageLimit As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents txtProhibitSendnRreceiveAtKB As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents grpReceipientLimits As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents txtReceipientLimit As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents txtProhibitSendAtKB As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents txtIssueWarningAtKB As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents chkProhibitSendnRreceiveAtKB As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkProhibitSendAtKB As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkIssueWarningatKB As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents pageProfileManager As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents pageLast As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class FormMigrationLight
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class FormMigrationLight
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents butPreShowParameters As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents SendingMessageSizeLimitOption As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents ReceivingMessageSizeLimit As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents ExchangeRecipientLimit As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents ExchangeStorageLimits As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents UltraGroupBox3 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents UltraLabel29 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents HideFromAddressBook As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents UltraLabel33 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents DownGradeX400 As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents UltraLabel37 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents SetOutlookWebAccess As Infragistics.Win.UltraWinEditors.UltraOptionSet
+    Friend WithEvents txtMessageSize As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents UltraLabel57 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel7 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel34 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel26 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents Ex2007MgmtRuntimeCodeExecutionManager As Ellerix.CommonClasses.RuntimeCodeExecutionManager
+    Friend WithEvents chkPreserveExistingPrimaryAddresses As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraLabel35 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblFileVersion As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents CmdRecipSelectall As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdrecipselectnone As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdMatchedSelectNone As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdMatchedSelectAll As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdUnmatchedselectnone As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdunmatchedSelectall As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdmailstoreselectnone As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdmailstoneselectall As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnAutoMatch As Infragistics.Win.Misc.UltraDropDownButton
+    Friend WithEvents AutoMatchByContainer As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents popupAutoMatch As Infragistics.Win.Misc.UltraPopupControlContainer
+    Friend WithEvents txtMessageDays As Infragistics.Win.UltraWinEditors.UltraNumericEditor
+    Friend WithEvents lblDoNotMigrateOlderMessage As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkDoNotMigOverMSGDays As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnFindMatch As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnConfigureBackgroundMigrator As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblBackgroundMIgrator As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents chkUseBackgroundMigrator As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents lblpowershell2010 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents KryptonManager1 As ComponentFactory.Krypton.Toolkit.KryptonManager
+    Friend WithEvents KryptonPanel1 As ComponentFactory.Krypton.Toolkit.KryptonPanel
+    Friend WithEvents butFinalizeRemoveParameters As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents butExportUnmatched As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents SFD_Tab As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents lblSelectedSize As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents lblMigStart_Environ As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_CopyFiles As Infragistics.Win.Misc.UltraLabel
+End Class

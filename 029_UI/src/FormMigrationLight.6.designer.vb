@@ -1,0 +1,59 @@
+Partial Class FormMigrationLight
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblMigStart_StartTime As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents pbjobstart As Infragistics.Win.UltraWinProgressBar.UltraProgressBar
+    Friend WithEvents UltraPictureBox3 As Infragistics.Win.UltraWinEditors.UltraPictureBox
+    Friend WithEvents lblMigStart_Environ_Deatil As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_StartTime_Deatil As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblMigStart_StartTime_ButGoNow As System.Windows.Forms.Button
+    Friend WithEvents lblMigStart_StartTime_ButCancel As System.Windows.Forms.Button
+    Friend WithEvents UltraGroupBox11 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents butBack As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnNext As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents KryptonPalette As ComponentFactory.Krypton.Toolkit.KryptonPalette
+    Friend WithEvents lblSourceSelections As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents pbarSourceSelections As Infragistics.Win.UltraWinProgressBar.UltraProgressBar
+    Friend WithEvents btnConfigureROHSource As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents chkUseROHforSource As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnConfigureROHTarget As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents chkUseROHforTarget As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkNoLDAP_Source As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkNoLDAP_Target As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents btnPickSourceFromAB As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnPickFromPasswordList As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents btnImportFromEmailList As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraTabPageControl1 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblPerformance As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents TotalMigrationProcesses As System.Windows.Forms.NumericUpDown
+    Friend WithEvents UltraLabel21 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents ChkUseFileBackingforDupeTables As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraLabel20 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lbltotalInstalledProcessors As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel39 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraTabPageControl2 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents chkAutoStartStageTwo As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraTabPageControl3 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblcustommatchenabled As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraTabPageControl4 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents BGwCheckForUpdates As System.ComponentModel.BackgroundWorker
+    Friend WithEvents UltraTabPageControl5 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents NumNotifyEveryXMins As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lvEmailAddresses As System.Windows.Forms.ListView
+    Friend WithEvents ChkSendNotications As System.Windows.Forms.CheckBox
+    Friend WithEvents UltraLabel49 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraLabel50 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cmdRemoveEmail As System.Windows.Forms.Button
+    Friend WithEvents cmdAddEmailAddress As System.Windows.Forms.Button
+    Friend WithEvents cmdTestEmail As System.Windows.Forms.Button
+    Friend WithEvents Email As System.Windows.Forms.ColumnHeader
+    Friend WithEvents UltraTabPageControl6 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents UltraGroupBox9 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents lblNotifyEnabled As ComponentFactory.Krypton.Toolkit.KryptonLabel
+
+    Friend WithEvents lbloperatingmode As ComponentFactory.Krypton.Toolkit.KryptonLabel
+End Class

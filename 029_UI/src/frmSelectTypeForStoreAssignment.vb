@@ -1,0 +1,9 @@
+''' <summary>
+''' Reads no state itself; btnOK and btnCancel close the dialog with OK or Cancel.
+''' </summary>
+Public Class frmSelectTypeForStoreAssignment
+
+    Private Sub KryptonCheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkReprovisioned.CheckedChanged, chkAssigned.CheckedChanged
+
+    End Sub
+End Class

@@ -1,0 +1,91 @@
+Imports System.Threading
+
+Public Class NetControlHost
+
+    Dim _hosts As New Dictionary(Of String, NetControl)
+    Dim _parentForm As Form = Nothing
+
+
+    Public Function AddHost(HostName As String, Optional OverrideIPAddress As Boolean = False, Optional IPAddress As System.Net.IPAddress = Nothing) As NetControl
+        Dim _hidx As String = HostName
+
+        If Not OverrideIPAddress Then
+            If HostName.Contains(".") Then
+                _hidx = Split(HostName, ".")(0)
+                If _hidx.ToLower = "www" Then
+                    _hidx = Split(HostName, ".")(1)
+                End If
+
+            End If
+        End If
+
+        If Not _hosts.ContainsKey(_hidx.ToLower) Then
+            Dim _newhost As New NetControl
+            If OverrideIPAddress Then
+                _newhost.UseThisIP = IPAddress
+            End If
+
+            _newhost.Hostname = HostName
+            MainPanel.Controls.Add(_newhost)
+            _newhost.Dock = DockStyle.Top
+            ' Docking follows z-order, so this sets where the new monitor sits in the stack.
+            _newhost.SendToBack()
+            _newhost.startICMP()
+
+            AddHandler _newhost.CollapsedChanged, AddressOf Handle_CollapsedChanged
+
+            _hosts.Add(_hidx.ToLower, _newhost)
+            AddHost = _newhost
+        Else
+            AddHost = _hosts(_hidx.ToLower)
+        End If
+    End Function
+
+    Public Sub RemoveHost(HostName As String)
+        Dim _hidx As String = HostName
+
+        If HostName.Contains(".") Then
+            _hidx = Split(HostName, ".")(0)
+            If _hidx.ToLower = "www" Then
+                _hidx = Split(HostName, ".")(1)
+            End If
+        End If
+
+        If _hosts.ContainsKey(_hidx.ToLower) Then
+            _hosts(_hidx.ToLower).stopICMP()
+            RemoveHandler _hosts(_hidx.ToLower).CollapsedChanged, AddressOf Handle_CollapsedChanged
+            MainPanel.Controls.Remove(_hosts(_hidx.ToLower))
+            _hosts.Remove(_hidx.ToLower)
+
+        End If
+    End Sub
+
+    Private Sub Handle_CollapsedChanged()
+        ' Waits a second on a pool thread so the UI isn't blocked, then marshals Refresh back to
+        ' the UI thread.
+        ThreadPool.QueueUserWorkItem(Sub()
+                                         Thread.Sleep(1000)
+                                         MainPanel.BeginInvoke(Sub()
+                                                                   MainPanel.Refresh()
+                                                               End Sub)
+                                     End Sub)
+    End Sub
+
+    Private Sub NetControlHost_Load(sender As Object, e As EventArgs) Handles Me.Load
+
+        ' The parent form is only known once the control is sited. Without one, closing never
+        ' stops monitoring.
+        _parentForm = Me.FindForm()
+        If _parentForm IsNot Nothing Then
+            AddHandler _parentForm.FormClosing, AddressOf Handler_ParentFormClosing
+        End If
+
+    End Sub
+
+    Private Sub Handler_ParentFormClosing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        For Each _n In _hosts
+            _n.Value.stopICMP()
+        Next
+    End Sub
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmProfConfig
+    Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
+
+    Friend WithEvents btnProfileRename As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Friend WithEvents btnStartupDialog As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Friend WithEvents btnProfileUpdateFilepuf As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Friend WithEvents btnConfigFile As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Friend WithEvents KryptonCheckSet As ComponentFactory.Krypton.Toolkit.KryptonCheckSet
+    Friend WithEvents KryptonPalette As ComponentFactory.Krypton.Toolkit.KryptonPalette
+    Friend WithEvents btnSaveConfig As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Friend WithEvents lbl1 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents btnBrowsePUFFile As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents txtPUFFile As TextWithLabel
+    Friend WithEvents KryptonWrapLabel1 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents grpShowUpdateWindow As ComponentFactory.Krypton.Toolkit.KryptonGroup
+    Friend WithEvents optUseDefaultText As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Friend WithEvents btnBrowseBitmap As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents txtBitmapLocation As ComponentFactory.Krypton.Toolkit.KryptonTextBox
+    Friend WithEvents txtCustomText As ComponentFactory.Krypton.Toolkit.KryptonTextBox
+    Friend WithEvents optUseBitmap As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Friend WithEvents optUseCustomText As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Friend WithEvents chkShowUpdateWindow As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents KryptonWrapLabel2 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents chkRenameProfileAfterUpdate As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents lbl2 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents cboUpdateMode As ComponentFactory.Krypton.Toolkit.KryptonComboBox
+    Friend WithEvents KryptonWrapLabel3 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents KryptonLabel2 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents KryptonLabel1 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents cboPFFavorites As ComponentFactory.Krypton.Toolkit.KryptonComboBox
+    Friend WithEvents cboHeaderMode As ComponentFactory.Krypton.Toolkit.KryptonComboBox
+    Friend WithEvents KryptonWrapLabel4 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents chkCopyPSTLocallyBeforeReconnect As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents btnBrowsePSTFolder As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents txtPSTLocation As TextWithLabel
+    Friend WithEvents KryptonWrapLabel5 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents btnBrowseLogsPath As ComponentFactory.Krypton.Toolkit.KryptonButton
+    Friend WithEvents txtLogsPath As TextWithLabel
+    Friend WithEvents KryptonWrapLabel6 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Friend WithEvents txtTimeout As ComponentFactory.Krypton.Toolkit.KryptonTextBox
+    Friend WithEvents lblTimeout As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents optGatherMailboxDetails As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Friend WithEvents optDoNotGatherMailboxDetails As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Friend WithEvents page_ROH As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents grpROHSettings As ComponentFactory.Krypton.Toolkit.KryptonGroup
+    Friend WithEvents txtExchangeProxyServer As TextWithLabel
+    Friend WithEvents txtExchangePrincipalName As TextWithLabel
+    Friend WithEvents cboROHAuthenticationMode As ComponentFactory.Krypton.Toolkit.KryptonComboBox
+    Friend WithEvents KryptonLabel4 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents chkHTTPonSlow As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents chkUseSSLOnly As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents chkHTTPonFast As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents chkUseExchangePrincipalName As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+End Class

@@ -1,0 +1,41 @@
+Partial Class frmProfConfig
+    Inherits ComponentFactory.Krypton.Toolkit.KryptonForm
+    Friend WithEvents KryptonWrapLabel20 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents KryptonWrapLabelThisOptionIsMostCommonlyUsedForOffice365Connections As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents chkMapiAuthAnon As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents page_OST_Slider As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Private WithEvents trkOstAge2013 As ComponentFactory.Krypton.Toolkit.KryptonTrackBar
+    Private WithEvents lblOfflineDataAgeLimitdataOlderThanSelectedRemainsInMailbox As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents btnCachedModeSlider As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Private WithEvents lblOL2013Age As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents chkPreserveExistingValueFirst As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Private WithEvents lblOSTage As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents KryptonLabel8 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents lblOL2016age As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents trkOstAge2016 As ComponentFactory.Krypton.Toolkit.KryptonTrackBar
+    Private WithEvents KryptonLabel10 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents KryptonLabel7 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents page_OutlookRunning As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Private WithEvents grpOutlookOpenActions As ComponentFactory.Krypton.Toolkit.KryptonGroup
+    Private WithEvents KryptonBorderEdge1 As ComponentFactory.Krypton.Toolkit.KryptonBorderEdge
+    Private WithEvents chkOutlookRunningReopenAfterForceClose As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Private WithEvents KryptonWrapLabel26 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents KryptonWrapLabel25 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents KryptonWrapLabel24 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents KryptonWrapLabel23 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents optOutlookRunningCloseWithoutPrompt As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Private WithEvents optOutlookRunningPromptAndClose As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Private WithEvents optOutlookRunningPromptAndWait As ComponentFactory.Krypton.Toolkit.KryptonRadioButton
+    Private WithEvents KryptonWrapLabel22 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents chkOutlookRunning As ComponentFactory.Krypton.Toolkit.KryptonCheckBox
+    Friend WithEvents chkOutlookRunningPage As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+    Private WithEvents txtOutlookRunningDelayValue As ComponentFactory.Krypton.Toolkit.KryptonNumericUpDown
+    Private WithEvents lblOutlookRunningSecondsToDelay As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents lblSourceOrgGuid As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents page_OL2016Autodiscover As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Private WithEvents KryptonLabel9 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Private WithEvents txtOL2016Autodiscover As ComponentFactory.Krypton.Toolkit.KryptonTextBox
+    Private WithEvents KryptonWrapLabel27 As ComponentFactory.Krypton.Toolkit.KryptonWrapLabel
+    Private WithEvents KryptonLabel6 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents chkOL2016Autodiscover As ComponentFactory.Krypton.Toolkit.KryptonCheckButton
+End Class
