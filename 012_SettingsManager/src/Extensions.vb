@@ -9,4 +9,19 @@ Friend Module Extensions
         Return Path.GetFileName(rk.Name)
     End Function
 
+    ' Copies the key with its values and subkeys, depth-first, to newName under parent.
+    <Runtime.CompilerServices.Extension>
+    Public Function CopySubTree(rk As RegistryKey, parent As RegistryKey, newName As String) As RegistryKey
+        Dim copy = parent.CreateSubKey(newName)
+        For Each name In rk.GetValueNames
+            copy.SetValue(name, rk.GetValue(name, Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames), rk.GetValueKind(name))
+        Next
+        For Each child In rk.GetSubKeyNames
+            Using src = rk.OpenSubKey(child)
+                src.CopySubTree(copy, child).Close()
+            End Using
+        Next
+        Return copy
+    End Function
+
 End Module
