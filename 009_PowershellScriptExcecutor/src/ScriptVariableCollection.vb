@@ -26,7 +26,7 @@ Public Class ScriptVariableCollection
     ''' Each item goes through Add, so bound controls get one ListChanged event per item.
     ''' </summary>
     Public Sub AddRange(values As IEnumerable(Of ScriptVariable))
-        For Each item In values
+        For Each item As ScriptVariable In values
             Me.Add(item)
         Next
     End Sub

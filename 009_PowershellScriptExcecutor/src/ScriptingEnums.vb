@@ -9,4 +9,10 @@ Public Enum ScriptingLevels
     Low
     Medium
     High
+    LowAccess = Low
+    Normal = Medium
+    HighAccess = High
+    All = Low
+    Standard = Medium
+    Advanced = High
 End Enum
