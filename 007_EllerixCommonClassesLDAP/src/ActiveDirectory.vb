@@ -211,7 +211,7 @@ Public Class ActiveDirectory
     ''' <param name="FailedGCs">
     ''' Keeps a list of GCs that failed to connect.
     ''' </param>
-    Public Shared Function GetFirstGCInDomain(ByVal Entry As DirectoryEntry, ByVal SortSameSiteGCsToTop As Boolean, Optional ByRef FailedGCs As String = Nothing) As DirectoryEntry
+    Public Shared Function GetFirstGCInDomain(ByVal Entry As DirectoryEntry, Optional ByVal SortSameSiteGCsToTop As Boolean = True, Optional ByRef FailedGCs As String = Nothing) As DirectoryEntry
         Dim fgcs As New StringBuilder
         Dim gc As DirectoryEntry = Nothing
         Try

@@ -531,7 +531,7 @@ Public Class Common
         End If
     End Sub
 
-    Public Shared Sub SetProp(ByVal DE As System.DirectoryServices.DirectoryEntry, ByVal PropName As String, ByVal Value As Object, ByVal CommmitChanges As Boolean)
+    Public Shared Sub SetProp(ByVal DE As System.DirectoryServices.DirectoryEntry, ByVal PropName As String, ByVal Value As Object, Optional ByVal CommmitChanges As Boolean = False)
         If DE Is Nothing Then Throw New ArgumentNullException("DE")
 
         Try
@@ -857,7 +857,7 @@ Public Class Common
     Public Shared Function GetFirstMatchFromMultiValueString(ByVal DE As System.DirectoryServices.DirectoryEntry, ByVal MultiValuedPropName As String, ByVal RegexPattern As String, Optional ByVal RegexOptions As RegexOptions = RegexOptions.IgnoreCase) As String
         ' Values are read in range order, and the first value matching the pattern is returned.
         ' Nothing is returned when none match.
-        For Each Val In GetLargeStringPropArray(DE, MultiValuedPropName)
+        For Each Val As String In GetLargeStringPropArray(DE, MultiValuedPropName)
             If Regex.IsMatch(Val, RegexPattern, RegexOptions) Then
                 Return Val
             End If
@@ -2066,6 +2066,10 @@ Public Class Common
         End Using
 
         Return RetList.ToArray()
+    End Function
+
+    Public Shared Function CreateDirectorySearcher(ByVal CacheResults As Boolean, ByVal RootDE As DirectoryEntry, ByVal Scope As SearchScope) As DirectorySearcher
+        Return CreateDirectorySearcher(CacheResults, RootDE, Scope, "(objectClass=*)")
     End Function
 
     Public Shared Function CreateDirectorySearcher(ByVal CacheResults As Boolean, ByVal RootDE As DirectoryEntry, ByVal Scope As SearchScope, ByVal Filter As String, ParamArray PropertiesToLoad() As String) As DirectorySearcher

@@ -1303,7 +1303,7 @@ Public Class Utilities
                 CreateEllerixSystemMailbox(Common.GetDefaultRootEntry(MDBEntry), mbxVersion, EllerixSysMbxString)
             Catch ex As Exception
                 Dim ContainerDN As String = "cn=Users"
-                Using RegKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Softare\Ellerix\LDAP\Control")
+                Using RegKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Ellerix\LDAP\Control")
                     If RegKey IsNot Nothing Then
                         ContainerDN = CStr(RegKey.GetValue("EllerixSystemMailboxLocation", "cn=Users"))
                     End If
