@@ -7,12 +7,11 @@ using System.Windows.Forms;
 
 namespace ComponentFactory.Krypton.Toolkit
 {
-    [TypeConverter(typeof(ExpandableObjectConverter))]
-    public class Values
+    public class ContentValues
     {
         readonly Control _c;
         Image _image;
-        public Values(Control c) { _c = c; }
+        public ContentValues(Control c) { _c = c; }
         public string Text { get => _c.Text; set => _c.Text = value; }
         public string Heading { get => Text; set => Text = value; }
         public string ExtraText { get; set; }
@@ -41,9 +40,9 @@ namespace ComponentFactory.Krypton.Toolkit
     {
         public PaletteMode PaletteMode { get; set; }
         public VisualOrientation Orientation { get; set; }
-        public KryptonLabel() { Values = new Values(this); AutoSize = true; }
+        public KryptonLabel() { Values = new ContentValues(this); AutoSize = true; }
         protected override void OnPaint(PaintEventArgs e) { base.OnPaint(e); Values.Paint(e); }
-        public Values Values { get; }
+        public ContentValues Values { get; }
         public LabelStyle LabelStyle { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
         public PaletteState StateNormal { get; } = new PaletteState();
@@ -52,7 +51,6 @@ namespace ComponentFactory.Krypton.Toolkit
     public class KryptonWrapLabel : Label
     {
         public PaletteMode PaletteMode { get; set; }
-        public LabelStyle LabelStyle { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
     }
 
@@ -61,8 +59,6 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteState StateDisabled { get; } = new PaletteState();
         public void BeginInit() { }
         public void EndInit() { }
-        public KryptonPanel() { }
-        public KryptonPanel(IContainer container) { }
         public PaletteState StateCommon { get; } = new PaletteState();
         public PaletteState StateNormal { get; } = new PaletteState();
         public PaletteBackStyle PanelBackStyle { get; set; }
@@ -72,20 +68,19 @@ namespace ComponentFactory.Krypton.Toolkit
     public class KryptonButton : Button
     {
         public VisualOrientation Orientation { get; set; }
-        public KryptonButton() { Values = new Values(this); }
-        public Values Values { get; }
+        public KryptonButton() { Values = new ContentValues(this); }
+        public ContentValues Values { get; }
         public ButtonStyle ButtonStyle { get; set; }
         public PaletteMode PaletteMode { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
-        public PaletteState StateNormal { get; } = new PaletteState();
         public PaletteState OverrideFocus { get; } = new PaletteState();
     }
 
     public class KryptonCheckBox : CheckBox
     {
         public VisualOrientation CheckPosition { get; set; }
-        public KryptonCheckBox() { Values = new Values(this); }
-        public Values Values { get; }
+        public KryptonCheckBox() { Values = new ContentValues(this); AutoSize = true; }
+        public ContentValues Values { get; }
         public LabelStyle LabelStyle { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
     }
@@ -93,17 +88,16 @@ namespace ComponentFactory.Krypton.Toolkit
     public class KryptonRadioButton : RadioButton
     {
         public PaletteState StateNormal { get; } = new PaletteState();
-        public KryptonRadioButton() { Values = new Values(this); }
-        public Values Values { get; }
-        public LabelStyle LabelStyle { get; set; }
+        public KryptonRadioButton() { Values = new ContentValues(this); AutoSize = true; }
+        public ContentValues Values { get; }
         public PaletteState StateCommon { get; } = new PaletteState();
     }
 
     public class KryptonCheckButton : CheckBox
     {
         public ButtonStyle ButtonStyle { get; set; }
-        public KryptonCheckButton() { Values = new Values(this); Appearance = Appearance.Button; }
-        public Values Values { get; }
+        public KryptonCheckButton() { Values = new ContentValues(this); Appearance = Appearance.Button; }
+        public ContentValues Values { get; }
         public PaletteState StateCommon { get; } = new PaletteState();
     }
 
@@ -171,8 +165,8 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteState OverrideFocus { get; } = new PaletteState();
         public PaletteState OverrideVisited { get; } = new PaletteState();
         public PaletteState OverrideNotVisited { get; } = new PaletteState();
-        public KryptonLinkLabel() { Values = new Values(this); }
-        public Values Values { get; }
+        public KryptonLinkLabel() { Values = new ContentValues(this); AutoSize = true; }
+        public ContentValues Values { get; }
         public KryptonLinkBehavior LinkBehavior { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
     }
@@ -215,15 +209,16 @@ namespace ComponentFactory.Krypton.Toolkit
         public LabelStyle ToolTipStyle { get; set; }
         public string ToolTipBody { get; set; }
         public bool AllowInheritToolTipTitle { get; set; }
-        public readonly Button Button = new Button { AutoSize = true, Dock = DockStyle.Right };
+        internal readonly Button Button = new Button { AutoSize = true, Dock = DockStyle.Right };
         PaletteButtonSpecStyle _type;
+        bool _visible = true;
         ButtonEnabled _enabled = ButtonEnabled.Container;
         public ButtonSpec() { Button.Click += (s, e) => Click?.Invoke(this, e); }
         public event EventHandler Click;
         public void PerformClick() { if (_enabled != ButtonEnabled.False) Click?.Invoke(this, EventArgs.Empty); }
         public string Text { get => Button.Text; set => Button.Text = value; }
         public Image Image { get => Button.Image; set { Button.Image = value; Button.TextImageRelation = TextImageRelation.ImageBeforeText; } }
-        public bool Visible { get => Button.Visible; set => Button.Visible = value; }
+        public bool Visible { get => _visible; set => Button.Visible = _visible = value; }
         public ButtonEnabled Enabled { get => _enabled; set { _enabled = value; Button.Enabled = value != ButtonEnabled.False; } }
         public PaletteButtonSpecStyle Type { get => _type; set { _type = value; if (string.IsNullOrEmpty(Text)) Text = value.ToString(); } }
         public PaletteButtonStyle Style { get; set; }
@@ -249,15 +244,14 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteState StateNormal { get; } = new PaletteState();
         public KryptonHeader()
         {
-            Values = new Values(this);
+            Values = new ContentValues(this);
             ButtonSpecs = new ButtonSpecCollection<ButtonSpecAny>(s => Controls.Add(s.Button));
             Dock = DockStyle.Top; TextAlign = ContentAlignment.MiddleLeft; Height = 28;
         }
         protected override void OnPaint(PaintEventArgs e) { base.OnPaint(e); Values.Paint(e); }
-        public Values Values { get; }
+        public ContentValues Values { get; }
         public ButtonSpecCollection<ButtonSpecAny> ButtonSpecs { get; }
         public HeaderStyle HeaderStyle { get; set; }
-        public VisualOrientation Orientation { get; set; }
         public PaletteMode PaletteMode { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
     }
@@ -277,8 +271,8 @@ namespace ComponentFactory.Krypton.Toolkit
         public LabelStyle CaptionStyle { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
-        public KryptonGroupBox() { Values = new Values(this); Controls.Add(Panel); }
-        public Values Values { get; }
+        public KryptonGroupBox() { Values = new ContentValues(this); Controls.Add(Panel); }
+        public ContentValues Values { get; }
         public KryptonPanel Panel { get; } = new KryptonPanel { Dock = DockStyle.Fill };
         public PaletteState StateCommon { get; } = new PaletteState();
     }
@@ -287,7 +281,7 @@ namespace ComponentFactory.Krypton.Toolkit
     {
         public Cursor PrimaryHeaderCursor { get => _primary.Cursor; set => _primary.Cursor = value; }
         public Cursor SecondaryHeaderCursor { get => _secondary.Cursor; set => _secondary.Cursor = value; }
-        bool _collapsed;
+        bool _collapsed, _secondaryVisible = true;
         public void BeginInit() { }
         public void EndInit() { }
         public bool Collapsed
@@ -306,13 +300,11 @@ namespace ComponentFactory.Krypton.Toolkit
             ButtonSpecs = new ButtonSpecCollection<ButtonSpecHeaderGroup>(s => (s.HeaderLocation == HeaderLocation.SecondaryHeader ? _secondary : _primary).Controls.Add(s.Button));
         }
         public KryptonPanel Panel { get; } = new KryptonPanel { Dock = DockStyle.Fill };
-        public Values ValuesPrimary => _primary.Values;
-        public Values ValuesSecondary => _secondary.Values;
+        public ContentValues ValuesPrimary => _primary.Values;
+        public ContentValues ValuesSecondary => _secondary.Values;
         public ButtonSpecCollection<ButtonSpecHeaderGroup> ButtonSpecs { get; }
-        public bool HeaderVisiblePrimary { get => _primary.Visible; set => _primary.Visible = value; }
-        public bool HeaderVisibleSecondary { get => _secondary.Visible; set => _secondary.Visible = value; }
+        public bool HeaderVisibleSecondary { get => _secondaryVisible; set => _secondary.Visible = _secondaryVisible = value; }
         public HeaderStyle HeaderStylePrimary { get; set; }
-        public HeaderStyle HeaderStyleSecondary { get; set; }
         public PaletteState StateCommon { get; } = new PaletteState();
         public PaletteState StateNormal { get; } = new PaletteState();
     }

@@ -1,5 +1,4 @@
 // Stand-in for the Krypton toolkit (ComponentFactory.Krypton.Toolkit): look settings, which are only stored.
-using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 
@@ -7,28 +6,27 @@ namespace ComponentFactory.Krypton.Toolkit
 {
     public enum PaletteRelativeAlign { Inherit = -1, Near, Center, Far }
     public enum PaletteRelativeEdgeAlign { Inherit = -1, Near, Far }
-    [System.Flags] public enum PaletteDrawBorders { None = 0, Top = 1, Bottom = 2, Left = 4, Right = 8, BottomLeftRight = 14, All = 15 }
-    public enum PaletteMode { Global, ProfessionalSystem, ProfessionalOffice2003, Office2007Blue, Office2007Silver, Office2007Black, Office2010Blue, Office2010Silver, Office2010Black, Custom }
-    public enum PaletteModeManager { ProfessionalSystem, Office2007Blue, Office2010Black, Custom }
-    public enum RendererMode { Inherit, Office2010 }
+    [System.Flags] public enum PaletteDrawBorders { Top = 1, Bottom = 2, Left = 4, Right = 8, BottomLeftRight = 14, All = 15 }
+    public enum PaletteMode { ProfessionalSystem, ProfessionalOffice2003, Office2007Blue, Office2007Silver, Office2007Black, Office2010Blue, Office2010Silver, Office2010Black }
+    public enum PaletteModeManager { Office2007Blue, Office2010Black, Custom }
+    public enum RendererMode { Office2010 }
     public enum LabelStyle { NormalControl, TitlePanel, ToolTip, SuperTip }
-    public enum HeaderStyle { Primary, Secondary, DockInactive, Form, WindowsXPCommand, Custom1 }
+    public enum HeaderStyle { Secondary, DockInactive, Form, WindowsXPCommand, Custom1 }
     public enum PaletteBackStyle { PanelClient, PanelAlternate, PanelStandalone, ControlClient, ControlAlternate, GridBackgroundList, GridBackgroundSheet, GridHeaderRowSheet, GroupPanelBreadCrumb, InputControlStandalone }
-    public enum PaletteButtonStyle { Inherit, Standalone, Cluster, PanelClient }
-    public enum ButtonStyle { Standalone, ButtonSpec }
-    public enum PaletteButtonSpecStyle { Generic, Context, ArrowUp, ArrowDown, ArrowLeft, ArrowRight, FormClose, PinHorizontal, PinVertical, WorkspaceRestore }
+    public enum PaletteButtonStyle { Standalone, Cluster, PanelClient }
+    public enum ButtonStyle { ButtonSpec }
+    public enum PaletteButtonSpecStyle { Context, ArrowUp, ArrowDown, ArrowLeft, ArrowRight, FormClose, PinHorizontal, PinVertical, WorkspaceRestore }
     public enum HeaderLocation { PrimaryHeader, SecondaryHeader }
     public enum ButtonEnabled { Container, True, False }
-    public enum InheritBool { Inherit, True, False }
-    public enum VisualOrientation { Top, Bottom, Left, Right }
-    public enum PaletteRectangleAlign { Inherit, Local, Control, Form }
-    public enum PaletteColorStyle { Inherit, Solid, Linear, LinearVertical, LinearLeftAndRight, Dashed, GlassCheckedFull, RaisedForm }
-    public enum PaletteTextTrim { Inherit, EllipsisWord }
-    public enum PaletteImageStyle { Inherit, TopLeft, TileFlipXY }
-    public enum KryptonLinkBehavior { AlwaysUnderline, HoverUnderline, NeverUnderline }
-    public enum DataGridViewStyle { List, Sheet, Custom, Mixed }
+    public enum InheritBool { True, False }
+    public enum VisualOrientation { Left, Right }
+    public enum PaletteRectangleAlign { Local, Form }
+    public enum PaletteColorStyle { Linear, LinearVertical, LinearLeftAndRight, Dashed, GlassCheckedFull, RaisedForm }
+    public enum PaletteTextTrim { EllipsisWord }
+    public enum PaletteImageStyle { TopLeft, TileFlipXY }
+    public enum KryptonLinkBehavior { NeverUnderline }
+    public enum DataGridViewStyle { Mixed }
 
-    [TypeConverter(typeof(ExpandableObjectConverter))]
     public class PaletteState
     {
         PaletteState _content, _shortText, _longText, _border, _back, _image, _header, _headerPrimary, _headerSecondary, _headerRow, _headerColumn, _background, _comboBox;

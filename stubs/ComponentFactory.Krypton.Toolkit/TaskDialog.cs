@@ -7,7 +7,7 @@ using System.Windows.Forms;
 
 namespace ComponentFactory.Krypton.Toolkit
 {
-    [Flags] public enum TaskDialogButtons { None = 0, OK = 1, Yes = 2, No = 4, Cancel = 8 }
+    [Flags] public enum TaskDialogButtons { OK = 1, Yes = 2, Cancel = 8 }
 
     public class KryptonTaskDialogCommand : Component
     {
@@ -42,7 +42,7 @@ namespace ComponentFactory.Krypton.Toolkit
                     radios[r] = c; flow.Controls.Add(r);
                 }
                 var buttons = new FlowLayoutPanel { AutoSize = true, Anchor = AnchorStyles.Right };
-                foreach (var (flag, res) in new[] { (TaskDialogButtons.OK, DialogResult.OK), (TaskDialogButtons.Yes, DialogResult.Yes), (TaskDialogButtons.No, DialogResult.No), (TaskDialogButtons.Cancel, DialogResult.Cancel) })
+                foreach (var (flag, res) in new[] { (TaskDialogButtons.OK, DialogResult.OK), (TaskDialogButtons.Yes, DialogResult.Yes), (TaskDialogButtons.Cancel, DialogResult.Cancel) })
                     if ((CommonButtons & flag) != 0) buttons.Controls.Add(new Button { Text = flag.ToString(), DialogResult = res });
                 flow.Controls.Add(buttons);
                 if (!string.IsNullOrEmpty(FooterText)) flow.Controls.Add(new Label { Text = FooterText, AutoSize = true, MaximumSize = new Size(450, 0) });
