@@ -11,7 +11,7 @@ Partial Public Class Condition(Of ObjectType)
             ''' property name of the object model
             ''' </summary>
             ''' <param name="name">property name</param>
-            Default Public ReadOnly Property Prop(name$, valueType As Type, [operator] As FilterOperator, propValue As Object) As ContinueOrEnd
+            Default Public Overloads ReadOnly Property Prop(name$, valueType As Type, [operator] As FilterOperator, propValue As Object) As ContinueOrEnd
                 Get
                     ' next1 stays Nothing when valueType matches no branch or the operator has
                     ' no Case in the chosen branch. Enum, Char and any other unlisted type all

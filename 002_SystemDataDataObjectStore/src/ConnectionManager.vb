@@ -93,7 +93,7 @@ Friend Class ConnectionManager
       Dim db As RegexGet = New RegexGet
       _dbcn(dataSource).BindFunction(New SQLiteFunctionAttribute("RegexGet", 2, FunctionType.Scalar, SQLiteFunctionFlags.Deterministic), db)
       Dim dotNet As DotNetUTC = New DotNetUTC
-      _dbcn(dataSource).BindFunction(New SQLiteFunctionAttribute("DotNetUTC", 2, FunctionType.Scalar, SQLiteFunctionFlags.Deterministic), dotNet)
+      _dbcn(dataSource).BindFunction(New SQLiteFunctionAttribute("DotNetUTC", 0, FunctionType.Scalar, SQLiteFunctionFlags.Deterministic), dotNet)
 
       Try
         Using cmd As SQLiteCommand = _dbcn(dataSource).CreateCommand

@@ -17,11 +17,11 @@ Friend Class DataObjectGetValue
             Dim DO_Data As DataObject = DataObject.FromBytes(args(0), True)
             Dim o = DO_Data(args(1))
             ' Values are converted into types SQLite can store and compare: Date as Int64 ticks,
-            ' Guid as 16 bytes, Version as text, Boolean as 1 or 0.
+            ' Guid as hyphenated text (the form GuidOperator binds), Version as text, Boolean as 1 or 0.
             If TypeOf o Is Date Then
                 Return CDate(o).Ticks
             ElseIf TypeOf o Is Guid Then
-                Return CType(o, Guid).ToByteArray
+                Return CType(o, Guid).ToString("d")
             ElseIf TypeOf o Is Version Then
                 Return CType(o, Version).ToString
             ElseIf TypeOf o Is Boolean Then

@@ -318,7 +318,7 @@ Partial Public Class DataStore(Of ObjectType)
         End Get
     End Property
 
-    Public Sub CreateWhenChangedMetaProperty(indexed As Boolean)
+    Public Sub CreateWhenChangedMetaProperty(Optional indexed As Boolean = False)
         Using t = StorageGroup.CN.BeginTransaction(IsolationLevel.ReadCommitted)
             Dim rollback = False
             Try
@@ -386,7 +386,7 @@ Partial Public Class DataStore(Of ObjectType)
         End Get
     End Property
 
-    Public Sub CreateWhenCreatedMetaProperty(indexed As Boolean)
+    Public Sub CreateWhenCreatedMetaProperty(Optional indexed As Boolean = False)
         Using t = StorageGroup.CN.BeginTransaction(IsolationLevel.ReadCommitted)
             Dim rollback = False
             Try

@@ -68,7 +68,7 @@ Public Class SettingsStore
             If value Is Nothing Then
                 _store.Remove(_store.FindObjectID(("category", category), ("name", name)))
             Else
-                _store.Upsert({"category", "name"}, (category, name, value))
+                _store.Upsert({"category", "name"}, (name, category, value))
             End If
         End Set
     End Property
