@@ -76,7 +76,7 @@ Friend Class ProxyHostUI
                 optionString = optionString & curChoice & " = " & choice.Label & vbTab & vbTab & choice.HelpMessage & vbNewLine
                 curChoice += 1
             Next
-            Return InputBox(message & vbNewLine & optionString, "Choose", Constants.vbDefault)
+            Return InputBox(message & vbNewLine & optionString, "Choose", "")
         End If
 
     End Function

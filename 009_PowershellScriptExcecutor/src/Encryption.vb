@@ -1,4 +1,4 @@
-' Symmetric decryption of the stored event scripts (ScriptExecutor.LoadScripts).
+' Symmetric encryption of the stored event scripts (written by the script picker, read by ScriptExecutor.LoadScripts).
 Imports System.Security.Cryptography
 
 Namespace Encryption
@@ -12,22 +12,33 @@ Namespace Encryption
     Public Class Symmetric
         Public Enum Provider
             RC2
+            TripleDES
         End Enum
 
         Private ReadOnly _alg As SymmetricAlgorithm
         Private ReadOnly _defaultIV As Boolean
 
         Public Sub New(provider As Provider, useDefaultInitializationVector As Boolean)
-            _alg = RC2.Create()
+            _alg = If(provider = Provider.TripleDES, CType(New TripleDESCryptoServiceProvider, SymmetricAlgorithm), RC2.Create())
             _defaultIV = useDefaultInitializationVector
         End Sub
 
-        ' The key is the given bytes; the default IV is the key's first block.
+        ' The key is the SHA-256 of the given bytes cut to the algorithm's largest key size (the
+        ' callers' all-zero key material is a weak TripleDES key); the default IV is the key material's first block.
         Public Function Decrypt(encrypted As Data, key As Data) As Data
+            Return Transform(encrypted, key, False)
+        End Function
+
+        Public Function Encrypt(plain As Data, key As Data) As Data
+            Return Transform(plain, key, True)
+        End Function
+
+        Private Function Transform(input As Data, key As Data, encrypt As Boolean) As Data
             Dim iv(_alg.BlockSize \ 8 - 1) As Byte
             If _defaultIV Then Array.Copy(key.Bytes, iv, Math.Min(iv.Length, key.Bytes.Length))
-            Using d = _alg.CreateDecryptor(key.Bytes, iv)
-                Return New Data(d.TransformFinalBlock(encrypted.Bytes, 0, encrypted.Bytes.Length))
+            Dim k = SHA256.Create().ComputeHash(key.Bytes).Take(_alg.LegalKeySizes(0).MaxSize \ 8).ToArray
+            Using t = If(encrypt, _alg.CreateEncryptor(k, iv), _alg.CreateDecryptor(k, iv))
+                Return New Data(t.TransformFinalBlock(input.Bytes, 0, input.Bytes.Length))
             End Using
         End Function
     End Class

@@ -1,6 +1,7 @@
 Public Enum EventTriggerType
     BeforeEvent
     AfterEvent
+    ProcessWithManualStart
 End Enum
 ''' <summary>
 ''' Values follow declaration order, Low 0 to High 2, so reordering changes comparisons.

@@ -11,6 +11,7 @@ Imports ExtensionsAndUtils
 ''' Holds a value with the type it came from. Its conversions and comparisons use Visual Basic's
 ''' runtime conversion of Value, so a failed conversion throws at the call site.
 ''' </summary>
+<Serializable>
 Public Class CoreType
     Inherits TypelessObject
 

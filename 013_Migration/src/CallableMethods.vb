@@ -13,4 +13,7 @@ Public Enum CallableMethods
     ModifyTargetFolder
     InitializeSource
     InitializeTarget
+    InitSourceMapiStoreData
+    InitTargetMapiStoreData
+    PostMessageCopy
 End Enum

@@ -100,7 +100,7 @@ Public Class PSBridge
         End If
         ' A nonzero Count converts to True. An empty or missing dictionary adds nothing.
         If startupVariables IsNot Nothing AndAlso startupVariables.Count Then
-            For Each Variable In startupVariables
+            For Each Variable As KeyValuePair(Of String, Object) In startupVariables
                 ' The variable's description is set to its own name.
                 _iss.Variables.Add(New SessionStateVariableEntry(Variable.Key, Variable.Value, Variable.Key))
             Next

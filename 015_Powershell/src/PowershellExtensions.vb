@@ -33,7 +33,7 @@ Public Module PowerShellExtensions
             Return Not String.IsNullOrEmpty(obj.Value)
         ElseIf TypeOf obj.Value Is IEnumerable Then
             ' The first element found is enough. An empty sequence gives False.
-            For Each val In obj.Value
+            For Each val As Object In obj.Value
                 Return True
             Next
 
@@ -113,12 +113,12 @@ Public Module PowerShellExtensions
             Return obj.BaseObject
         ElseIf GetType(AsType) Is GetType(String) Then
             ' This uses the wrapper's ToString, not the base object's.
-            Return obj.ToString
+            Return CObj(obj.ToString)
         Else
             RealValue = obj.BaseObject
 
             If GetType(AsType) Is GetType(Collection(Of PSObject)) AndAlso TypeOf RealValue Is PSObject Then
-                Return New Collection(Of PSObject)(New PSObject() {RealValue})
+                Return CObj(New Collection(Of PSObject)(New PSObject() {RealValue}))
             ElseIf GetType(AsType).IsArray Then
                 If TypeOf RealValue Is Array Then
                     ' With the same element type the original array is returned as-is.
@@ -129,7 +129,7 @@ Public Module PowerShellExtensions
                         For Each v In RealValue
                             strings.Add(v.ToString)
                         Next
-                        Return strings.ToArray
+                        Return CObj(strings.ToArray)
                     End If
                 End If
             End If
@@ -145,9 +145,9 @@ Public Module PowerShellExtensions
                         For Each v In RealValue
                             strings.Add(v.ToString)
                         Next
-                        Return strings.ToArray
+                        Return CObj(strings.ToArray)
                     ElseIf Not DirectCast(RealValue, IEnumerable).GetEnumerator.MoveNext Then
-                        Return Array.CreateInstance(GetType(AsType).GetElementType, 0)
+                        Return CObj(Array.CreateInstance(GetType(AsType).GetElementType, 0))
                     Else
                         Dim values As New ArrayList
                         For Each v In DirectCast(RealValue, IEnumerable)
@@ -157,7 +157,7 @@ Public Module PowerShellExtensions
                         ' If the elements cannot be converted to the element type, the exception
                         ' is dropped and Nothing is returned.
                         Try
-                            Return values.ToArray(GetType(AsType).GetElementType)
+                            Return CObj(values.ToArray(GetType(AsType).GetElementType))
                         Catch ex As Exception
 
                         End Try
@@ -452,10 +452,10 @@ Public Module PowerShellExtensions
             If TypeOf val Is ValueType Then
                 Return val
             ElseIf GetType(ValueType) Is GetType(String) Then
-                Return val.ToString
+                Return CObj(val.ToString)
             Else
                 If GetType(ValueType) Is GetType(Collection(Of PSObject)) AndAlso TypeOf val Is PSObject Then
-                    Return New Collection(Of PSObject)(New PSObject() {val})
+                    Return CObj(New Collection(Of PSObject)(New PSObject() {val}))
                 ElseIf GetType(ValueType).IsArray Then
                     If TypeOf val Is Array Then
                         If GetType(ValueType).GetElementType Is val.GetType.GetElementType Then
@@ -478,7 +478,7 @@ Public Module PowerShellExtensions
                         For Each v In val
                             strings.Add(v.ToString)
                         Next
-                        Return strings.ToArray
+                        Return CObj(strings.ToArray)
                     Else
                         Return DefaultValue
                     End If

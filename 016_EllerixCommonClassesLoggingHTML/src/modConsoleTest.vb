@@ -150,10 +150,10 @@ fillHeader();"
             ' The text log is read as UTF-16 (Encoding.Unicode).
             Dim logLines As String() = File.ReadAllLines("c:\logtest.txt", System.Text.Encoding.Unicode)
             logEntry = New List(Of String)
-            For Each line As String In logLines
+            For Each line As String In logLines.Concat({"["})
                 ' A line starting with "[" begins a new entry. The lines before it belong to the
                 ' buffered entry, which is written out here before the new one starts.
-                If line.StartsWith("[") Then
+                If line.StartsWith("[") AndAlso logEntry.Count > 0 Then
                     ' An entry is an error if any of its lines contained "error" in any case.
                     If IsError Then
                         xl.LogError(String.Join(vbCrLf, logEntry.ToArray))

@@ -1,6 +1,6 @@
 using System;
 using System.Diagnostics;
-using EllerixADHelperClass.EllerixADHelper;
+using static Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper;
 
 namespace Ellerix.TORRADORCommon.DomainObjects
 {
