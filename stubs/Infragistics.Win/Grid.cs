@@ -43,10 +43,8 @@ namespace Infragistics.Win.UltraWinDataSource
         UltraDataRow(DataRow r) { Row = r; }
         internal static UltraDataRow For(DataRow r) => map.GetValue(r, x => new UltraDataRow(x));
         public object this[string key] { get => GetCellValue(key); set => SetCellValue(key, value); }
-        public object this[int index] { get => Row[index]; set => Row[index] = value ?? DBNull.Value; }
         public object GetCellValue(string key) => Row[key] is DBNull ? null : Row[key];
         public void SetCellValue(string key, object value, bool fireNotifications = true) => Row[key] = value ?? DBNull.Value;
-        public int Index => Row.Table.Rows.IndexOf(Row);
     }
 
     public class UltraDataRowsCollection : IEnumerable
@@ -55,14 +53,15 @@ namespace Infragistics.Win.UltraWinDataSource
         public int Count => t.Rows.Count;
         public UltraDataRow this[int i] => UltraDataRow.For(t.Rows[i]);
         public UltraDataRow Add() { var r = t.NewRow(); t.Rows.Add(r); return UltraDataRow.For(r); }
-        public UltraDataRow Add(object[] values) { var r = t.Rows.Add(values); return UltraDataRow.For(r); }
-        public void Remove(UltraDataRow r) => t.Rows.Remove(r.Row);
+        public void Remove(UltraDataRow r, bool fireNotifications = true) => t.Rows.Remove(r.Row);
         public void Clear() => t.Rows.Clear();
         public IEnumerator GetEnumerator() { foreach (DataRow r in t.Rows) yield return UltraDataRow.For(r); }
     }
 
-    public class UltraDataSource : Component, IListSource
+    public class UltraDataSource : Component, IListSource, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public UltraDataSource() { Rows = new UltraDataRowsCollection(Band.Table); }
         public UltraDataSource(IContainer c) : this() { c.Add(this); }
         public UltraDataBand Band { get; } = new UltraDataBand();
@@ -203,9 +202,7 @@ namespace Infragistics.Win.UltraWinGrid
     {
         readonly DataGridViewCell c; internal UltraGridCell(DataGridViewCell c) { this.c = c; }
         public object Value { get => c.Value is DBNull ? null : c.Value; set => c.Value = value; }
-        public string Text => c.FormattedValue?.ToString();
-        public UltraGridColumn Column => ((UltraGrid)c.DataGridView).DisplayLayout.Bands[0].Columns[c.OwningColumn.DataPropertyName ?? c.OwningColumn.Name];
-        public UltraGridRow Row => UltraGridRow.For(c.OwningRow);
+        public UltraGridColumn Column => ((UltraGrid)c.DataGridView).DisplayLayout.Bands[0].Columns[string.IsNullOrEmpty(c.OwningColumn.DataPropertyName) ? c.OwningColumn.Name : c.OwningColumn.DataPropertyName];
     }
 
     public class UltraGridRow
@@ -278,12 +275,11 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridLayout DisplayLayout { get; }
         public SelectedRows Selected { get; }
         public new RowsCollection Rows => new RowsCollection(base.Rows, this);
-        public UltraGridRow ActiveRow { get => UltraGridRow.For(CurrentRow); set { if (value?.R.Cells.Count > 0) CurrentCell = value.R.Cells.Cast<DataGridViewCell>().FirstOrDefault(c => c.Visible); } }
         internal IList SelectedRowsInOrder() => base.SelectedRows.Cast<DataGridViewRow>().OrderBy(r => r.Index).ToList();
         public object UseOsThemes { get; set; }
         public void DataBind() => OnDataBindingComplete(new DataGridViewBindingCompleteEventArgs(ListChangedType.Reset));
         public void SuspendRowSynchronization() { } public void ResumeRowSynchronization() { }
-        public void PrintPreview() => InitializePrintPreview?.Invoke(this, new CancelablePrintPreviewEventArgs());
+        public void PrintPreview(object layout = null, object printDocument = null) => InitializePrintPreview?.Invoke(this, new CancelablePrintPreviewEventArgs());
         public event EventHandler<InitializeLayoutEventArgs> InitializeLayout;
         public event EventHandler<DoubleClickRowEventArgs> DoubleClickRow;
         public event EventHandler<AfterSelectChangeEventArgs> AfterSelectChange;
@@ -296,7 +292,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             base.OnCellValidating(e);
             if (e.RowIndex < 0 || !IsCurrentCellDirty) return;
-            var a = new BeforeCellUpdateEventArgs(new UltraGridCell(base.Rows[e.RowIndex].Cells[e.ColumnIndex]), e.FormattedValue); BeforeCellUpdate?.Invoke(this, a); e.Cancel = a.Cancel;
+            var a = new BeforeCellUpdateEventArgs(new UltraGridCell(base.Rows[e.RowIndex].Cells[e.ColumnIndex])); BeforeCellUpdate?.Invoke(this, a); e.Cancel = a.Cancel;
         }
         protected override void OnCellValueChanged(DataGridViewCellEventArgs e) { base.OnCellValueChanged(e); if (e.RowIndex >= 0) AfterCellUpdate?.Invoke(this, new CellEventArgs(new UltraGridCell(base.Rows[e.RowIndex].Cells[e.ColumnIndex]))); }
         protected override void OnColumnWidthChanged(DataGridViewColumnEventArgs e) { base.OnColumnWidthChanged(e); AfterColRegionSize?.Invoke(this, new ColScrollRegionEventArgs()); }
@@ -316,7 +312,7 @@ namespace Infragistics.Win.UltraWinGrid
     public class DoubleClickRowEventArgs : EventArgs { public DoubleClickRowEventArgs(UltraGridRow r) { Row = r; } public UltraGridRow Row { get; } }
     public class ColScrollRegionEventArgs : EventArgs { }
     public class CellEventArgs : EventArgs { public CellEventArgs(UltraGridCell c) { Cell = c; } public UltraGridCell Cell { get; } }
-    public class BeforeCellUpdateEventArgs : CancelEventArgs { public BeforeCellUpdateEventArgs(UltraGridCell c, object v) { Cell = c; NewValue = v; } public UltraGridCell Cell { get; } public object NewValue { get; } }
+    public class BeforeCellUpdateEventArgs : CancelEventArgs { public BeforeCellUpdateEventArgs(UltraGridCell c) { Cell = c; } public UltraGridCell Cell { get; } }
     public class CancelablePrintPreviewEventArgs : CancelEventArgs
     {
         public object DefaultLogicalPageLayoutInfo { get; } = new Bag(); public object PrintPreviewSettings { get; } = new Bag(); public object PrintDocument { get; set; }

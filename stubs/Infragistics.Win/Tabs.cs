@@ -21,7 +21,6 @@ namespace Infragistics.Win.UltraWinTabControl
         public string Text { get => text; set { text = value; if (page != null) page.Text = value; } }
         public bool Visible { get => visible; set { visible = value; Owner?.SyncPages(); } }
         public int Index => Owner?.Tabs.IndexOf(this) ?? -1;
-        public bool Selected { get => Owner?.SelectedTab == this; set { if (value && Owner != null) Owner.SelectedTab = this; } }
         public Appearance Appearance { get; set; } = new Appearance(); public Appearance ClientAreaAppearance { get; set; } = new Appearance();
         public Appearance ActiveAppearance { get; set; } = new Appearance(); public object AllowMoving { get; set; }
     }
@@ -32,12 +31,13 @@ namespace Infragistics.Win.UltraWinTabControl
     public class UltraTabsCollection : KeyedList<UltraTab>
     {
         readonly UltraTabControl o; internal UltraTabsCollection(UltraTabControl o) { this.o = o; }
-        public UltraTab Add(string key, string text) { var t = new UltraTab { Key = key }; t.TabPage = new UltraTabPageControl(); t.Text = text; Add(t); return t; }
         protected override void InsertItem(int i, UltraTab t) { t.Owner = o; base.InsertItem(i, t); o.SyncPages(); }
     }
 
-    public class UltraTabControl : TabControl
+    public class UltraTabControl : TabControl, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         class Pages : ControlCollection
         {
             readonly UltraTabControl o; public Pages(UltraTabControl o) : base(o) { this.o = o; }
@@ -50,7 +50,6 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTabSharedControlsPage SharedControlsPage { get => shared; set { shared = value; if (value != null) value.Dock = DockStyle.Fill; MoveShared(); } }
         public Control.ControlCollection SharedControls => (shared ?? (SharedControlsPage = new UltraTabSharedControlsPage())).Controls;
         public new UltraTab SelectedTab { get => (base.SelectedTab as UltraTabPageControl)?.Tab; set { if (value?.TabPage != null) base.SelectedTab = value.TabPage; } }
-        public UltraTab ActiveTab { get => SelectedTab; set => SelectedTab = value; }
         public void PerformAction(UltraTabControlAction a) { if (SelectedIndex < TabCount - 1) SelectedIndex++; }
         internal void SyncPages()
         {
@@ -60,6 +59,7 @@ namespace Infragistics.Win.UltraWinTabControl
             if (sel != null && TabPages.Contains(sel)) base.SelectedTab = sel;
             ResumeLayout(); MoveShared();
         }
+        protected override void OnCreateControl() { base.OnCreateControl(); MoveShared(); }
         void MoveShared() { if (shared != null && base.SelectedTab != null) { shared.Parent = base.SelectedTab; shared.SendToBack(); } }
         public event EventHandler<SelectedTabChangedEventArgs> SelectedTabChanged;
         public event EventHandler<SelectedTabChangingEventArgs> SelectedTabChanging;
@@ -127,7 +127,6 @@ namespace Infragistics.Win.UltraWinExplorerBar
     {
         readonly UltraExplorerBar o; internal GroupsCollection(UltraExplorerBar o) { this.o = o; }
         protected override void InsertItem(int i, UltraExplorerBarGroup g) { g.Owner = o; base.InsertItem(i, g); o.Rebuild(); }
-        public UltraExplorerBarGroup Add(string key, string text) { var g = new UltraExplorerBarGroup(key) { Text = text }; Add(g); return g; }
         public void CollapseAll() { foreach (var g in this) g.Expanded = false; }
     }
 
@@ -267,7 +266,6 @@ namespace Infragistics.Win.UltraWinStatusBar
     {
         readonly StatusStrip s; internal PanelsCollection(StatusStrip s) { this.s = s; }
         protected override void InsertItem(int i, UltraStatusPanel p) { base.InsertItem(i, p); s.Items.Add(p.L); }
-        public UltraStatusPanel Add(string key) { var p = new UltraStatusPanel { Key = key }; Add(p); return p; }
     }
 
     public class PanelEventArgs : EventArgs { public PanelEventArgs(UltraStatusPanel p) { Panel = p; } public UltraStatusPanel Panel { get; } }
@@ -288,8 +286,8 @@ namespace Infragistics.Win.UltraWinChart
     public class UltraChart : Control
     {
         public object Axis { get; } = new Bag(); public object Legend { get; } = new Bag(); public object TitleBottom { get; } = new Bag(); public object TitleTop { get; } = new Bag();
-        public object Border { get; } = new Bag(); public object PieChart { get; } = new Bag(); public object Tooltips { get; } = new Bag(); public object ColorModel { get; } = new Bag();
-        public object Data { get; } = new Bag(); public object Effects { get; } = new Bag(); public object Transform3D { get; } = new Bag();
+        public object Border { get; } = new Bag(); public object PieChart { get; set; } = new Bag(); public object Tooltips { get; } = new Bag(); public object ColorModel { get; } = new Bag();
+        public object Data { get; } = new Bag(); public object Effects { get; } = new Bag(); public object Transform3D { get; set; } = new Bag();
         public object DataSource { get; set; } public object ChartType { get; set; } public object EmptyChartText { get; set; } public object SmoothingMode { get; set; }
         public object AcceptsFocus { get; set; } public object AutoSizeMode { get; set; }
         public void DataBind() => Invalidate();

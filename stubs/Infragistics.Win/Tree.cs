@@ -36,7 +36,6 @@ namespace Infragistics.Win.UltraWinTree
         public void AddRange(UltraTreeNode[] nodes) => n.AddRange(nodes);
         public void Remove(UltraTreeNode node) => n.Remove(node);
         public void Clear() => n.Clear();
-        public bool Exists(string key) => n.ContainsKey(key);
         public NodeEnumerator GetEnumerator() => new NodeEnumerator(n.Cast<UltraTreeNode>());
         IEnumerator<UltraTreeNode> IEnumerable<UltraTreeNode>.GetEnumerator() => GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
@@ -47,13 +46,13 @@ namespace Infragistics.Win.UltraWinTree
     public class UltraTreeNode : TreeNode
     {
         public UltraTreeNode() { }
+        public UltraTreeNode(string key) { Name = key; }
         public UltraTreeNode(string key, string text) : base(text) { Name = key; }
         public string Key { get => Name; set => Name = value; }
         public new TreeNodesCollection Nodes => new TreeNodesCollection(base.Nodes, this);
         public new UltraTreeNode Parent => base.Parent as UltraTreeNode;
         public CheckState CheckedState { get => Checked ? CheckState.Checked : CheckState.Unchecked; set => Checked = value != CheckState.Unchecked; }
         public bool Expanded { get => IsExpanded; set { if (value) Expand(); else Collapse(); } }
-        public bool Selected { get => IsSelected; set { if (value && TreeView != null) TreeView.SelectedNode = this; } }
         public bool HasNodes => base.Nodes.Count > 0;
         public bool Enabled { get; set; } = true;
         public bool Visible { get; set; } = true;
@@ -75,23 +74,23 @@ namespace Infragistics.Win.UltraWinTree
     public class CancelableNodeEventArgs : CancelEventArgs { public CancelableNodeEventArgs(UltraTreeNode n) { TreeNode = n; } public UltraTreeNode TreeNode { get; } }
     public class SelectEventArgs : EventArgs { public SelectEventArgs(SelectedNodesCollection s) { NewSelections = s; } public SelectedNodesCollection NewSelections { get; } }
 
-    public class UltraTree : TreeView
+    public class UltraTree : TreeView, ISupportInitialize
     {
-        public UltraTree() { CheckBoxes = true; }
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
+        EventHandler<NodeEventArgs> afterCheck;
         public new TreeNodesCollection Nodes => new TreeNodesCollection(base.Nodes);
-        public UltraTreeNode ActiveNode { get => SelectedNode as UltraTreeNode; set => SelectedNode = value; }
         public SelectedNodesCollection SelectedNodes { get { var s = new SelectedNodesCollection(); if (SelectedNode is UltraTreeNode n) s.Add(n); return s; } }
-        public UltraTreeNode GetNodeByKey(string key) => base.Nodes.Find(key, true).OfType<UltraTreeNode>().FirstOrDefault();
         public Override Override { get; set; } = new Override();
         public object ImageTransparentColor { get; set; } public object NodeConnectorColor { get; set; } public object ColumnSettings { get; } = new Bag(); public object UseFlatMode { get; set; }
         public new event EventHandler<SelectEventArgs> AfterSelect;
         public new event EventHandler<CancelableNodeEventArgs> BeforeExpand;
         public new event EventHandler<NodeEventArgs> AfterExpand;
-        public new event EventHandler<NodeEventArgs> AfterCheck;
+        public new event EventHandler<NodeEventArgs> AfterCheck { add { afterCheck += value; CheckBoxes = true; } remove { afterCheck -= value; } }
         protected override void OnAfterSelect(TreeViewEventArgs e) { base.OnAfterSelect(e); AfterSelect?.Invoke(this, new SelectEventArgs(SelectedNodes)); }
         protected override void OnBeforeExpand(TreeViewCancelEventArgs e) { base.OnBeforeExpand(e); var a = new CancelableNodeEventArgs(e.Node as UltraTreeNode); BeforeExpand?.Invoke(this, a); e.Cancel = a.Cancel; }
         protected override void OnAfterExpand(TreeViewEventArgs e) { base.OnAfterExpand(e); AfterExpand?.Invoke(this, new NodeEventArgs(e.Node as UltraTreeNode)); }
-        protected override void OnAfterCheck(TreeViewEventArgs e) { base.OnAfterCheck(e); AfterCheck?.Invoke(this, new NodeEventArgs(e.Node as UltraTreeNode)); }
+        protected override void OnAfterCheck(TreeViewEventArgs e) { base.OnAfterCheck(e); afterCheck?.Invoke(this, new NodeEventArgs(e.Node as UltraTreeNode)); }
     }
 }
 
@@ -122,7 +121,6 @@ namespace Infragistics.Win.UltraWinListView
     public class SubItemColumnsCollection : KeyedList<UltraListViewSubItemColumn>
     {
         readonly UltraListView o; internal SubItemColumnsCollection(UltraListView o) { this.o = o; }
-        public UltraListViewSubItemColumn Add(string key) { var c = new UltraListViewSubItemColumn(key); Add(c); return c; }
         protected override void InsertItem(int i, UltraListViewSubItemColumn c) { c.Owner = o; base.InsertItem(i, c); o.SyncColumns(); }
     }
 
@@ -227,8 +225,10 @@ namespace Infragistics.Win.UltraWinListView
         public bool Exists(string key) => this[key] != null;
     }
 
-    public class UltraListView : ListView
+    public class UltraListView : ListView, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public UltraListView()
         {
             base.View = System.Windows.Forms.View.Details; FullRowSelect = true;

@@ -141,6 +141,7 @@ namespace Infragistics.Win.Misc
 {
     public class UltraLabel : Label
     {
+        public new Size Padding { get => new Size(base.Padding.Left, base.Padding.Top); set => base.Padding = new Padding(value.Width, value.Height, value.Width, value.Height); }
         public Appearance Appearance { get; set; } = new Appearance();
         public object TextRenderingMode { get; set; } public object BorderStyleOuter { get; set; } public object BorderStyleInner { get; set; } public object WrapText { get; set; }
         public object UseOsThemes { get; set; } public object ImageSize { get; set; } public object InnerBorderPadding { get; set; } public object BackColorInternal { get; set; }
@@ -157,8 +158,10 @@ namespace Infragistics.Win.Misc
         public void CloseUp() => ClosedUp?.Invoke(this, EventArgs.Empty);
         public Appearance Appearance { get; set; } = new Appearance(); public object PopupItemKey { get; set; } public object PopupItemProvider { get; set; }
     }
-    public class UltraGroupBox : GroupBox
+    public class UltraGroupBox : GroupBox, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public Appearance Appearance { get; set; } = new Appearance(); public Appearance HeaderAppearance { get; set; } = new Appearance();
         public Appearance ContentAreaAppearance { get; set; } = new Appearance(); public object ContentPadding { get; } = new StandIn.Bag();
         public object BorderStyle { get; set; } public object TextRenderingMode { get; set; } public object BackColorInternal { get; set; } public object ViewStyle { get; set; }
@@ -190,8 +193,10 @@ namespace Infragistics.Win.Misc.CommonControls
 
 namespace Infragistics.Win.UltraWinEditors
 {
-    public class UltraTextEditor : TextBox
+    public class UltraTextEditor : TextBox, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public event EventHandler ValueChanged;
         public event EventHandler AfterExitEditMode;
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); ValueChanged?.Invoke(this, e); }
@@ -202,6 +207,18 @@ namespace Infragistics.Win.UltraWinEditors
     }
     public class UltraComboEditor : ComboBox
     {
+        public class ItemsCollection : System.Collections.IEnumerable
+        {
+            readonly ComboBox c; internal ItemsCollection(ComboBox c) { this.c = c; }
+            public int Count => c.Items.Count;
+            public object this[int i] => c.Items[i];
+            public ValueListItem Add(object dataValue, string displayText) { var i = new ValueListItem(dataValue, displayText); c.Items.Add(i); return i; }
+            public void AddRange(object[] items) => c.Items.AddRange(items);
+            public void Clear() => c.Items.Clear();
+            public System.Collections.IEnumerator GetEnumerator() => c.Items.GetEnumerator();
+        }
+        public UltraComboEditor() { Items = new ItemsCollection(this); }
+        public new ItemsCollection Items { get; }
         public event EventHandler SelectionChanged;
         public event CancelEventHandler BeforeDropDown;
         protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); SelectionChanged?.Invoke(this, e); }
@@ -224,16 +241,18 @@ namespace Infragistics.Win.UltraWinEditors
     }
     public class UltraPictureBox : PictureBox
     {
+        public new Size Padding { get => new Size(base.Padding.Left, base.Padding.Top); set => base.Padding = new Padding(value.Width, value.Height, value.Width, value.Height); }
         public object BorderShadowColor { get; set; } public Appearance Appearance { get; set; } = new Appearance(); public object MaintainAspectRatio { get; set; }
         public object ScaleImage { get; set; } public object ImageTransparentColor { get; set; }
     }
-    public class UltraOptionSet : FlowLayoutPanel
+    public class UltraOptionSet : FlowLayoutPanel, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public class ItemsCollection : List<ValueListItem>
         {
             readonly UltraOptionSet o; internal ItemsCollection(UltraOptionSet o) { this.o = o; }
             public new void Add(ValueListItem i) { base.Add(i); o.Rebuild(); }
-            public ValueListItem Add(object dataValue, string displayText) { var i = new ValueListItem(dataValue, displayText); Add(i); return i; }
             public new void AddRange(IEnumerable<ValueListItem> items) { base.AddRange(items); o.Rebuild(); }
             public new void Clear() { base.Clear(); o.Rebuild(); }
         }
@@ -256,5 +275,3 @@ namespace Infragistics.Win.UltraWinEditors
     }
 }
 
-namespace Infragistics.Shared { }
-namespace Infragistics.Win.UltraWinGrid.ExcelExport { }
