@@ -39,7 +39,7 @@ namespace System.DirectoryServices
         public DirectoryEntryConfiguration Options => options ?? (options = new DirectoryEntryConfiguration());
 
         internal AdsPath Ads => AdsPath.Parse(path);
-        internal LdapConnection Conn => Ldap.Connect(Ads, credentials);
+        internal LdapConnection Conn => LdapLink.Connect(Ads, credentials);
         internal bool IsNew => newClass != null;
         internal DirectoryEntry Sibling(string newPath) => new DirectoryEntry { path = newPath, credentials = credentials, AuthenticationType = AuthenticationType };
 
@@ -52,7 +52,7 @@ namespace System.DirectoryServices
                 var p = Ads;
                 if (p.IsRootDse || p.Dn.Length > 0 || p.Scheme == "GC") return resolvedDn = p.IsRootDse ? "" : p.Dn;
                 var c = Conn;
-                return resolvedDn = Ldap.Try(() => c.Read("", new[] { "defaultNamingContext" })).getAttribute("defaultNamingContext")?.StringValue ?? "";
+                return resolvedDn = LdapLink.Try(() => c.Read("", new[] { "defaultNamingContext" })).getAttribute("defaultNamingContext")?.StringValue ?? "";
             }
         }
 
@@ -64,7 +64,7 @@ namespace System.DirectoryServices
             var p = Ads;
             string dn = Dn;
             string[] request = names == null ? (dn.Length == 0 ? new[] { "*", "+" } : new[] { "*" }) : names.Select(n => n.Split(';')[0]).ToArray();
-            LdapEntry e = Ldap.Try(() => c.Read(dn, request));
+            LdapEntry e = LdapLink.Try(() => c.Read(dn, request));
             var map = Properties.map;
             if (names == null)
             {
@@ -76,13 +76,13 @@ namespace System.DirectoryServices
             {
                 string attr = name.Split(';')[0];
                 var range = Regex.Match(name, @";range=(\d+)-(\d+|\*)", RegexOptions.IgnoreCase);
-                IEnumerable<object> values = (e.getAttribute(attr)?.ByteValueArray ?? new sbyte[0][]).Select(v => Ldap.FromLdap(v, Ldap.KindOf(c, p, attr)));
+                IEnumerable<object> values = (e.getAttribute(attr)?.ByteValueArray ?? new sbyte[0][]).Select(v => LdapLink.FromLdap(v, LdapLink.KindOf(c, p, attr)));
                 if (range.Success)
                     values = values.Skip(int.Parse(range.Groups[1].Value)).Take(range.Groups[2].Value == "*" ? int.MaxValue : int.Parse(range.Groups[2].Value) - int.Parse(range.Groups[1].Value) + 1);
                 map[attr] = new PropertyValueCollection(attr, values.ToArray());
             }
             if (dn.Length > 0 && !(map.TryGetValue("distinguishedName", out var dnv) && dnv.Count > 0) && (names == null || request.Contains("distinguishedName", StringComparer.OrdinalIgnoreCase)))
-                map["distinguishedName"] = new PropertyValueCollection("distinguishedName", new object[] { Ldap.Pretty(e.DN) });
+                map["distinguishedName"] = new PropertyValueCollection("distinguishedName", new object[] { LdapLink.Pretty(e.DN) });
         }
 
         public void RefreshCache()
@@ -108,7 +108,7 @@ namespace System.DirectoryServices
                 string rdn = Name, value = Regex.Replace(rdn.Substring(rdn.IndexOf('=') + 1), @"\\(.)", "$1");
                 attrs["objectClass"] = new object[] { newClass };
                 attrs[rdn.Split('=')[0]] = new object[] { value };
-                if (Ldap.IsA(c, p, newClass, "adTop"))
+                if (LdapLink.IsA(c, p, newClass, "adTop"))
                 {
                     attrs["distinguishedName"] = new object[] { dn };
                     attrs["name"] = new object[] { value };
@@ -119,7 +119,7 @@ namespace System.DirectoryServices
                 foreach (var v in changed.Where(v => v.Count > 0)) attrs[v.PropertyName] = v.Cast<object>().ToArray();
                 var set = new LdapAttributeSet();
                 foreach (var a in attrs) set.Add(Attribute(a.Key, a.Value));
-                Ldap.Try(() => { c.Add(new LdapEntry(dn, set)); return 0; });
+                LdapLink.Try(() => { c.Add(new LdapEntry(dn, set)); return 0; });
                 newClass = null;
                 properties = null;
                 securityLoaded = sd;
@@ -128,7 +128,7 @@ namespace System.DirectoryServices
             var mods = changed.Select(v => new LdapModification(LdapModification.REPLACE, Attribute(v.PropertyName, v.Cast<object>()))).ToList();
             if (sd != null && !sd.SequenceEqual(securityLoaded ?? new byte[0]))
                 mods.Add(new LdapModification(LdapModification.REPLACE, Attribute("nTSecurityDescriptor", new object[] { sd })));
-            if (mods.Count > 0) Ldap.Try(() => { c.Modify(dn, mods.ToArray()); return 0; });
+            if (mods.Count > 0) LdapLink.Try(() => { c.Modify(dn, mods.ToArray()); return 0; });
             securityLoaded = sd;
             if (changed.Count > 0) Load(changed.Select(v => v.PropertyName).ToArray());
         }
@@ -136,7 +136,7 @@ namespace System.DirectoryServices
         static LdapAttribute Attribute(string name, IEnumerable<object> values)
         {
             var a = new LdapAttribute(name);
-            foreach (object v in values) a.addValue(Ldap.ToLdap(v));
+            foreach (object v in values) a.addValue(LdapLink.ToLdap(v));
             return a;
         }
 
@@ -145,20 +145,20 @@ namespace System.DirectoryServices
             get
             {
                 string dn = Dn;
-                return dn.Substring(0, dn.Length - Ldap.Parent(dn).Length).TrimEnd(',');
+                return dn.Substring(0, dn.Length - LdapLink.Parent(dn).Length).TrimEnd(',');
             }
         }
 
-        public string SchemaClassName => newClass ?? Ldap.MostSpecific(Conn, Ads, Properties["objectClass"].Cast<object>().ToList());
+        public string SchemaClassName => newClass ?? LdapLink.MostSpecific(Conn, Ads, Properties["objectClass"].Cast<object>().ToList());
         public Guid Guid => Properties["objectGUID"].Value is byte[] b ? new Guid(b) : Guid.Empty;
         public string NativeGuid => Properties["objectGUID"].Value is byte[] b ? string.Concat(b.Select(x => x.ToString("x2"))) : null;
-        public DirectoryEntry Parent => Sibling(Ads.For(Ldap.Parent(Dn)));
+        public DirectoryEntry Parent => Sibling(Ads.For(LdapLink.Parent(Dn)));
         public DirectoryEntries Children => new DirectoryEntries(this);
         public object NativeObject => this;
 
         internal DirectoryEntry Child(string name, string className)
         {
-            var e = Sibling(Ads.For(Ldap.Pretty(name) + "," + Dn));
+            var e = Sibling(Ads.For(LdapLink.Pretty(name) + "," + Dn));
             e.newClass = className;
             return e;
         }
@@ -168,7 +168,7 @@ namespace System.DirectoryServices
             if (!methodName.Equals("setPassword", StringComparison.OrdinalIgnoreCase)) throw new NotSupportedException(methodName);
             var c = Conn;
             string dn = Dn;
-            Ldap.Try(() => { c.Modify(dn, new LdapModification(LdapModification.REPLACE, Attribute("userPassword", new[] { args[0] }))); return 0; });
+            LdapLink.Try(() => { c.Modify(dn, new LdapModification(LdapModification.REPLACE, Attribute("userPassword", new[] { args[0] }))); return 0; });
             return null;
         }
 
@@ -209,21 +209,21 @@ namespace System.DirectoryServices
         {
             var e = parent.Child(name, null);
             var c = e.Conn;
-            Ldap.Try(() => c.Read(e.Dn, new[] { "1.1" }));
+            LdapLink.Try(() => c.Read(e.Dn, new[] { "1.1" }));
             return e;
         }
 
         public void Remove(DirectoryEntry entry)
         {
             var c = parent.Conn;
-            Ldap.Try(() => { c.Delete(entry.Dn); return 0; });
+            LdapLink.Try(() => { c.Delete(entry.Dn); return 0; });
         }
 
         public IEnumerator GetEnumerator()
         {
-            string filter = SchemaFilter.Count == 0 ? "(objectClass=*)" : "(|" + string.Concat(SchemaFilter.Cast<string>().Select(s => "(objectClass=" + Ldap.Escape(s) + ")")) + ")";
+            string filter = SchemaFilter.Count == 0 ? "(objectClass=*)" : "(|" + string.Concat(SchemaFilter.Cast<string>().Select(s => "(objectClass=" + LdapLink.Escape(s) + ")")) + ")";
             var p = parent.Ads;
-            return Ldap.All(Ldap.Search(parent.Conn, parent.Dn, LdapConnection.SCOPE_ONE, filter, new[] { "1.1" })).Select(e => parent.Sibling(p.For(Ldap.Pretty(e.DN)))).GetEnumerator();
+            return LdapLink.All(LdapLink.Search(parent.Conn, parent.Dn, LdapConnection.SCOPE_ONE, filter, new[] { "1.1" })).Select(e => parent.Sibling(p.For(LdapLink.Pretty(e.DN)))).GetEnumerator();
         }
     }
 

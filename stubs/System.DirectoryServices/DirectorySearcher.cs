@@ -47,19 +47,19 @@ namespace System.DirectoryServices
             string dn = root.Dn;
             // A GC root (no DN) searches every naming context, as the forest-wide catalog does.
             var bases = dn.Length == 0 && SearchScope != SearchScope.Base
-                ? Ldap.Try(() => c.Read("", new[] { "namingContexts" })).getAttribute("namingContexts").StringValueArray
+                ? LdapLink.Try(() => c.Read("", new[] { "namingContexts" })).getAttribute("namingContexts").StringValueArray
                 : new[] { dn };
             var results = new List<SearchResult>();
             foreach (string b in bases)
-                foreach (LdapEntry e in Ldap.All(Ldap.Search(c, b, (int)SearchScope, filter, attrs, max)))
+                foreach (LdapEntry e in LdapLink.All(LdapLink.Search(c, b, (int)SearchScope, filter, attrs, max)))
                 {
                     if (max > 0 && results.Count >= max) break;
                     var props = new ResultPropertyCollection();
                     foreach (LdapAttribute a in e.getAttributeSet())
-                        props.map[a.Name.ToLowerInvariant()] = new ResultPropertyValueCollection(a.ByteValueArray.Select(v => Ldap.FromLdap(v, Ldap.KindOf(c, p, a.Name))));
+                        props.map[a.Name.ToLowerInvariant()] = new ResultPropertyValueCollection(a.ByteValueArray.Select(v => LdapLink.FromLdap(v, LdapLink.KindOf(c, p, a.Name))));
                     if (!props.map.ContainsKey("distinguishedname") && (attrs[0] == "*" || names.Contains("distinguishedName", StringComparer.OrdinalIgnoreCase)))
-                        props.map["distinguishedname"] = new ResultPropertyValueCollection(new object[] { Ldap.Pretty(e.DN) });
-                    string path = p.For(Ldap.Pretty(e.DN));
+                        props.map["distinguishedname"] = new ResultPropertyValueCollection(new object[] { LdapLink.Pretty(e.DN) });
+                    string path = p.For(LdapLink.Pretty(e.DN));
                     props.map["adspath"] = new ResultPropertyValueCollection(new object[] { path });
                     results.Add(new SearchResult(root, path, props));
                 }

@@ -38,7 +38,7 @@ namespace System.DirectoryServices
 
     internal enum Kind { Text, Binary, Integer, Dn }
 
-    internal static class Ldap
+    internal static class LdapLink
     {
         static readonly Dictionary<string, LdapConnection> pool = new Dictionary<string, LdapConnection>();
         static readonly Dictionary<string, Dictionary<string, Kind>> kinds = new Dictionary<string, Dictionary<string, Kind>>();
