@@ -26,9 +26,9 @@ namespace Mapi.NET
 
     public class Store : MapiProps
     {
-        public enum WellKnownFolderTypes { ipm_subtree, IPMFolder = ipm_subtree, inbox, outbox, sent_items, deleted_items, calendar, journal, notes, tasks, drafts, junkemail, SearchFolders, FreeBusy }
-        static readonly string[] Names = { "Top of Information Store", "Inbox", "Outbox", "Sent Items", "Deleted Items", "Calendar", "Journal", "Notes", "Tasks", "Drafts", "Junk E-mail", "Finder", "Freebusy Data" };
-        static readonly string[] Classes = { "", "IPF.Note", "IPF.Note", "IPF.Note", "IPF.Note", "IPF.Appointment", "IPF.Journal", "IPF.StickyNote", "IPF.Task", "IPF.Note", "IPF.Note", "", "" };
+        public enum WellKnownFolderTypes { ipm_subtree, IPMFolder = ipm_subtree, inbox, outbox, sent_items, deleted_items, calendar, journal, notes, tasks, drafts, junkemail, contacts, SearchFolders, FreeBusy }
+        static readonly string[] Names = { "Top of Information Store", "Inbox", "Outbox", "Sent Items", "Deleted Items", "Calendar", "Journal", "Notes", "Tasks", "Drafts", "Junk E-mail", "Contacts", "Finder", "Freebusy Data" };
+        static readonly string[] Classes = { "", "IPF.Note", "IPF.Note", "IPF.Note", "IPF.Note", "IPF.Appointment", "IPF.Journal", "IPF.StickyNote", "IPF.Task", "IPF.Note", "IPF.Note", "IPF.Contact", "", "" };
 
         internal readonly string Dir; internal readonly Guid G; readonly string[] entry;
         internal Store(Session s, string[] e) { Session = s; entry = e; G = Guid.Parse(e[0]); Dir = Path.Combine(Disk.Root, e[0]); P = Bag.Load(Path.Combine(Dir, "store.props")); }
