@@ -234,9 +234,9 @@ Partial Public Class frmProfConfig
                     Case "headersonly"
                         cboHeaderMode.SelectedIndex = 1
                     Case "full"
-                        cboHeaderMode.SelectedIndex = 2
-                    Case "headersthenfull" ' recommended mode
                         cboHeaderMode.SelectedIndex = 3
+                    Case "headersthenfull" ' recommended mode
+                        cboHeaderMode.SelectedIndex = 2
                 End Select
             End If
             If rxcachedModePFFavs.IsMatch(configText) Then

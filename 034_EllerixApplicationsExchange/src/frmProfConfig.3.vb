@@ -55,9 +55,9 @@ Partial Public Class frmProfConfig
             Case 1
                 strBuilder.AppendLine("cachedModeDownloadOption=HeadersOnly")
             Case 2
-                strBuilder.AppendLine("cachedModeDownloadMode=HeadersThenFull")
+                strBuilder.AppendLine("cachedModeDownloadOption=HeadersThenFull")
             Case 3
-                strBuilder.AppendLine("cachedModeDownloadMode=Full")
+                strBuilder.AppendLine("cachedModeDownloadOption=Full")
         End Select
 
         Select Case cboPFFavorites.SelectedIndex
