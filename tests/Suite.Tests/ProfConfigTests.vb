@@ -1,0 +1,33 @@
+Imports System.IO
+Imports Ellerix.Applications.Exchange
+Imports Xunit
+
+Public Class ProfConfigTests
+    ' Opened as the wizard's profile-update page opens it (FormMigration.8.vb).
+    Private Shared Function Open(path As String) As frmProfConfig
+        Dim f As New frmProfConfig()
+        Dim text = File.ReadAllText(path)
+        f.txtConfigFile.Text = text
+        f.txtConfigFilePath.Text = path
+        f.LoadConfig(text)
+        Return f
+    End Function
+
+    <Fact>
+    Sub TheDownloadOptionIsSavedUnderTheNameLoadReads()
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllText(path, "[Profile Update Manager]" & vbCrLf & "cachedmode=FORCEON" & vbCrLf & "cachedModeDownloadOption=HeadersThenFull" & vbCrLf)
+        Using f = Open(path)
+            Dim mode = Field(Of ComboBox)(f, "_cboHeaderMode")
+            Assert.Equal(2, mode.SelectedIndex)
+            mode.SelectedIndex = 3
+            Using New DialogAnswerer("Yes")
+                Invoke(f, "btnSaveConfig_Click", Nothing, EventArgs.Empty)
+            End Using
+        End Using
+        Assert.Contains("cachedModeDownloadOption=Full", File.ReadAllText(path))
+        Using f = Open(path)
+            Assert.Equal(3, Field(Of ComboBox)(f, "_cboHeaderMode").SelectedIndex)
+        End Using
+    End Sub
+End Class
