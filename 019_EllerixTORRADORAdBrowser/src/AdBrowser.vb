@@ -38,6 +38,10 @@ Public Class AdBrowser
         OnlyPublicFolders = 5
         OnlyContacts = 6
         OnlyAllUsers = 7
+        OrganizationalUnit = OnlyOUs
+        OU = OnlyOUs
+        Container = OnlyOUs
+        Recipient = OnlyMailEnabledUsers
     End Enum
 
     Sub New()

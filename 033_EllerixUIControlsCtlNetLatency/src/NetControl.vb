@@ -372,7 +372,12 @@ Public Class NetControl
 				NetLatency.StateNormal.HeaderPrimary.Back.Color1 = Color.Red
 				If _NotifySoundEnabled = True Then
 					' While over the threshold, this beeps on every ping, once per interval.
-					MessageBeep(New IntPtr(CInt(_DefaultBeepSound)))
+					Try
+						MessageBeep(New IntPtr(CInt(_DefaultBeepSound)))
+					Catch ex As DllNotFoundException
+						' No user32 (Mono on Linux): the runtime's own beep.
+						Beep()
+					End Try
 				End If
 			Else
 				' Nothing is Color.Empty, which puts back the palette's own header colour.

@@ -1,5 +1,4 @@
-' MiscExtensions: window messages (user32 on Windows, Mono's own message pump elsewhere) and script-text helpers.
-Imports System.Reflection
+' MiscExtensions: window messages (user32 on Windows; under Mono, WM_SETCURSOR sets the window's cursor from the wait-cursor state, which Mono's Application.UseWaitCursor = False leaves on) and script-text helpers.
 Imports System.Runtime.InteropServices
 
 Public Enum WM As Integer
@@ -13,9 +12,9 @@ Public Module MiscExtensions
 
     Public Function SendMessage(hWnd As IntPtr, msg As WM, wParam As IntPtr, lParam As IntPtr) As IntPtr
         If Environment.OSVersion.Platform = PlatformID.Win32NT Then Return User32SendMessage(hWnd, msg, wParam, lParam)
-        Dim xplat = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
-        Dim send = xplat.GetMethod("SendMessage", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {GetType(IntPtr), xplat.Assembly.GetType("System.Windows.Forms.Msg"), GetType(IntPtr), GetType(IntPtr)}, Nothing)
-        Return CType(send.Invoke(Nothing, {hWnd, [Enum].ToObject(send.GetParameters()(1).ParameterType, CInt(msg)), wParam, lParam}), IntPtr)
+        Dim window = Control.FromHandle(hWnd)
+        If msg = WM.SETCURSOR AndAlso window IsNot Nothing Then window.Cursor = If(Application.UseWaitCursor, Cursors.WaitCursor, Nothing)
+        Return IntPtr.Zero
     End Function
 
     Public Function EscapePSSingleQuotes(value As String) As String

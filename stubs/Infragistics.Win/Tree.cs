@@ -78,6 +78,7 @@ namespace Infragistics.Win.UltraWinTree
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
+        public new UIElementBorderStyle BorderStyle { get; set; }
         EventHandler<NodeEventArgs> afterCheck;
         public new TreeNodesCollection Nodes => new TreeNodesCollection(base.Nodes);
         public SelectedNodesCollection SelectedNodes { get { var s = new SelectedNodesCollection(); if (SelectedNode is UltraTreeNode n) s.Add(n); return s; } }
