@@ -106,7 +106,7 @@ namespace Powershell.EXOv3
         }
 
         public Powershell(global::System.Management.Automation.Host.PSHost host)
-            : base(new[] { $"{global::System.AppDomain.CurrentDomain.BaseDirectory}EXOV3\\ExchangeOnlineManagement.psm1" }, "", null, host)
+            : base(new[] { $"{(global::System.AppDomain.CurrentDomain.BaseDirectory)}EXOV3\\ExchangeOnlineManagement.psm1" }, "", null, host)
         {
             if (host is null)
                 throw new global::System.ArgumentNullException(nameof(host), $"{nameof(host)} is nothing.");
@@ -114,7 +114,7 @@ namespace Powershell.EXOv3
         }
 
         public Powershell(global::System.Collections.Generic.Dictionary<string, object> startupVariables, global::System.Management.Automation.Host.PSHost host)
-            : base(new[] { $"{global::System.AppDomain.CurrentDomain.BaseDirectory}EXOV3\\ExchangeOnlineManagement.psm1" }, "", startupVariables, host)
+            : base(new[] { $"{(global::System.AppDomain.CurrentDomain.BaseDirectory)}EXOV3\\ExchangeOnlineManagement.psm1" }, "", startupVariables, host)
         {
             if (host is null)
                 throw new global::System.ArgumentNullException(nameof(host), $"{nameof(host)} is nothing.");
@@ -122,7 +122,7 @@ namespace Powershell.EXOv3
         }
 
         public Powershell(string initializationScript, global::System.Management.Automation.Host.PSHost host)
-            : base(new[] { $"{global::System.AppDomain.CurrentDomain.BaseDirectory}EXOV3\\ExchangeOnlineManagement.psm1" }, initializationScript, null, host)
+            : base(new[] { $"{(global::System.AppDomain.CurrentDomain.BaseDirectory)}EXOV3\\ExchangeOnlineManagement.psm1" }, initializationScript, null, host)
         {
             if (host is null)
                 throw new global::System.ArgumentNullException(nameof(host), $"{nameof(host)} is nothing.");
@@ -130,7 +130,7 @@ namespace Powershell.EXOv3
         }
 
         public Powershell(global::System.Management.Automation.Host.PSHost host, SessionOptions options)
-            : base(new[] { $"{global::System.AppDomain.CurrentDomain.BaseDirectory}EXOV3\\ExchangeOnlineManagement.psm1" }, "", null, host)
+            : base(new[] { $"{(global::System.AppDomain.CurrentDomain.BaseDirectory)}EXOV3\\ExchangeOnlineManagement.psm1" }, "", null, host)
         {
             _sessionOptions = options;
             if (host is null)
@@ -139,7 +139,7 @@ namespace Powershell.EXOv3
         }
 
         public Powershell(global::System.Collections.Generic.Dictionary<string, object> startupVariables, global::System.Management.Automation.Host.PSHost host, SessionOptions options)
-            : base(new[] { $"{global::System.AppDomain.CurrentDomain.BaseDirectory}EXOV3\\ExchangeOnlineManagement.psm1" }, "", startupVariables, host)
+            : base(new[] { $"{(global::System.AppDomain.CurrentDomain.BaseDirectory)}EXOV3\\ExchangeOnlineManagement.psm1" }, "", startupVariables, host)
         {
             _sessionOptions = options;
             if (host is null)
@@ -148,7 +148,7 @@ namespace Powershell.EXOv3
         }
 
         public Powershell(string initializationScript, global::System.Management.Automation.Host.PSHost host, SessionOptions options)
-            : base(new[] { $"{global::System.AppDomain.CurrentDomain.BaseDirectory}EXOV3\\ExchangeOnlineManagement.psm1" }, initializationScript, null, host)
+            : base(new[] { $"{(global::System.AppDomain.CurrentDomain.BaseDirectory)}EXOV3\\ExchangeOnlineManagement.psm1" }, initializationScript, null, host)
         {
             _sessionOptions = options;
             if (host is null)
@@ -351,7 +351,7 @@ namespace Powershell.EXOv3
         {
             // Marks the session as not connected even when the script returns without error
             // output.
-            _ = CallScript("Disconnect-ExchangeOnline");
+            CallScript("Disconnect-ExchangeOnline");
             _connected = false;
         }
 

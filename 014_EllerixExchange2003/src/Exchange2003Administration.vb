@@ -23,6 +23,9 @@ Public Class Exchange2003Administration
     Private Const ADS_ACETYPE_SYSTEM_ALARM_OBJECT As Integer = 8
 
 
+    Public _MigrationPackage As DomainObjects.MigrationPackage
+    Public _SourceActiveDirectory, _TargetActiveDirectory As Object
+
     Private Const cWMINameSpace As String = "root/MicrosoftExchangeV2"
     Private Const cWMIInstance As String = "Exchange_DSAccessDC"
 

@@ -365,7 +365,7 @@ Partial Public Class Migration
                                             Return RunState.Failed
                                         End Try
                                     ElseIf objFilePropHandler.HasProp("Office365FullAccessGrantedDateTime") AndAlso DateTime.Now.Subtract(objFilePropHandler.GetProp("Office365FullAccessGrantedDateTime")).TotalMinutes < 1.5 Then
-                                        Dim waitTimeinMilliSeconds = CDbl(DateTime.Now.Subtract(objFilePropHandler.GetProp("Office365FullAccessGrantedDateTime")).TotalMilliseconds)
+                                        Dim waitTimeinMilliSeconds = TimeSpan.FromMinutes(1.5).TotalMilliseconds - CDbl(DateTime.Now.Subtract(objFilePropHandler.GetProp("Office365FullAccessGrantedDateTime")).TotalMilliseconds)
                                         StatusEvent(Selection, "The target Office 365 mailbox is not yet ready for further processing after granting FullAccess permissions. Waiting " & waitTimeinMilliSeconds.ToString & " milliseconds for the permission to take effect in the cloud.", True, 3235, Nothing)
                                         System.Threading.Thread.Sleep(waitTimeinMilliSeconds)
                                     End If

@@ -673,7 +673,7 @@ Partial Public Class Migration
                 ' This runs only for on-premises targets other than 5.5, 2003 and 2013. A
                 ' failed association rolls the mailbox back.
                 Dim TargetExternal As String = String.Empty
-                Dim gotExt As Boolean = DoLocateAssocExternalFromSource(TargetRightsMig, TargetExternal, True)
+                DoLocateAssocExternalFromSource(TargetRightsMig, TargetExternal, True)
                 Dim bAss As Boolean = DoAssocExternal(Selection, TargetExternal)
                 If Not bAss Then
                     Return RunState.Failed_RollBack
@@ -1046,6 +1046,7 @@ Partial Public Class Migration
             End Try
         End If
 
+        Return RunState.OK
     End Function
 
 End Class

@@ -16,7 +16,6 @@ Imports Enums = Ellerix.TORRADORCommon.EnumAndConstant
 Imports Ellerix.TORRADORCommon.EllerixADHelperClass
 Imports Ellerix.CommonClasses.LDAP
 Imports LDAPCommon = Ellerix.CommonClasses.LDAP.Common
-Imports Mapi = Ellerix.Mapi
 Imports System.Management.Automation
 Imports UI = Ellerix.TORRADORCommon.UISelections
 Imports Pscx.Utilities

@@ -154,11 +154,10 @@ Partial Public Class Migration
     Private Sub WarningEvent(ByVal selection As Ellerix.TORRADORCommon.DomainObjects.MigrationSelection, ByVal status As String, Optional ByVal eventID As Integer = 200)
         Try
 
-            ' Only a status that begins with "ellerix database checks", in any letter case, is
-            ' handled here. Every other status is dropped with no log entry and no event. For
-            ' example "Ellerix Database Checks: 3 issues" passes and "Database checks failed"
-            ' does not. The prefix is tested before any OEM name substitution.
-            If status.IndexOf("ellerix database checks", System.StringComparison.OrdinalIgnoreCase) = 0 Then
+            ' A status that begins with "ellerix database checks", in any letter case, is dropped
+            ' with no log entry and no event; every other status is handled. The prefix is tested
+            ' before any OEM name substitution.
+            If status.IndexOf("ellerix database checks", System.StringComparison.OrdinalIgnoreCase) <> 0 Then
 
                 ' The log entry needs the log to be installed, but the event below is raised
                 ' either way.

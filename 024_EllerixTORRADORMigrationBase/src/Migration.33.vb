@@ -577,12 +577,11 @@ Step2LF_O365LicenseCheckDone:
                     myFile.GetDatafromFile(False)
                     If myFile.HasProp("LEGDNSSWAPPED") Then
                         ' LEGDNSSWAPPED is written with Date.UtcNow at the swap further down, so
-                        ' both sides of this subtraction must stay in UTC. The sleep length equals
-                        ' the time already elapsed since the swap. A swap 30 seconds ago gives msc
-                        ' = 30000 and a 30-second sleep. One 80 seconds ago gives an 80-second
+                        ' both sides of this subtraction must stay in UTC. The sleep is what is left
+                        ' of 90 seconds since the swap: a swap 30 seconds ago gives a 60-second
                         ' sleep. At 90 seconds or later nothing waits.
                         If Date.UtcNow.Subtract(myFile.GetProp("LEGDNSSWAPPED")).TotalMinutes < 1.5 Then
-                            Dim msc As Double = Date.UtcNow.Subtract(myFile.GetProp("LEGDNSSWAPPED")).TotalMilliseconds
+                            Dim msc As Double = TimeSpan.FromMinutes(1.5).TotalMilliseconds - Date.UtcNow.Subtract(myFile.GetProp("LEGDNSSWAPPED")).TotalMilliseconds
                             StatusEvent(Selection, "The LegacyExchangeDN of the backup mailbox and original user were recently swapped as part of the migration. Waiting " + msc.ToString + " milliseconds for DC/GC replication before continuing.", True, 3236, Nothing)
                             Threading.Thread.Sleep(CInt(msc))
                         End If

@@ -116,14 +116,14 @@ Partial Public Class Migration
               ' This is a failure count per source object, keyed by LegacyExchangeDN. Below the
               ' threshold the object is handed back to be retried; past it the object is rolled
               ' back.
-              Me(Selection.SourceRecipient.LegacyExchangeDN) += 1
+              Ex2007RestartCount(Selection.SourceRecipient.LegacyExchangeDN) += 1
 
-              If Me(Selection.SourceRecipient.LegacyExchangeDN) <= Ex2007RestartThreshold Then
+              If Ex2007RestartCount(Selection.SourceRecipient.LegacyExchangeDN) <= Ex2007RestartThreshold Then
                 shouldReturn = True
                 Return RunState.Ex2007EnvironmentNotReadyForMailbox
               Else
                 ErrorEvent(Selection,
-                  "The target account has failed " & CStr(Me(Selection.SourceRecipient.LegacyExchangeDN)) &
+                  "The target account has failed " & CStr(Ex2007RestartCount(Selection.SourceRecipient.LegacyExchangeDN)) &
                   " times when trying to create the mailbox, giving up for now.  You can restart this account " &
                   "manually using the console's 'Restart Failed' menu option if you like.", ex1, True)
 

@@ -192,7 +192,7 @@ Partial Public Class Migration
                         If CurrentRightsObj.SourceRights.Count Then
                             Dim rightsList As New StringBuilder()
                             rightsList.AppendLine(vbTab & "User Name" & vbTab & "Access right")
-                            For Each Right In CurrentRightsObj.SourceRights
+                            For Each Right As Ellerix.Exchange2003.MailboxAccessControlEntry In CurrentRightsObj.SourceRights
                                 rightsList.AppendLine(vbTab & Right.Trustee & vbTab & Right.AccessMask.ToString)
                             Next
                             StatusEvent(Selection, String.Format("The source objects non-inherited mailbox rights have been collected as follows:{0}{0}{1}", vbCrLf, rightsList.ToString), False, 6969, Nothing)

@@ -343,7 +343,7 @@ Partial Public Class Migration
 
                         ' Limits the security write to the DACL, so owner and SACL rights are
                         ' not needed.
-                        tgtEntry.Options.SecurityMasks = SecurityMasks.Dacl
+                        tgtEntry.Options.SecurityMasks = System.DirectoryServices.SecurityMasks.Dacl
 
                         'Perfom the ACE addition
                         tgtEntry.ObjectSecurity.AddAccessRule(accessRule)

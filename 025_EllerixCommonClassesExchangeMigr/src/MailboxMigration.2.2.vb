@@ -4,23 +4,6 @@ Imports System.Text
 
 Partial Public Class MailboxMigration
 
-    Public sourceSession As Mapi.NET.Session
-    Public targetSession As Mapi.NET.Session
-    Private targetStore As Mapi.NET.Store
-    Private sourceMailboxOwnerEntryID As Mapi.NET.EIDs.AddressBookEntryID
-
-    Public OnlyCopyMessagesOfTheseTypes() As String
-
-    Private _delegateDetail As Dictionary(Of String, DelegateDetailRecord)
-    Private _doAssociatedMessageCopy As Boolean
-    Private _doMessageCopy As Boolean
-    Private _hasDelegates As Boolean
-
-    Private _sourceMailbox As Mailbox
-    Private _targetMailbox As Mailbox
-
-    Private loggedOn As Boolean
-
     ''' <summary>
     ''' Sets the ROH settings for the connection to the source exchange server
     ''' </summary>
@@ -85,10 +68,6 @@ Partial Public Class MailboxMigration
             sourceROH.Flags = sourceROH.Flags Or Mapi.NET.Flags.PR_ROH_FLAGS.CONNECT_FLAGS_PROXY_SSL
         End If
     End Sub
-
-    Private sourceROH As Mapi.Net.Profiles.OutlookAnywereSettings
-    Private targetROH As Mapi.Net.Profiles.OutlookAnywereSettings
-
 
     Public Sub SetSourceROHSettings(base64stringSettings As String)
         ' Input is base64 of "key=value" items joined by "|", read with the system ANSI code page,
@@ -392,8 +371,6 @@ Partial Public Class MailboxMigration
         End Get
     End Property
 
-    Public SourceMailboxEntryID As Mapi.NET.EIDs.MailboxStoreEntryID
-
     Public ReadOnly Property SourceMailboxServernameFromEntryID As String
         Get
             ' Returns an empty string, not Nothing, until an entry ID is set.
@@ -418,12 +395,6 @@ Partial Public Class MailboxMigration
             Return _targetMailbox
         End Get
     End Property
-
-    ''' <summary>
-    ''' TargetMailboxReady passes the inverse of this flag to GetMailboxStore.
-    ''' </summary>
-    Public TargetIsOffice365 As Boolean
-    Public TargetMailboxEntryID As Mapi.NET.EIDs.MailboxStoreEntryID
 
     Public ReadOnly Property TargetMailboxServernameFromEntryID As String
         Get

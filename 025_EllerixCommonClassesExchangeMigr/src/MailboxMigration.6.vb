@@ -232,7 +232,7 @@ Partial Public Class MailboxMigration
                         Try
 
                             If ProfileNames.Contains(profName, StringComparer.OrdinalIgnoreCase) Then DeleteProfile(profName)
-                            Dim prof As Profiles.Profile = CreateProfile(profName)
+                            Dim prof As Profiles.Profile = Profiles.Profiles.CreateProfile(profName)
 
                             Try
                                 If prof IsNot Nothing Then
@@ -380,7 +380,7 @@ Partial Public Class MailboxMigration
                     Try
 
                         If ProfileNames.Contains(profName, StringComparer.OrdinalIgnoreCase) Then DeleteProfile(profName)
-                        Dim prof As Profiles.Profile = CreateProfile(profName)
+                        Dim prof As Profiles.Profile = Profiles.Profiles.CreateProfile(profName)
 
                         If prof IsNot Nothing Then
                             Dim exVersion As String = Common.GetStringProp(exServerContainer, "serialNumber", vbCr)
@@ -507,7 +507,7 @@ Partial Public Class MailboxMigration
             Dim profName As String = String.Format("PS-O365-TestProfile-{0}-{1:X}", pid, Date.Now.Ticks)
 
             If ProfileNames.Contains(profName, StringComparer.OrdinalIgnoreCase) Then DeleteProfile(profName)
-            Dim prof As Profiles.Profile = CreateProfile(profName)
+            Dim prof As Profiles.Profile = Profiles.Profiles.CreateProfile(profName)
 
             If prof IsNot Nothing Then
                 Dim mbxADXInfo As AutoDiscoverInfo = GetAutoDiscoverInfo(MailboxLegDN, _

@@ -347,29 +347,29 @@ Partial Public Class MailboxMigration
                 ' The ElseIf chain means a child is recorded under the first well-known folder
                 ' whose EntryID it matches.
                 If eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.inbox) Then
-                    immediateSubfolderNames(0) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.deleted_items) Then
-                    immediateSubfolderNames(1) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.outbox) Then
-                    immediateSubfolderNames(2) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.sent_items) Then
-                    immediateSubfolderNames(3) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.calendar) Then
                     immediateSubfolderNames(4) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.journal) Then
-                    immediateSubfolderNames(5) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.notes) Then
-                    immediateSubfolderNames(6) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.tasks) Then
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.deleted_items) Then
+                    immediateSubfolderNames(3) = fld.Key
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.outbox) Then
                     immediateSubfolderNames(7) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.drafts) Then
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.sent_items) Then
+                    immediateSubfolderNames(6) = fld.Key
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.calendar) Then
+                    immediateSubfolderNames(0) = fld.Key
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.journal) Then
                     immediateSubfolderNames(8) = fld.Key
-                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.junkemail) Then
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.notes) Then
+                    immediateSubfolderNames(5) = fld.Key
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.tasks) Then
                     immediateSubfolderNames(9) = fld.Key
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.drafts) Then
+                    immediateSubfolderNames(2) = fld.Key
+                ElseIf eid = sourceStore.GetWellknownFolderID(Mapi.NET.Store.WellKnownFolderTypes.contacts) Then
+                    immediateSubfolderNames(1) = fld.Key
                 End If
             Next
-            ' The ten slots are joined with ";", so empty slots still keep their positions,
-            ' e.g. "Inbox;;Outbox;...".
+            ' The ten slots are joined with ";" in the order of the culture table keys (Calendar;Contacts;
+            ' Drafts;Deleted Items;Inbox;Notes;Sent Items;Outbox;Journal;Tasks); empty slots keep their positions.
             Dim companiesFoldername As String = String.Format("{0}", String.Join(";", immediateSubfolderNames))
             ' The handler receives CancelOperations and can set it. Cancel is checked right
             ' after the event.

@@ -35,6 +35,8 @@ Partial Public Class MailboxMigration
             ' The folder is created on first use.
             store = Data.DataObjectStore.StorageGroup.NewFileBasedStore(fn, dtLoc, "", True)
             dupeTable = store.CreateStore(Of DupeTableItem)(True)
+            dupeTable.SerializationOptions.AddSerializer(Of Mapi.NET.EntryID)("TargetEntryID", Function(e) e.ToString())
+            dupeTable.DeserializationOptions.AddDeserializer(Of Mapi.NET.EntryID)("TargetEntryID", Function(s As String) CType(s, Mapi.NET.EntryID))
             dupeTable.CreateIndex("SourceEntryID", True, True, False)
             ' A StoreID is generated only when the file has none, so it stays the same on every
             ' later open of the same file.

@@ -35,12 +35,12 @@ Imports Mapi.NET
     ''' Constructor for the OperationResult object
     ''' </summary>
     ''' <param name="Success">A value defining wheather the result is a success or failure</param>
-    ''' <param name="CallingMethod">The calling method USE System.Reflection.MehodBase.GetCurrentMethod.Name</param>
-    ''' <param name="Ex">Any Exception object thrown by the operation, or Nothing (Nil)</param>
-    Public Sub New(ByVal Success As Boolean, ByVal CallingMethod As String, Optional ByVal ResultMessage As String = "", Optional ByVal Ex As Exception = Nothing)
+    ''' <param name="operationName">The calling method USE System.Reflection.MehodBase.GetCurrentMethod.Name</param>
+    ''' <param name="operationException">Any Exception object thrown by the operation, or Nothing (Nil)</param>
+    Public Sub New(ByVal Success As Boolean, ByVal operationName As String, Optional ByVal ResultMessage As String = "", Optional ByVal operationException As Exception = Nothing)
         _Success = Success
-        _CallingMethod = CallingMethod
-        _OperationException = Ex
+        _CallingMethod = operationName
+        _OperationException = operationException
         _resultMessage = ResultMessage
     End Sub
 

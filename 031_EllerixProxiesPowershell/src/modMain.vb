@@ -124,7 +124,7 @@ Module modMain
             End If
             Call Threading.Thread.Sleep(100)
             If Not SetupMethodQueues() Then Return
-            _trayIconEvent.WaitOne()
+            If Environment.UserInteractive Then _trayIconEvent.WaitOne()
             If Not SetupInboundMailslot() Then Return
 
             'At this point, the proxy is fully functional and be likely will not exit
@@ -277,7 +277,7 @@ Module modMain
 
     Private Sub _in_DataArrived(ByVal Data As Byte()) Handles _in.DataArrived
         Try
-            _trayIcon.SetIconGreen()
+            _trayIcon?.SetIconGreen()
             Dim m As Method = Thaw(Data)
             ' Now add the method to our processing queue
             AddMethodToQueue(m)
@@ -710,6 +710,7 @@ Module modMain
                                 If _msolpsSessions(m.SessionID).ReferenceCount Then
                                     _msolpsSessions(m.SessionID).ReleaseRef()
                                     If _msolpsSessions(m.SessionID).ReferenceCount = 0 Then
+                                        _msolpsSessions(m.SessionID).CloseMSOLPowershellSession(m)
                                         ret = New [Return](GetType(String), Net.HttpStatusCode.OK, m.MethodID, m.SessionID,
                                                          "Session for user '" & username & "' was released.  Reference count is now: 0.")
                                     Else
@@ -878,7 +879,7 @@ Module modMain
                 _traceLog.TraceEvent(TraceCache, "PowershellProxy", TraceEventType.Error, 0, ex.ToString)
             End Try
         End If
-        _trayIcon.SetIconGray()
+        _trayIcon?.SetIconGray()
     End Sub
 
     Private Sub ShutdownProxy()
@@ -1067,7 +1068,7 @@ Module modMain
                 If Not CommonClasses.MailSlots.MailSlotWriter.SlotExists(MSOLOutSlotName) AndAlso _msolProcess Is Nothing Then
                     'The mailslot does not exist and the method we need has not yet been started by this class.  Start the process and wait for it to come active
                     Dim msolProxyExec As String = String.Empty
-                    msolProxyExec = System.IO.Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName) & "\MSOLProxy.exe"
+                    msolProxyExec = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath), "MSOLProxy.exe")
                     _msolProcess = Process.Start(msolProxyExec, "/msolInstanceID=" & SessionID.ToString)
                     _msolProcess.EnableRaisingEvents = True
 

@@ -45,6 +45,7 @@ Public Class MigrationEventStatus
 
     Public Class ErrorList
         Public AllErrors As New ArrayList
+        Public Error_ex As Exception
     End Class
 
     Public Class UserDetails
@@ -53,7 +54,7 @@ Public Class MigrationEventStatus
 
     Public StatusType As StatusEventType
     Public Status As String = ""
-    Public HasError As Boolean
+    Public HasError, HasExtendedData As Boolean
     Public Tag As Object
     Public Errors As New ErrorList
     Public User_Details As New UserDetails

@@ -99,8 +99,10 @@ Namespace DomainObjects
     Public Class MigratedState
         Public CurrentState As MigrationState = MigrationState.NotMigrated
         Public Migrated As Boolean
-        Public DateFirstMigrated, DateLastMigrated, LastMigrationStartTime, MapiStart, MapiStop As Date
+        Public DateFirstMigrated, DateLastMigrated, LastMigrationStartTime, LastMigrationEndTime, MapiStart, MapiStop As Date
+        Public TotalMailboxSize, TotalMessages, TotalMigratedMessages As Long
         Public MigrationLogs As New List(Of String)
+        Public MigErrors As New ArrayList
     End Class
 
     <Serializable>
