@@ -25,8 +25,10 @@ Public Class frmSetupAndConfig
 			If e.Y < hdrMain.Bottom Then
 				' Releasing the mouse capture and sending a caption hit to the window makes
 				' Windows drag this borderless form as if its title bar was pressed.
-				ReleaseCapture()
-				SendMessage(Handle, WM_NCLBUTTONDOWN, HT_CAPTION, 0)
+				If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+					ReleaseCapture()
+					SendMessage(Handle, WM_NCLBUTTONDOWN, HT_CAPTION, 0)
+				End If
 			End If
 		End If
 	End Sub
@@ -52,14 +54,11 @@ Public Class frmSetupAndConfig
 
 		Try
 
-			' GetKeyboardState fills all 256 virtual-key entries, and a set high bit (128) marks a
-			' key that is held down.
-			Dim state As Byte() = New Byte(255) {}
-			GetKeyboardState(state)
-
 			' Next with Ctrl+Shift+Alt held goes back one page instead. The Finally block still
-			' runs after Exit Sub and re-enables Next.
-			If (state(System.Windows.Forms.Keys.ControlKey) And 128) = 128 AndAlso (state(System.Windows.Forms.Keys.ShiftKey) And 128) = 128 AndAlso (state(System.Windows.Forms.Keys.Menu) And 128) = 128 Then
+			' runs after Exit Sub and re-enables Next. ModifierKeys reads the keys where user32's
+			' GetKeyboardState is missing (Mono).
+			Const chord As Keys = Keys.Control Or Keys.Shift Or Keys.Alt
+			If (Control.ModifierKeys And chord) = chord Then
 				btnPrev_Click(sender, e)
 				Exit Sub
 			End If

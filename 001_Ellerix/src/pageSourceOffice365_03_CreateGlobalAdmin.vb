@@ -87,7 +87,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                                                                                                                                                                                       "passwordPolicies"})
 
                     If res.Code = System.Net.HttpStatusCode.OK Then
-                        If TypeOf res.Value Is Proxies.ComplexType AndAlso Not Text.RegularExpressions.Regex.IsMatch(CType(res.Value, Proxies.ComplexType).Property("PasswordPolicies"), "DisablePasswordExpiration", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                        If TypeOf res.Value Is Proxies.ComplexType AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(CType(res.Value, Proxies.ComplexType).Property("PasswordPolicies"), "DisablePasswordExpiration", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                             Invoke(Sub() lblSettingExpire.Image = My.Resources.warning)
                             Invoke(Sub() ValidatorError.SetError(lblSettingExpire, "The account is set with 'PasswordNeverExpires' as False, meaning that the password on the account WILL expire at some point.  Migrations should use an account who's password does not expire.  Please click the back button and choose a different account."))
                             OnPageNotification("BackButton", True)
@@ -114,7 +114,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                     End If
                 End If
 
-                newUserPassword = newUserPassword & Text.Encoding.Default.GetString(oid.ToByteArray.Select(Function(__) As Byte
+                newUserPassword = newUserPassword & System.Text.Encoding.Default.GetString(oid.ToByteArray.Select(Function(__) As Byte
                                                                                                                  If __ < 33 Then
                                                                                                                      Return CByte(__ + 33)
                                                                                                                  ElseIf __ > 127 Then

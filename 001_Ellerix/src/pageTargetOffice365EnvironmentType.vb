@@ -8,9 +8,8 @@ Public Class pageTargetOffice365EnvironmentType
         '   Tell the system what page is next
         If optYES.Checked Then
             '   Make sure 64bit OS is installed
-            If (System.IO.Directory.Exists(System.Environment.ExpandEnvironmentVariables("%systemroot%\syswow64")) = False) Then
-                ' No SysWOW64 folder means 32-bit Windows, so neither NextPageType nor the choice
-                ' is recorded.
+            If System.Environment.Is64BitOperatingSystem = False Then
+                ' On a 32-bit OS neither NextPageType nor the choice is recorded.
                 MsgBox("In order to migrate to Office 365 you must run the Ellerix Migration Suite for Exchange on a 64bit version of Windows.", MsgBoxStyle.Exclamation, "64bit OS required")
                 PageValidated = False
                 Exit Sub

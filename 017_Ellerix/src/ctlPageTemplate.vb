@@ -246,6 +246,12 @@ Public Class ctlPageTemplate
             Return _NextPageType
         End Get
         Set(value As Type)
+            ' A new type drops the page built for the old one, so a choice changed after going back
+            ' takes effect.
+            If value IsNot _NextPageType AndAlso _nextPage IsNot Nothing Then
+                _nextPage.Dispose()
+                _nextPage = Nothing
+            End If
             _NextPageType = value
         End Set
     End Property
@@ -462,9 +468,10 @@ Public Class ctlPageTemplate
     ' *** [     Never Resize     ]
     Protected Overrides Sub SetBoundsCore(ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal specified As System.Windows.Forms.BoundsSpecified)
         ' The requested width and height are ignored so the page is always 664 x 302, matching its
-        ' Minimum and Maximum sizes. Setting Size re-enters here with the same values.
+        ' Minimum and Maximum sizes. Size is set only when it differs, since Mono's Size setter
+        ' re-enters here even with the same values.
         MyBase.SetBoundsCore(x, y, 664, 302, specified)
-        Me.Size = New Size(664, 302)
+        If Me.Size <> New Size(664, 302) Then Me.Size = New Size(664, 302)
     End Sub
 #End Region
 

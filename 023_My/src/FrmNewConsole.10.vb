@@ -67,14 +67,6 @@ Partial Public Class FrmNewConsole
 
     Private _BatchHasAlreadyBeenStartedOnce As Boolean = False
 
-    Private Class O365EndPoint
-        Public URi As String
-
-        Public Response As New NetTestResult
-
-    End Class
-
-
     Private Office365EndPoints As List(Of O365EndPoint) = New List(Of O365EndPoint)
     Private UseOffice365FastestEndPoints As Boolean = False
     Private FileDB As Infragistics.Win.UltraWinDataSource.UltraDataSource = New Infragistics.Win.UltraWinDataSource.UltraDataSource() 'our data model

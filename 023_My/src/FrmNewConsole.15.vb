@@ -39,7 +39,7 @@ Partial Public Class FrmNewConsole
                         MigratingCount += 1
                     Case ".MigrationCompleted"
                         CompletedCount += 1
-                    Case ".MigrationFailed", ".MigrationFailed_WithRollBack"
+                    Case ".MigrationFailed", ".MigrationFailed_WithRollBack", ".MigrationFailed_NoLicense"
                         FailedCount += 1
                     Case ".Provisioned"
                         ProvisionedCount += 1

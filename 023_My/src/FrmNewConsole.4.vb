@@ -52,7 +52,7 @@ Partial Public Class FrmNewConsole
             End Try
         End If
 
-        Me.Text = String.Format(Me.Tag, EnumAndConstant.ApplicationName(EnumAndConstant.GetOEMStatus)) & " Migration Console"
+        Me.Text = String.Format(If(Me.Tag, "{0}"), EnumAndConstant.ApplicationName(EnumAndConstant.GetOEMStatus)) & " Migration Console"
 
         ' A local account has no domain name, so the domain and backslash are left out.
         If System.Environment.UserDomainName = String.Empty AndAlso System.Environment.UserName <> String.Empty Then
@@ -652,7 +652,7 @@ Partial Public Class FrmNewConsole
         CType(My.Application.SplashScreen, frmSplash).lblStatus.Text = "Running pre-batch script, If any...."
         CType(My.Application.SplashScreen, frmSplash).lblStatus.Refresh()
         Try
-            Dim PreBatchScript_Script As Script
+            Dim PreBatchScript_Script As PowershellScriptExcecutor.ScriptEvent
             ' If the engine cannot be created, the outer Catch logs the error to ScriptErrors.txt
             ' and load continues without the script.
             ScriptEngine = New PowershellScriptExcecutor.ScriptExecutor(WorkingPath & "\EventScripts.sdf")

@@ -256,7 +256,7 @@ Partial Public Class FrmNewConsole
     ''' count is appended, e.g. "u1.MigrationFailed.&lt;ticks&gt;".
     ''' </summary>
     Private Sub CleanActive()
-        Dim files() As String = System.IO.Directory.GetFiles(Workingpath, "*.processing")
+        Dim files() As String = System.IO.Directory.GetFiles(Workingpath, "*.Processing")
         For Each afile In files
             Try
                 Dim repName = Path.GetFileNameWithoutExtension(afile)
@@ -298,7 +298,7 @@ Partial Public Class FrmNewConsole
     Private Function GetPendingCount() As Integer
         ' Pending is the sum of Provisioned, .mp and .processing files, so it overlaps
         ' GetPendingOnlyCount and GetActiveCount.
-        Return System.IO.Directory.GetFiles(Workingpath, "*.Provisioned").Length + System.IO.Directory.GetFiles(Workingpath, "*.mp").Length + System.IO.Directory.GetFiles(Workingpath, "*.processing").Length
+        Return System.IO.Directory.GetFiles(Workingpath, "*.Provisioned").Length + System.IO.Directory.GetFiles(Workingpath, "*.mp").Length + System.IO.Directory.GetFiles(Workingpath, "*.Processing").Length
     End Function
     Private Function GetBackfillReadyCount() As Integer
         Return System.IO.Directory.GetFiles(Workingpath, "*.StageOneCompleted").Length
@@ -313,7 +313,7 @@ Partial Public Class FrmNewConsole
     End Function
     Private Function GetActiveCount() As Integer
         ' Also matches extensions that only contain "processing".
-        Return System.IO.Directory.GetFiles(Workingpath, "*.*processing*").Length
+        Return System.IO.Directory.GetFiles(Workingpath, "*.*Processing*").Length
     End Function
     Private Function SetupWorker(Optional ByVal CommandLine As String = "") As Process
         Dim p As Process = KickOffProcess(My.Application.Info.DirectoryPath & "\MigrationManagerProcess.exe", AppWinStyle.NormalNoFocus, CommandLine)

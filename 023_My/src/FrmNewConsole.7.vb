@@ -4,6 +4,7 @@ Imports Migration.Common.Log
 Imports System.Data.SqlClient
 Imports System.Timers
 Imports System.IO
+Imports Microsoft.VisualBasic.FileIO
 Imports Migration.Common.Msg
 Imports Migration.Common.Interfaces
 Imports Migration.Common.Progress

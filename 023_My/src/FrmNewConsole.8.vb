@@ -112,8 +112,8 @@ Partial Public Class FrmNewConsole
                                 Try
                                     Dim txt As String = System.Diagnostics.Process.GetProcessById(CInt(PSFileProps.Item("ProcessPID"))).MainModule.ModuleName
                                     ' A claim is only kept when its recorded PID belongs to a
-                                    ' process whose main module is named MailboxMigrationProcess.
-                                    If txt = "MailboxMigrationProcess" Then Continue For ' The file is not stale.
+                                    ' process whose main module is the worker, MigrationManagerProcess.exe.
+                                    If txt = "MigrationManagerProcess.exe" Then Continue For ' The file is not stale.
                                 Catch exa As ArgumentException
                                 Catch ssx As Exception
                                     Continue For
@@ -268,7 +268,7 @@ endfunc:
                         If PSFileProps.ContainsKey("ProcessPID") Then
                             Try
                                 Dim txt As String = System.Diagnostics.Process.GetProcessById(CInt(PSFileProps.Item("ProcessPID"))).MainModule.ModuleName
-                                If txt = "MailboxMigrationProcess" Then Continue For ' The file is not stale.
+                                If txt = "MigrationManagerProcess.exe" Then Continue For ' The file is not stale.
                             Catch exa As ArgumentException
                             Catch ssx As Exception
                                 Continue For
@@ -325,7 +325,7 @@ endfunc:
 
                 'Run this script because there are no staged items left to process and ALL batches of mailboxes are idle.
 
-                Dim script As PowershellScriptExcecutor.PSScript = ScriptEngine.Script("AfterBatchIdle")
+                Dim script As PowershellScriptExcecutor.ScriptEvent = ScriptEngine.Script("AfterBatchIdle")
                 If script Is Nothing = False AndAlso script.EventEnabled = True Then
                     ' Names are matched in lower case, so variable names are not case sensitive.
                     ' Only these four are filled, and other variables keep their values.

@@ -7,7 +7,6 @@ Imports Infragistics.Excel
 Imports Infragistics.Shared
 Imports Infragistics.Win
 Imports System.Windows.Forms.DataVisualization
-Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.IO
 Imports Ellerix.TORRADORCommon.DomainObjects
 Imports Ellerix.TORRADORCommon
@@ -396,7 +395,7 @@ Partial Public Class FrmNewConsole
                     DataChanged = True
                     DoUIViews(Refreshmode.SingleItem, MigItemName, Nothing)
                     If PendingFailedMove Then
-                        Dim filestomove() As String = Directory.GetFiles(Workingpath, "*.processing")
+                        Dim filestomove() As String = Directory.GetFiles(Workingpath, "*.Processing")
                         For Each foundFile As String In filestomove
                             ' .processing files are matched to the row by FileKey substring. A
                             ' move that hits an IOException leaves the file in place.

@@ -167,7 +167,6 @@ Partial Public Class FrmNewConsole
 
 #Region "File Data Source"
 
-    Friend WithEvents FileDB As Infragistics.Win.UltraWinDataSource.UltraDataSource
     Private FormIsClosing As Boolean
 #End Region
     Private _GBperHourStartTime As Date

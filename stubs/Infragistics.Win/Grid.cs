@@ -64,6 +64,7 @@ namespace Infragistics.Win.UltraWinDataSource
         void ISupportInitialize.EndInit() { }
         public UltraDataSource() { Rows = new UltraDataRowsCollection(Band.Table); }
         public UltraDataSource(IContainer c) : this() { c.Add(this); }
+        public void ResumeBindingNotifications(bool refresh) { }
         public UltraDataBand Band { get; } = new UltraDataBand();
         public UltraDataRowsCollection Rows { get; }
         bool IListSource.ContainsListCollection => false;

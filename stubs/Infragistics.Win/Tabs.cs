@@ -283,8 +283,10 @@ namespace Infragistics.Win.UltraWinStatusBar
 
 namespace Infragistics.Win.UltraWinChart
 {
-    public class UltraChart : Control
+    public class UltraChart : Control, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public object Axis { get; } = new Bag(); public object Legend { get; } = new Bag(); public object TitleBottom { get; } = new Bag(); public object TitleTop { get; } = new Bag();
         public object Border { get; } = new Bag(); public object PieChart { get; set; } = new Bag(); public object Tooltips { get; } = new Bag(); public object ColorModel { get; } = new Bag();
         public object Data { get; } = new Bag(); public object Effects { get; } = new Bag(); public object Transform3D { get; set; } = new Bag();

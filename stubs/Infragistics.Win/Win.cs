@@ -14,6 +14,7 @@ namespace Infragistics.Win.StandIn
         readonly Dictionary<string, object> v = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public override bool TryGetMember(GetMemberBinder b, out object r) { if (!v.TryGetValue(b.Name, out r)) v[b.Name] = r = new Bag(); return true; }
         public override bool TrySetMember(SetMemberBinder b, object x) { v[b.Name] = x; return true; }
+        public object this[object key] { get { if (!v.TryGetValue(key.ToString(), out var r)) v[key.ToString()] = r = new Bag(); return r; } set => v[key.ToString()] = value; }
     }
 
     public interface IKeyed { string Key { get; } }
