@@ -11,7 +11,7 @@ Partial Public Class FrmUI
     Dim _MaxBPS As Double = 0
     Dim _MigPackageFileLocation As String = String.Empty
     Dim _PerfcountersInstalled As Boolean = False
-    Dim _CanClose As Boolean = False
+    Friend _CanClose As Boolean = False
     Dim _TotalItems As Integer = 0
     Dim _TotalMigrated As Integer = 0
     Dim _TotalSkipped As Integer = 0
@@ -31,8 +31,8 @@ Partial Public Class FrmUI
     Dim _ItemsSkippedDueToException As Long = 0
     Dim _SkipMsgTrackerUIOnly As Int32 = 0
     Dim _skipMsgDoEventsLimit As Int32 = 250
-    Dim _EnterpriseLogsPath As String = String.Empty
-    Dim _UseEnterpriseLogsPath As Boolean = False
+    Friend _EnterpriseLogsPath As String = String.Empty
+    Friend _UseEnterpriseLogsPath As Boolean = False
     Dim _UsePlainTextLogging As Boolean = False
     Dim _instanceName As String = String.Empty
     Dim _CancelRequested As Boolean = False

@@ -442,7 +442,7 @@ Partial Public Class FrmUI
                 Me.RenameMP(MigPackageFileLocationRoot & ".Provisioned", ForceToBottomofQueue)
             Case MigrationEventStatus.StatusEventType.ProvisionedandReady
                 Me.RenameMP(MigPackageFileLocationRoot & ".Provisioned", ForceToBottomofQueue)
-            Case MigrationEventStatus.StatusEventType.onHoldforSystemCriteria
+            Case MigrationEventStatus.StatusEventType.onHoldforSystemCriteria, MigrationEventStatus.StatusEventType.FailedPreDeathbitAutoRetry
                 ' Returning to the .mp extension puts the package back in the queue for a later
                 ' pass.
                 Me.RenameMP(MigPackageFileLocationRoot & ".mp", ForceToBottomofQueue)

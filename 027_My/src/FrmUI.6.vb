@@ -18,7 +18,7 @@ Imports Infragistics.Win.UltraWinStatusBar
 Partial Public Class FrmUI
     Inherits KryptonForm
 
-    Friend Delegate Sub CancelRequestedEventHandler()
+    Public Delegate Sub CancelRequestedEventHandler()
 
     Public Delegate Sub UIReadyEventHandler()
 

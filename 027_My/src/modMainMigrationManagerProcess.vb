@@ -556,8 +556,8 @@ SkipMigration:
 #Region "MPFailedRename"
 
     ''' <summary>
-    ''' Moves the package to Filepath plus ".bak" after deleting any old .bak and any file already
-    ''' at FileName. If that fails it tries deleting the package, then moving it to FileName, and
+    ''' Moves the package to FileName after deleting any old .bak and any file already at
+    ''' FileName. If that fails it tries deleting the package, then moving it to FileName, and
     ''' gives up if both fail.
     ''' </summary>
     Private Sub RenameMP(FileName As String)
@@ -567,7 +567,7 @@ SkipMigration:
             Try
                 If System.IO.File.Exists(Filepath & ".bak") Then System.IO.File.Delete(Filepath & ".bak")
                 If System.IO.File.Exists(FileName) Then System.IO.File.Delete(FileName)
-                fined.MoveTo(Filepath & ".bak")
+                fined.MoveTo(FileName)
             Catch
                 Try
                     fined.Delete()

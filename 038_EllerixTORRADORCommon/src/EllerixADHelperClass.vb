@@ -23,6 +23,14 @@ Public Module EllerixADHelperClass
         LdapCommon.SetProp(DE, PropName, Value, CommitChanges)
     End Sub
 
+    Public Function PropExists(DE As DirectoryEntry, PropName As String) As Boolean
+        Return LdapCommon.PropExists(DE, PropName)
+    End Function
+
+    Public Function GetStringArray(DE As DirectoryEntry, PropName As String) As String()
+        Return LdapCommon.GetStringArray(DE, PropName)
+    End Function
+
     Public Function GetBinaryProp(DE As DirectoryEntry, PropName As String, Optional ReturnEmptyArrayOnFail As Boolean = True) As Byte()
         Return LdapCommon.GetBinaryProp(DE, PropName, ReturnEmptyArrayOnFail)
     End Function
@@ -459,7 +467,7 @@ Public Module EllerixADHelperClass
             Public Failed, Pending, Processing, Provisioned As Integer
             Public IsDryRun, IsFailedStat, Isbackground, MigrationCompleted, stageOneComplete As Boolean
             Public MapiStart, MapiStop, MigStarted, MigEnded As Date
-            Public MapiDuration, MigrationDuration As TimeSpan
+            Public MapiDuration, MigrationDuration As String
         End Class
 
         Public Class ServiceNotRunningException

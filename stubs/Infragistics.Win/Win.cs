@@ -14,6 +14,8 @@ namespace Infragistics.Win.StandIn
         readonly Dictionary<string, object> v = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public override bool TryGetMember(GetMemberBinder b, out object r) { if (!v.TryGetValue(b.Name, out r)) v[b.Name] = r = new Bag(); return true; }
         public override bool TrySetMember(SetMemberBinder b, object x) { v[b.Name] = x; return true; }
+        readonly List<object> items = new List<object>();
+        public void Add(object item) => items.Add(item);
         public object this[object key] { get { if (!v.TryGetValue(key.ToString(), out var r)) v[key.ToString()] = r = new Bag(); return r; } set => v[key.ToString()] = value; }
     }
 
