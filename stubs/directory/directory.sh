@@ -66,12 +66,9 @@ EOF
 }
 
 stop() {
-  for f in "$DATA"/*/slapd.pid; do
-    [ -f "$f" ] || continue
-    kill "$(cat "$f")" 2>/dev/null || true
-    for _ in $(seq 50); do [ -f "$f" ] && kill -0 "$(cat "$f")" 2>/dev/null || break; sleep 0.1; done
-    rm -f "$f"
-  done
+  pkill -f "slapd -f $DATA/" 2>/dev/null || true
+  for _ in $(seq 50); do pgrep -f "slapd -f $DATA/" >/dev/null || break; sleep 0.1; done
+  rm -f "$DATA"/*/slapd.pid
 }
 
 start() {

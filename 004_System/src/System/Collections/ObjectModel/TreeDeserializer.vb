@@ -64,6 +64,7 @@ Public Class TreeDeserializer(Of TKeyType, TNodeType)
     End Function
 
     Public Function DeserializeTreeProps(stream As IO.Stream) As Dictionary(Of String, Object)
+        refs.Clear() : vals.Clear()
 
         Dim props As New Dictionary(Of String, Object)
         Dim br As New IO.BinaryReader(stream)
@@ -96,6 +97,7 @@ Public Class TreeDeserializer(Of TKeyType, TNodeType)
     End Function
 
     Public Function Deserialize(stream As IO.Stream) As KeyedTree(Of TKeyType, TNodeType)
+        refs.Clear() : vals.Clear()
 
         Dim br As New IO.BinaryReader(stream)
         Dim ident = br.ReadBytes(32)
