@@ -1820,6 +1820,9 @@ Public Class Utilities
         Ex2013 = 2013
         Ex2016 = 2016
         Ex2019 = 2019
+        Exch2013 = Ex2013
+        Exch2016 = Ex2016
+        Exch2019 = Ex2019
     End Enum
 
     Public Enum OutlookProviders As Integer

@@ -7,19 +7,28 @@ Namespace Encryption
         Public Sub New(bytes As Byte())
             Me.Bytes = bytes
         End Sub
+        Public Sub New(text As String, Optional unicode As Boolean = False)
+            Bytes = If(unicode, System.Text.Encoding.Unicode, System.Text.Encoding.UTF8).GetBytes(text)
+        End Sub
+        Public ReadOnly Property Text As String
+            Get
+                Return System.Text.Encoding.UTF8.GetString(Bytes)
+            End Get
+        End Property
     End Class
 
     Public Class Symmetric
         Public Enum Provider
             RC2
             TripleDES
+            DES
         End Enum
 
         Private ReadOnly _alg As SymmetricAlgorithm
         Private ReadOnly _defaultIV As Boolean
 
         Public Sub New(provider As Provider, useDefaultInitializationVector As Boolean)
-            _alg = If(provider = Provider.TripleDES, CType(New TripleDESCryptoServiceProvider, SymmetricAlgorithm), RC2.Create())
+            _alg = If(provider = Provider.TripleDES, CType(New TripleDESCryptoServiceProvider, SymmetricAlgorithm), If(provider = Provider.DES, DES.Create(), RC2.Create()))
             _defaultIV = useDefaultInitializationVector
         End Sub
 

@@ -42,6 +42,7 @@ Public Class AdBrowser
         OU = OnlyOUs
         Container = OnlyOUs
         Recipient = OnlyMailEnabledUsers
+        UserAndContact = OnlyMailEnabledUsers
     End Enum
 
     Sub New()

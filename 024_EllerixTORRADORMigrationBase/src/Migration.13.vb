@@ -100,14 +100,14 @@ Partial Public Class Migration
         DoCheckBackFill(Selection, MigratingWPreviouslySetAccount)
 
 
-        ' The source account is needed before every later stage. For an Exchange2016 target
+        ' The source account is needed before every later stage. For an Office 365 target
         ' the target account lookup and ADC prep at 168 are skipped.
         tState = DoMigration_GetSourceADAccount(Selection, bCancel)
         If bCancel Then
             Return tState
         End If
 
-        If Not _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+        If Not _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
             tState = DoMigration_GetTargetADAccount(Selection, bCancel)
             If bCancel Then
                 Return tState
@@ -196,7 +196,7 @@ Partial Public Class Migration
             If Not MigrationPackage.IsOffice365BasedTarget Then DoMigration_LogTargetStatePriorToMigration(Selection)
 
             ' Do ADC Mailbox Prep
-            If Not MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+            If Not MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                 tState = DoMigration_ADCMigrationPrep(Selection, bCancel)
                 If bCancel Then
                     Return tState

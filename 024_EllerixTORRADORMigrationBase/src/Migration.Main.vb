@@ -33,8 +33,13 @@ Partial Public Class Migration
         If Not CBool(HelperClass.ObtainAppSetting("NoPerformanceCounters", HelperClass.AppSettingType.Boolean, "Control", False, "")) Then GetCounters(_TaskID, Package.IsOem)
     End Sub
 
-    ' Migrates the package's selection whose source DN matches; RestartingMapi repeats only the data copy of a migrated mailbox.
+    ' Migrates the package's selection whose source DN matches; RestartingMapi repeats only the data copy of a migrated mailbox,
+    ' as does the pass after a provisioning pass (recorded in the package's .dat by MigrateObject).
     Public Sub MigrateSelection(ByVal SourceDN As String, ByVal RestartingMapi As Boolean)
+        Using fp As New FileProps(Path.ChangeExtension(_MigPackageFileLocation, ".dat"), True)
+            fp.GetDatafromFile(False)
+            If fp.HasProp("ProvisioningPassCompletedTime") Then RestartingMapi = True
+        End Using
         Dim selection As MigrationSelection = Nothing
         For Each s As MigrationSelection In _MigrationPackage.MigrationSelections
             If String.Equals(s.SourceRecipient.DN, SourceDN, StringComparison.OrdinalIgnoreCase) Then selection = s : Exit For

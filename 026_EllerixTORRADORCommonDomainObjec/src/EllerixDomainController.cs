@@ -14,7 +14,7 @@ namespace Ellerix.TORRADORCommon.DomainObjects
 
         public EllerixDomainController() { }
 
-        public EllerixDomainController(string server, string port, string userName, string domain, string password, bool isTarget, bool isExchange55, bool useSSL)
+        public EllerixDomainController(string server, string port, string userName, string domain, string password, bool isTarget, bool isExchange55 = false, bool useSSL = false)
         {
             DomainControllerName = server; LdapPort = port; UserName = userName; Domain = domain; Password = password;
             IsTarget = isTarget; IsExchange55 = isExchange55; UseSSL = useSSL;
@@ -26,7 +26,7 @@ namespace Ellerix.TORRADORCommon.DomainObjects
 
         public string DomainControllerFQDN => GetStringProp(Bind(DomainNamingContext), "dNSHostName", "\r") is var h && h != "" ? h : DomainControllerName;
 
-        public EllerixADHelperClass.EllerixADHelper.EX2010Server Exchange2010OrHigher_PowerShellRemoteHost;
+        public EllerixADHelperClass.EllerixADHelper.EXServerInfo Exchange2010OrHigher_PowerShellRemoteHost;
         public MigrationSelection Exchange2010OrHigher_JumpMailbox = new MigrationSelection();
 
         [Serializable]

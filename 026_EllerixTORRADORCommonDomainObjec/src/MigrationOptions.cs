@@ -12,14 +12,25 @@ namespace Ellerix.TORRADORCommon.DomainObjects
             AssociatedExternalMailbox, LinkedMailboxDisabledAccount, Room, Share, Equipment
         }
 
-        public MailboxCreateType CreateMailboxAsType = MailboxCreateType.Legacy;
-        public bool AssignSourceWindowsAccountRighttoTarget, CreateAssociatedMailboxes, CreateLinkedMailboxes, DisableSourceWindowsAccountPostMigration,
-            InstallPerformanceCounter, MigrateMailboxAccessRights, MigrateSendAsPermissions, MigrationStartTimeSet, ModifySourceLegacyDNWhenCoexisting,
-            PreserveExchangeDNonTargetObject, PreserveTargetPrimaryEmailAddress, UseExistingAssociatedExternalAccount;
+        public MailboxCreateType CreateMailboxAsType { get; set; } = MailboxCreateType.Legacy;
+        public bool CreateLinkedMailboxes, MigrationStartTimeSet;
+        public bool AssignSourceWindowsAccountRighttoTarget { get; set; }
+        public bool CreateAssociatedMailboxes { get; set; }
+        public bool DisableSourceWindowsAccountPostMigration { get; set; }
+        public bool InstallPerformanceCounter { get; set; }
+        public bool MigrateMailboxAccessRights { get; set; }
+        public bool MigrateSendAsPermissions { get; set; }
+        public bool ModifySourceLegacyDNWhenCoexisting { get; set; }
+        public bool PreserveExchangeDNonTargetObject { get; set; }
+        public bool PreserveTargetPrimaryEmailAddress { get; set; }
+        public bool UseExistingAssociatedExternalAccount { get; set; }
         public DateTime MigrationStartTime;
         public object DefaultLanguage;
         public ADEnvironment AssociatedExternalAccountDomainInfo;
-        public ScriptOptions PreBatchScript = new ScriptOptions(), PreMailboxScript = new ScriptOptions(), PostMailboxScript = new ScriptOptions(), FinalizationScript = new ScriptOptions();
+        public ScriptOptions PreBatchScript { get; set; } = new ScriptOptions();
+        public ScriptOptions PreMailboxScript { get; set; } = new ScriptOptions();
+        public ScriptOptions PostMailboxScript { get; set; } = new ScriptOptions();
+        public ScriptOptions FinalizationScript { get; set; } = new ScriptOptions();
     }
 
     [Serializable]
@@ -42,6 +53,7 @@ namespace Ellerix.TORRADORCommon.DomainObjects
     public class EllerixOffice365ServiceAccount
     {
         public string ID, DispalyName, UPN, Guid, Password;
+        public string Username => UPN;
         public EllerixOffice365ServiceAccount() { }
         public EllerixOffice365ServiceAccount(string id, string displayName, string upn, string guid, string password)
         {

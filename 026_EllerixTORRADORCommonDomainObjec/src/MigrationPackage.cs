@@ -29,8 +29,9 @@ namespace Ellerix.TORRADORCommon.DomainObjects
 
         public Version PackageVersionConstantInternal => new Version(6, 7, 0, 0);
 
-        public bool IsOffice365BasedSource => MigrationType.SourceExchangeVersion == MigrationType.ExchangeVersion.Office365;
-        public bool IsOffice365BasedTarget => MigrationType.TargetExchangeVersion == MigrationType.ExchangeVersion.Office365;
+        private bool? _o365Source, _o365Target;
+        public bool IsOffice365BasedSource { get => _o365Source ?? MigrationType.SourceExchangeVersion == MigrationType.ExchangeVersion.Office365; set => _o365Source = value; }
+        public bool IsOffice365BasedTarget { get => _o365Target ?? MigrationType.TargetExchangeVersion == MigrationType.ExchangeVersion.Office365; set => _o365Target = value; }
 
         public void SaveToFile(string path)
         {

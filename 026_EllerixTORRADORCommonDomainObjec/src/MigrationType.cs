@@ -15,7 +15,7 @@ namespace Ellerix.TORRADORCommon.DomainObjects
             Ex2007 = Exchange2007, Exchange2007 = 3, Exch2007 = Exchange2007, E2007 = Exchange2007, V2007 = Exchange2007, Microsoft_Exchange_2007 = Exchange2007,
             _4 = Exchange55, Ex55 = Exchange55, E55 = Exchange55, V55 = Exchange55, Exchange55 = 4, Exchange5_5 = Exchange55, Exchange_5_5 = Exchange55, Exchange5X = Exchange55, Exchange5AndLegacy = Exchange55,
             Ex2010 = Exchange2010, Exch2010 = Exchange2010, E2010 = Exchange2010, Microsoft_Exchange_2010 = Exchange2010, Exchange2010OrAbove = Exchange2010, Exchange2010 = 5,
-            O365 = Office365, Exchange365 = Office365, ExchangeO365 = Office365, Microsoft365 = Office365, Office365Version = Office365, ExchangeOnline = Office365, Online = Office365, VersionOnline = Office365, Office365 = 6, OfficeS_Exchange_Online = Office365,
+            O365 = Office365, Exchange365 = Office365, ExchangeO365 = Office365, Microsoft365 = Office365, Office365Version = Office365, ExchangeOnline = Office365, Online = Office365, VersionOnline = Office365, Office365 = 6, OfficeS_Exchange_Online = Office365, Exchange2010Online = Office365,
             Exchange2010SP2 = 7, Exchange2010SP2orhigher = Exchange2010SP2,
             Exchange2010SP3 = 8,
             ActiveDirectory = 9,
@@ -34,7 +34,7 @@ namespace Ellerix.TORRADORCommon.DomainObjects
         public ExchangeVersion SourceExchangeVersion, TargetExchangeVersion;
         public bool IntraOrgMigration;
 
-        public bool IsExchange2010OrHigherTarget => TargetExchangeVersion == ExchangeVersion.Exchange2010 || TargetExchangeVersion == ExchangeVersion.Exchange2010SP2 || TargetExchangeVersion == ExchangeVersion.Exchange2010SP3
+        public bool IsExchange2010OrHigherTarget(bool intraOrgMailboxGuidsFlipped = false) => TargetExchangeVersion == ExchangeVersion.Exchange2010 || TargetExchangeVersion == ExchangeVersion.Exchange2010SP2 || TargetExchangeVersion == ExchangeVersion.Exchange2010SP3
             || TargetExchangeVersion == ExchangeVersion.Exchange2013 || TargetExchangeVersion == ExchangeVersion.Exchange2016 || TargetExchangeVersion == ExchangeVersion.Exchange2019 || TargetExchangeVersion == ExchangeVersion.ExchangeSE;
     }
 }

@@ -221,20 +221,20 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
                         ' the DN in an LDAP path on the connected domain controller.
                         If ls.SubItems("Type").Value = "InterOrg" Then
                             If _RBClass.RollbackAccount(_DomainInfo, EllerixADHelper.GetAdObject("LDAP://" & _DomainInfo.DomainControllerName & "/" & ls.Key, _DomainInfo.Domain, _DomainInfo.UserName, _DomainInfo.Password, False, False, Nothing), Lg) = True Then
-                                lg55.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
+                                Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
                                 ' Only items whose rollback returned True are collected, so only
                                 ' they are removed from the list below.
                                 lst.Add(ls)
                             End If
                         ElseIf ls.SubItems("Type").Value = "BackupMailboxUser" Then
                             If _RBClass.RollBackBackupMailboxUser(_DomainInfo, EllerixADHelper.GetAdObject("LDAP://" & _DomainInfo.DomainControllerName & "/" & ls.Key, _DomainInfo.Domain, _DomainInfo.UserName, _DomainInfo.Password, False, False, Nothing), Lg, ls.Tag) = True Then
-                                lg55.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
+                                Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
                                 lst.Add(ls)
                             End If
                             Me.Refresh()
                         Else
                             If _RBClass.RollbackIntraOrgAccount(_DomainInfo, EllerixADHelper.GetAdObject("LDAP://" & _DomainInfo.DomainControllerName & "/" & ls.Key, _DomainInfo.Domain, _DomainInfo.UserName, _DomainInfo.Password, False, False, Nothing), Lg, ls.Tag) = True Then
-                                lg55.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
+                                Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
                                 lst.Add(ls)
                             End If
                         End If
@@ -302,14 +302,15 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
         End If
     End Sub
     ''' <summary>
-    ''' Appends to FileName and creates it if needed. Returns False for a Nothing or empty list, or
-    ''' for any write failure, such as a missing Migration Logs folder. Nothing is reported to the
+    ''' Appends to FileName and creates it and its folder if needed. Returns False for a Nothing or
+    ''' empty list, or for any write failure. Nothing is reported to the
     ''' user.
     ''' </summary>
     Private Function BuildLogFile(ByVal FileName As String, ByVal logs As ArrayList) As Boolean
         Try
             If logs IsNot Nothing Then
                 If logs.Count <> 0 Then
+                    Directory.CreateDirectory(Path.GetDirectoryName(FileName))
                     Dim sw As New StreamWriter(FileName, True)
                     For Each i As String In logs
                         sw.WriteLine(i)

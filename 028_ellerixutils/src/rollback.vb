@@ -1363,9 +1363,7 @@ Public Class rollback
                     If legacyExchangeDN.EndsWith("$MIGRATED", System.StringComparison.OrdinalIgnoreCase) Then
                         De.Properties("legacyExchangeDN").Value = legacyExchangeDN.Remove(legacyExchangeDN.IndexOf("$MIGRATED"))
                         De.CommitChanges()
-                    End If
-
-                    If legacyExchangeDN.EndsWith("MIGRATED", System.StringComparison.OrdinalIgnoreCase) Then
+                    ElseIf legacyExchangeDN.EndsWith("MIGRATED", System.StringComparison.OrdinalIgnoreCase) Then
                         De.Properties("legacyExchangeDN").Value = legacyExchangeDN.Remove(legacyExchangeDN.IndexOf("MIGRATED"))
                         De.CommitChanges()
                     End If
@@ -1609,7 +1607,7 @@ Public Class rollback
                             Exit For
                         End If
                     Next
-                    If iAddrs >= 0 Then
+                    If iAddrs >= 0 AndAlso CStr(addrs(iAddrs)).StartsWith("EOR:TRUE") Then
                         addrs(iAddrs) = "EOR:FALSE"
                     End If
                     De.CommitChanges()

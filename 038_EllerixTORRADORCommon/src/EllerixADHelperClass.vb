@@ -111,9 +111,52 @@ Public Module EllerixADHelperClass
         Return Ellerix.CommonClasses.LDAP.Utilities.VerifyWriteContainer(De, Is55)
     End Function
 
-    Public Function HostPing(Optional Host As String = "", Optional Port As Integer = 389) As Boolean
-        Return LdapCommon.TcpPing(If(Host = "", "127.0.0.1", Host), Port, 1).Count > 0
-    End Function
+    Public Class HostPing
+        Public Class PingResults
+            Public TotalFailed, TotalWarning As Integer
+        End Class
+        Public ReadOnly Results As New PingResults
+        Private ReadOnly _Log As New Text.StringBuilder
+        Private _Thread As Threading.Thread
+
+        Public ReadOnly Property IsRunning As Boolean
+            Get
+                Return _Thread IsNot Nothing AndAlso _Thread.IsAlive
+            End Get
+        End Property
+
+        Public ReadOnly Property UI_Results As String
+            Get
+                SyncLock _Log
+                    Return _Log.ToString
+                End SyncLock
+            End Get
+        End Property
+
+        Public Sub ResolveHosts(Hosts As IEnumerable(Of String))
+            _Thread = New Threading.Thread(Sub()
+                                               For Each h In Hosts.ToList
+                                                   Dim line As String
+                                                   Try
+                                                       Dim ip = Net.Dns.GetHostAddresses(h).First
+                                                       If New Net.NetworkInformation.Ping().Send(ip, 2000).Status = Net.NetworkInformation.IPStatus.Success Then
+                                                           line = h & " resolves to " & ip.ToString & " and answers."
+                                                       Else
+                                                           Results.TotalWarning += 1
+                                                           line = "WARNING: " & h & " resolves to " & ip.ToString & " but does not answer a ping."
+                                                       End If
+                                                   Catch ex As Exception
+                                                       Results.TotalFailed += 1
+                                                       line = "FAILED: " & h & " could not be resolved: " & ex.Message
+                                                   End Try
+                                                   SyncLock _Log
+                                                       _Log.AppendLine(line)
+                                                   End SyncLock
+                                               Next
+                                           End Sub) With {.IsBackground = True}
+            _Thread.Start()
+        End Sub
+    End Class
 
     Public Function LoadSynchTable(FilePath As String) As DataSet
         Dim ds As New DataSet(MatchUsersDataSetName)
@@ -243,11 +286,12 @@ Public Module EllerixADHelperClass
             Return result
         End Function
 
-        Public Shared Function GetExchangeOrgInfoFromForest(Server As String, Port As Integer, Domain As String, UserName As String, Password As String, Optional Is55 As Boolean = False) As EXOrgInfo
+        Public Shared Function GetExchangeOrgInfoFromForest(Server As String, Port As Integer, Domain As String, UserName As String, Password As String, Optional use55Methods As Boolean = False) As EXOrgInfo
             Dim org = ConfigSearch(Server, Port, Domain, UserName, Password, "(objectClass=msExchOrganizationContainer)").FirstOrDefault
             If org Is Nothing Then Return Nothing
             Return New EXOrgInfo With {.Name = GetStringProp(org, "name"), .OrgGUID = org.Guid.ToString, .LegacyExchangeDN = GetStringProp(org, "legacyExchangeDN"),
-                .ExchangeVersionCode = GetStringProp(org, "objectVersion"), .ExchangeVersionString = GetStringProp(org, "msExchProductID")}
+                .ExchangeVersionCode = GetStringProp(org, "objectVersion"), .ExchangeVersionString = GetStringProp(org, "msExchProductID"),
+                .DistinguishedName = GetStringProp(org, "distinguishedName"), .WhenCreated = CDate(If(GetProp(org, "whenCreated"), Date.MinValue)), .WhenChanged = CDate(If(GetProp(org, "whenChanged"), Date.MinValue))}
         End Function
 
         Public Shared Function GetExchangeServers(OrgInfo As EXOrgInfo, Server As String, Port As Integer, Domain As String, UserName As String, Password As String) As ArrayList
@@ -275,7 +319,9 @@ Public Module EllerixADHelperClass
             Dim filter = "(objectClass=msExchPrivateMDB)"
             For Each de In ConfigSearch(Server, Port, Domain, UserName, Password, filter, If(Is2010OrHigher, "", StorageGroup.DistinguishedName))
                 If Is2010OrHigher AndAlso Not GetStringProp(de, "msExchOwningServer").Equals(StorageGroup.Server.DN, StringComparison.OrdinalIgnoreCase) Then Continue For
-                al.Add(New EXStore With {.Name = GetStringProp(de, "name"), .DistinguishedName = GetStringProp(de, "distinguishedName"), .ProhibitSendAndReceiveLimitKB = GetInt32Prop(de, "mDBOverHardQuotaLimit")})
+                al.Add(New EXStore With {.Name = GetStringProp(de, "name"), .DistinguishedName = GetStringProp(de, "distinguishedName"), .ProhibitSendAndReceiveLimitKB = GetInt32Prop(de, "mDBOverHardQuotaLimit"),
+                    .IssueWarningLimitKB = GetInt32Prop(de, "mDBStorageQuota"), .ProhibitSendLimitKB = GetInt32Prop(de, "mDBOverQuotaLimit"), .LegacyExchangeDN = GetStringProp(de, "legacyExchangeDN"),
+                    .MsExchOwningServer = GetStringProp(de, "msExchOwningServer"), .DatabaseOffline = GetStringProp(de, "msExchEDBOffline").Equals("TRUE", StringComparison.OrdinalIgnoreCase)})
             Next
             Return al
         End Function
@@ -384,7 +430,7 @@ Public Module EllerixADHelperClass
         <Serializable>
         Public Class EXServerInfo
             Public ServerName, DN, LDAPPath, LegacyExchangeDN, VersionInformation, ServerSite As String
-            Public NetworkAddress As String() = New String() {}
+            Public Property NetworkAddress As String() = New String() {}
             Public ServerRoles As Integer
             Public CanBeUsedAsAutoSeletedMailboxDataBase As Boolean = True
             Public Sub New()
@@ -449,6 +495,11 @@ Public Module EllerixADHelperClass
         Public Class EXStorageGroup
             Public Name, DistinguishedName As String
             Public Server As EXServerInfo
+            Public ReadOnly Property StorageGroupName As String
+                Get
+                    Return Name
+                End Get
+            End Property
         End Class
 
         <Serializable>
@@ -567,9 +618,9 @@ Public Module EllerixADHelperClass
                 Next
             End Sub
 
-            Public Function UpdateConsoleObject(Info As DomainObjects.ADLDSConnectionInfo, Version As String, IsLicensed As Boolean, Licenses As Object, DataPath As String, ByRef ConsoleDN As String) As String
+            Public Function UpdateConsoleObject(Info As DomainObjects.ADLDSConnectionInfo, Version As String, IsLicensed As Boolean, Licenses As Object, DataPath As String, LicenseCount As Integer, ByRef ConsoleDN As String) As String
                 Dim c = Child(GetApplicationRoot(Info, "Consoles"), Environment.MachineName)
-                SetProp(c, "description", String.Join(";", {Version, IsLicensed.ToString, DataPath}), True)
+                SetProp(c, "description", String.Join(";", {Version, IsLicensed.ToString, DataPath, LicenseCount.ToString}), True)
                 ConsoleDN = GetStringProp(c, "distinguishedName")
                 Return ConsoleDN
             End Function
@@ -588,8 +639,8 @@ Public Module EllerixADHelperClass
                 Return GetStringProp(b, "distinguishedName")
             End Function
 
-            Public Sub UpdateMigrationSelection(Settings As DomainObjects.ADLDSSettings, Selection As DomainObjects.MigrationSelection, Package As Object, Optional Remove As Boolean = False, Optional State As String = "", Optional Message As String = "")
-                If Settings.ADLDS_BatchDN = "" Then Return
+            Public Function UpdateMigrationSelection(Settings As DomainObjects.ADLDSSettings, Selection As DomainObjects.MigrationSelection, Package As Object, Optional Remove As Boolean = False, Optional State As String = "", Optional Message As String = "") As String
+                If Settings.ADLDS_BatchDN = "" Then Return ""
                 Dim batch = Bind(Settings.ADLDSConnectionInfo, Settings.ADLDS_BatchDN)
                 Dim name = Selection.SourceRecipient.DN.GetHashCode.ToString("X8")
                 If Remove Then
@@ -597,12 +648,13 @@ Public Module EllerixADHelperClass
                         batch.Children.Remove(batch.Children.Find("CN=" & name))
                     Catch ex As Exception
                     End Try
-                    Return
+                    Return ""
                 End If
                 Dim u = Child(batch, name)
                 SetProp(u, "description", String.Join(";", {Selection.SourceRecipient.DN, If(State <> "", State, Selection.MigratedState.CurrentState.ToString), Message}), True)
                 Selection.SourceRecipient.UserADLDSObjectDNPath = GetStringProp(u, "distinguishedName")
-            End Sub
+                Return Selection.SourceRecipient.UserADLDSObjectDNPath
+            End Function
         End Class
 
         <Serializable>
@@ -627,7 +679,10 @@ Public Module EllerixADHelperClass
             Public LegacyExchangeDN As String
             Public ExchangeVersionCode As String
             Public ExchangeVersionString As String
-            Public ExchangeTargetDatabases As New List(Of Ex2010Database)
+            Public DistinguishedName As String
+            Public WhenCreated, WhenChanged As Date
+            Public ExchangeTargetDatabases As New List(Of EXStore)
+            Public Exchange2010OrHigher_Databases As New List(Of Ex2010Database)
             Public Exchange2010OrHigherSevers As New List(Of EX2010Server)
         End Class
 
@@ -646,21 +701,43 @@ Public Module EllerixADHelperClass
         Public Class Ex2010Database
             Inherits EXStore
             Public ServerName As String
+            Public IsMounted As Boolean = True, BackupInProgress As Boolean, CanBeUsedAsAutoSeletedMailboxDataBase As Boolean = True
+            Public TargetServerAddresses As String()
             Public Sub New()
             End Sub
             Public Sub New(Props As IDictionary)
                 Name = CStr(Props("Name"))
                 DistinguishedName = CStr(Props("DistinguishedName"))
-                ServerName = CStr(Props("ServerName"))
+                ServerName = CStr(If(Props("ServerName"), Props("Server")))
+                LegacyExchangeDN = CStr(Props("ExchangeLegacyDN"))
+                If Props("Mounted") IsNot Nothing Then IsMounted = CBool(Props("Mounted"))
+                If Props("BackupInProgress") IsNot Nothing Then BackupInProgress = CBool(Props("BackupInProgress"))
             End Sub
+            Public ReadOnly Property Dn As String
+                Get
+                    Return DistinguishedName
+                End Get
+            End Property
+            Public ReadOnly Property LegDN As String
+                Get
+                    Return LegacyExchangeDN
+                End Get
+            End Property
+            Public ReadOnly Property Server As String
+                Get
+                    Return ServerName
+                End Get
+            End Property
         End Class
 
         <Serializable>
         Public Class EXStore
             Public Name As String
             Public DistinguishedName As String
-            Public ProhibitSendAndReceiveLimitKB As Long
-            Public LegacyExchangeDN As String
+            Public ProhibitSendAndReceiveLimitKB, IssueWarningLimitKB, ProhibitSendLimitKB As Long
+            Public LegacyExchangeDN, NetworkAddress, MsExchOwningServer As String
+            Public DatabaseOffline, Installed As Boolean
+            <NonSerialized> Public DirectoryEntry As DirectoryEntry
             Public Function GetLegacyExchangeDNFormat() As String
                 Return If(LegacyExchangeDN, "")
             End Function

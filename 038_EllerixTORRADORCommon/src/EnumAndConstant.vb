@@ -4,6 +4,8 @@ Public Module EnumAndConstant
     Public Const strOEMName As String = "Application"
     Public Const ApplicationDisplayVersion As String = "6.7"
     Public Const RunAS As String = "Running as: "
+    Public Const DELEGATERESOLVERINSTRUCTIONPACKAGEEXT As String = ".drpkg"
+    Public Const ALTEXCHANGENAME As String = "exmapi32.dll"
     Public Const EvtLogSpace As String = vbCrLf
     Public Const JoinDelimiter As String = ";"
     Public Const Str_Ucase_X500 As String = "X500:"
@@ -106,6 +108,12 @@ Public Module EnumAndConstant
     Public Const ProgressBarAutoScanTotal As String = "Total: {0}"
     Public Const ProgressBarAutoScanSuccessCount As String = "Success: {0}"
     Public Const ProgressBarAutoScanFailureCount As String = "Failure: {0}"
+    Public Const ProgressBarUserCreationTotal As String = "Total users : {0}"
+    Public Const ProgressBarUserFailureCount As String = "Total users that could not be created : {0}"
+    Public Const ProgressBarUsersSuccessCount As String = "Total users that created successfully : {0}"
+    Public Const ProgressBarUserPurgeTotal As String = "Total users : {0}"
+    Public Const ProgressBarUserFailurePurge As String = "Total users that could not be purged : {0}"
+    Public Const ProgressBarUsersSuccessPurge As String = "Total users that purged successfully : {0}"
     Public Const AlreadyMatchedUserError As String = "The user {0} is already matched."
     Public Const UnmatchedFromOpenPickerError As String = "Only unmatched recipients can be matched from the picker."
     Public Const ConcurrentMessage As String = "Number of mailboxes migrated concurrently"
@@ -297,8 +305,15 @@ Public Module EnumAndConstant
     Public Const STR_WithFullMailboxRightsToTheTargetExchange20002003 As String = " with full mailbox rights to the target Exchange 2000/2003 mailbox."
     Public Const STR_WithFullMailboxRightsToTheTargetExchange2007Mail As String = " with full mailbox rights to the target Exchange 2007 mailbox."
 
+    Public Const CouldNotSetProp As String = "Could not set the property on the target object. "
+    Public Const SobCantBind As String = "Could not bind to the send-on-behalf delegate: "
+
     Public Enum EventLog_EventIds
         CouldNotQueryDatabaseLogicalDiskForFreeSpacePerc = 7001
+    End Enum
+
+    Public Enum EventLogID
+        Other = 200
     End Enum
 
     Public Enum Office365AdditionalInfo
@@ -411,9 +426,9 @@ Public Module EnumAndConstant
 
     Public Enum MigrationScenario
         Staged
+        IntraOrg = Staged
         CoExistence
         CoExistance = CoExistence
-        IntraOrg
         DataOnly
         Office365
         CrossPremToO365 = Office365

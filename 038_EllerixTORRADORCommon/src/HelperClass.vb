@@ -75,16 +75,16 @@ Public Module HelperClass
         Return If(LocalMachine, Microsoft.Win32.Registry.LocalMachine, Microsoft.Win32.Registry.CurrentUser)
     End Function
 
-    Public Function ObtainAppSetting(Name As String, Optional SettingType As AppSettingType = AppSettingType.Control, Optional Section As String = "Control", Optional LocalMachine As Boolean = False, Optional DefaultValue As String = "") As Object
+    Public Function ObtainAppSetting(AppSettingName As String, Optional AppSetType As AppSettingType = AppSettingType.Control, Optional Section As String = "Control", Optional LocalMachine As Boolean = False, Optional DefaultValue As String = "") As Object
         Dim raw As Object = Nothing
-        If SettingType <> AppSettingType.Registry Then raw = ConfigurationManager.AppSettings(Name)
-        If raw Is Nothing AndAlso SettingType <> AppSettingType.AppSetting Then
+        If AppSetType <> AppSettingType.Registry Then raw = ConfigurationManager.AppSettings(AppSettingName)
+        If raw Is Nothing AndAlso AppSetType <> AppSettingType.AppSetting Then
             Using k = Hive(LocalMachine).OpenSubKey(SettingsRoot & "\" & Section)
-                If k IsNot Nothing Then raw = k.GetValue(Name)
+                If k IsNot Nothing Then raw = k.GetValue(AppSettingName)
             End Using
         End If
         If raw Is Nothing AndAlso DefaultValue <> "" Then raw = DefaultValue
-        Select Case SettingType
+        Select Case AppSetType
             Case AppSettingType.Boolean
                 Return raw IsNot Nothing AndAlso CBool(raw)
             Case AppSettingType.Number
@@ -149,11 +149,11 @@ Public Module HelperClass
     End Function
 
     Public Function IsPathValid(PathName As String) As Boolean
-        Return File.Exists(PathName) OrElse Directory.Exists(PathName)
+        Return File.Exists(PathName) OrElse IO.Directory.Exists(PathName)
     End Function
 
     Public Function VerifyWriteAccessToDir(PathName As String) As Boolean
-        Dim dir As String = If(Directory.Exists(PathName), PathName, Path.GetDirectoryName(PathName))
+        Dim dir As String = If(IO.Directory.Exists(PathName), PathName, Path.GetDirectoryName(PathName))
         Dim probe As String = Path.Combine(dir, Guid.NewGuid.ToString & ".tmp")
         Try
             File.WriteAllText(probe, "")

@@ -63,14 +63,15 @@ End Class
 Public Class Logger
     Private Shared _Source As String = "", _LogFile As String
 
-    Public Shared Sub SetupEventLog(Source As String, LogName As String)
+    Public Shared Function SetupEventLog(Source As String, LogName As String) As EventLog
         _Source = Source
         Try
             If Not EventLog.SourceExists(Source) Then EventLog.CreateEventSource(Source, LogName)
         Catch ex As Exception
             _LogFile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), LogName & ".log")
         End Try
-    End Sub
+        Return New EventLog(LogName, ".", Source)
+    End Function
 
     Public Shared Sub Write(Message As String, EntryType As EventLogEntryType, EventID As Integer, Optional Category As Object = Nothing, Optional Log As Object = Nothing)
         If TypeOf Category Is EventLog Then Log = Category : Category = Nothing
@@ -164,7 +165,7 @@ Public Class CloundStatsQueue
 
     Public Function SaveMetricsToQueue(Stats As EllerixADHelperClass.EllerixADHelper.MigStats) As Boolean
         Try
-            Directory.CreateDirectory(_LocalLoglocation)
+            IO.Directory.CreateDirectory(_LocalLoglocation)
             File.WriteAllBytes(Path.Combine(_LocalLoglocation, Guid.NewGuid.ToString & ".stat"), Serialize(Stats))
             Return True
         Catch ex As Exception
@@ -173,8 +174,8 @@ Public Class CloundStatsQueue
     End Function
 
     Public Sub CleanUpQueue()
-        If Not Directory.Exists(_LocalLoglocation) Then Return
-        For Each f In Directory.GetFiles(_LocalLoglocation, "*.stat")
+        If Not IO.Directory.Exists(_LocalLoglocation) Then Return
+        For Each f In IO.Directory.GetFiles(_LocalLoglocation, "*.stat")
             If File.GetLastWriteTimeUtc(f) < Date.UtcNow.AddDays(-30) Then File.Delete(f)
         Next
     End Sub
@@ -224,6 +225,7 @@ Public Class NativeMethods
     End Function
 End Class
 
+Namespace Directory
 Public Class DistinguishedName
     Public ReadOnly Value As String
     Public Sub New(Dn As String)
@@ -236,3 +238,4 @@ Public Class DistinguishedName
         Return Value
     End Function
 End Class
+End Namespace

@@ -159,16 +159,15 @@ namespace ComponentFactory.Krypton.Toolkit
         public PaletteState StateCommon { get; } = new PaletteState();
     }
 
-    public class KryptonLinkLabel : LinkLabel
+    public class KryptonLinkLabel : KryptonLabel
     {
-        public PaletteMode PaletteMode { get; set; }
         public PaletteState OverrideFocus { get; } = new PaletteState();
         public PaletteState OverrideVisited { get; } = new PaletteState();
         public PaletteState OverrideNotVisited { get; } = new PaletteState();
-        public KryptonLinkLabel() { Values = new ContentValues(this); AutoSize = true; }
-        public ContentValues Values { get; }
+        public KryptonLinkLabel() { ForeColor = SystemColors.HotTrack; Cursor = Cursors.Hand; }
         public KryptonLinkBehavior LinkBehavior { get; set; }
-        public PaletteState StateCommon { get; } = new PaletteState();
+        public event EventHandler LinkClicked;
+        protected override void OnClick(EventArgs e) { base.OnClick(e); LinkClicked?.Invoke(this, e); }
     }
 
     public class KryptonBorderEdge : Control

@@ -227,7 +227,7 @@ namespace System.DirectoryServices
         }
     }
 
-    public class PropertyCollection
+    public class PropertyCollection : IEnumerable
     {
         readonly DirectoryEntry owner;
         internal readonly Dictionary<string, PropertyValueCollection> map = new Dictionary<string, PropertyValueCollection>(StringComparer.OrdinalIgnoreCase);
@@ -253,6 +253,12 @@ namespace System.DirectoryServices
         {
             Ensure(propertyName);
             return map.TryGetValue(propertyName, out var v) && v.Count > 0;
+        }
+
+        public IEnumerator GetEnumerator()
+        {
+            Ensure(null);
+            return map.Values.Where(v => v.Count > 0).ToList().GetEnumerator();
         }
 
         public ICollection PropertyNames

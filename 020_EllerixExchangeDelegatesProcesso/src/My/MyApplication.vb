@@ -32,6 +32,7 @@ Namespace My
                             ' This sets the package on the default FrmDelegate instance, which
                             ' OnCreateMainForm later uses as the main form.
                             Global.Ellerix.ExchangeDelegatesProcessor.FrmDelegate.infopkg = Global.Ellerix.ExchangeDelegatesProcessor.Ellerix.CommonClasses.Exchange.Migration.DelegateResolverInstructionPackage.GetInstructionPackage(FileIO.FileSystem.ReadAllText(Command.Trim(CHR(34))))
+                            If Global.Ellerix.ExchangeDelegatesProcessor.FrmDelegate.infopkg Is Nothing Then Throw New FormatException()
                         Catch
                             MsgBox("A *" + DELEGATERESOLVERINSTRUCTIONPACKAGEEXT + " file was specified on the command line but could not be parsed.  The file could be in use or malformed." + vbCr _
                                    + "File Specified: " + Command(), vbCritical, "Bad File:")
@@ -50,6 +51,7 @@ Namespace My
                     ' itself.
                     Try
                         Global.Ellerix.ExchangeDelegatesProcessor.FrmDelegate.infopkg = Global.Ellerix.ExchangeDelegatesProcessor.Ellerix.CommonClasses.Exchange.Migration.DelegateResolverInstructionPackage.GetInstructionPackage(Command())
+                        If Global.Ellerix.ExchangeDelegatesProcessor.FrmDelegate.infopkg Is Nothing Then Throw New FormatException()
                     Catch ex As Exception
                         MsgBox("This application requires a properly formatted command line for operation.  The command line supplied could not be parsed.  Please contact support@vendor.example", vbCritical, "Incorrect Command:")
                         Environment.Exit(3)

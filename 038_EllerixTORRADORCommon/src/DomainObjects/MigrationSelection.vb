@@ -11,12 +11,18 @@ Namespace DomainObjects
         Public LegacyExchangeDN As String = "", Department As String = "", Office As String = "", Street As String = "", Manager As String = "", ManagerDisplayName As String = ""
         Public HomeServer As String = "", ObjectType As String = "", RecipientTypeDetails As String = "", UPN As String = ""
         Public SourceServerName As String = "", SourceMailStore As String = "", SourceMailStoreDN As String = "", UserADLDSObjectDNPath As String = "", ROHSettings As String = ""
-        Public HasDelegates, IsSourceOffice365based, UseROHForExchange, Is55Recipient As Boolean
+        Public Description As String = "", WebPage As String = "", POBox As String = "", City As String = "", Region As String = "", ZipCode As String = "", Country As String = "", SourcePath As String = ""
+        Public TargetMailStore As String = "", TargetMailStoreDN As String = "", TargetServerName As String = "", TargetStorageGroup As String = ""
+        Public TargetServeraddresses As String() = New String() {}
+        Public HasDelegates, IsSourceOffice365based, UseROHForExchange, Is55Recipient, ISVIPUser As Boolean
+        Public UserAccountControl As Integer
+        Public MailboxSize As Long
+        Public Delegates As ArrayList
         Public TotalMailboxSize As Long = -1
         Public TotalItemsInMailbox, ItemsSkipped, ItemsMigrated, BytesMigrated As Long
         Public SourceMSOLUser, SourceMailboxUser As Object
         Public Ellerix_SourceMailboxStore As EXStore
-        Public EmailAddresses As New List(Of String)
+        Public EmailAddresses As New ArrayList
         Public AdditionalProperties As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         <NonSerialized> Private _DirObj As DirectoryEntry
         Private _PrimarySmtp As String = ""
@@ -64,26 +70,16 @@ Namespace DomainObjects
 
     <Serializable>
     Public Class TargetRecipient
+        Inherits Recipient
         Public TargetDN As String = "", TargetDisplayName As String = "", TargetSamAccount As String = "", TargetUpn As String = "", TargetContainer As String = ""
-        Public TargetLegacyExchangeDN As String = "", TargetMailboxAlias As String = "", TargetExchangeServerDN As String = "", TargetServerName As String = "", TargetServerFQDN As String = ""
-        Public TargetMailStore As String = "", TargetMailStoreDN As String = "", TargetStorageGroup As String = ""
+        Public TargetLegacyExchangeDN As String = "", TargetMailboxAlias As String = "", TargetExchangeServerDN As String = "", TargetServerFQDN As String = ""
         Public TargetReprovisionMailStore As String = "", TargetReprovisionMailStoreDN As String = "", TargetReprovisionServerName As String = "", TargetReprovisionStorageGroup As String = ""
-        Public TargetUserNativeADGuid As String = "", MailboxGuid As String = "", Ex2013ServerID As String = "", ROHSettings As String = ""
-        Public TargetProxyAddresses As String() = New String() {}, TargetServeraddresses As String() = New String() {}, TargetExtensionAttributes As String() = New String() {}
-        Public TargetMailEnabled, HasSourceContact, Is2010OrHigherTarget, IsOffice365Based, UseROHForExchange As Boolean
+        Public TargetUserNativeADGuid As String = "", MailboxGuid As String = "", Ex2013ServerID As String = ""
+        Public TargetProxyAddresses As String() = New String() {}, TargetExtensionAttributes As String() = New String() {}
+        Public TargetMailEnabled, HasSourceContact, Is2010OrHigherTarget, IsOffice365Based As Boolean
         Public CASServer As EX2010Server
         Public Ellerix_TargetMailboxStore As EXStore
-        Public AdditionalProperties As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
-        <NonSerialized> Private _DirObj, _CoexObj As DirectoryEntry
-
-        Public Property CurrentDirectoryObject As DirectoryEntry
-            Get
-                Return _DirObj
-            End Get
-            Set(value As DirectoryEntry)
-                _DirObj = value
-            End Set
-        End Property
+        <NonSerialized> Private _CoexObj As DirectoryEntry
 
         Public Property CurrentCoexistanceObject As DirectoryEntry
             Get
@@ -111,7 +107,7 @@ Namespace DomainObjects
         Public Property TargetRecipient As New TargetRecipient
         Public Property MigratedState As New MigratedState
         Public MailboxMergeState As MailboxState = MailboxState.Unassigned
-        Public Matched, ISVIPUser, FailedOnceDueToTargetLimits As Boolean
+        Public Matched, FailedOnceDueToTargetLimits As Boolean
         Public Tag As Object
 
         Public Sub New()
@@ -147,11 +143,20 @@ Namespace DomainObjects
                 End Try
             End If
         End Sub
+
+        Public Function GetParameterValues(Params As ParametersCollection) As String
+            Dim de = SourceRecipient.CurrentDirectoryObject
+            Return String.Concat(Params.Where(Function(p) p.Enabled).Select(Function(p) " """ & If(de Is Nothing, "", GetStringProp(de, p.ReplacementParameter, ";")) & """"))
+        End Function
     End Class
 
     <Serializable>
     Public Class MigrationSelections
         Inherits List(Of MigrationSelection)
+
+        Public Shared Widening Operator CType(s As MigrationSelections) As ArrayList
+            Return New ArrayList(s)
+        End Operator
 
         Public Function ContainsSourceRecipientBySourceDN(SourceDN As String) As Boolean
             Return Me.Any(Function(s) String.Equals(s.SourceRecipient.DN, SourceDN, StringComparison.OrdinalIgnoreCase))
@@ -186,7 +191,7 @@ Namespace DomainObjects
 
         Private Shared Function SourceValues(s As MigrationSelection) As Object()
             Dim r = s.SourceRecipient
-            Return {r.SourceServerName, r.DN, r.FirstName, r.LastName, r.Department, r.Manager, r.Office, r.HasDelegates, r.TotalMailboxSize, s.ISVIPUser, r.SourceMailStore}
+            Return {r.SourceServerName, r.DN, r.FirstName, r.LastName, r.Department, r.Manager, r.Office, r.HasDelegates, r.TotalMailboxSize, r.ISVIPUser, r.SourceMailStore}
         End Function
 
         Public Function GetListViewItems_SourceSelections() As UltraListViewItem()
@@ -206,7 +211,7 @@ Namespace DomainObjects
             Return Me.Where(Function(s) s.Matched).Select(Function(s)
                                                               Dim li = Item(s, {s.SourceRecipient.SourceServerName, s.SourceRecipient.DN, s.SourceRecipient.Department, s.SourceRecipient.Manager, s.SourceRecipient.Office,
                                                                   s.TargetRecipient.TargetMailStoreDN, s.TargetRecipient.TargetServerName, s.TargetRecipient.TargetMailStore, s.TargetRecipient.TargetStorageGroup,
-                                                                  StateText(s.MailboxMergeState), s.ISVIPUser, s.SourceRecipient.SourceMailStore, If(s.TargetRecipient.AdditionalProperties.ContainsKey("O365LicenseToAssign"), s.TargetRecipient.AdditionalProperties("O365LicenseToAssign"), "")})
+                                                                  StateText(s.MailboxMergeState), s.SourceRecipient.ISVIPUser, s.SourceRecipient.SourceMailStore, If(s.TargetRecipient.AdditionalProperties.ContainsKey("O365LicenseToAssign"), s.TargetRecipient.AdditionalProperties("O365LicenseToAssign"), "")})
                                                               If Icon IsNot Nothing Then li.Appearance.Image = Icon
                                                               Return li
                                                           End Function).ToArray

@@ -7,6 +7,7 @@ Namespace DomainObjects
         Public Property Description As String
         Public Property ReplacementParameter As String
         Public Property Enabled As Boolean
+        Public Property PropertyIndex As String
         Public ReadOnly Property FormattedId As String
             Get
                 Return "%" & Id & "%"
