@@ -432,6 +432,7 @@ Module modMain
 
         If _outs.ContainsKey(disconnectMethod.CallerID) Then
             SyncLock _outs
+                _outs(disconnectMethod.CallerID).WriteData(CType(New [Return](GetType(String), Net.HttpStatusCode.OK, disconnectMethod.MethodID, Guid.Empty, "Caller disconnect completed."), Byte()), False)
                 _outs(disconnectMethod.CallerID).CloseMailSlot()
                 _outs.Remove(disconnectMethod.CallerID)
             End SyncLock
