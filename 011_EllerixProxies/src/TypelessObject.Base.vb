@@ -105,6 +105,10 @@ Public Class TypelessObject
         Return New CoreType(GetType(String), v)
     End Operator
 
+    Public Shared Narrowing Operator CType(v As TypelessObject) As String
+        Return If(v Is Nothing, Nothing, CStr(v.Value))
+    End Operator
+
     Public Shared Widening Operator CType(v As Boolean) As TypelessObject
         Return New CoreType(GetType(Boolean), v)
     End Operator
