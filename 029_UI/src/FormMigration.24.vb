@@ -18,6 +18,7 @@ Partial Public Class FormMigration
                     MethodInvoker))
             Else
                 Me.lblcurrentTask.Text = value
+                Me.lblcurrentTask.Refresh()
             End If
         End Set
     End Property

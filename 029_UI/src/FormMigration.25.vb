@@ -217,7 +217,7 @@ Partial Public Class FormMigration
         Else
             Me.lblMigStart_StartTime_Deatil.Text = "Start immediately, after MAPI tests."
         End If
-        Utils.Utils.Initialize(True, False)
+        Mapi.NET.Utils.Utils.Initialize(True, False)
         Me.thMapiTests = New Thread(New ThreadStart(AddressOf StartConsole_MapiTests))
         Me.thMapiTests.Name = "Mapi Connection Test Thread"
         ' As a background thread it does not keep the process alive once the application closes.

@@ -391,15 +391,5 @@ skipout:
 
 #End Region
 
-    ''' <summary>
-    ''' Refresh repaints the label right away instead of waiting for the next paint. Callers
-    ''' reach this setter through Me.Invoke, so it runs on the UI thread.
-    ''' </summary>
-    Private WriteOnly Property lblCurrentTask_Text As String
-        Set(value As String)
-            Me.lblcurrentTask.Text = value
-            Me.lblcurrentTask.Refresh()
-        End Set
-    End Property
 
 End Class

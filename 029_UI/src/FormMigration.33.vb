@@ -4,13 +4,11 @@ Option Explicit On
 Imports Ellerix.Components.UI
 Imports System.DirectoryServices
 Imports System.Runtime.InteropServices
-Imports Interop.MSSoftware.MigrationToolkit
 
 Imports Migration.Common
 Imports Migration.Common.PSExectuor
 Imports Migration.Common.PSExectuor.ADObjectBrowser
 Imports System.IO
-Imports Interop
 Imports System.ServiceProcess
 Imports Migration.Common.Migration
 Imports WindowsEnvironmentPickers

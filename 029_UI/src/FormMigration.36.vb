@@ -430,7 +430,7 @@ Partial Public Class FormMigration
             Try
                 ' The script maps the application's identifier URI to "Low", "Medium" or "High".
                 ' If no URI matches, it returns nothing, and the level later falls back to Low.
-                Dim valuerestuls As Ellerix.Proxies.Powershell.Return = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
+                Dim valuerestuls As Ellerix.Proxies.Powershell.Return = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
                 ' Only a successful reply that holds a plain value is used. Any other reply leaves
                 ' the target level empty, which also becomes Low.
                 If valuerestuls.Code = System.Net.HttpStatusCode.OK AndAlso valuerestuls.Value.IsCoreType = True Then

@@ -171,7 +171,7 @@ Partial Public Class FormMigration
                         ' Takes the first 36-character id from the output in case other text
                         ' surrounds it. A GUID has 8+4+4+4+12 hex digits plus 4 hyphens, which is
                         ' 36.
-                        Dim RE = Text.RegularExpressions.Regex.Match(scriptUser, "[0-9a-f-]{36}", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        Dim RE = System.Text.RegularExpressions.Regex.Match(scriptUser, "[0-9a-f-]{36}", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         If RE.Success Then scriptUser = RE.Value
                     End If
 
@@ -196,9 +196,9 @@ Partial Public Class FormMigration
                     Using container = settingsHandler.EllerixContainer
                         Dim accessLevel As String = ""
 
-                        ' The switch maps each service principal name to Low, Medium or High. With
+                        ' The switch maps the identifier URI written on Save to Low, Medium or High. With
                         ' no match nothing is output, so the level falls back to Low below.
-                        chk = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp serviceprincipalnames; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
+                        chk = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
                         If chk.Code = HttpStatusCode.OK Then
 
                             If chk.Value.IsCoreType Then

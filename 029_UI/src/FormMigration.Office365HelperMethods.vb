@@ -11,7 +11,6 @@ Imports Microsoft.Win32
 Partial Public Class FormMigration
     Inherits System.Windows.Forms.Form
 
-    Private Property _Office365Helper As Office365Helper
 
     Private Sub Ellerix365Proxy_ProxyExited() Handles Ellerix365Proxy.ProxyExited
         If Me.InvokeRequired Then

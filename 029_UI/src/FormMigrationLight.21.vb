@@ -269,7 +269,7 @@ Partial Public Class FormMigrationLight
         End If
 
 
-        Utils.Utils.Initialize(True, False)
+        Mapi.NET.Utils.Utils.Initialize(True, False)
 
         thMapiTests = New Thread(AddressOf StartConsole_MapiTests)
         thMapiTests.Name = "Mapi Connection Test Thread"

@@ -577,11 +577,6 @@ Partial Public Class FormMigrationLight
 
 #Region "Office 365 Stuff"
 
-    Private Property Ellerix365Proxy As PowershellProxyInstance
-
-    Private Property _Office365Helper_Target As Office365Helper
-
-    Private Property _Office365Helper_Source As Office365Helper
 
 #End Region
 

@@ -54,7 +54,7 @@ Partial Public Class FormMigrationLight
         End If
 
         ' Directory environments keep the level as the "SAL" value in the settings container, read
-        ' with the source credentials. Office 365 tenants hold it in the service principal names
+        ' with the source credentials. Office 365 tenants hold it in the identifier URIs
         ' of an application.
         If migrationPack.MigrationType.SourceExchangeVersion <> MigrationType.ExchangeVersion.Office365 Then
             Try
@@ -72,9 +72,9 @@ Partial Public Class FormMigrationLight
         Else
 
             Try
-                ' Only the three known service principal names map to a level. Any other name, or
+                ' Only the three known identifier URI endings map to a level. Any other name, or
                 ' no application, yields nothing, which later falls back to Low.
-                Dim lCallResult = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Source.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp serviceprincipalnames; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
+                Dim lCallResult = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Source.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
 
                 ' Anything other than an OK call with a core-type value leaves the level empty.
                 If lCallResult.Code = HttpStatusCode.OK AndAlso lCallResult.Value.IsCoreType Then
@@ -102,7 +102,7 @@ Partial Public Class FormMigrationLight
             End Try
         Else
             Try
-                Dim lCallResult = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Target.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp serviceprincipalnames; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
+                Dim lCallResult = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Target.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
 
                 If lCallResult.Code = HttpStatusCode.OK AndAlso lCallResult.Value.IsCoreType Then
                     ltargetScriptAccessLevel = lCallResult.Value.ToCoreType.Value
@@ -362,7 +362,7 @@ Partial Public Class FormMigrationLight
                     Dim lScriptAccessLevel As String = ""
                     ' The current target level is read the same way as in the unlock handler;
                     ' empty means Low.
-                    lCallResult = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Target.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp serviceprincipalnames; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
+                    lCallResult = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Target.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
                     If lCallResult.Code = HttpStatusCode.OK AndAlso lCallResult.Value.IsCoreType Then
                         lScriptAccessLevel = lCallResult.Value.ToCoreType.Value
                     End If

@@ -153,10 +153,10 @@ Partial Public Class FormMigrationLight
 
 
                     Dim currLevel = ""
-                    ' The switch turns the app's service principal name into Low, Medium or High.
+                    ' The switch turns the app's identifier URI into Low, Medium or High.
                     ' No app or an unmatched name gives empty output, which falls back to Low
                     ' below.
-                    ret = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Source.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp serviceprincipalnames; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
+                    ret = _Office365Helper_Source.MSOLProxy.CallMSOLPowershellScript(_Office365Helper_Source.MSOLSessionGuid, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
                     If ret.Code = Net.HttpStatusCode.OK AndAlso ret.Value.IsCoreType Then
                         currLevel = CStr(ret.Value.ToCoreType.Value)
                     End If
@@ -296,11 +296,6 @@ Partial Public Class FormMigrationLight
 
 
     'page executions
-    Private WriteOnly Property lblCurrentTask_Text As String
-        Set(value As String)
-            lblcurrentTask.Text = value
-        End Set
-    End Property
 
 
 #End Region

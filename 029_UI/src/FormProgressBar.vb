@@ -532,7 +532,7 @@ Public Class FormProgressBar
                                 End Try
 
                                 Try
-                                    sourceMsolUser = _Office365Helper.FindO365User(objectGuid, CType(sa.SourceRecipient, Recipient).PrimarySmtp, (From pr In CType(sa.SourceRecipient, Recipient).EmailAddresses.ToArray Select pr.ToString).ToArray, CType(sa.SourceRecipient, Recipient).SamAccountName, Ellerix.CommonClasses.LDAP.Common.GetProp(sourceAdEntry, "userPrincipalName", False), Ellerix.CommonClasses.LDAP.Common.GetProp(sourceAdEntry, "mailNickName", False))
+                                    sourceMsolUser = _Office365Helper.FindO365User(objectGuid, CType(sa.SourceRecipient, Recipient).PrimarySmtp, (From pr In CType(sa.SourceRecipient, Recipient).EmailAddresses.ToArray Select s = pr.ToString).ToArray, CType(sa.SourceRecipient, Recipient).SamAccountName, Ellerix.CommonClasses.LDAP.Common.GetProp(sourceAdEntry, "userPrincipalName", False), Ellerix.CommonClasses.LDAP.Common.GetProp(sourceAdEntry, "mailNickName", False))
                                 Catch ex As Exception
                                     Dim errLogFile As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
                                     IO.File.AppendAllText(errLogFile, Date.Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: FindO365User" & vbCrLf & vbTab & ex.ToString & vbCrLf & vbCrLf & vbCrLf)
@@ -557,7 +557,7 @@ Public Class FormProgressBar
                                 Next
 
                                 Try
-                                    sourceMsolUser = _Office365Helper.FindO365User(objectGuid, CType(sa.SourceRecipient, Recipient).PrimarySmtp, (From pr In CType(sa.SourceRecipient, Recipient).EmailAddresses.ToArray Select pr.ToString).ToArray, CType(sa.SourceRecipient, Recipient).SamAccountName, CType(sa.SourceRecipient, Recipient).SourceMSOLUser.UserPrincipalName, CType(sa.SourceRecipient, Recipient).SourceMailboxUser.DisplayName)
+                                    sourceMsolUser = _Office365Helper.FindO365User(objectGuid, CType(sa.SourceRecipient, Recipient).PrimarySmtp, (From pr In CType(sa.SourceRecipient, Recipient).EmailAddresses.ToArray Select s = pr.ToString).ToArray, CType(sa.SourceRecipient, Recipient).SamAccountName, CType(sa.SourceRecipient, Recipient).SourceMSOLUser.UserPrincipalName, CType(sa.SourceRecipient, Recipient).SourceMailboxUser.DisplayName)
                                 Catch ex As Exception
                                     Dim errLogFile As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
                                     IO.File.AppendAllText(errLogFile, Date.Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: FindO365User" & vbCrLf & vbTab & ex.ToString & vbCrLf & vbCrLf & vbCrLf)

@@ -142,7 +142,7 @@ Public Class Office365Helper
         value = _ExchClient.CallExchangePowershellScript(_ExchSessionGuid, "$" & _ExchVarName & ".remove([guid]'" & ObjectID.EscapePSSingleQuotes() & "')", False)
         If value.Code <> Net.HttpStatusCode.OK Then
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -164,7 +164,7 @@ Public Class Office365Helper
         ' number and enum name.
         If value.Code <> Net.HttpStatusCode.OK Then
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -185,7 +185,7 @@ Public Class Office365Helper
             RemoveMSOLUserFromCollection(ObjectID)
         Else
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -205,7 +205,7 @@ Public Class Office365Helper
         value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, "$" & _MsolVarName & ".remove([guid]'" & ObjectID.EscapePSSingleQuotes() & "')", False)
         If value.Code <> Net.HttpStatusCode.OK Then
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -437,14 +437,14 @@ ToReturnNull:
                 value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, $"Remove-Variable {TmpName}", False)
             Else
                 If TypeOf value.Value.Value Is Exception Then
-                    Throw value.Value.Value
+                    Throw CType(value.Value.Value, Exception)
                 Else
                     Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
                 End If
             End If
         Else
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -506,14 +506,14 @@ ToReturnNull:
                 End If
             Else
                 If TypeOf value.Value.Value Is Exception Then
-                    Throw value.Value.Value
+                    Throw CType(value.Value.Value, Exception)
                 Else
                     Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
                 End If
             End If
         Else
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -532,7 +532,7 @@ ToReturnNull:
             Exit Sub
         Else
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
             End If
@@ -805,7 +805,7 @@ $<%= MSOLTempName %> | foreach {
             value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, X.Value, False)
             If value.Code <> Net.HttpStatusCode.OK Then
                 If TypeOf value.Value.Value Is Exception Then
-                    Throw value.Value.Value
+                    Throw CType(value.Value.Value, Exception)
                 Else
                     Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
                 End If
@@ -823,7 +823,7 @@ $<%= MSOLTempName %> | foreach {
                 RaiseEvent DataCollectionStatus("Completed MSOL User collection with a total of " & value.Value.Value.ToString & " MSOL Users")
             Else
                 If TypeOf value.Value.Value Is Exception Then
-                    Throw value.Value.Value
+                    Throw CType(value.Value.Value, Exception)
                 Else
                     Throw New Exception("The Powershell Proxy returned an error. Error: " & value.Code.ToString & " - " & System.Enum.GetName(GetType(System.Net.HttpStatusCode), value.Code))
                 End If
@@ -833,7 +833,7 @@ $<%= MSOLTempName %> | foreach {
             _MSolPSVariables.Remove(MSOLUsersOnAddress)
             _MSolPSVariables.Remove(MSOLUsersOnPrefix)
             If TypeOf value.Value.Value Is Exception Then
-                Throw value.Value.Value
+                Throw CType(value.Value.Value, Exception)
             Else
                 If value.Value Is Nothing = False Then
                     If value.ValueType Is GetType(Exception) Then

@@ -544,7 +544,7 @@ Partial Public Class FormMigrationLight
                         ' it is embedded in the -ANR filter.
                         Dim strQueryOffice365 As String =
                             "get-MailUser -ANR '" & searchkey.EscapePSSingleQuotes() & "'|select -property ID, DisplayName, UserPrincipalName, ExternalDirectoryObjectID"
-                        Dim upnResult As Powershell.Return = Ellerix365Proxy.ProxyClient.CallExchangePowershellScript(_Office365Helper_Target.ExchSessionGuid, strQueryOffice365, True)
+                        Dim upnResult As Ellerix.Proxies.Powershell.Return = Ellerix365Proxy.ProxyClient.CallExchangePowershellScript(_Office365Helper_Target.ExchSessionGuid, strQueryOffice365, True)
                         ' Accounts are added only for an OK status with a list result. Any other
                         ' result leaves the list empty yet still marks collection as done.
                         If upnResult.Code = Net.HttpStatusCode.OK AndAlso TypeOf (upnResult.Value) Is ComplexList Then
@@ -578,7 +578,7 @@ Partial Public Class FormMigrationLight
 
                         Dim strQueryOffice365 As String =
                             "get-MailUser -ANR '" & searchkey.EscapePSSingleQuotes() & "'|select -property ID, DisplayName, UserPrincipalName, ExternalDirectoryObjectID"
-                        Dim upnResult As Powershell.Return =
+                        Dim upnResult As Ellerix.Proxies.Powershell.Return =
                             _Office365Helper_Source.ExchangeProxy.CallExchangePowershellScript(_Office365Helper_Source.ExchSessionGuid, strQueryOffice365, True)
                         If upnResult.Code = Net.HttpStatusCode.OK AndAlso TypeOf (upnResult.Value) Is ComplexList Then
                             For Each mailuser As ComplexType In CType(upnResult.Value, ComplexList)

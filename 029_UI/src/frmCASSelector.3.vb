@@ -69,11 +69,8 @@ Partial Public Class frmCASSelector
                     tNode = CType(CASs.All.Cast(Of UltraTreeNode).FirstOrDefault(Function(__) __.Text.Equals(de.Name, StringComparison.OrdinalIgnoreCase)), DirectoryNode)
                     If tNode Is Nothing Then
                         tNode = New DirectoryNode(de, CASs, False)
-                        BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(tNode.Clone)))
                     End If
                     tNode.Name = GetStringProp(de, "Name", vbCr)
-                    ' cNode is declared inside the loop, so each queued BeginInvoke delegate adds
-                    ' the node from its own iteration.
                     Dim cNode As DirectoryNode = New DirectoryNode(CAS, tNode.Nodes, True)
                     Dim networkAddress = CAS.Properties("networkAddress")
                     ' Server node names are upper-case FQDNs, matching the upper-cased certificate
@@ -86,7 +83,6 @@ Partial Public Class frmCASSelector
                     cNode.AdditionalStrings("objectClass") = CAS.SchemaClassName
                     cNode.AdditionalStrings("distinguishedName") = GetStringProp(CAS, "distinguishedName", vbCr)
 
-                    BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(cNode.Clone)))
 
                     ' Keyed by distinguished name, so each server is kept once. The array pass
                     ' below reads these entries.
@@ -106,23 +102,17 @@ Partial Public Class frmCASSelector
                             ' gets the untrusted-root message.
                             If info.IsSelfSigned Then
                                 If Not info.ValidationPassed Then
-                                    Dim selfSignedDEInfo As New SelectableNode("The Self-Signed certificate for this CAS will be installed locally if used.", False, Nothing)
-                                    BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(selfSignedDEInfo)))
+                                    Dim selfSignedDEInfo As New SelectableNode("The Self-Signed certificate for this CAS will be installed locally if used.", False, cNode.Nodes)
                                 End If
-                                BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(cNode.Clone)))
                             ElseIf info.IsUntrustedRoot Then
-                                Dim untrustedRootDEInfo As New SelectableNode("The certificate is from an untrusted root CA and will be installed locally if used.", False, Nothing)
-                                BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(untrustedRootDEInfo)))
+                                Dim untrustedRootDEInfo As New SelectableNode("The certificate is from an untrusted root CA and will be installed locally if used.", False, cNode.Nodes)
                             ElseIf info.ValidationPassed Then
-                                BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(cNode.Clone)))
                             ElseIf Not info.ValidationPassed Then
-                                Dim certValidationFailedDEInfo As New SelectableNode(info.ValidationFailText, False, Nothing)
+                                Dim certValidationFailedDEInfo As New SelectableNode(info.ValidationFailText, False, cNode.Nodes)
                                 certValidationFailedDEInfo.Override.Multiline = DefaultableBoolean.True
-                                BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(certValidationFailedDEInfo)))
                             End If
                         Else
                             SetWaitText("SSL is not required...")
-                            BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(cNode.Clone)))
                         End If
                     End If
                 Next
@@ -147,7 +137,6 @@ Partial Public Class frmCASSelector
                                         If casArrayNode Is Nothing Then
                                             casArrayNode = New DirectoryNode(CASArray, CASArraysOrNames, True)
 
-                                            BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(casArrayNode.Clone)))
                                             'This server may have an A record and exist at more than one site
                                         Else
                                             casArrayNode.AdditionalEntries.Add(CASArray)
@@ -162,7 +151,6 @@ Partial Public Class frmCASSelector
                                             ' case.
                                             If serverSiteDN.Equals(GetStringProp(CASArray, "msExchServerSite", vbCr), StringComparison.OrdinalIgnoreCase) Then
                                                 Dim casNode = New DirectoryNode(CAS, casArrayNode.Nodes, False)
-                                                BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(casNode.Clone)))
                                             End If
                                         Next
                                     Next
@@ -207,7 +195,7 @@ Partial Public Class frmCASSelector
                     ' ipAddresses and certNames receive the same keys in the same loop, so the
                     ' certNames lookup below always finds an entry.
                     For Each certName In ipAddresses
-                        Dim nameNode As New SelectableNode(String.Concat(certName.Key.ToUpper, "   | IP Address(es) = ", certName.Value), True, Nothing)
+                        Dim nameNode As New SelectableNode(String.Concat(certName.Key.ToUpper, "   | IP Address(es) = ", certName.Value), True, CASArraysOrNames)
                         nameNode.Name = certName.Key.ToUpper
                         ' sharedNames holds certificate names here and CAS array FQDNs for
                         ' Exchange 2010. Its keys are what SyncListView matches against earlier
@@ -228,7 +216,6 @@ Partial Public Class frmCASSelector
                             Dim casNode = New DirectoryNode(entry.Key, nameNode.Nodes, False)
                             casNode.Text = "CAS: " & GetStringProp(casNode.DE, "name", vbCr).ToUpper
                         Next
-                        BeginInvoke(New MethodInvoker(Sub() lvExcluded.Items.Add(nameNode)))
                     Next
                 End If
                 'Exclude any that have been previously selected
@@ -236,7 +223,7 @@ Partial Public Class frmCASSelector
 
                 SetWaitText("Analysis completed")
                 ' All control changes are posted with BeginInvoke, so they run on the form's
-                ' thread after the queued list additions.
+                ' thread.
                 BeginInvoke(New MethodInvoker(Sub()
                                                   lblSearchingAD.Hide()
                                                   picSearchingAD.Hide()

@@ -140,7 +140,13 @@ Partial Public Class frmCASSelector
 
         Public Property Name As String
 
-        Public Property AdditionalStrings As Dictionary(Of String, String)
+        Public Property AdditionalStrings As New Dictionary(Of String, String)
+
+        Public Sub New(text As String, selectable As Boolean, addToNodes As TreeNodesCollection)
+            MyBase.New(Nothing, text)
+            Me.Selectable = selectable
+            If addToNodes IsNot Nothing Then addToNodes.Add(Me)
+        End Sub
 
         Public Property Selectable As Boolean
             Get

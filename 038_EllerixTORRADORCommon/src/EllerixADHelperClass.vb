@@ -291,7 +291,12 @@ Public Module EllerixADHelperClass
             If org Is Nothing Then Return Nothing
             Return New EXOrgInfo With {.Name = GetStringProp(org, "name"), .OrgGUID = org.Guid.ToString, .LegacyExchangeDN = GetStringProp(org, "legacyExchangeDN"),
                 .ExchangeVersionCode = GetStringProp(org, "objectVersion"), .ExchangeVersionString = GetStringProp(org, "msExchProductID"),
-                .DistinguishedName = GetStringProp(org, "distinguishedName"), .WhenCreated = CDate(If(GetProp(org, "whenCreated"), Date.MinValue)), .WhenChanged = CDate(If(GetProp(org, "whenChanged"), Date.MinValue))}
+                .DistinguishedName = GetStringProp(org, "distinguishedName"), .WhenCreated = AdDate(GetProp(org, "whenCreated")), .WhenChanged = AdDate(GetProp(org, "whenChanged"))}
+        End Function
+
+        ' A directory time: a Date, or LDAP's generalized time text ("20240101000000.0Z").
+        Private Shared Function AdDate(Value As Object) As Date
+            Return If(TypeOf Value Is String, Date.ParseExact(CStr(Value), "yyyyMMddHHmmss.0'Z'", Globalization.CultureInfo.InvariantCulture), CDate(If(Value, Date.MinValue)))
         End Function
 
         Public Shared Function GetExchangeServers(OrgInfo As EXOrgInfo, Server As String, Port As Integer, Domain As String, UserName As String, Password As String) As ArrayList

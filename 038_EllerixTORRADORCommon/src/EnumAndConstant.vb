@@ -332,24 +332,12 @@ Public Module EnumAndConstant
         AutoAssignPendingO365Licence
         SmartMatched
         Unmatched
-        Create
-        NewMailbox
         NewlyCreated
-        FreshProvision
         JustMailboxCreated
         JustMailUserCreated
         Mailboxenabled
-        MailboxBound
-        UserMailbox
         Present
-        TargetExists
-        TargetAlreadyExists = TargetExists
-        AlreadyExists = TargetExists
-        TargetHasMailbox
         TargetMailboxPickedBySystem
-        SourceMailboxNoTargetMailbox
-        HasExchangeMailboxButNotLinked
-        HasNoExchangeMailbox
         Merge
         MailboxMerge = Merge
         MergeMailbox = Merge
@@ -361,14 +349,11 @@ Public Module EnumAndConstant
         NotMerged
         NoMergeOverwrite
         StubAttachMerge
-        StubExists
-        StubOnly
         MergeDescriptionNotSet
         MergeCategoryDescriptionNotSet
         Reprovision
         DATAREPROVISION = Reprovision
         Reprovisioned
-        ReprovisionandMerge
         Recreated
         ConvertAlias
         AssociateAndSkip
@@ -389,6 +374,23 @@ Public Module EnumAndConstant
         UsePSTExportInfo
         AddedViaCsvOnBoarding
         TypelessObject
+        ' The wizards' selection states and the engine's names for them: Assigned = the target user is prepared and gets a new mailbox on TargetMailStore;
+        ' Merge = the data goes into the target's existing mailbox (no clean-up, no create); Reprovision = the target's mailbox is cleared and re-created on TargetReprovisionMailStore.
+        Create = Assigned
+        FreshProvision = Assigned
+        StubExists = Assigned
+        NewMailbox = Assigned
+        HasNoExchangeMailbox = Assigned
+        TargetExists = Merge
+        TargetAlreadyExists = Merge
+        AlreadyExists = Merge
+        MailboxBound = Merge
+        SourceMailboxNoTargetMailbox = Merge
+        StubOnly = Reprovision
+        ReprovisionandMerge = Reprovision
+        UserMailbox = Reprovision
+        HasExchangeMailboxButNotLinked = Reprovision
+        TargetHasMailbox = Reprovision
     End Enum
 
     Public Enum MigrationState

@@ -229,13 +229,15 @@ Public Module HelperClass
 
     Public Function GetSANsFromCert(Url As String) As SANinfo
         Dim info As New SANinfo
-        Dim req = CType(WebRequest.Create(Url), HttpWebRequest)
-        req.ConnectionGroupName = Guid.NewGuid.ToString
+        Dim req As HttpWebRequest = Nothing
         Try
+            req = CType(WebRequest.Create(Url), HttpWebRequest)
+            req.ConnectionGroupName = Guid.NewGuid.ToString
             req.GetResponse().Close()
         Catch ex As WebException
+        Catch ex As UriFormatException
         End Try
-        If req.ServicePoint.Certificate Is Nothing Then Return info
+        If req Is Nothing OrElse req.ServicePoint.Certificate Is Nothing Then Return info
         Dim cert As New X509Certificate2(req.ServicePoint.Certificate)
         info.CertificatePrincipalName = cert.GetNameInfo(X509NameType.SimpleName, False)
         Dim ext = cert.Extensions("2.5.29.17")

@@ -36,8 +36,9 @@ namespace Infragistics.Win.UltraWinTabControl
 
     public class UltraTabControl : TabControl, ISupportInitialize
     {
-        void ISupportInitialize.BeginInit() { }
-        void ISupportInitialize.EndInit() { }
+        bool initializing;
+        void ISupportInitialize.BeginInit() { initializing = true; }
+        void ISupportInitialize.EndInit() { initializing = false; }
         class Pages : ControlCollection
         {
             readonly UltraTabControl o; public Pages(UltraTabControl o) : base(o) { this.o = o; }
@@ -76,12 +77,16 @@ namespace Infragistics.Win.UltraWinTabControl
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             base.OnSelectedIndexChanged(e); MoveShared();
+            if (initializing) return;
             SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(SelectedTab));
             ActiveTabChanged?.Invoke(this, new ActiveTabChangedEventArgs(SelectedTab));
         }
         public new Appearance Appearance { get; set; } = new Appearance();
         public object TextRenderingMode { get; set; } public Appearance ActiveTabAppearance { get; set; } = new Appearance(); public Appearance ClientAreaAppearance { get; set; } = new Appearance();
-        public object Style { get; set; } public object TabOrientation { get; set; } public object ViewStyle { get; set; } public Appearance SelectedTabAppearance { get; set; } = new Appearance();
+        object style;
+        public object Style { get => style; set { style = value; PerformLayout(); } }
+        public override Rectangle DisplayRectangle => UltraTabControlStyle.Wizard.Equals(style) ? ClientRectangle : base.DisplayRectangle;
+        public object TabOrientation { get; set; } public object ViewStyle { get; set; } public Appearance SelectedTabAppearance { get; set; } = new Appearance();
         public object UseOsThemes { get; set; } public object BackColorInternal { get; set; } public object TabLayoutStyle { get; set; } public object TabPageMargins { get; } = new Bag();
         public object InterTabSpacing { get; set; } public object ScrollButtons { get; set; } public object ScrollTrackExtent { get; set; } public object ShowPartialTabs { get; set; }
         public object ShowTabListButton { get; set; } public object TabPadding { get; set; } public object TextOrientation { get; set; }
@@ -130,8 +135,11 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public void CollapseAll() { foreach (var g in this) g.Expanded = false; }
     }
 
-    public class UltraExplorerBar : FlowLayoutPanel
+    public class UltraExplorerBar : FlowLayoutPanel, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
+        public new UIElementBorderStyle BorderStyle { get; set; }
         public UltraExplorerBar() { Groups = new GroupsCollection(this); FlowDirection = FlowDirection.TopDown; WrapContents = false; AutoScroll = true; }
         public GroupsCollection Groups { get; }
         public event EventHandler<ItemEventArgs> ItemClick;

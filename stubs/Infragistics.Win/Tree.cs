@@ -104,7 +104,7 @@ namespace Infragistics.Win.UltraWinListView
         public string Key { get; set; }
         public string Text { get => text ?? Key; set { text = value; Owner?.SyncColumns(); } }
         public int Width { get; set; } = 100;
-        public bool VisibleInDetailsView { get; set; } = true;
+        public DefaultableBoolean VisibleInDetailsView { get; set; }
         public Type DataType { get; set; }
         public string Format { get; set; }
         public object VisiblePositionInDetailsView { get; set; } public object AllowMoving { get; set; } public object AllowSizing { get; set; } public object ShowSortIndicators { get; set; }
@@ -159,7 +159,7 @@ namespace Infragistics.Win.UltraWinListView
         {
             if (!(ListView is UltraListView lv)) return;
             if (pending != null) { for (int n = 0; n < pending.Length && n < lv.SubItemColumns.Count; n++) Values[lv.SubItemColumns[n].Key] = pending[n]; pending = null; }
-            var cols = lv.SubItemColumns.Where(c => c.VisibleInDetailsView).ToList();
+            var cols = lv.SubItemColumns.Where(c => c.VisibleInDetailsView != DefaultableBoolean.False).ToList();
             while (base.SubItems.Count > cols.Count + 1) base.SubItems.RemoveAt(base.SubItems.Count - 1);
             for (int n = 0; n < cols.Count; n++)
             {
@@ -230,6 +230,7 @@ namespace Infragistics.Win.UltraWinListView
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
+        public new UIElementBorderStyle BorderStyle { get; set; }
         public UltraListView()
         {
             base.View = System.Windows.Forms.View.Details; FullRowSelect = true;
@@ -272,7 +273,7 @@ namespace Infragistics.Win.UltraWinListView
         {
             Columns.Clear();
             Columns.Add(MainColumn.Text, MainColumn.Width);
-            foreach (var c in SubItemColumns.Where(c => c.VisibleInDetailsView)) Columns.Add(c.Text, c.Width);
+            foreach (var c in SubItemColumns.Where(c => c.VisibleInDetailsView != DefaultableBoolean.False)) Columns.Add(c.Text, c.Width);
             foreach (UltraListViewItem i in base.Items) i.Sync();
         }
         protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); ItemSelectionChanged?.Invoke(this, new ItemSelectionChangedEventArgs(SelectedItems)); }

@@ -170,8 +170,10 @@ namespace Infragistics.Win.Misc
         public object BorderStyle { get; set; } public object TextRenderingMode { get; set; } public object BackColorInternal { get; set; } public object ViewStyle { get; set; }
         public object UseAppStyling { get; set; } public object HeaderBorderStyle { get; set; } public object HeaderPosition { get; set; }
     }
-    public class UltraExpandableGroupBox : GroupBox
+    public class UltraExpandableGroupBox : GroupBox, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public Appearance Appearance { get; set; } = new Appearance(); public Appearance HeaderAppearance { get; set; } = new Appearance();
         public bool Expanded { get; set; } = true; public object BorderStyle { get; set; } public object ExpandedSize { get; set; }
         public object HeaderBorderStyle { get; set; } public object TextRenderingMode { get; set; }
@@ -200,6 +202,7 @@ namespace Infragistics.Win.UltraWinEditors
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
+        public new UIElementBorderStyle BorderStyle { get; set; }
         public event EventHandler ValueChanged;
         public event EventHandler AfterExitEditMode;
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); ValueChanged?.Invoke(this, e); }
@@ -208,8 +211,12 @@ namespace Infragistics.Win.UltraWinEditors
         public Appearance Appearance { get; set; } = new Appearance(); public Appearance NullTextAppearance { get; set; } = new Appearance();
         public string NullText { get; set; } public object DisplayStyle { get; set; } public object TextRenderingMode { get; set; } public object ShowOverflowIndicator { get; set; }
     }
-    public class UltraComboEditor : ComboBox
+    public class UltraComboEditor : ComboBox, ISupportInitialize
     {
+        bool initializing;
+        void ISupportInitialize.BeginInit() { initializing = true; }
+        void ISupportInitialize.EndInit() { initializing = false; }
+        public new Infragistics.Win.DropDownStyle DropDownStyle { get => base.DropDownStyle == ComboBoxStyle.DropDownList ? Infragistics.Win.DropDownStyle.DropDownList : Infragistics.Win.DropDownStyle.DropDown; set => base.DropDownStyle = value == Infragistics.Win.DropDownStyle.DropDownList ? ComboBoxStyle.DropDownList : ComboBoxStyle.DropDown; }
         public class ItemsCollection : System.Collections.IEnumerable
         {
             readonly ComboBox c; internal ItemsCollection(ComboBox c) { this.c = c; }
@@ -224,7 +231,7 @@ namespace Infragistics.Win.UltraWinEditors
         public new ItemsCollection Items { get; }
         public event EventHandler SelectionChanged;
         public event CancelEventHandler BeforeDropDown;
-        protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); SelectionChanged?.Invoke(this, e); }
+        protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); if (!initializing) SelectionChanged?.Invoke(this, e); }
         protected override void OnDropDown(EventArgs e) { BeforeDropDown?.Invoke(this, new CancelEventArgs()); base.OnDropDown(e); }
         public new object BorderStyle { get; set; } public string NullText { get; set; }
     }
@@ -250,8 +257,10 @@ namespace Infragistics.Win.UltraWinEditors
     }
     public class UltraOptionSet : FlowLayoutPanel, ISupportInitialize
     {
-        void ISupportInitialize.BeginInit() { }
-        void ISupportInitialize.EndInit() { }
+        bool initializing;
+        void ISupportInitialize.BeginInit() { initializing = true; }
+        void ISupportInitialize.EndInit() { initializing = false; }
+        public new UIElementBorderStyle BorderStyle { get; set; }
         public class ItemsCollection : List<ValueListItem>
         {
             readonly UltraOptionSet o; internal ItemsCollection(UltraOptionSet o) { this.o = o; }
@@ -270,7 +279,7 @@ namespace Infragistics.Win.UltraWinEditors
             if (idx >= Items.Count) idx = -1; Sync();
         }
         void Sync() { for (int n = 0; n < Controls.Count; n++) ((RadioButton)Controls[n]).Checked = n == idx; }
-        public int CheckedIndex { get => idx; set { if (idx == value) return; idx = value; Sync(); ValueChanged?.Invoke(this, EventArgs.Empty); } }
+        public int CheckedIndex { get => idx; set { if (idx == value) return; idx = value; Sync(); if (!initializing) ValueChanged?.Invoke(this, EventArgs.Empty); } }
         public ValueListItem CheckedItem { get => idx >= 0 && idx < Items.Count ? Items[idx] : null; set => CheckedIndex = Items.IndexOf(value); }
         public object Value { get => CheckedItem?.DataValue; set => CheckedIndex = Items.FindIndex(i => Equals(i.DataValue, value) || Equals(i.DataValue?.ToString(), value?.ToString())); }
         public object TextRenderingMode { get; set; } public Appearance Appearance { get; set; } = new Appearance(); public object ItemSpacingHorizontal { get; set; }

@@ -21,7 +21,8 @@ namespace Mapi.NET
         static string Key(string v) => Guid.TryParse(v, out var g) ? g.ToString() : v.ToLowerInvariant();
         // A mailbox by legacyExchangeDN ("X500:" optional), mailbox GUID or SMTP address ("SMTP:" optional).
         internal static string[] Find(string key) => string.IsNullOrEmpty(key) ? null : Entries().FirstOrDefault(e => e.Skip(2).Take(3).Any(v => Key(v) == Key(System.Text.RegularExpressions.Regex.Replace(key, "^(SMTP|X500):", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase))));
-        internal static bool SameServer(string a, string b) => string.Equals((a ?? "").Split('.')[0], (b ?? "").Split('.')[0], StringComparison.OrdinalIgnoreCase);
+        // Host names match on their first label; a store's server may also come as "<server>/cn=Microsoft Private MDB".
+        internal static bool SameServer(string a, string b) => string.Equals((a ?? "").Split('.', '/')[0], (b ?? "").Split('.', '/')[0], StringComparison.OrdinalIgnoreCase);
     }
 
     public class Store : MapiProps

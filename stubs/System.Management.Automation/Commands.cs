@@ -34,6 +34,7 @@ namespace System.Management.Automation
         {
             if (Builtin.TryGetValue(name, out var f)) return f;
             if (rs.Exchange != null && (rs.ExchangeCommands == null || rs.ExchangeCommands.Contains(name)) && Exchange.Cmdlets.TryGetValue(name, out f)) return f;
+            if (Exchange.GraphCmdlets.TryGetValue(name, out f)) return f;
             return Exchange.Connectors.TryGetValue(name, out f) ? f : null;
         }
 

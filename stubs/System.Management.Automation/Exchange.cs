@@ -32,12 +32,23 @@ namespace System.Management.Automation
             ["Update-GlobalAddressList"] = i => Org(i).UpdateGal(i),
             ["Set-AdServerSettings"] = i => { Org(i).ViewEntireForest = i.Switch("ViewEntireForest"); return null; },
             ["Get-OrganizationConfig"] = i => Org(i).Config("(objectClass=msExchOrganizationContainer)", null).Select(e => Typed(Org(i).Obj(e, "Name", "cn"), "OrganizationConfig")).ToList(),
+            ["Get-Recipient"] = i => Org(i).GetRecipients(i, "(|(objectClass=user)(objectClass=group))(mailNickname=*)", "Recipient"),
+            ["Get-DistributionGroup"] = i => Org(i).GetRecipients(i, Groups, "DistributionGroup"),
+            ["New-DistributionGroup"] = i => Org(i).NewGroup(i),
+            ["Set-DistributionGroup"] = i => Org(i).SetRecipient(i, Groups, "distribution group"),
+            ["Add-DistributionGroupMember"] = i => Org(i).GroupMembers(i, true),
+            ["Update-DistributionGroupMember"] = i => Org(i).GroupMembers(i, false),
+            ["Add-RecipientPermission"] = i => Org(i).AddSendAs(i),
+            ["Set-CASMailbox"] = i => Org(i).SetCas(i),
+            ["Set-MailboxAutoReplyConfiguration"] = i => Org(i).SetAutoReply(i),
         };
 
         internal static readonly Dictionary<string, Func<Invocation, object>> Connectors = new Dictionary<string, Func<Invocation, object>>(StringComparer.OrdinalIgnoreCase)
         {
             ["Connect-ExchangeOnline"] = i => { i.Ip.Rs.Exchange = Connect(CloudServer, Cred(i, i.Str("UserPrincipalName"))); i.Ip.Rs.ExchangeCommands = Commands.Names(i.Get("CommandName")); return null; },
             ["Disconnect-ExchangeOnline"] = i => { i.Ip.Rs.Exchange = null; return null; },
+            ["Connect-MgGraph"] = i => { Graph = Connect(CloudServer, Cred(i, null)); return null; },
+            ["Disconnect-MgGraph"] = i => { Graph = null; return null; },
         };
 
         internal readonly string Server; internal bool ViewEntireForest;
@@ -47,7 +58,7 @@ namespace System.Management.Automation
         private Exchange(string server, string user, string password)
         {
             Server = server; _user = user; _password = password;
-            var root = Entry(null);
+            var root = Entry("RootDSE");
             DomainNC = (string)root.Properties["defaultNamingContext"].Value;
             ConfigNC = (string)root.Properties["configurationNamingContext"].Value;
         }
@@ -116,17 +127,19 @@ namespace System.Management.Automation
                 var modType = asm.GetType("Novell.Directory.Ldap.LdapModification");
                 var mods = Array.CreateInstance(modType, changes.Length);
                 for (int k = 0; k < changes.Length; k++)
-                {
-                    dynamic a = Activator.CreateInstance(asm.GetType("Novell.Directory.Ldap.LdapAttribute"), changes[k].attr);
-                    var v = changes[k].value;
-                    foreach (var item in v == null ? new object[0] : v is byte[] || v is string ? new[] { v } : Commands.Many(v))
-                        if (item is byte[] b) { var sb = new sbyte[b.Length]; Buffer.BlockCopy(b, 0, sb, 0, b.Length); a.addValue(sb); }
-                        else a.addValue(Interpreter.Text(item));
-                    mods.SetValue(Activator.CreateInstance(modType, v == null ? 1 : 2, a), k);
-                }
+                    mods.SetValue(Activator.CreateInstance(modType, changes[k].value == null ? 1 : 2, Attr(asm, changes[k].attr, changes[k].value)), k);
                 c.Modify(dn, (dynamic)mods);
             }
             finally { c.Disconnect(); }
+        }
+
+        private static object Attr(Reflection.Assembly asm, string name, object v)
+        {
+            dynamic a = Activator.CreateInstance(asm.GetType("Novell.Directory.Ldap.LdapAttribute"), name);
+            foreach (var item in v == null ? new object[0] : v is byte[] || v is string ? new[] { v } : Commands.Many(v))
+                if (item is byte[] b) { var sb = new sbyte[b.Length]; Buffer.BlockCopy(b, 0, sb, 0, b.Length); a.addValue(sb); }
+                else a.addValue(Interpreter.Text(item));
+            return a;
         }
 
         internal IEnumerable<SearchResult> Search(string root, string filter, SearchScope scope)
@@ -182,7 +195,7 @@ namespace System.Management.Automation
             var primary = proxies.FirstOrDefault(p => p.StartsWith("SMTP:", StringComparison.Ordinal))?.Substring(5) ?? Str(r, "mail");
             int.TryParse(Str(r, "msExchRecipientTypeDetails"), out var details);
             var mailbox = Val(r, "homeMDB") != null;
-            o.Note("Identity", Dn(r.Path)).Note("EmailAddresses", proxies).Note("PrimarySmtpAddress", primary)
+            o.Note("Identity", Dn(r.Path)).Note("Id", Cn(Dn(r.Path))).Note("EmailAddresses", proxies).Note("PrimarySmtpAddress", primary)
              .Note("Database", Cn(Str(r, "homeMDB"))).Note("IsMailboxEnabled", mailbox).Note("ExchangeGuid", GuidOf(r, "msExchMailboxGuid") ?? Guid.Empty)
              .Note("HiddenFromAddressListsEnabled", string.Equals(Str(r, "msExchHideFromAddressLists"), "TRUE", StringComparison.OrdinalIgnoreCase))
              .Note("RecipientType", mailbox ? "UserMailbox" : Val(r, "targetAddress") != null ? "MailUser" : "User")
@@ -207,12 +220,13 @@ namespace System.Management.Automation
         private IEnumerable<SearchResult> Find(string kind, object identity)
         {
             var id = identity is PSObject ? Interpreter.Text(Interpreter.GetMember(identity, "DistinguishedName")) : Interpreter.Text(identity);
+            var cls = kind.Contains("(objectClass=") ? "" : "(objectClass=user)";
             if (identity != null && id.Contains('=') && id.Contains(','))
             {
-                try { return Search(id, $"(&(objectClass=user){kind})", SearchScope.Base).ToList(); }
+                try { return Search(id, $"(&{cls}{kind})", SearchScope.Base).ToList(); }
                 catch (Exception) { return new SearchResult[0]; }
             }
-            return Search(DomainNC, $"(&(objectClass=user){kind}{(identity == null ? "" : IdentityFilter(identity))})", SearchScope.Subtree);
+            return Search(DomainNC, $"(&{cls}{kind}{(identity == null ? "" : IdentityFilter(identity))})", SearchScope.Subtree);
         }
 
         private object GetRecipients(Invocation i, string kind, string type)
@@ -220,7 +234,8 @@ namespace System.Management.Automation
             var identity = i.Get("Identity", 0);
             var anr = i.Str("Anr");
             if (anr != null) kind += $"(|(displayName={Esc(anr)}*)(cn={Esc(anr)}*)(mail={Esc(anr)}*)(sAMAccountName={Esc(anr)}*)(mailNickname={Esc(anr)}*)(givenName={Esc(anr)}*)(sn={Esc(anr)}*))";
-            var list = Find(kind, identity).Select(r => RecipientObject(r, type));
+            var list = Find(kind, identity).Where(r => Dn(r.Path).IndexOf(",CN=Deleted Objects,", StringComparison.OrdinalIgnoreCase) >= 0 == i.Switch("SoftDeletedMailbox"))
+                .Select(r => IsGroup(r) ? GroupObject(r) : RecipientObject(r, type));
             var filter = i.Str("Filter");
             if (filter != null)
             {
@@ -343,6 +358,8 @@ namespace System.Management.Automation
             foreach (var (p, a) in new[] { ("DisplayName", "displayName"), ("Alias", "mailNickname"), ("MicrosoftOnlineServicesID", "userPrincipalName"), ("PrimarySmtpAddress", "mail"), ("FirstName", "givenName") })
                 if (i.Str(p) != null) e.Properties[a].Value = i.Str(p);
             e.CommitChanges();
+            var g = Guid.NewGuid();
+            Write(Dn(e.Path), new[] { ("objectGUID", (object)g.ToByteArray()), ("objectSid", CloudSid(g)) }.Take(Server == CloudServer ? 2 : 1).ToArray());
             if (i.Get("Password") is Security.SecureString pw) e.Invoke("SetPassword", new Net.NetworkCredential("", pw).Password);
             return RecipientObject(Search(Dn(e.Path), "(objectClass=*)", SearchScope.Base).First(), "MailUser");
         }

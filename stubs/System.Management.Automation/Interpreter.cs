@@ -84,7 +84,7 @@ namespace System.Management.Automation
 
     internal sealed class SwitchStmt : Stmt
     {
-        internal Stmt Value; internal readonly List<(Expr match, List<Stmt> body)> Cases = new List<(Expr, List<Stmt>)>(); internal List<Stmt> Default;
+        internal Stmt Value; internal bool Wildcard; internal readonly List<(Expr match, List<Stmt> body)> Cases = new List<(Expr, List<Stmt>)>(); internal List<Stmt> Default;
         internal override void Exec(Interpreter ip, List<object> output)
         {
             var items = new List<object>(); Value.Exec(ip, items);
@@ -92,7 +92,7 @@ namespace System.Management.Automation
             {
                 bool hit = false;
                 foreach (var (match, body) in Cases)
-                    if (Interpreter.Compare("eq", i, match.Eval(ip)) is bool b && b) { hit = true; ip.WithItem(i, () => ip.ExecBlock(body, output)); }
+                    if (Interpreter.Compare(Wildcard ? "like" : "eq", i, match.Eval(ip)) is bool b && b) { hit = true; ip.WithItem(i, () => ip.ExecBlock(body, output)); }
                 if (!hit && Default != null) ip.WithItem(i, () => ip.ExecBlock(Default, output));
             }
         }

@@ -93,7 +93,8 @@ namespace System.Management.Automation
                 }
                 if (Keyword("switch"))
                 {
-                    var st = new SwitchStmt { Value = Paren() }; Expect('{');
+                    Ws(false); var wildcard = Keyword("-wildcard");
+                    var st = new SwitchStmt { Wildcard = wildcard, Value = Paren() }; Expect('{');
                     while (true)
                     {
                         Ws(true); while (C() == ';') { _p++; Ws(true); }

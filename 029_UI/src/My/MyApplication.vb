@@ -1,4 +1,3 @@
-Imports ModiOti = Modioti
 Imports migrationCommon = Ellerix.TORRADORCommon
 Imports ProfConfig = Ellerix.ProfileConfig.CommonTypes
 Imports System.Text.RegularExpressions
