@@ -550,6 +550,9 @@ Public Class Common
             DE.Properties(PropName).Clear()
         ElseIf TypeOf Value Is System.Array AndAlso CType(Value, System.Array).Length = 0 Then
             DE.Properties(PropName).Clear()
+        ElseIf TypeOf Value Is Long AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ' Mono has no COM to build the large-integer object; its directory takes the Long as is.
+            DE.Properties(PropName).Value = Value
         ElseIf TypeOf Value Is Long Then
             ' A Long is written as a large-integer COM object, split into two 32-bit halves. For
             ' 5000000000 (&H12A05F200), HighPart is 1 and LowPart is 705032704 (&H2A05F200).

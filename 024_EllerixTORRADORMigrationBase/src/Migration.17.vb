@@ -380,7 +380,7 @@ Partial Public Class Migration
                 Else 'Not CO-existense scenario
                     ' Outside coexistence, the DoNotModifySourceMailboxes setting leaves the
                     ' source mailbox unmodified.
-                    If Not ObtainAppSetting("DoNotModifySourceMailboxes", AppSettingType.String, "Control", False, "") Then
+                    If Not ObtainAppSetting("DoNotModifySourceMailboxes", AppSettingType.Boolean, "Control", False, "") Then
                         Me.DoSourceMods(Selection)
                     End If
                 End If

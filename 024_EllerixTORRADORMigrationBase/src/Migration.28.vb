@@ -524,8 +524,8 @@ Partial Class Migration
         Catch
             Return Nothing
         Finally
-            'Unload all cache
-            DE.RefreshCache()
+            ' Reloading drops uncommitted edits, so a caller that asked for no refresh keeps its pending changes.
+            If DoRefreshCache Then DE.RefreshCache()
         End Try
     End Function
 

@@ -208,13 +208,13 @@ Partial Public Class Migration
             ' SourceSysMbxServer.
             sourceSANs = GetSANsFromCert("https://" & CType(Selection.SourceRecipient.AdditionalProperties("SourceSysMbxServer"), String) & "/autodiscover")
             If Not MigrationPackage.IsOffice365BasedTarget Then
-                ' Without a target FQDN, the RPC address comes from TargetSysMailboxServer or is
+                ' Without a target FQDN, the RPC address comes from TargetSysMbxServer or is
                 ' traced through the directory. The chain is homeMdb, its msExchOwningServer, that
                 ' server's msExchHostServerLink, and then the entry in the link's parent container
                 ' whose legacyExchangeDN equals msExchHomeServerName. Any directory error leaves
                 ' the addresses unset.
                 If String.IsNullOrEmpty(Selection.TargetRecipient.TargetServerFQDN) Then
-                    Dim a As Object = Selection.TargetRecipient.AdditionalProperties("TargetSysMailboxServer")
+                    Dim a As Object = Selection.TargetRecipient.AdditionalProperties("TargetSysMbxServer")
                     If Not String.IsNullOrEmpty(CStr(a)) Then
                         ' RPC over TCP binding string, for example
                         ' "ncacn_ip_tcp:mbx01.corp.example".
@@ -612,11 +612,11 @@ Partial Public Class Migration
                                 Using lbSiteEntry As SolutionSettings.CASLoadBalancedSite = casLoadBalancer.GetChildObject(trgMbxServerSite)
                                     Dim entry As SolutionSettings.CASLoadBalancedEntry = Nothing
                                     If _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2013 Then
-                                        entry = lbSiteEntry.GetLeastUsedCAS(ExServerVersion.Exchange2010)
-                                    ElseIf _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
                                         entry = lbSiteEntry.GetLeastUsedCAS(ExServerVersion.Exchange2013)
-                                    ElseIf _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2019 Then
+                                    ElseIf _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
                                         entry = lbSiteEntry.GetLeastUsedCAS(ExServerVersion.Exchange2016)
+                                    ElseIf _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2019 Then
+                                        entry = lbSiteEntry.GetLeastUsedCAS(ExServerVersion.Exchange2019)
                                     End If
 
                                     If entry Is Nothing Then
@@ -959,11 +959,11 @@ Partial Public Class Migration
 
                     Else
 
-                        Dim mailboxDetails As DirectorySearcher = LDAP.Common.CreateDirectorySearcher(False, LDAP.Common.GetDefaultRootEntry(Selection.SourceRecipient.CurrentDirectoryObject), SearchScope.Subtree, "legacyExchangeDN=" & exchangeServerDN, {"mail"})
+                        Dim mailboxDetails As DirectorySearcher = LDAP.Common.CreateDirectorySearcher(False, LDAP.Common.GetDefaultRootEntry(Selection.SourceRecipient.CurrentDirectoryObject), SearchScope.Subtree, "legacyExchangeDN=" & EscapeLdapFilterValue(exchangeServerDN), {"mail"})
                         Using (mailboxDetails)
                             Dim sr As SearchResult = mailboxDetails.FindOne
                             If Not sr Is Nothing Then
-                                Dim xmlUrl As String = LDAP.Utilities.GetSystemMailboxAutoDisoverXml(sr.GetDirectoryEntry, SourceCASEntry.FQDN, MigrationPackage.SourceEnvironment.DomainController.Credentials)
+                                Dim xmlUrl As String = LDAP.Utilities.GetSystemMailboxAutoDisoverXml(sr.GetDirectoryEntry, If(SourceCASEntry Is Nothing, exchangeServer, SourceCASEntry.FQDN), MigrationPackage.SourceEnvironment.DomainController.Credentials)
 
                                 'Save the autodiscover XML when the diagnostic file is present
                                 If (File.Exists(AppDomain.CurrentDomain.BaseDirectory & "SourceADXML.xml") = True) Then
@@ -1030,7 +1030,7 @@ Partial Public Class Migration
                         End If
                     Else
                         Using gcEntry As DirectoryEntry = LDAP.ActiveDirectory.GetFirstGCInDomain(Selection.TargetRecipient.CurrentDirectoryObject, True, Nothing)
-                            Using targetMbxSearcher As DirectorySearcher = LDAP.Common.CreateDirectorySearcher(False, gcEntry, SearchScope.Subtree, "legacyExchangeDN=" & targetExchangeServerDN, {"mail"})
+                            Using targetMbxSearcher As DirectorySearcher = LDAP.Common.CreateDirectorySearcher(False, gcEntry, SearchScope.Subtree, "legacyExchangeDN=" & EscapeLdapFilterValue(targetExchangeServerDN), {"mail"})
                                 Dim srr As SearchResult = targetMbxSearcher.FindOne
                                 If Not srr Is Nothing Then
                                     Dim pDir As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject

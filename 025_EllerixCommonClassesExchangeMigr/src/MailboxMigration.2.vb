@@ -89,7 +89,7 @@ Retry:
         Next
     End Function
     Private Function CopyFolderProperties(ByVal SourceFolder As Folder, ByVal TargetFolder As Folder, ByVal ParamArray PropertiesToCopy() As Tags) As Boolean
-        Dim specialCopy() As String = HelperClass.ObtainAppSetting("FolderProperties", HelperClass.AppSettingType.AppSetting, "MAPI", False, "").split("||")
+        Dim specialCopy() As String = (HelperClass.ObtainAppSetting("FolderProperties", HelperClass.AppSettingType.AppSetting, "MAPI", False, "") & "").split("||")
         Try
             For Each tagId As Tags In PropertiesToCopy
                 ' And binds tighter than OrElse. These two tags are only copied when the source is

@@ -177,7 +177,7 @@ Public Module HelperClass
 
     Public Function MapiVersion() As FileVersionInfo
         Dim sysMapi As String = Path.Combine(Environment.SystemDirectory, "mapi32.dll")
-        Dim mapiFile As String = If(File.Exists(sysMapi), sysMapi, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Mapi.NET.dll"))
+        Dim mapiFile As String = If(File.Exists(sysMapi), sysMapi, Path.Combine(Path.GetDirectoryName(GetType(HelperClass).Assembly.Location), "Mapi.NET.dll"))
         Return FileVersionInfo.GetVersionInfo(mapiFile)
     End Function
 

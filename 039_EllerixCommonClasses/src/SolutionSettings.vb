@@ -204,7 +204,8 @@ Namespace SolutionSettingsManager
             End Sub
             Default Public ReadOnly Property Product(name As String) As ProductContainer
                 Get
-                    Return New ProductContainer(Me, name)
+                    ' Callers pass their main module's product name, which is empty under Mono (the runtime is the main module): the programs then share one container.
+                    Return New ProductContainer(Me, If(String.IsNullOrEmpty(name), "Mailbox Migration Manager", name))
                 End Get
             End Property
         End Class

@@ -1,5 +1,6 @@
 // Stand-in for the Mapi.NET library: the enums, flags and property tags the suite uses (values as in MAPI).
 using System;
+[assembly: System.Reflection.AssemblyFileVersion("16.0.0.0")]
 
 namespace Mapi.NET
 {

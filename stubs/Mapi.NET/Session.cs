@@ -46,7 +46,7 @@ namespace Mapi.NET
         public Store OpenExchangeMailbox(string mailbox, string autoDiscoverHost, NetworkCredential creds, PR_PROFILE_OPEN_FLAGS profileFlags, OpenMsgStoreFlags storeFlags, object x, bool y)
         {
             Check();
-            return new Store(this, Disk.Find(mailbox) ?? throw MapiException.NotFound("Mailbox " + mailbox));
+            return new Store(this, Disk.Find(mailbox, Profile.MailboxDN) ?? throw MapiException.NotFound("Mailbox " + mailbox));
         }
         public Store OpenDefaultStore(OpenMsgStoreFlags flags = 0) => OpenExchangeMailbox(Profile.MailboxDN, Profile.Server, 0, flags, true);
 

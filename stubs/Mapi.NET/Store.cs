@@ -20,7 +20,10 @@ namespace Mapi.NET
         internal static List<string[]> Entries() => File.Exists(Index) ? File.ReadAllLines(Index).Where(l => l.Length > 0).Select(l => l.Split('\t')).ToList() : new List<string[]>();
         static string Key(string v) => Guid.TryParse(v, out var g) ? g.ToString() : v.ToLowerInvariant();
         // A mailbox by legacyExchangeDN ("X500:" optional), mailbox GUID or SMTP address ("SMTP:" optional).
-        internal static string[] Find(string key) => string.IsNullOrEmpty(key) ? null : Entries().FirstOrDefault(e => e.Skip(2).Take(3).Any(v => Key(v) == Key(System.Text.RegularExpressions.Regex.Replace(key, "^(SMTP|X500):", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase))));
+        // With a nearDN, a mailbox of the same organisation (/o=) as that DN comes first (an address can be on both sides of a cross-org move).
+        internal static string[] Find(string key, string nearDN = null) => string.IsNullOrEmpty(key) ? null : Entries().Where(e => e.Skip(2).Take(3).Any(v => Key(v) == Key(System.Text.RegularExpressions.Regex.Replace(key, "^(SMTP|X500):", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase))))
+            .OrderBy(e => nearDN != null && Org(e[2]) == Org(nearDN) ? 0 : 1).FirstOrDefault();
+        static string Org(string dn) => System.Text.RegularExpressions.Regex.Match(dn ?? "", "^/o=[^/]*", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.ToLowerInvariant();
         // Host names match on their first label; a store's server may also come as "<server>/cn=Microsoft Private MDB".
         internal static bool SameServer(string a, string b) => string.Equals((a ?? "").Split('.', '/')[0], (b ?? "").Split('.', '/')[0], StringComparison.OrdinalIgnoreCase);
     }

@@ -63,11 +63,11 @@ fp.WriteDataToFIle(); fp.Dispose();
 mp.SaveToFile(System.IO.Path.Combine(batch, key + ".mp"));
 
 // Mail stores on the Exchange server (EX1): the source mailbox with content, the target mailbox (the legacyExchangeDN it has, or gets from Enable-Mailbox).
-var srcServer = (string)ms.SourceRecipient.AdditionalProperties["SourceSysMbxServer"];
 Mapi.NET.Store.CreateMailboxStore(ms.SourceRecipient.LegacyExchangeDN, new System.Guid(AD.GetBinaryProp(srcDE, "msExchMailboxGuid", true)), ms.SourceRecipient.SourceServerName, ms.SourceRecipient.get_PrimarySmtp(false), ms.SourceRecipient.DisplayName);
 var tgtLeg = t.TargetLegacyExchangeDN != "" ? t.TargetLegacyExchangeDN : mp.TargetEnvironment.ExchangeOrgInfo.LegacyExchangeDN + "/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" + AD.GetStringProp(t.CurrentDirectoryObject, "sAMAccountName", "\r");
-Mapi.NET.Store.CreateMailboxStore(tgtLeg, System.Guid.Empty, cas.ServerName, t.TargetUpn, t.TargetDisplayName);
-var p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("mkbatch"); p.AddExchangeMailbox(srcServer, "", ms.SourceRecipient.LegacyExchangeDN, null);
+// The target mailbox is opened by the address it has during the copy: the source primary address, which the engine moves onto the target first.
+Mapi.NET.Store.CreateMailboxStore(tgtLeg, System.Guid.Empty, cas.ServerName, ms.SourceRecipient.get_PrimarySmtp(false), t.TargetDisplayName);
+var p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("mkbatch"); p.AddExchangeMailbox(ms.SourceRecipient.SourceServerName, "", ms.SourceRecipient.LegacyExchangeDN, null);
 var s = p.CreateSession(); s.Logon(0);
 var inbox = s.OpenExchangeMailbox(ms.SourceRecipient.LegacyExchangeDN, ms.SourceRecipient.SourceServerName, 0, 0, true).GetInboxFolder();
 var projects = inbox.NewFolder("Projects", 0, "IPF.Note"); var reports = projects.NewFolder("Reports", 0, "IPF.Note"); var archive = inbox.NewFolder("Archive", 0, "IPF.Note");
