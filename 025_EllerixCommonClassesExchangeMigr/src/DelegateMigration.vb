@@ -1246,11 +1246,11 @@ Public Class DelegateMigration
                         If match.Success Then
                             searcher.Filter = String.Format(ADSearchFilderForDelegatesBySid, match.Groups("sid").Value)
                         Else
-                            searcher.Filter = String.Format(ADSearchFilterForDelegates, lookupForX500)
+                            searcher.Filter = String.Format(ADSearchFilterForDelegates, EscapeFilterValue(lookupForX500))
                         End If
                     End If
                 Else
-                    searcher.Filter = String.Format(ADSearchFilterForDelegates, lookupForX500)
+                    searcher.Filter = String.Format(ADSearchFilterForDelegates, EscapeFilterValue(lookupForX500))
                 End If
 
                 Dim collResults As SearchResultCollection = searcher.FindAll()
@@ -1313,11 +1313,11 @@ Public Class DelegateMigration
                         If match.Success Then
                             searcher.Filter = String.Format(ADSearchFilderForDelegatesBySid, match.Groups("sid").Value)
                         Else
-                            searcher.Filter = String.Format(ADSearchFilterForDelegates, lookupForX500)
+                            searcher.Filter = String.Format(ADSearchFilterForDelegates, EscapeFilterValue(lookupForX500))
                         End If
                     End If
                 Else
-                    searcher.Filter = String.Format(ADSearchFilterForDelegates, lookupForX500)
+                    searcher.Filter = String.Format(ADSearchFilterForDelegates, EscapeFilterValue(lookupForX500))
                 End If
 
                 Dim collResults As SearchResultCollection = searcher.FindAll()
@@ -1490,11 +1490,11 @@ Public Class DelegateMigration
                                 If match.Success Then
                                     searcher.Filter = String.Format(ADSearchFilderForDelegatesBySid, match.Groups("sid").Value)
                                 Else
-                                    searcher.Filter = String.Format(ADSearchFilterForDelegates, lookupForX500)
+                                    searcher.Filter = String.Format(ADSearchFilterForDelegates, EscapeFilterValue(lookupForX500))
                                 End If
                             End If
                         Else
-                            searcher.Filter = String.Format(ADSearchFilterForDelegates, lookupForX500)
+                            searcher.Filter = String.Format(ADSearchFilterForDelegates, EscapeFilterValue(lookupForX500))
                         End If
                         Dim collResults As SearchResultCollection = searcher.FindAll()
                         If collResults IsNot Nothing AndAlso collResults.Count <> 0 Then
@@ -1681,6 +1681,11 @@ Public Class DelegateMigration
         End Try
     End Function
 
+    ' X500 addresses hold "(" and ")" (FYDIBOHF23SPDLT), which must be escaped inside a filter.
+    Private Shared Function EscapeFilterValue(value As String) As String
+        Return value.Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29")
+    End Function
+
     Private Function CreateMailboxProfile(ByVal Profilename As String, ByVal ExchangeServer As String, ByVal ExchangeServerDN As String, ByVal MailboxDN As String,
                                     ByRef newProfile As Profiles.Profile, Optional ByVal ROHSettings As Mapi.Net.Profiles.OutlookAnywereSettings = Nothing,
                                     Optional ByVal EncryptRPC As Boolean = False, Optional ByVal AdditionalProps As System.Collections.Generic.List(Of Mapi.NET.Wrappers.PropValue) = Nothing) As OperationResult
@@ -1701,6 +1706,7 @@ Public Class DelegateMigration
                     Return New OperationResult(False, "CreateMailboxProfile", "Failed to create the Exchange Server profile. " & ex.Message, ex)
                 End Try
             Else
+                newProfile = Profiles.Profiles.GetProfile(Profilename)
                 Return New OperationResult(True, "CreateMailboxProfile", "Using existing profile, " & Profilename & ". ", Nothing)
             End If
         Catch ex As Exception
