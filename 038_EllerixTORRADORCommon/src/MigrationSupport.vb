@@ -119,12 +119,17 @@ Public Class FileProps
         _Path = FilePath : _ReadOnly = IsReadOnly
     End Sub
 
+    ' The worker's window and its migration thread read and write the same file at once: one at a time in a process.
+    Private Shared ReadOnly FileLock As New Object
+
     Public Sub GetDatafromFile(Optional Lock As Boolean = False)
-        If Not File.Exists(_Path) Then _Data.Clear() : Return
-        Using fs As New FileStream(_Path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-            If fs.Length = 0 Then _Data.Clear() : Return
-            _Data = New Dictionary(Of String, Object)(DirectCast(New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs), Dictionary(Of String, Object)), StringComparer.OrdinalIgnoreCase)
-        End Using
+        SyncLock FileLock
+            If Not File.Exists(_Path) Then _Data.Clear() : Return
+            Using fs As New FileStream(_Path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                If fs.Length = 0 Then _Data.Clear() : Return
+                _Data = New Dictionary(Of String, Object)(DirectCast(New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs), Dictionary(Of String, Object)), StringComparer.OrdinalIgnoreCase)
+            End Using
+        End SyncLock
     End Sub
 
     Public Function HasProp(Name As String) As Boolean
@@ -151,9 +156,11 @@ Public Class FileProps
 
     Public Sub WriteDataToFIle()
         If _ReadOnly Then Throw New InvalidOperationException("The property file " & _Path & " was opened read-only.")
-        Using fs As New FileStream(_Path, FileMode.Create, FileAccess.Write, FileShare.Read)
-            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(fs, New Dictionary(Of String, Object)(_Data))
-        End Using
+        SyncLock FileLock
+            Using fs As New FileStream(_Path, FileMode.Create, FileAccess.Write, FileShare.Read)
+                Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(fs, New Dictionary(Of String, Object)(_Data))
+            End Using
+        End SyncLock
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,168 @@
+Imports System.IO
+Imports Ellerix.CommonClasses.LDAP
+Imports Ellerix.TORRADORCommon
+Imports Mapi.NET
+Imports Xunit
+
+' 024/027: alice moved from the source org (127.0.0.2) to the target org (127.0.0.3) by the worker, MigrationManagerProcess.exe,
+' started on her package as the console starts it; the batch is made as the wizard makes it (stubs/directory/mkbatch.sh: 3 folders,
+' 5 messages, one attachment in her source store). Each test has its own stores and home folder and resets the directory before and after.
+Public Class EngineTests
+    Implements IDisposable
+    Const Recip = "/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=alice"
+    Const SrcDN = "CN=Alice Able,OU=Staff,DC=source,DC=local", TgtDN = "CN=Alice Able,OU=Staff,DC=target,DC=local"
+    Shared ReadOnly Seeded As String() = {"Inbox: Seed message 1", "Inbox: Seed message 2", "Inbox\Archive: Seed message 5", "Inbox\Projects: Seed message 3", "Inbox\Projects\Reports: Seed message 4 report.txt"}
+    ReadOnly Root As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(EngineTests).Assembly.Location), ".."))
+    ReadOnly Work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "engine-" & Guid.NewGuid().ToString("N"))).FullName
+    ReadOnly Batch As String = Path.Combine(Work, "batch"), Stores As String = Path.Combine(Work, "stores")
+    ReadOnly OldStores As String = Environment.GetEnvironmentVariable("MAPI_STORES_ROOT")
+
+    ' The test process keeps a connection to the display, as a desktop session does (with none, a worker's window now and then
+    ' failed to open the display).
+    Sub New()
+        Assert.NotEqual(Rectangle.Empty, SystemInformation.WorkingArea)
+        Run("bash", "stubs/directory/directory.sh reset")
+        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", Stores)
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", OldStores)
+        Run("bash", "stubs/directory/directory.sh reset")
+        Directory.Delete(Work, True)
+    End Sub
+
+    ' Runs a tool from the repository root with this test's stores, home folder (the worker's logs and settings) and temp folder (its mailslot).
+    Private Function Start(file As String, args As String, Optional merge As String = "0") As Process
+        Dim psi As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .WorkingDirectory = Root, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        psi.EnvironmentVariables("MAPI_STORES_ROOT") = Stores
+        psi.EnvironmentVariables("HOME") = Directory.CreateDirectory(Path.Combine(Work, "home")).FullName
+        psi.EnvironmentVariables("TMPDIR") = Work
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.EnvironmentVariables("MERGE") = merge
+        Dim p = Process.Start(psi)
+        p.BeginOutputReadLine()
+        p.BeginErrorReadLine()
+        Return p
+    End Function
+
+    Private Sub Run(file As String, args As String, Optional merge As String = "0")
+        Using p = Start(file, args, merge)
+            If Not p.WaitForExit(120000) Then p.Kill()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+    End Sub
+
+    ' The console's claim of a queued package (<KEY>.<state> -> .NextItem) and the worker run on it.
+    Private Function Claim(state As String) As Process
+        File.Move(Path.Combine(Batch, "ALICE." & state), Path.Combine(Batch, "ALICE.NextItem"))
+        Return Start("mono", $"bin/MigrationManagerProcess.exe ""$$={Batch}/ALICE.NextItem""")
+    End Function
+
+    ' The state the worker renamed the package to.
+    Private Function Outcome(worker As Process) As String
+        Assert.True(worker.WaitForExit(120000))
+        worker.Dispose()
+        Return Path.GetExtension(Directory.GetFiles(Batch, "ALICE.*").Single(Function(f) Not f.EndsWith(".dat") AndAlso Not f.EndsWith(".ProvisioningCompleted")))
+    End Function
+
+    Private Function Dat(name As String) As Object
+        Using fp As New FileProps(Path.Combine(Batch, "ALICE.dat"), True)
+            fp.GetDatafromFile()
+            Return fp.GetProp(name)
+        End Using
+    End Function
+
+    Private Shared Function Mailbox(org As String) As Store
+        Dim p = Profiles.Profiles.GetOrCreateProfile("engine " & org)
+        p.AddExchangeMailbox("EX1", "", "/o=" & org & Recip, Nothing)
+        Dim s = p.CreateSession()
+        s.Logon(0)
+        Return s.OpenExchangeMailbox("/o=" & org & Recip, "EX1", 0, 0, True)
+    End Function
+
+    ' "<folder under the Inbox>: <subject> <attachment names>" for each message of the target mailbox's Inbox tree.
+    Private Shared Function TargetInbox() As String()
+        Dim walk As Func(Of Folder, String, IEnumerable(Of String)) = Nothing
+        walk = Function(f, name) f.IterateContents().Select(Function(r) f.ItemFromID(r.EntryID)).Select(Function(m) String.Join(" ", {name & ": " & m.Subject}.Concat(m.Attachments.Select(Function(a) a.FileName)))) _
+            .Concat(f.Subfolders.SelectMany(Function(c) walk(c, name & "\" & c.DisplayName)))
+        Return walk(Mailbox("TargetOrg").GetInboxFolder(), "Inbox").OrderBy(Function(s) s, StringComparer.Ordinal).ToArray()
+    End Function
+
+    Private Shared Function Entry(dn As String) As DirectoryServices.DirectoryEntry
+        Return If(dn = SrcDN, Common.GetAdObject("LDAP://127.0.0.2/" & dn, "SOURCE", "Administrator", "P@ssw0rd"), Common.GetAdObject("LDAP://127.0.0.3/" & dn, "TARGET", "Administrator", "P@ssw0rd"))
+    End Function
+
+    ' The target account has no mailbox: the provisioning pass mailbox-enables it and is recorded in the package's .dat, so the
+    ' next pass copies the data; the source account is left marked as migrated.
+    <Fact>
+    Sub ACrossOrgMigrationMailboxEnablesTheTargetAndCopiesTheMailbox()
+        Dim target = Entry(TgtDN)
+        For Each a In {"homeMDB", "homeMTA", "msExchHomeServerName", "msExchMailboxGuid", "legacyExchangeDN", "msExchRecipientTypeDetails", "msExchRecipientDisplayType", "msExchVersion", "mail", "mailNickname", "proxyAddresses", "showInAddressBook"}
+            target.Properties(a).Clear()
+        Next
+        target.CommitChanges()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Assert.IsType(Of Date)(Dat("ProvisioningPassCompletedTime"))
+        Assert.Empty(TargetInbox())
+        Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))
+
+        Assert.Equal(Seeded, TargetInbox())
+        target = Entry(TgtDN)
+        Assert.Equal("CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups,CN=TargetOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration,DC=target,DC=local", Common.GetStringProp(target, "homeMDB"), ignoreCase:=True)
+        Assert.Contains("X500:/o=SourceOrg" & Recip, Common.GetStringArray(target, "proxyAddresses"))
+        Dim source = Entry(SrcDN)
+        Assert.Equal("MIG$alice", Common.GetStringProp(source, "mailNickname"))
+        Assert.Contains("MIGRATED:" & TgtDN, Common.GetStringArray(source, "proxyAddresses"))
+    End Sub
+
+    ' The target keeps its mailbox (the same mailbox GUID) and what it held; the source data is added to it.
+    <Fact>
+    Sub AMergeAddsTheSourceDataToTheExistingTargetMailbox()
+        Dim mailboxGuid = Common.GetBinaryProp(Entry(TgtDN), "msExchMailboxGuid")
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice", merge:="1")
+        Dim kept = Mailbox("TargetOrg").GetInboxFolder().NewItem(0, 0, "IPM.Note")
+        kept.Subject = "Already in the target"
+        kept.SaveChanges()
+
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))
+
+        Assert.Equal(Seeded.Concat({"Inbox: Already in the target"}).OrderBy(Function(s) s, StringComparer.Ordinal).ToArray(), TargetInbox())
+        Assert.Equal(mailboxGuid, Common.GetBinaryProp(Entry(TgtDN), "msExchMailboxGuid"))
+    End Sub
+
+    ' The source account was deleted after the batch was made.
+    <Fact>
+    Sub AMissingSourceUserFailsTheMailboxWithTheReason()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Ldif.DeleteTree("127.0.0.2", "DC=source,DC=local", SrcDN)
+
+        Assert.Equal(".MigrationFailed", Outcome(Claim("mp")))
+        Assert.StartsWith("Failed to connect to the source Windows account. Please make sure it exists", CStr(Dat("LastErrorMessage")))
+    End Sub
+
+    ' A .Cancel file beside the package, dropped once ten messages reached the target (past the engine's one-message write test), stops the copy of 1005.
+    <Fact>
+    Sub ACancelFileStopsTheDataCopy()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Dim inbox = Mailbox("SourceOrg").GetInboxFolder()
+        For i = 1 To 1000
+            Dim m = inbox.NewItem(0, 0, "IPM.Note")
+            m.Subject = "Bulk " & i
+            m.SaveChanges()
+        Next
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+
+        Dim target = Mailbox("TargetOrg"), worker = Claim("Provisioned")
+        While target.ContentCount < 10 AndAlso Not worker.HasExited
+            Threading.Thread.Sleep(10)
+        End While
+        File.WriteAllText(Path.Combine(Batch, "ALICE.Cancel"), "")
+
+        Assert.Equal(".MigrationFailed", Outcome(worker))
+        Assert.InRange(target.ContentCount, 10, 500)
+        Assert.Contains("The migration was canceled", File.ReadAllText(Path.Combine(Work, "home", "Migration Logs", "Production", "Alice Able (alice@source.local).hta")))
+    End Sub
+End Class
