@@ -102,6 +102,7 @@ namespace System.Management.Automation
     internal sealed class VarExpr : Expr { internal string Name; internal override object Eval(Interpreter ip) => ip.GetVar(Name); }
     internal sealed class BarewordExpr : Expr { internal string Name; internal override object Eval(Interpreter ip) => ip.FilterObject != null ? Interpreter.GetMember(ip.FilterObject, Name) : Name; }
     internal sealed class MemberExpr : Expr { internal Expr Target; internal string Name; internal override object Eval(Interpreter ip) => Interpreter.GetMember(Target.Eval(ip), Name); }
+    internal sealed class MethodExpr : Expr { internal Expr Target; internal string Name; internal List<Expr> Args; internal override object Eval(Interpreter ip) => Interpreter.CallMethod(Target.Eval(ip), Name, Args.Select(a => Interpreter.Base(a.Eval(ip))).ToArray()); }
     internal sealed class IndexExpr : Expr
     {
         internal Expr Target, Index;
@@ -345,6 +346,19 @@ namespace System.Management.Automation
             }
             return null;
         }
+
+        internal static object CallMethod(object o, string name, object[] args)
+        {
+            var t = Base(o) ?? throw new RuntimeException("You cannot call a method on a null-valued expression.");
+            var m = t.GetType().GetMethods(Reflection.BindingFlags.Public | Reflection.BindingFlags.Instance)
+                .Where(x => string.Equals(x.Name, name, StringComparison.OrdinalIgnoreCase) && x.GetParameters().Length == args.Length)
+                .OrderBy(x => x.GetParameters().Count(p => !(args[p.Position] == null ? !p.ParameterType.IsValueType : p.ParameterType.IsInstanceOfType(args[p.Position]))))
+                .FirstOrDefault() ?? throw new RuntimeException($"Cannot find an overload for \"{name}\" and the argument count: \"{args.Length}\".");
+            return m.Invoke(t, m.GetParameters().Select(p => ConvertArg(args[p.Position], p.ParameterType)).ToArray());
+        }
+
+        private static object ConvertArg(object a, Type t) => a == null || t.IsInstanceOfType(a) ? a : t == typeof(string) ? Text(a)
+            : a is IConvertible && typeof(IConvertible).IsAssignableFrom(t) && !t.IsEnum ? Convert.ChangeType(a, t, CultureInfo.InvariantCulture) : a;
 
         internal static void SetMember(object o, string name, object value)
         {

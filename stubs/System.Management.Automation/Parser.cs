@@ -270,8 +270,10 @@ namespace System.Management.Automation
                     if (C() == '.' && (char.IsLetter(C(1)) || C(1) == '_'))
                     {
                         _p++; var n = Ident();
-                        if (C() == '(') throw Err("Method invocation is not supported in this language mode.");
-                        e = new MemberExpr { Target = e, Name = n };
+                        if (C() != '(') { e = new MemberExpr { Target = e, Name = n }; continue; }
+                        _p++; Ws(true);
+                        var a = C() == ')' ? null : Expression(); Expect(')');
+                        e = new MethodExpr { Target = e, Name = n, Args = a == null ? new List<Expr>() : a is ArrayExpr ae ? ae.Items : new List<Expr> { a } };
                     }
                     else if (C() == '[') { _p++; Ws(true); var i = Expression(); Expect(']'); e = new IndexExpr { Target = e, Index = i }; }
                     else return e;
