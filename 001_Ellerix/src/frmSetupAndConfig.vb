@@ -111,6 +111,7 @@ Public Class frmSetupAndConfig
 
 		If ctlPageTemplate.CurrentPage IsNot Nothing Then
 			ctlPageTemplate.ShowPreviousPage()
+			SetPageHeader()
 		End If
 
 		btnPrev.Visible = False

@@ -92,7 +92,7 @@ Public Class pageSourceOffice365_02_EnvironmentCredentials
                     taskConfirm.Content = "Name: " & displayName & vbCrLf & "City: " & city & vbCrLf & "State: " & state & vbCrLf & "Post Code: " & postalCode
                     taskConfirm.Icon = MessageBoxIcon.Information
                     ' Only a Cancel result rejects the tenant; any other result accepts it.
-                    taskConfirm.CommonButtons = TaskDialogButtons.OK Or TaskDialogButtons.Yes
+                    taskConfirm.CommonButtons = TaskDialogButtons.OK Or TaskDialogButtons.Cancel
                     taskConfirm.FooterText = "Please confirm that the tenant details are correct."
                     ' Runs on the worker thread, so the dialog is marshalled to the UI thread and
                     ' owned by the wizard form.

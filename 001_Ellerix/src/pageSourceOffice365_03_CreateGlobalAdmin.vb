@@ -32,7 +32,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                                              vbCrLf & " - Set to not be disabled by policy " &
                                              vbCrLf & " - Set to not require a new password on next logon" & vbCrLf & vbCrLf & "Click OK to accept these changes (if necessary) to the existing account.",
                                            .Icon = MessageBoxIcon.Question,
-                                           .CommonButtons = TaskDialogButtons.OK Or TaskDialogButtons.Yes
+                                           .CommonButtons = TaskDialogButtons.OK Or TaskDialogButtons.Cancel
             }.ShowDialog(Me) = DialogResult.Cancel Then
                 btnCreateGlobalAdmin.Enabled = True
                 optCreateAdmin.Enabled = True
@@ -59,7 +59,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                 If res.Code = System.Net.HttpStatusCode.OK Then
                     Invoke(Sub() lblSearching.Image = My.Resources.GreenCheck)
                     Invoke(Sub() lblCreating.Image = My.Resources.loadinfo)
-                    Dim EsgasUser As Proxies.ComplexType = CType(sourceProxy.GetVariable(psSessionID, "gauser", Nothing).Value, Proxies.ComplexType)
+                    Dim EsgasUser As Proxies.ComplexType = TryCast(sourceProxy.GetVariable(psSessionID, "gauser", Nothing).Value, Proxies.ComplexType)
                     Dim oid As String = res.Value.ToCoreType.Value
 
                     res = sourceProxy.CallMSOLPowershellScript(psSessionID, $"if(Get-MgDirectoryRoleMember -DirectoryRoleId (Get-MgDirectoryRole|?{{$_.RoleTemplateId -eq '62e90394-69f5-4237-9190-012177145e10'}}).Id|?{{$_.id -eq '{oid.EscapePSSingleQuotes}'}}){{$true}}else{{$false}}", True)

@@ -340,7 +340,7 @@ Partial Public Class FrmNewConsole
             End If
             ' Characters that are invalid in file names are replaced with spaces below, so the
             ' display name and address can be used as a file name.
-            Dim fileName As String = DirectCast(Selection.SourceRecipient, Recipient).DisplayName & "(" & DirectCast(Selection.SourceRecipient, Recipient).PrimarySmtp(False)
+            Dim fileName As String = DirectCast(Selection.SourceRecipient, Recipient).DisplayName & " (" & DirectCast(Selection.SourceRecipient, Recipient).PrimarySmtp(False) & ").txt"
             For Each invalidChar As Char In Path.GetInvalidFileNameChars()
                 fileName = fileName.Replace(CStr(invalidChar), " ")
             Next
@@ -405,10 +405,13 @@ Partial Public Class FrmNewConsole
         c_pdSetup = New PrintDocument
         ' Landscape with zero margins for printing the grid.
         c_pdSetup.DefaultPageSettings.Landscape = True
+        ' Mono's page margins need an installed printer.
+        If c_pdSetup.PrinterSettings.IsValid Then
         c_pdSetup.DefaultPageSettings.Margins.Bottom = 0
         c_pdSetup.DefaultPageSettings.Margins.Left = 0
         c_pdSetup.DefaultPageSettings.Margins.Right = 0
         c_pdSetup.DefaultPageSettings.Margins.Top = 0
+        End If
 
         'get proc count
         procCount = Environment.ProcessorCount

@@ -127,6 +127,8 @@ Partial Public Class FrmNewConsole
                     ' MB committed against a 16,384 MB limit shows 50 on the gauge.
                     Dim CommittedMemory As Long = CLng(PerfCounters.Item("CommitBytes").nextvalue / 1024 / 1024)
                     Dim CommitLimit As Long = CLng(PerfCounters.Item("CommitLimit").nextvalue / 1024 / 1024)
+                    ' Mono has no Memory counters (they read 0): physical memory stands in for the limit.
+                    If CommitLimit = 0 Then CommitLimit = CLng(My.Computer.Info.TotalPhysicalMemory / 1024 / 1024)
                     Dim psValues As New GaugeValue
                     psValues.Value = CLng(CommittedMemory / CommitLimit * 100)
                     Dim EllerixAPPsmem As Double = GetEllerixAppsMem()

@@ -512,6 +512,8 @@ Public Class ProcessMemManager
             If CSng((instanceCount + 1) * _UserMinMEMRequired) > _physMemTotal * (1 - _freePercentage) Then
                 Return False
             End If
+            ' Mono has no Memory counters (they read 0); the total-RAM check above is all it gets.
+            If Not PerformanceCounterCategory.Exists("Memory") Then Return True
             ' Both available physical memory and commit headroom must hold twice the per-instance
             ' requirement.
             If _physMemAvail.NextValue() < CSng(_UserMinMEMRequired * 2) Then

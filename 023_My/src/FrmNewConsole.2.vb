@@ -239,6 +239,9 @@ Partial Public Class FrmNewConsole
         ' This path skips the prompt and the registry cleanup. The closedown runs only when a
         ' package is loaded.
         If _NoPromptClose Then
+            ' Mono's Application.Exit closes this form again: the second pass has nothing to do.
+            If FormIsClosing Then Exit Sub
+            FormIsClosing = True
             Me.Hide()
             If Not _MigrationPackage Is Nothing Then DoFormClose_Closedown()
             Application.Exit()

@@ -316,7 +316,8 @@ Partial Public Class FrmNewConsole
         Return System.IO.Directory.GetFiles(Workingpath, "*.*Processing*").Length
     End Function
     Private Function SetupWorker(Optional ByVal CommandLine As String = "") As Process
-        Dim p As Process = KickOffProcess(My.Application.Info.DirectoryPath & "\MigrationManagerProcess.exe", AppWinStyle.NormalNoFocus, CommandLine)
+        ' Path.Combine: Mono takes the exe's folder from the last "/", so a "\" path would start the worker outside bin.
+        Dim p As Process = KickOffProcess(IO.Path.Combine(My.Application.Info.DirectoryPath, "MigrationManagerProcess.exe"), AppWinStyle.NormalNoFocus, CommandLine)
         ' Arguments is recorded on the returned object only; the worker was already started
         ' through Shell. A Nothing from KickOffProcess makes this line throw.
         p.StartInfo.Arguments = CommandLine

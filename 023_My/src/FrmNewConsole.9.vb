@@ -212,7 +212,8 @@ Partial Public Class FrmNewConsole
                     ' The package is claimed by renaming it to .NextItem and stamping its write
                     ' time. A failed move is logged and ends the session.
                     Using New MutexThis("Ellerix.Migrator.GetNextItem")
-                        NextItemPath = Path.GetDirectoryName(pfp) + "\" & NextItemPath & ".NextItem"
+                        ' Path.Combine: the worker takes its key (and mailslot) from this path's file name, which a "\" would break on Mono.
+                        NextItemPath = Path.Combine(Path.GetDirectoryName(pfp), NextItemPath & ".NextItem")
                         Dim claimwhoiam As New FileInfo(pfp)
                         Try
                             If claimwhoiam.Exists Then

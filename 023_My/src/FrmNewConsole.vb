@@ -174,21 +174,21 @@ Partial Public Class FrmNewConsole
     Private NextHostIndex As Integer
 
 
-    Private DataRowsSynchlock As Object
+    Private DataRowsSynchlock As New Object
 
 
-    Private UserCountersToAdd As Dictionary(Of String, UserPerfCounterUpdates)
-    Private _PctPerfCounters As Hashtable
-    Private _TotalMessagesPerfCounters As Hashtable
-    Private _TotalProcessedPerfCounters As Hashtable
-    Private _TotalSkippedPerfCounters As Hashtable
-    Private _MsgPerSecPerfCounters As Hashtable
+    Private UserCountersToAdd As New Dictionary(Of String, UserPerfCounterUpdates)
+    Private _PctPerfCounters As New Hashtable
+    Private _TotalMessagesPerfCounters As New Hashtable
+    Private _TotalProcessedPerfCounters As New Hashtable
+    Private _TotalSkippedPerfCounters As New Hashtable
+    Private _MsgPerSecPerfCounters As New Hashtable
     Private _DelayCheckTime As Date
     Private _DelayCheckProcess As Process
 
     Private _dispatching As Boolean
     Private NumOfWorkers As Integer
-    Private NumOfWorkersLock As Object
+    Private NumOfWorkersLock As New Object
 
     Private MemTooHighMessage As String
     Private RefreshNeeded As Boolean
@@ -199,7 +199,7 @@ Partial Public Class FrmNewConsole
 #End Region
 
 #Region "Memory restart Vars"
-    Private WorkerMemHelper As Dictionary(Of Integer, DateTime)
+    Private WorkerMemHelper As New Dictionary(Of Integer, DateTime)
     Private LastTrim As DateTime
 
 #End Region
@@ -208,7 +208,7 @@ Partial Public Class FrmNewConsole
     Private _max As Long 'for perf counts
     Private StageTwoKickoffOnce As Boolean
     Private ListOfDispatchedObjects As List(Of String)
-    Private DispathcedObjectLocker As Object
+    Private DispathcedObjectLocker As New Object
     Private _UserPropsSelectedItem As Infragistics.Win.UltraWinGrid.UltraGridRow
     Private _IsGridFiltered As Boolean
     Private _ShowUIItem As String

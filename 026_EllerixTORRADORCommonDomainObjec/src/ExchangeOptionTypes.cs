@@ -15,10 +15,9 @@ namespace Ellerix.TORRADORCommon.DomainObjects
 
     public enum UISizeLimitOption
     {
+        DoNotModify, Off = DoNotModify,
         UseDefault,
-        Custom, CustomSettings = Custom, SizeCommand = Custom,
-        Maximum,
-        DoNotModify, Off = DoNotModify
+        Custom, CustomSettings = Custom, SizeCommand = Custom, Maximum = Custom
     }
 
     [Serializable]

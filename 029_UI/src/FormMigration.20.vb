@@ -125,7 +125,7 @@ Partial Public Class FormMigration
         If Regex.IsMatch(ExchangeVersion, "201[0369]$") Then
             Dim ExchangeEnvironmentVersion As Integer = CInt(Regex.Match(ExchangeVersion, "[0-9]+").Value)
 
-            Dim Exchange2010ServersInsideSourceDomain As ArrayList = GetExchangeServers(Exinfo, TempDc.DomainControllerName, CInt(TempDc.LDAPPath), TempDc.Domain, TempDc.UserName,
+            Dim Exchange2010ServersInsideSourceDomain As ArrayList = GetExchangeServers(Exinfo, TempDc.DomainControllerName, CInt(TempDc.LdapPort), TempDc.Domain, TempDc.UserName,
                                                                        TempDc.Password)
 
             'Determine Powershell remote host, quickly ...
@@ -267,7 +267,7 @@ Partial Public Class FormMigration
 
         Dim MigDate As Date = cboMigStartDate.Value
         Dim MigTime As Date = cboMigStarttime.Value
-        If cboMigStartDate.Enabled And cboMigStarttime.Enabled Then
+        If rdoMigStartTime.CheckedIndex = 1 Then
             ' Only a start on today's date is checked against the clock.
             If Date.Compare(MigDate.Date, Date.Now.Date) = 0 Then
 
@@ -356,15 +356,15 @@ Partial Public Class FormMigration
         End If
 
         migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.RecipientLimit.UISetting = CInt(ExchangeRecipientLimit.CheckedItem.DataValue)
-        ' Here the maximum is kept only when the stored setting is UIOptionsSet.Set.
-        If migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.RecipientLimit.UISetting = UIOptionsSet.Set Then
+        ' Here the maximum is kept only when the stored setting is Custom (the third option).
+        If migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.RecipientLimit.UISetting = UISizeLimitOption.Custom Then
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.RecipientLimit.Maximum = txtReceipientLimit.Value
         Else
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.RecipientLimit.Maximum = Nothing
         End If
 
         migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.StorageLimits.UISetting = CInt(ExchangeStorageLimits.CheckedItem.DataValue)
-        If migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.StorageLimits.UISetting = UIOptionsSet.Set Then
+        If migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.StorageLimits.UISetting = UISizeLimitOption.Custom Then
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.StorageLimits.IssueWarning = chkIssueWarningatKB.Checked
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.StorageLimits.IssueWarningAtKB = txtIssueWarningAtKB.Value
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.StorageLimits.ProhibitSend = chkProhibitSendAtKB.Checked

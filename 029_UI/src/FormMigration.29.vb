@@ -767,7 +767,7 @@ Partial Public Class FormMigration
                         For Each ci In cult
                             If Not ci.IsNeutralCulture Then
                                 If Not String.IsNullOrEmpty(ci.Name) Then
-                                    cultureNames.Add(ci.DisplayName, ci.Name)
+                                    cultureNames(ci.DisplayName) = ci.Name
                                 End If
                             End If
                         Next

@@ -76,7 +76,7 @@ Partial Public Class FormMigration
         ' "$$=" prefix.
         p.StartInfo.Arguments = "$$=""" + migrationPackagePath + """"
         p.StartInfo.ErrorDialog = False
-        p.StartInfo.FileName = System.Windows.Forms.Application.StartupPath & "\MigConsole.exe"
+        p.StartInfo.FileName = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "MigConsole.exe")
         p.StartInfo.LoadUserProfile = True
         p.StartInfo.UseShellExecute = True
         p.StartInfo.WindowStyle = WinStyle

@@ -103,14 +103,14 @@ Partial Public Class FormMigration
     End Sub
 
     ''' <summary>
-    ''' Only selected items in the MailboxMerged state are unassigned. Other selected items are left
+    ''' Only selected items in the StubExists (assigned) state are unassigned. Other selected items are left
     ''' unchanged.
     ''' </summary>
     Private Sub TsUnassignUsers_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TsUnassignUsers.Click
         Dim ittemsCollecion As Infragistics.Win.UltraWinListView.UltraListViewSelectedItemsCollection = lstvMailStoreAssigments.SelectedItems
 
         For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In ittemsCollecion
-            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.MailboxMerged Then
+            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.StubExists Then
                 'Unassigne it only
                 Try
                     CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.AdditionalProperties.Remove("TargetSysMbxServer")
@@ -137,9 +137,9 @@ Partial Public Class FormMigration
                 Catch
                 End Try
 
-                ' Puts the selection back to NotSelected and blanks every target store field so it
+                ' Puts the selection back to Unassigned and blanks every target store field so it
                 ' no longer counts as assigned.
-                CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.NotSelected
+                CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.Unassigned
                 CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.TargetMailStore = ""
                 CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.TargetMailStoreDN = ""
                 CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.TargetServerName = ""
@@ -168,7 +168,7 @@ Partial Public Class FormMigration
         Dim cntmbxnotmerged As Integer = 0
 
         For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In lstvMailStoreAssigments.SelectedItems
-            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState <> EnumAndConstant.MailboxState.MailboxMerged Then
+            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState <> EnumAndConstant.MailboxState.StubExists Then
                 cntmbxnotmerged += 1
             End If
         Next

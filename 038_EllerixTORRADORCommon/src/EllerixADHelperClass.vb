@@ -97,7 +97,12 @@ Public Module EllerixADHelperClass
 
     Public Function CreateContainer(RootDE As DirectoryEntry, Name As String, Optional Flags As CreateObject_ConfigFlags = CreateObject_ConfigFlags.AllFlags, Optional Props As Hashtable = Nothing, Optional ByRef FailedProps As Hashtable = Nothing, Optional ObjectClass As String = "") As DirectoryEntry
         If ObjectClass = "" Then Return LdapCommon.CreateContainer(RootDE, Name, CType(Flags, LdapCommon.CreateObject_ConfigFlags), Props, FailedProps)
-        Dim de = RootDE.Children.Add("CN=" & Name, ObjectClass)
+        Dim de As DirectoryEntry
+        Try
+            de = RootDE.Children.Find("CN=" & Name)
+        Catch ex As DirectoryServicesCOMException
+            de = RootDE.Children.Add("CN=" & Name, ObjectClass)
+        End Try
         If Props IsNot Nothing Then
             For Each k As DictionaryEntry In Props
                 SetProp(de, CStr(k.Key), k.Value)
@@ -405,6 +410,9 @@ Public Module EllerixADHelperClass
                 .TargetUpn = GetStringProp(target, "userPrincipalName")
                 .TargetLegacyExchangeDN = GetStringProp(target, "legacyExchangeDN")
                 .TargetMailStoreDN = GetStringProp(target, "homeMDB")
+                .TargetMailStore = .TargetMailStoreDN.Split(","c)(0)
+                .TargetServerName = GetStringProp(target, "msExchHomeServerName").Split("="c).Last
+                .AdditionalProperties("GUID") = target.Guid.ToString
                 .TargetMailEnabled = GetStringProp(target, "mail") <> ""
                 .TargetContainer = .TargetDN.Substring(.TargetDN.IndexOf(","c) + 1)
                 .IsOffice365Based = IsOffice365

@@ -188,13 +188,9 @@ Public Class CloundStatsQueue
     End Sub
 End Class
 
-Public Class KeySetting
-    Public Shared ReadOnly Property SkipHostNameTests As Boolean
-        Get
-            Return CBool(ObtainAppSetting("SkipHostNameTests", AppSettingType.Boolean))
-        End Get
-    End Property
-End Class
+Public Enum KeySetting
+    SkipHostNameTests
+End Enum
 
 Public Class MigWizard
     Public Shared Function ValidateSourceSelections(Selection As MigrationSelection, FailedValidation As ArrayList) As Boolean

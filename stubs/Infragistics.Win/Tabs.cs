@@ -85,7 +85,8 @@ namespace Infragistics.Win.UltraWinTabControl
         public object TextRenderingMode { get; set; } public Appearance ActiveTabAppearance { get; set; } = new Appearance(); public Appearance ClientAreaAppearance { get; set; } = new Appearance();
         object style;
         public object Style { get => style; set { style = value; PerformLayout(); } }
-        public override Rectangle DisplayRectangle => UltraTabControlStyle.Wizard.Equals(style) ? ClientRectangle : base.DisplayRectangle;
+        // Both wizard styles lay the pages over the whole control (the designers record pages at y 0, full height).
+        public override Rectangle DisplayRectangle => UltraTabControlStyle.Wizard.Equals(style) || UltraTabControlStyle.WindowsVistaCalendar.Equals(style) ? ClientRectangle : base.DisplayRectangle;
         public object TabOrientation { get; set; } public object ViewStyle { get; set; } public Appearance SelectedTabAppearance { get; set; } = new Appearance();
         public object UseOsThemes { get; set; } public object BackColorInternal { get; set; } public object TabLayoutStyle { get; set; } public object TabPageMargins { get; } = new Bag();
         public object InterTabSpacing { get; set; } public object ScrollButtons { get; set; } public object ScrollTrackExtent { get; set; } public object ShowPartialTabs { get; set; }

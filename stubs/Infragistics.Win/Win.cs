@@ -237,6 +237,7 @@ namespace Infragistics.Win.UltraWinEditors
     }
     public class UltraNumericEditor : NumericUpDown
     {
+        public UltraNumericEditor() { Maximum = int.MaxValue; }
         public new object Value { get => base.Value; set => base.Value = Convert.ToDecimal(value); }
         public object MinValue { get => Minimum; set => Minimum = Convert.ToDecimal(value); }
         public object MaxValue { get => Maximum; set => Maximum = Convert.ToDecimal(value); }

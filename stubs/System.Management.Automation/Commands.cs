@@ -22,6 +22,7 @@ namespace System.Management.Automation
             ["Import-Module"] = i => { foreach (var m in Many(i.Get("Name", 0))) i.Ip.Rs.Modules.Add(m.ToString()); return null; },
             ["Set-ExecutionPolicy"] = i => { i.Ip.Rs.InitialSessionState.ExecutionPolicy = (Microsoft.PowerShell.ExecutionPolicy)Enum.Parse(typeof(Microsoft.PowerShell.ExecutionPolicy), i.Str("ExecutionPolicy", 0), true); return null; },
             ["Add-Member"] = AddMember,
+            ["New-Object"] = i => new[] { Activator.CreateInstance(Interpreter.FindType(i.Str("TypeName", 0)), Many(i.Get("ArgumentList", 1)).ToArray()) },
             ["ConvertTo-SecureString"] = i => new NetworkCredential("", i.Str("String", 0)).SecurePassword,
             ["Get-Command"] = GetCommand,
             ["New-PSSessionOption"] = i => { var o = new PSObject(); foreach (var kv in i.Named) o.Note(kv.Key, kv.Value); return o; },
@@ -32,6 +33,7 @@ namespace System.Management.Automation
 
         internal static Func<Invocation, object> Find(Runspace rs, string name)
         {
+            lock (rs.Functions) if (rs.Functions.TryGetValue(name, out var fn)) return fn.Call;
             if (Builtin.TryGetValue(name, out var f)) return f;
             if (rs.Exchange != null && (rs.ExchangeCommands == null || rs.ExchangeCommands.Contains(name)) && Exchange.Cmdlets.TryGetValue(name, out f)) return f;
             if (Exchange.GraphCmdlets.TryGetValue(name, out f)) return f;
@@ -111,6 +113,9 @@ namespace System.Management.Automation
         {
             var name = i.Str("Name", 0);
             var type = i.Str("CommandType", 1);
+            FunctionStmt fn; lock (i.Ip.Rs.Functions) i.Ip.Rs.Functions.TryGetValue(name, out fn);
+            if (fn != null && (type == null || type.Equals("Function", StringComparison.OrdinalIgnoreCase)))
+                return new PSObject().Note("Name", name).Note("CommandType", "Function").Note("Definition", fn.Text);
             if (Find(i.Ip.Rs, name) == null || (type != null && !type.Equals("Cmdlet", StringComparison.OrdinalIgnoreCase)))
                 throw new CommandNotFoundException($"The term '{name}' is not recognized as the name of a cmdlet, function, script file, or operable program.");
             return new PSObject().Note("Name", name).Note("CommandType", "Cmdlet").Note("Definition", name);

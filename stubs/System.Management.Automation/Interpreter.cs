@@ -40,11 +40,13 @@ namespace System.Management.Automation
 
     internal sealed class AssignStmt : Stmt
     {
-        internal Expr Target; internal Stmt Value;
+        internal Expr Target; internal Stmt Value; internal bool Plus;
         internal override void Exec(Interpreter ip, List<object> output)
         {
-            var v = new List<object>(); Value.Exec(ip, v);
-            var value = Interpreter.Collapse(v);
+            var pl = Value as PipelineStmt; object value;
+            if (pl != null && pl.Elements.Count == 1 && pl.Elements[0].Expr != null) value = pl.Elements[0].Expr.Eval(ip);
+            else { var v = new List<object>(); Value.Exec(ip, v); value = Interpreter.Collapse(v); }
+            if (Plus) value = Interpreter.Add(Target.Eval(ip), value);
             switch (Target)
             {
                 case VarExpr ve: ip.SetVar(ve.Name, value); break;
@@ -78,7 +80,42 @@ namespace System.Management.Automation
         internal override void Exec(Interpreter ip, List<object> output)
         {
             var items = new List<object>(); Source.Exec(ip, items);
-            foreach (var i in items) { ip.SetVar(Var, i); ip.ExecBlock(Body, output); }
+            foreach (var i in items) { ip.SetVar(Var, i); try { ip.ExecBlock(Body, output); } catch (Flow f) when (!f.Return) { } }
+        }
+    }
+
+    internal sealed class FlowStmt : Stmt
+    {
+        internal string Kind; internal Stmt Value;
+        internal override void Exec(Interpreter ip, List<object> output)
+        {
+            var v = new List<object>(); Value?.Exec(ip, v);
+            if (Kind == "throw") throw new ScriptStop(new RuntimeException(Interpreter.Text(Interpreter.Collapse(v))));
+            output.AddRange(v); throw new Flow(Kind == "return");
+        }
+    }
+
+    internal sealed class FunctionStmt : Stmt
+    {
+        internal string Name, Text; internal List<Stmt> Body; internal readonly List<(string name, string type, Expr def)> Params = new List<(string, string, Expr)>();
+        internal override void Exec(Interpreter ip, List<object> output) { lock (ip.Rs.Functions) ip.Rs.Functions[Name] = this; }
+        internal object Call(Invocation inv)
+        {
+            var ip = inv.Ip; var o = new List<object>(); Dictionary<string, object> saved;
+            lock (ip.Rs.Variables) saved = new Dictionary<string, object>(ip.Rs.Variables, StringComparer.OrdinalIgnoreCase);
+            try
+            {
+                for (var k = 0; k < Params.Count; k++)
+                {
+                    var (n, type, def) = Params[k];
+                    var v = inv.Has(n) || k < inv.Positional.Count ? inv.Get(n, k) : def?.Eval(ip);
+                    ip.SetVar(n, type == null ? v : new CastExpr { Type = type, E = new ConstExpr { V = v } }.Eval(ip));
+                }
+                ip.ExecBlock(Body, o);
+            }
+            catch (Flow f) when (f.Return) { }
+            finally { lock (ip.Rs.Variables) { ip.Rs.Variables.Clear(); foreach (var kv in saved) ip.Rs.Variables[kv.Key] = kv.Value; } }
+            return o;
         }
     }
 
@@ -103,6 +140,18 @@ namespace System.Management.Automation
     internal sealed class BarewordExpr : Expr { internal string Name; internal override object Eval(Interpreter ip) => ip.FilterObject != null ? Interpreter.GetMember(ip.FilterObject, Name) : Name; }
     internal sealed class MemberExpr : Expr { internal Expr Target; internal string Name; internal override object Eval(Interpreter ip) => Interpreter.GetMember(Target.Eval(ip), Name); }
     internal sealed class MethodExpr : Expr { internal Expr Target; internal string Name; internal List<Expr> Args; internal override object Eval(Interpreter ip) => Interpreter.CallMethod(Target.Eval(ip), Name, Args.Select(a => Interpreter.Base(a.Eval(ip))).ToArray()); }
+    internal sealed class StaticExpr : Expr
+    {
+        internal string Type, Name; internal List<Expr> Args;
+        internal override object Eval(Interpreter ip)
+        {
+            var t = Interpreter.FindType(Type);
+            if (Args != null) return Interpreter.CallMethod(null, Name, Args.Select(a => Interpreter.Base(a.Eval(ip))).ToArray(), t);
+            const Reflection.BindingFlags f = Reflection.BindingFlags.Public | Reflection.BindingFlags.Static | Reflection.BindingFlags.IgnoreCase;
+            var p = t.GetProperty(Name, f);
+            return p != null ? p.GetValue(null) : t.GetField(Name, f)?.GetValue(null);
+        }
+    }
     internal sealed class IndexExpr : Expr
     {
         internal Expr Target, Index;
@@ -168,6 +217,7 @@ namespace System.Management.Automation
         {
             if (Op == "and") return Interpreter.IsTrue(L.Eval(ip)) && Interpreter.IsTrue(R.Eval(ip));
             if (Op == "or") return Interpreter.IsTrue(L.Eval(ip)) || Interpreter.IsTrue(R.Eval(ip));
+            if (Op == "+") return Interpreter.Add(L.Eval(ip), R.Eval(ip));
             return Interpreter.Compare(Op, L.Eval(ip), R.Eval(ip));
         }
     }
@@ -205,7 +255,7 @@ namespace System.Management.Automation
             var p = new PipelineStmt();
             foreach (var c in commands)
             {
-                if (c.IsScript) { _line = c.CommandText; ExecBlock(Parse(c.CommandText), output); continue; }
+                if (c.IsScript) { _line = c.CommandText; try { ExecBlock(Parse(c.CommandText), output); } catch (Flow) { } continue; }
                 _line = c.CommandText;
                 p.Elements.Add(new Element
                 {
@@ -338,6 +388,7 @@ namespace System.Management.Automation
             }
             var prop = o.GetType().GetProperty(name, Reflection.BindingFlags.Public | Reflection.BindingFlags.Instance | Reflection.BindingFlags.IgnoreCase);
             if (prop != null && prop.GetIndexParameters().Length == 0) return prop.GetValue(o);
+            if (o is Array a && name.Equals("Count", StringComparison.OrdinalIgnoreCase)) return a.Length;
             if (o is IEnumerable e && !(o is string))
             {
                 var r = new List<object>();
@@ -347,10 +398,10 @@ namespace System.Management.Automation
             return null;
         }
 
-        internal static object CallMethod(object o, string name, object[] args)
+        internal static object CallMethod(object o, string name, object[] args, Type type = null)
         {
-            var t = Base(o) ?? throw new RuntimeException("You cannot call a method on a null-valued expression.");
-            var m = t.GetType().GetMethods(Reflection.BindingFlags.Public | Reflection.BindingFlags.Instance)
+            var t = type != null ? null : Base(o) ?? throw new RuntimeException("You cannot call a method on a null-valued expression.");
+            var m = (type ?? t.GetType()).GetMethods(Reflection.BindingFlags.Public | (type != null ? Reflection.BindingFlags.Static : Reflection.BindingFlags.Instance))
                 .Where(x => string.Equals(x.Name, name, StringComparison.OrdinalIgnoreCase) && x.GetParameters().Length == args.Length)
                 .OrderBy(x => x.GetParameters().Count(p => !(args[p.Position] == null ? !p.ParameterType.IsValueType : p.ParameterType.IsInstanceOfType(args[p.Position]))))
                 .FirstOrDefault() ?? throw new RuntimeException($"Cannot find an overload for \"{name}\" and the argument count: \"{args.Length}\".");
@@ -359,6 +410,33 @@ namespace System.Management.Automation
 
         private static object ConvertArg(object a, Type t) => a == null || t.IsInstanceOfType(a) ? a : t == typeof(string) ? Text(a)
             : a is IConvertible && typeof(IConvertible).IsAssignableFrom(t) && !t.IsEnum ? Convert.ChangeType(a, t, CultureInfo.InvariantCulture) : a;
+
+        internal static Type FindType(string name)
+        {
+            var g = name.IndexOf('[');
+            if (g > 0 && name.EndsWith("]"))
+            {
+                var args = name.Substring(g + 1, name.Length - g - 2).Split(',').Select(a => FindType(a.Trim())).ToArray();
+                return FindType(name.Substring(0, g) + "`" + args.Length).MakeGenericType(args);
+            }
+            return AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, true) ?? a.GetType("System." + name, false, true)).FirstOrDefault(t => t != null)
+                ?? throw new RuntimeException($"Unable to find type [{name}].");
+        }
+
+        internal static object Add(object l, object r)
+        {
+            l = Base(l); var rb = Base(r);
+            if (l == null) return r;
+            if (l is string s) return s + Text(r);
+            if (l is IEnumerable e && !(l is IDictionary))
+            {
+                var list = e.Cast<object>().ToList();
+                if (rb is IEnumerable re && !(rb is string) && !(rb is IDictionary)) list.AddRange(re.Cast<object>()); else list.Add(r);
+                return list.ToArray();
+            }
+            var d = Convert.ToDouble(l, CultureInfo.InvariantCulture) + Convert.ToDouble(rb, CultureInfo.InvariantCulture);
+            return l is double || rb is double || d != Math.Floor(d) ? d : d >= int.MinValue && d <= int.MaxValue && !(l is long) ? (object)(int)d : (long)d;
+        }
 
         internal static void SetMember(object o, string name, object value)
         {
@@ -410,5 +488,6 @@ namespace System.Management.Automation
         }
     }
 
-    internal sealed class ScriptStop : Exception { internal ScriptStop(Exception inner) : base(inner.Message, inner) { } }
+    internal class ScriptStop : Exception { internal ScriptStop(Exception inner) : base(inner?.Message, inner) { } }
+    internal sealed class Flow : ScriptStop { internal readonly bool Return; internal Flow(bool ret) : base(null) { Return = ret; } }
 }

@@ -105,15 +105,38 @@ namespace System.Management.Automation
                     }
                     return st;
                 }
+                if (Keyword("function"))
+                {
+                    Ws(false); var fn = new FunctionStmt { Name = Bare() }; Expect('{');
+                    var start = _p; Ws(true);
+                    if (Keyword("param"))
+                    {
+                        Expect('(');
+                        while (true)
+                        {
+                            Ws(true); if (C() == ')') { _p++; break; }
+                            var type = C() == '[' ? TypeName().ToLowerInvariant() : null; Ws(true);
+                            if (C() != '$') throw Err("Missing variable name in param block.");
+                            _p++; var n = Name(); Ws(true);
+                            Expr def = null; if (C() == '=') { _p++; Ws(true); def = Unary(); Ws(true); }
+                            fn.Params.Add((n, type, def));
+                            if (C() == ',') _p++;
+                        }
+                    }
+                    fn.Body = Block('}'); fn.Text = _s.Substring(start, _p - start); Expect('}');
+                    return fn;
+                }
+                foreach (var k in new[] { "return", "throw", "continue" })
+                    if (Keyword(k)) { Ws(false); return new FlowStmt { Kind = k, Value = k == "continue" || AtEnd() ? null : Pipeline() }; }
                 if (C() == '$')
                 {
                     var save = _p;
                     var target = Postfix(Primary());
                     Ws(false);
-                    if (C() == '=' && C(1) != '=' && (target is VarExpr || target is IndexExpr || target is MemberExpr))
+                    if (((C() == '=' && C(1) != '=') || (C() == '+' && C(1) == '=')) && (target is VarExpr || target is IndexExpr || target is MemberExpr))
                     {
-                        _p++; Ws(true);
-                        return new AssignStmt { Target = target, Value = Statement() };
+                        var plus = C() == '+'; _p += plus ? 2 : 1; Ws(true);
+                        return new AssignStmt { Target = target, Value = Statement(), Plus = plus };
                     }
                     _p = save;
                 }
@@ -247,12 +270,23 @@ namespace System.Management.Automation
 
             private Expr Comma()
             {
-                var first = Unary(); var save = _p; Ws(false);
+                var first = Additive(); var save = _p; Ws(false);
                 if (C() != ',') { _p = save; return first; }
                 var items = new List<Expr> { first };
-                while (C() == ',') { _p++; Ws(true); items.Add(Unary()); save = _p; Ws(false); }
+                while (C() == ',') { _p++; Ws(true); items.Add(Additive()); save = _p; Ws(false); }
                 _p = save;
                 return new ArrayExpr { Items = items };
+            }
+
+            private Expr Additive()
+            {
+                var l = Unary();
+                while (true)
+                {
+                    var save = _p; Ws(false);
+                    if (C() != '+' || C(1) == '=') { _p = save; return l; }
+                    _p++; Ws(true); l = new BinExpr { Op = "+", L = l, R = Unary() };
+                }
             }
 
             private Expr Unary()
@@ -270,14 +304,24 @@ namespace System.Management.Automation
                     if (C() == '.' && (char.IsLetter(C(1)) || C(1) == '_'))
                     {
                         _p++; var n = Ident();
-                        if (C() != '(') { e = new MemberExpr { Target = e, Name = n }; continue; }
-                        _p++; Ws(true);
-                        var a = C() == ')' ? null : Expression(); Expect(')');
-                        e = new MethodExpr { Target = e, Name = n, Args = a == null ? new List<Expr>() : a is ArrayExpr ae ? ae.Items : new List<Expr> { a } };
+                        e = C() != '(' ? new MemberExpr { Target = e, Name = n } : (Expr)new MethodExpr { Target = e, Name = n, Args = Args() };
                     }
                     else if (C() == '[') { _p++; Ws(true); var i = Expression(); Expect(']'); e = new IndexExpr { Target = e, Index = i }; }
                     else return e;
                 }
+            }
+
+            private List<Expr> Args()
+            {
+                _p++; Ws(true);
+                var a = C() == ')' ? null : Expression(); Expect(')');
+                return a == null ? new List<Expr>() : a is ArrayExpr ae ? ae.Items : new List<Expr> { a };
+            }
+
+            private string TypeName()
+            {
+                var end = _s.IndexOf(']', _p); if (end < 0) throw Err("Missing ']'.");
+                var type = _s.Substring(_p + 1, end - _p - 1).Trim(); _p = end + 1; return type;
             }
 
             private Expr Primary()
@@ -317,8 +361,9 @@ namespace System.Management.Automation
                 }
                 if (c == '[')
                 {
-                    var end = _s.IndexOf(']', _p); if (end < 0) throw Err("Missing ']'.");
-                    var type = _s.Substring(_p + 1, end - _p - 1).Trim(); _p = end + 1; Ws(false);
+                    var type = TypeName();
+                    if (C() == ':' && C(1) == ':') { _p += 2; var n = Ident(); return new StaticExpr { Type = type, Name = n, Args = C() == '(' ? Args() : null }; }
+                    Ws(false);
                     return new CastExpr { Type = type.ToLowerInvariant(), E = Postfix(Primary()) };
                 }
                 if (char.IsDigit(c) || (c == '-' && char.IsDigit(C(1))))

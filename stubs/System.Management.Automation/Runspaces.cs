@@ -128,6 +128,7 @@ namespace System.Management.Automation.Runspaces
     {
         internal readonly Dictionary<string, object> Variables = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         internal readonly List<string> Modules = new List<string>();
+        internal readonly Dictionary<string, FunctionStmt> Functions = new Dictionary<string, FunctionStmt>(StringComparer.OrdinalIgnoreCase);
         internal readonly PSHost Host;
         internal Exchange Exchange;
         internal HashSet<string> ExchangeCommands;

@@ -10,7 +10,8 @@ Namespace DomainObjects
         Public DN As String = "", DisplayName As String = "", FirstName As String = "", LastName As String = "", SamAccountName As String = ""
         Public LegacyExchangeDN As String = "", Department As String = "", Office As String = "", Street As String = "", Manager As String = "", ManagerDisplayName As String = ""
         Public HomeServer As String = "", ObjectType As String = "", RecipientTypeDetails As String = "", UPN As String = ""
-        Public SourceServerName As String = "", SourceMailStore As String = "", SourceMailStoreDN As String = "", UserADLDSObjectDNPath As String = "", ROHSettings As String = ""
+        Private _SourceServerName As String = ""
+        Public SourceMailStore As String = "", SourceMailStoreDN As String = "", UserADLDSObjectDNPath As String = "", ROHSettings As String = ""
         Public Description As String = "", WebPage As String = "", POBox As String = "", City As String = "", Region As String = "", ZipCode As String = "", Country As String = "", SourcePath As String = ""
         Public TargetMailStore As String = "", TargetMailStoreDN As String = "", TargetServerName As String = "", TargetStorageGroup As String = ""
         Public TargetServeraddresses As String() = New String() {}
@@ -26,6 +27,16 @@ Namespace DomainObjects
         Public AdditionalProperties As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         <NonSerialized> Private _DirObj As DirectoryEntry
         Private _PrimarySmtp As String = ""
+
+        ' Unless set, the server of the mailbox: the last part of msExchHomeServerName (".../cn=Servers/cn=EX1").
+        Public Property SourceServerName As String
+            Get
+                Return If(_SourceServerName <> "" OrElse HomeServer Is Nothing, _SourceServerName, HomeServer.Substring(HomeServer.LastIndexOf("="c) + 1))
+            End Get
+            Set(value As String)
+                _SourceServerName = value
+            End Set
+        End Property
 
         Public Property CurrentDirectoryObject As DirectoryEntry
             Get
@@ -129,6 +140,7 @@ Namespace DomainObjects
                     .Manager = GetStringProp(de, "manager", vbCr)
                     .PrimarySmtp = GetStringProp(de, "mail", vbCr)
                     .SourceMailStoreDN = GetStringProp(de, "homeMDB", vbCr)
+                    .HomeServer = GetStringProp(de, "msExchHomeServerName", vbCr)
                 End With
             Else
                 For Each name In {"DN", "DisplayName", "FirstName", "LastName", "SamAccountName", "LegacyExchangeDN", "Department", "Office", "Manager"}
