@@ -147,13 +147,13 @@ Public Class EngineTests
     <Fact>
     Sub ACancelFileStopsTheDataCopy()
         Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
         Dim inbox = Mailbox("SourceOrg").GetInboxFolder()
         For i = 1 To 1000
             Dim m = inbox.NewItem(0, 0, "IPM.Note")
             m.Subject = "Bulk " & i
             m.SaveChanges()
         Next
-        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
 
         Dim target = Mailbox("TargetOrg"), worker = Claim("Provisioned")
         While target.ContentCount < 10 AndAlso Not worker.HasExited
