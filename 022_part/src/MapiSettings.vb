@@ -69,7 +69,7 @@ Public Class MapiSettings
             Return GetValue(Of Double)(SettingNames.CopyItemsRetryDelayIncreaseFactor, 1.2)
         End Get
         Set(value As Single)
-            SetValue(SettingNames.CopyItemsRetryDelayIncreaseFactor, value)
+            SetValue(SettingNames.CopyItemsRetryDelayIncreaseFactor, CDbl(value))
         End Set
     End Property
 

@@ -308,7 +308,7 @@ namespace System.Management.Automation
         }
 
         private static readonly string[] ExchangeAttributes = { "homeMDB", "homeMTA", "msExchHomeServerName", "msExchMailboxGuid", "msExchRecipientTypeDetails", "msExchRecipientDisplayType",
-            "msExchUserAccountControl", "msExchMasterAccountSid", "msExchMailboxSecurityDescriptor", "legacyExchangeDN", "proxyAddresses", "mailNickname", "targetAddress", "showInAddressBook", "msExchUserCulture" };
+            "msExchUserAccountControl", "msExchMasterAccountSid", "msExchMailboxSecurityDescriptor", "legacyExchangeDN", "proxyAddresses", "mail", "mailNickname", "targetAddress", "showInAddressBook", "msExchUserCulture" };
 
         private object Disable(Invocation i, string attribute, string what)
         {

@@ -1,0 +1,152 @@
+Imports System.Collections.ObjectModel
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Threading
+Imports Ellerix.TORRADORCommon
+Imports Ellerix.TORRADORCommon.DomainObjects
+
+' A batch folder as the wizard writes it (Master.dat, <key>.dat, <key>.<state>) and the console opened on it
+' as "MigConsole.exe $$=<folder>" opens it. Keys are user names: "ALICE.mp" is alice, pending.
+Public Class ConsoleBatch
+    Implements IDisposable
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath, "console-" & Guid.NewGuid.ToString("N"))
+    Public Console As FrmNewConsole
+
+    ' startedBefore: console.dat says the batch was started before, so it opens paused.
+    Public Sub New(startedBefore As Boolean, ParamArray files() As String)
+        Directory.CreateDirectory(Folder)
+        Dim master = Path.Combine(Folder, "Master.dat")
+        Dim mp As New MigrationPackage With {.BatchName = "Batch1"}
+        mp.PackageVersion = mp.PackageVersionConstantInternal
+        mp.SourceEnvironment.DomainController = New EllerixDomainController("127.0.0.2", "389", "Administrator", "SOURCE", "P@ssw0rd", False)
+        mp.TargetEnvironment.DomainController = New EllerixDomainController("127.0.0.3", "389", "Administrator", "TARGET", "P@ssw0rd", True)
+        mp.SaveToFile(master)
+        For Each f In files
+            Dim user = Path.GetFileNameWithoutExtension(f).ToLower
+            Dim pkg = MigrationPackage.LoadFromFile(master)
+            Dim sel As New MigrationSelection
+            sel.SourceRecipient.DisplayName = user
+            sel.SourceRecipient.PrimarySmtp = user & "@source.local"
+            sel.MigratedState.MigrationLogs.Add("Migration of " & user & " started.")
+            pkg.MigrationSelections.Add(sel)
+            pkg.SaveToFile(Path.Combine(Folder, f))
+            Dat(user.ToUpper, "displayname", user, "smtp", user & "@source.local")
+        Next
+        If startedBefore Then
+            Using fs = File.Create(Path.Combine(Folder, "console.dat"))
+                Call New BinaryFormatter().Serialize(fs, New Dictionary(Of String, Object) From {{"BatchHasAlreadyBeenStartedOnce", True}})
+            End Using
+        End If
+    End Sub
+
+    ' Adds name/value pairs to <key>.dat.
+    Public Sub Dat(key As String, ParamArray nameValues() As Object)
+        Using fp As New FileProps(Path.Combine(Folder, key & ".dat"))
+            fp.GetDatafromFile()
+            For i = 0 To nameValues.Length - 1 Step 2
+                fp.SetProp(CStr(nameValues(i)), nameValues(i + 1))
+            Next
+            fp.WriteDataToFIle()
+        End Using
+    End Sub
+
+    Public Function Files() As String()
+        Return Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
+    End Function
+
+    Public Function Open() As FrmNewConsole
+        Dim app As Object = GetType(FrmNewConsole).Assembly.GetType("My.MyProject").GetProperty("Application", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        app.GetType.GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(app, New ReadOnlyCollection(Of String)({"$$=" & Folder}))
+        app.SplashScreen = New frmSplash
+        ' My.Application.Info describes MigConsole.exe (its folder holds the worker), not the test runner.
+        GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(FrmNewConsole).Assembly))
+        Console = New FrmNewConsole
+        Try
+            Console.Show()
+        Catch ex As ObjectDisposedException When Console.IsDisposed
+        End Try
+        Return Console
+    End Function
+
+    ' The grid as the user sees it: key -> State column.
+    Public Function States() As Dictionary(Of String, String)
+        Return Grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).ToDictionary(Function(r) CStr(r.Cells("Display Name").Value), Function(r) CStr(r.Cells("State").Value))
+    End Function
+
+    Public ReadOnly Property Grid As Infragistics.Win.UltraWinGrid.UltraGrid
+        Get
+            Return Field(Of Infragistics.Win.UltraWinGrid.UltraGrid)(Console, "_UltraGrid1")
+        End Get
+    End Property
+
+    ' Selects the row of one mailbox, as a click on it does.
+    Public Sub SelectRow(user As String)
+        For Each r As Infragistics.Win.UltraWinGrid.UltraGridRow In Grid.Rows
+            r.Selected = CStr(r.Cells("Display Name").Value) = user
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ' Opens the grid's context menu (its Opening handler sets which actions apply) and clicks the item.
+    Public Sub ContextClick(item As String)
+        Dim menu = Field(Of ContextMenuStrip)(Console, "_ContextMenuStrip_working")
+        Dim e As New System.ComponentModel.CancelEventArgs
+        Invoke(Console, "ContextMenuStrip_working_Opening", menu, e)
+        Dim mi = menu.Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = item)
+        If e.Cancel OrElse Not mi.Enabled Then Throw New InvalidOperationException(item & " is not offered")
+        mi.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' Runs a test on its own UI thread, as the console runs on the main thread of its own process (its Load
+    ' names that thread, which can be done once per thread).
+    Public Shared Sub Run(body As Action)
+        Dim err As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    body()
+                                Catch ex As Exception
+                                    err = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        ' Mono posts every thread's background-worker progress to the first UI thread: keep pumping it.
+        Do Until t.Join(20)
+            Application.DoEvents()
+        Loop
+        If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    Public Shared Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim till = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > till Then Return False
+            Application.DoEvents()
+            Thread.Sleep(50)
+        Loop
+        Return True
+    End Function
+
+    ' Closes the console as the user does, answering its prompts (close with mailboxes pending: yes).
+    Public Sub Close()
+        If Console IsNot Nothing AndAlso Not Console.IsDisposed Then
+            Field(Of Windows.Forms.Timer)(Console, "_DispatchTimer").Enabled = False
+            WaitFor(Function() Not Field(Of System.ComponentModel.BackgroundWorker)(Console, "_BGWDispatcher").IsBusy, 30)
+            Console.GetType.GetField("_DelegateProcessKickedOffOnce", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Console, True)
+            Using New DialogAnswerer("Yes")
+                Console.Close()
+            End Using
+            Console.Dispose()
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Close()
+        Try
+            Directory.Delete(Folder, True)
+        Catch
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,136 @@
+Imports System.IO
+Imports System.Threading
+Imports Ellerix
+Imports Ellerix.CommonClasses.LDAP
+Imports Ellerix.CommonClasses.MailSlots
+Imports Ellerix.Components
+Imports Ellerix.Proxies.Powershell
+Imports ComponentFactory.Krypton.Toolkit
+Imports Xunit
+
+' Starts PowershellProxy.exe from the tests' folder when none runs, connects once through the credentials page as a user
+' would (one tenant session for the class), and at the end leaves and shuts the proxy down with its MSOL workers.
+Public Class SetupProxyFixture
+    Implements IDisposable
+    Private ReadOnly _proxy As Process
+    Public ReadOnly Reached As ctlPageTemplate
+    Public ReadOnly Session As New Dictionary(Of String, Object)
+
+    Public Sub New()
+        If Not MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then
+            _proxy = Process.Start(New ProcessStartInfo(Path.Combine(Path.GetDirectoryName(GetType(SetupProxyFixture).Assembly.Location), "PowershellProxy.exe")) With {.UseShellExecute = False})
+            For i = 1 To 300
+                If MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then Exit For
+                Thread.Sleep(100)
+            Next
+        End If
+        Using wiz As New frmSetupAndConfig
+            wiz.Show()
+            Dim sel = Field(Of ADCredentialSelector)(ctlPageTemplate.ShowPage(Of pageSourceOffice365_02_EnvironmentCredentials)(Field(Of KryptonHeaderGroup)(wiz, "_grpMain").Panel), "_credsOffice365")
+            sel.Account = "administrator@tenant.local" : sel.Password = "P@ssw0rd"
+            Using New DialogAnswerer("OK")
+                Field(Of ButtonSpecHeaderGroup)(wiz, "_btnNext").PerformClick()
+            End Using
+            Reached = ctlPageTemplate.CurrentPage
+        End Using
+        For Each key In ctlPageTemplate.PageData.Keys.Where(Function(k) k.StartsWith("Source"))
+            Session(key) = ctlPageTemplate.PageData(key)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim client = TryCast(If(Session.ContainsKey("SourcePowershellProxy"), Session("SourcePowershellProxy"), Nothing), ProxyClient)
+        client?.DisconnectFromProxy()
+        If _proxy Is Nothing OrElse client Is Nothing Then Return
+        Call New MailSlotWriter(ProxyClient.ProxySlotName, 0).WriteData(New Method(Method.Methods.Shutdown, client.CallerID, True), False)
+        If Not _proxy.WaitForExit(20000) Then _proxy.Kill()
+    End Sub
+End Class
+
+' 001 setup wizard: the Office 365 source pages against the tenant stand-in through the PowerShell proxy, moved on by the wizard's Next.
+Public Class SetupOffice365Tests
+    Implements IClassFixture(Of SetupProxyFixture), IDisposable
+    Shared ReadOnly Tenant As String = If(Environment.GetEnvironmentVariable("ELLERIX_TENANT_IP"), "127.0.0.4")
+    Const TenantServer = "Office 365 (Tenant Org)"
+    Private ReadOnly F As SetupProxyFixture
+    Private ReadOnly Wiz As New frmSetupAndConfig
+    Private ReadOnly Panel As Control, NextButton As ButtonSpecHeaderGroup
+
+    Sub New(f As SetupProxyFixture)
+        Me.F = f
+        For Each kv In f.Session
+            ctlPageTemplate.PageData(kv.Key) = kv.Value
+        Next
+        Wiz.Show()
+        Panel = Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel
+        NextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Wiz.Close()
+    End Sub
+
+    Private Shared Function Entry(dn As String) As DirectoryServices.DirectoryEntry
+        Return Common.GetAdObject($"LDAP://{Tenant}/{dn}", "", "administrator@tenant.local", "P@ssw0rd")
+    End Function
+
+    Private Shared Sub Uncache()
+        Dim all = clsCredentials.Load
+        all.RemoveAll(Function(c) c.Server = TenantServer)
+        all.Save()
+    End Sub
+
+    ' The fixture's Next on the credentials page checked the account through the proxy and read the tenant.
+    <Fact>
+    Sub TheCredentialsPageConnectsThroughTheProxyAndNamesTheTenant()
+        Assert.IsType(Of pageSourceOffice365_03_CreateGlobalAdmin)(F.Reached)
+        Assert.Equal("Tenant Org", CStr(F.Session("SourceO365TenantName")))
+    End Sub
+
+    ' Next stays until the run has made Ellerix-GA a Global Administrator and cached its credential.
+    <Fact>
+    Sub TheGlobalAdminPageCreatesEllerixGAInTheRole()
+        Const Role = "CN=Global Administrator,CN=Tenant Directory,DC=tenant,DC=local"
+        Dim page = ctlPageTemplate.ShowPage(Of pageSourceOffice365_03_CreateGlobalAdmin)(Panel), btn = Field(Of KryptonButton)(page, "_btnCreateGlobalAdmin")
+        NextButton.PerformClick()
+        Assert.Same(page, ctlPageTemplate.CurrentPage)
+        Try
+            Using New DialogAnswerer("OK")
+                Invoke(page, "btnCreateGlobalAdmin_Click", btn, EventArgs.Empty)
+                Dim until = Now.AddSeconds(60)
+                Do Until NextButton.Enabled = ButtonEnabled.True OrElse Now > until
+                    Application.DoEvents() : Thread.Sleep(50)
+                Loop
+            End Using
+            NextButton.PerformClick()
+            Assert.IsType(Of pageSourceOffice365_04_CreateServiceAccounts)(ctlPageTemplate.CurrentPage)
+            Assert.Contains(Entry(Role).Properties("member").Cast(Of String), Function(m) m.StartsWith("cn=Ellerix-GA,", StringComparison.OrdinalIgnoreCase))
+            Assert.Equal("Ellerix-GA@tenant.local", clsCredentials.Load.Single(Function(c) c.Server = TenantServer).Username)
+        Finally
+            Dim r = Entry(Role), ga = r.Properties("member").Cast(Of String).FirstOrDefault(Function(m) m.StartsWith("cn=Ellerix-GA,", StringComparison.OrdinalIgnoreCase))
+            If ga IsNot Nothing Then r.Properties("member").Remove(ga) : r.CommitChanges()
+            Ldif.DeleteTree(Tenant, "DC=tenant,DC=local", "CN=Ellerix-GA,OU=Users,DC=tenant,DC=local")
+            Uncache()
+        End Try
+    End Sub
+
+    ' The licence page gives the migration account (with no global admin cached: the entered admin) the Exchange licence picked in the chooser.
+    <Fact>
+    Sub TheLicencePageAssignsTheChosenLicenceToTheMigrationAccount()
+        Const Admin = "CN=Administrator,CN=Users,DC=tenant,DC=local"
+        Uncache()
+        Dim page = ctlPageTemplate.ShowPage(Of pageSourceOffice365_04_CreateServiceAccounts)(Panel)
+        NextButton.PerformClick()
+        Assert.Same(page, ctlPageTemplate.CurrentPage)
+        Try
+            Using New DialogAnswerer("Close and Select")
+                Invoke(page, "btnLicense_Click", Nothing, EventArgs.Empty)
+            End Using
+            NextButton.PerformClick()
+            Assert.IsType(Of pageCompleted)(ctlPageTemplate.CurrentPage)
+            Assert.Equal("8f0c5670-4e56-4892-b06d-91c085d7004f", Common.GetStringProp(Entry(Admin), "assignedLicense"))
+        Finally
+            Common.SetProp(Entry(Admin), "assignedLicense", Nothing, True)
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,47 @@
+Imports Xunit
+Imports System.DirectoryServices
+Imports System.Reflection
+Imports Ellerix.TORRADORCommon.DomainObjects
+Imports AD = Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper
+
+' Brings the wizard to one of its later pages (behind the licence count) with the state the earlier pages leave (directory stand-in: source 127.0.0.2, target 127.0.0.3).
+Module WizardLater
+    Friend ReadOnly Src As String = If(Environment.GetEnvironmentVariable("ELLERIX_SOURCE_IP"), "127.0.0.2")
+    Friend ReadOnly Tgt As String = If(Environment.GetEnvironmentVariable("ELLERIX_TARGET_IP"), "127.0.0.3")
+
+    Sub SetField(owner As Object, name As String, value As Object)
+        owner.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(owner, value)
+    End Sub
+
+    Function AtPage(page As String) As UI.FormMigration
+        Dim f As New UI.FormMigration
+        SetField(f, "_PromptFormClose", False)
+        f.Show()
+        MoveTo(f, page)
+        Return f
+    End Function
+
+    ' The source and target pages' result: both forests checked, 2010 -> 2016.
+    Sub Environments(f As UI.FormMigration)
+        Dim p = Pack(f)
+        p.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Exchange2010
+        p.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Exchange2016
+        p.SourceEnvironment.DomainController = New EllerixDomainController(Src, "389", "Administrator", "SOURCE", "P@ssw0rd", False)
+        p.TargetEnvironment.DomainController = New EllerixDomainController(Tgt, "389", "Administrator", "TARGET", "P@ssw0rd", True)
+        p.SourceEnvironment.ExchangeOrgInfo = AD.GetExchangeOrgInfoFromForest(Src, 389, "SOURCE", "Administrator", "P@ssw0rd")
+        p.TargetEnvironment.ExchangeOrgInfo = AD.GetExchangeOrgInfoFromForest(Tgt, 389, "TARGET", "Administrator", "P@ssw0rd")
+        Field(Of ComboBox)(f, "_cboSourceExchangeVersion").SelectedIndex = 1
+        Field(Of ComboBox)(f, "_cbotargetExchangeVersion").SelectedIndex = 2
+    End Sub
+
+    ' The selection and matching pages' result for one source user.
+    Function Matched(f As UI.FormMigration, sam As String) As MigrationSelection
+        Dim p = Pack(f), err As Exception = Nothing, text = ""
+        Dim root = AD.GetAdObject("LDAP://" & Src & ":389/DC=source,DC=local", "", "Administrator", "P@ssw0rd", False, False, err)
+        Dim ms As New MigrationSelection(New DirectorySearcher(root, "(sAMAccountName=" & sam & ")").FindOne().GetDirectoryEntry())
+        ms.SourceRecipient.SourceMailStore = ms.SourceRecipient.SourceMailStoreDN.Split(","c)(0)
+        Assert.True(AD.MatchUser(False, p.SourceEnvironment, p.TargetEnvironment, ms, False, Nothing, "", text, False), text)
+        p.MigrationSelections.Add(ms)
+        Return ms
+    End Function
+End Module

@@ -1,0 +1,47 @@
+Imports System.IO
+Imports Ellerix.TORRADORCommon
+Imports Ellerix.TORRADORCommon.DomainObjects
+Imports Xunit
+
+' Page 12, Review & Migrate: the MAPI connection tests and the batch folder the console reads.
+Public Class WizardLaterReviewTests
+    Private Shared Function Ready(f As UI.FormMigration) As MigrationSelection
+        Environments(f)
+        Dim ms = Matched(f, "alice")
+        Dim s = ms.SourceRecipient, t = ms.TargetRecipient
+        Mapi.NET.Store.CreateMailboxStore(s.LegacyExchangeDN, Guid.Empty, s.SourceServerName, s.PrimarySmtp, s.DisplayName)
+        Mapi.NET.Store.CreateMailboxStore(t.TargetLegacyExchangeDN, Guid.Empty, t.TargetServerName, s.PrimarySmtp, t.TargetDisplayName)
+        Return ms
+    End Function
+
+    <Fact>
+    Sub MapiTestsReachTheServerAndDatabaseOfEachMailbox()
+        Using f = AtPage("pageLast")
+            Ready(f)
+            For Each side In {"Source", "Target"}
+                Dim r = Invoke(f, "Check" & side & "MapiConnections")
+                Assert.Equal({"EX1 True"}, CType(r.ServerList, IEnumerable(Of Object)).Select(Function(i) i.Name & " " & i.Success))
+                Assert.Equal({"CN=DB01 True"}, CType(r.DBList, IEnumerable(Of Object)).Select(Function(i) i.Name & " " & i.Success))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Sub TheBatchFolderHoldsTheMasterAndOnePackagePerMailbox()
+        Using f = AtPage("pageLast")
+            Dim ms = Ready(f)
+            Dim batch = CStr(Invoke(f, "DoExtraction", Pack(f), Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString), True, False))
+            Dim master = MigrationPackage.LoadFromFile(Path.Combine(batch, "Master.dat"))
+            Assert.Empty(master.MigrationSelections)
+            Assert.Equal(master.PackageVersionConstantInternal, master.PackageVersion)
+            Dim key = Directory.GetFiles(batch, "*.mp").Single
+            Assert.Equal("alice", MigrationPackage.LoadFromFile(key).MigrationSelections.Single.SourceRecipient.SamAccountName)
+            Using dat As New FileProps(Path.ChangeExtension(key, "dat"))
+                dat.GetDatafromFile()
+                Assert.Equal({ms.SourceRecipient.DisplayName, "EX1", "EX1", "CN=DB01"}, {dat.GetProp("displayname"), dat.GetProp("SourceServer"), dat.GetProp("TargetExchServer"), dat.GetProp("TargetMailboxStore")})
+            End Using
+            Assert.True(File.Exists(Path.Combine(batch, "console.dat")))
+            Assert.Single(Directory.GetFiles(batch, "*.drpkg"))
+        End Using
+    End Sub
+End Class
