@@ -9,7 +9,7 @@ Imports ComponentFactory.Krypton.Toolkit
 Imports Xunit
 
 ' Starts PowershellProxy.exe from the tests' folder when none runs, connects once through the credentials page as a user
-' would (one tenant session for the class), and at the end leaves and shuts the proxy down with its MSOL workers.
+' would (one tenant session for the class), and at the end shuts the proxy it started down with its MSOL workers, or else leaves it.
 Public Class SetupProxyFixture
     Implements IDisposable
     Private ReadOnly _proxy As Process
@@ -40,8 +40,8 @@ Public Class SetupProxyFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim client = TryCast(If(Session.ContainsKey("SourcePowershellProxy"), Session("SourcePowershellProxy"), Nothing), ProxyClient)
-        client?.DisconnectFromProxy()
-        If _proxy Is Nothing OrElse client Is Nothing Then Return
+        ' The proxy drops requests from a caller that has disconnected, so a Shutdown must come before any disconnect.
+        If _proxy Is Nothing OrElse client Is Nothing Then client?.DisconnectFromProxy() : Return
         Call New MailSlotWriter(ProxyClient.ProxySlotName, 0).WriteData(New Method(Method.Methods.Shutdown, client.CallerID, True), False)
         If Not _proxy.WaitForExit(20000) Then _proxy.Kill()
     End Sub

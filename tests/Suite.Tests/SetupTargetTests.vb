@@ -1,0 +1,90 @@
+Imports Ellerix
+Imports Ellerix.Components
+Imports ComponentFactory.Krypton.Toolkit
+Imports Microsoft.Win32
+Imports Xunit
+
+' 001 setup wizard: where the target pages differ from their source twins, against the target directory stand-in, moved on by the wizard's Next.
+Public Class SetupTargetTests
+    Implements IDisposable
+    Private ReadOnly Wiz As New frmSetupAndConfig
+    Private ReadOnly Panel As Control, NextButton As ButtonSpecHeaderGroup
+
+    Sub New()
+        Wiz.Show()
+        Panel = Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel
+        NextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Wiz.Close()
+    End Sub
+
+    ' With an Office 365 target the on-premises target may be declined (NO is enabled only then), which ends the wizard.
+    <Fact>
+    Sub ATenantTargetMayDeclineTheOnPremisesTarget()
+        Dim control = Registry.CurrentUser.CreateSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\Control"), stamp = control.GetValue("SetupRanToCompletion")
+        ctlPageTemplate.PageData("TargetToOffice365") = True
+        Try
+            Dim no = Field(Of KryptonRadioButton)(ctlPageTemplate.ShowPage(Of pageTargetOnPremEnvironmentType)(Panel), "_optNO")
+            Assert.True(no.Enabled)
+            no.Checked = True
+            NextButton.PerformClick()
+            Assert.IsType(Of pageCompleted)(ctlPageTemplate.CurrentPage)
+        Finally
+            ctlPageTemplate.PageData.Remove("TargetToOffice365")
+            If stamp Is Nothing Then control.DeleteValue("SetupRanToCompletion", False) Else control.SetValue("SetupRanToCompletion", stamp, RegistryValueKind.QWord)
+        End Try
+    End Sub
+
+    ' A source set up for public folders needs them in the target too: with none there, Next stays with the reason.
+    <Fact>
+    Sub TheVersionsPageRefusesATargetWithoutPublicFoldersWhenTheSourceHasThem()
+        Dim sel = Field(Of ADCredentialSelector)(ctlPageTemplate.ShowPage(Of pageTargetOnPremEnvironmentCredentials)(Panel), "_credsOnPrem")
+        sel.Server = "127.0.0.3" : sel.Account = "TARGET\Administrator" : sel.Password = "P@ssw0rd"
+        NextButton.PerformClick()
+        ctlPageTemplate.PageData("SourceSetupForPublicFolders") = True
+        Try
+            Dim page = ctlPageTemplate.ShowPage(Of pageTargetOnPremExchangeVersions)(Panel)
+            Field(Of KryptonCheckBox)(page, "_chkExchange2016").Checked = True
+            NextButton.PerformClick()
+            Assert.Same(page, ctlPageTemplate.CurrentPage)
+            Assert.StartsWith("The source environment has Public Folders", page.ValidatorError.GetError(Field(Of Control)(page, "_lblNoPfs")))
+        Finally
+            ctlPageTemplate.PageData.Remove("SourceSetupForPublicFolders")
+        End Try
+    End Sub
+End Class
+
+' 001 setup wizard: the Office 365 target pages against the tenant stand-in through the PowerShell proxy (one for the class, with no tenant session yet).
+Public Class SetupTargetOffice365Tests
+    Implements IClassFixture(Of ProxyFixture), IDisposable
+    Private ReadOnly Wiz As New frmSetupAndConfig
+
+    Sub New(f As ProxyFixture)
+        Wiz.Show()
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Wiz.Close()
+    End Sub
+
+    ' YES for Office 365 leads to the target credentials page; its Next signs in to the tenant, and the global admin page
+    ' it opens works on that target session (under the keys the source page reads).
+    <Fact>
+    Sub TheTenantTargetSignsInAndTheGlobalAdminPageUsesItsSession()
+        Dim nextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
+        Field(Of KryptonRadioButton)(ctlPageTemplate.ShowPage(Of pageTargetOffice365EnvironmentType)(Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel), "_optYES").Checked = True
+        nextButton.PerformClick()
+        Dim sel = Field(Of ADCredentialSelector)(Assert.IsType(Of pageTargetOffice365EnvironmentCredentials)(ctlPageTemplate.CurrentPage), "_credsOffice365")
+        sel.Account = "administrator@tenant.local" : sel.Password = "P@ssw0rd"
+        Using New DialogAnswerer("OK")
+            nextButton.PerformClick()
+        End Using
+        Assert.IsType(Of pageTargetOffice365CreateGlobalAdmin)(ctlPageTemplate.CurrentPage)
+        Assert.True(CBool(ctlPageTemplate.PageData("TargetToOffice365")))
+        Assert.Equal("Tenant Org", CStr(ctlPageTemplate.PageData("TargetO365TenantName")))
+        Assert.Same(ctlPageTemplate.PageData("TargetPowershellProxy"), ctlPageTemplate.PageData("SourcePowershellProxy"))
+        Assert.Equal(ctlPageTemplate.PageData("TargetPowershellSessionID"), ctlPageTemplate.PageData("SourcePowershellSessionID"))
+    End Sub
+End Class
