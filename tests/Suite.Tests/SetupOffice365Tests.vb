@@ -49,12 +49,11 @@ End Class
 
 ' 001 setup wizard: the Office 365 source pages against the tenant stand-in through the PowerShell proxy, moved on by the wizard's Next.
 Public Class SetupOffice365Tests
-    Implements IClassFixture(Of SetupProxyFixture), IDisposable
+    Inherits SetupWizardTest
+    Implements IClassFixture(Of SetupProxyFixture)
     Shared ReadOnly Tenant As String = If(Environment.GetEnvironmentVariable("ELLERIX_TENANT_IP"), "127.0.0.4")
     Const TenantServer = "Office 365 (Tenant Org)"
     Private ReadOnly F As SetupProxyFixture
-    Private ReadOnly Wiz As New frmSetupAndConfig
-    Private ReadOnly Panel As Control, NextButton As ButtonSpecHeaderGroup
 
     Sub New(f As SetupProxyFixture)
         Me.F = f
@@ -62,12 +61,6 @@ Public Class SetupOffice365Tests
             ctlPageTemplate.PageData(kv.Key) = kv.Value
         Next
         Wiz.Show()
-        Panel = Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel
-        NextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
-    End Sub
-
-    Sub Dispose() Implements IDisposable.Dispose
-        Wiz.Close()
     End Sub
 
     Private Shared Function Entry(dn As String) As DirectoryServices.DirectoryEntry

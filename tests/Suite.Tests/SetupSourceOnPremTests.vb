@@ -7,23 +7,37 @@ Imports ComponentFactory.Krypton.Toolkit
 Imports Microsoft.Win32
 Imports Xunit
 
-' 001 setup wizard: the source on-premises pages against the source directory stand-in, moved on by the wizard's Next.
-Public Class SetupSourceOnPremTests
+' The setup wizard's window as the setup page tests open it (each shows it), closed after each test.
+Public MustInherit Class SetupWizardTest
     Implements IDisposable
-    Shared ReadOnly Dc As String = If(Environment.GetEnvironmentVariable("ELLERIX_SOURCE_IP"), "127.0.0.2")
-    Const Domain = "DC=source,DC=local", Org = "CN=SourceOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration," & Domain
-    Const Db01 = "CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups," & Org
-    Private ReadOnly Wiz As New frmSetupAndConfig
-    Private ReadOnly Panel As Control, NextButton As ButtonSpecHeaderGroup
+    Protected ReadOnly Wiz As New frmSetupAndConfig
 
-    Sub New()
-        Wiz.Show()
-        Panel = Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel
-        NextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
-    End Sub
+    Protected ReadOnly Property Panel As Control
+        Get
+            Return Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel
+        End Get
+    End Property
+
+    Protected ReadOnly Property NextButton As ButtonSpecHeaderGroup
+        Get
+            Return Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
+        End Get
+    End Property
 
     Sub Dispose() Implements IDisposable.Dispose
         Wiz.Close()
+    End Sub
+End Class
+
+' 001 setup wizard: the source on-premises pages against the source directory stand-in, moved on by the wizard's Next.
+Public Class SetupSourceOnPremTests
+    Inherits SetupWizardTest
+    Shared ReadOnly Dc As String = If(Environment.GetEnvironmentVariable("ELLERIX_SOURCE_IP"), "127.0.0.2")
+    Const Domain = "DC=source,DC=local", Org = "CN=SourceOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration," & Domain
+    Const Db01 = "CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups," & Org
+
+    Sub New()
+        Wiz.Show()
     End Sub
 
     ' The source credentials page reads the environment the later pages use.

@@ -6,18 +6,10 @@ Imports Xunit
 
 ' 001 setup wizard: where the target pages differ from their source twins, against the target directory stand-in, moved on by the wizard's Next.
 Public Class SetupTargetTests
-    Implements IDisposable
-    Private ReadOnly Wiz As New frmSetupAndConfig
-    Private ReadOnly Panel As Control, NextButton As ButtonSpecHeaderGroup
+    Inherits SetupWizardTest
 
     Sub New()
         Wiz.Show()
-        Panel = Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel
-        NextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
-    End Sub
-
-    Sub Dispose() Implements IDisposable.Dispose
-        Wiz.Close()
     End Sub
 
     ' With an Office 365 target the on-premises target may be declined (NO is enabled only then), which ends the wizard.
@@ -58,28 +50,23 @@ End Class
 
 ' 001 setup wizard: the Office 365 target pages against the tenant stand-in through the PowerShell proxy (one for the class, with no tenant session yet).
 Public Class SetupTargetOffice365Tests
-    Implements IClassFixture(Of ProxyFixture), IDisposable
-    Private ReadOnly Wiz As New frmSetupAndConfig
+    Inherits SetupWizardTest
+    Implements IClassFixture(Of ProxyFixture)
 
     Sub New(f As ProxyFixture)
         Wiz.Show()
-    End Sub
-
-    Sub Dispose() Implements IDisposable.Dispose
-        Wiz.Close()
     End Sub
 
     ' YES for Office 365 leads to the target credentials page; its Next signs in to the tenant, and the global admin page
     ' it opens works on that target session (under the keys the source page reads).
     <Fact>
     Sub TheTenantTargetSignsInAndTheGlobalAdminPageUsesItsSession()
-        Dim nextButton = Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnNext")
-        Field(Of KryptonRadioButton)(ctlPageTemplate.ShowPage(Of pageTargetOffice365EnvironmentType)(Field(Of KryptonHeaderGroup)(Wiz, "_grpMain").Panel), "_optYES").Checked = True
-        nextButton.PerformClick()
+        Field(Of KryptonRadioButton)(ctlPageTemplate.ShowPage(Of pageTargetOffice365EnvironmentType)(Panel), "_optYES").Checked = True
+        NextButton.PerformClick()
         Dim sel = Field(Of ADCredentialSelector)(Assert.IsType(Of pageTargetOffice365EnvironmentCredentials)(ctlPageTemplate.CurrentPage), "_credsOffice365")
         sel.Account = "administrator@tenant.local" : sel.Password = "P@ssw0rd"
         Using New DialogAnswerer("OK")
-            nextButton.PerformClick()
+            NextButton.PerformClick()
         End Using
         Assert.IsType(Of pageTargetOffice365CreateGlobalAdmin)(ctlPageTemplate.CurrentPage)
         Assert.True(CBool(ctlPageTemplate.PageData("TargetToOffice365")))
