@@ -19,21 +19,30 @@ Public Class ProxyFixture
     Public ReadOnly Connect As [Return]
 
     Public Sub New()
-        If Not MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then
-            _proxy = Process.Start(New ProcessStartInfo(Path.Combine(Path.GetDirectoryName(GetType(ProxyFixture).Assembly.Location), "PowershellProxy.exe")) With {.UseShellExecute = False})
-            For i = 1 To 300
-                If MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then Exit For
-                Thread.Sleep(100)
-            Next
-        End If
+        _proxy = StartProxy()
         Instance = New PowershellProxyInstance
         Connect = Instance.ProxyClient.ConnectToExchangePowershell("SOURCE\Administrator", "P@ssw0rd", "127.0.0.2", False, PowershellAuthTypes.Kerberos)
     End Sub
 
+    ' The proxy, started when none runs (Nothing when one already does), once its mailslot is there.
+    Public Shared Function StartProxy() As Process
+        If MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then Return Nothing
+        Dim proxy = Process.Start(New ProcessStartInfo(Path.Combine(Path.GetDirectoryName(GetType(ProxyFixture).Assembly.Location), "PowershellProxy.exe")) With {.UseShellExecute = False})
+        For i = 1 To 300
+            If MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return proxy
+    End Function
+
+    ' Shuts a started proxy down with its workers, on a request from a caller that is still connected.
+    Public Shared Sub StopProxy(proxy As Process, callerID As Guid)
+        Call New MailSlotWriter(ProxyClient.ProxySlotName, 0).WriteData(New Method(Method.Methods.Shutdown, callerID, True), False)
+        If Not proxy.WaitForExit(20000) Then proxy.Kill()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
-        If _proxy Is Nothing Then Return
-        Call New MailSlotWriter(ProxyClient.ProxySlotName, 0).WriteData(New Method(Method.Methods.Shutdown, Instance.ProxyClient.CallerID, True), False)
-        If Not _proxy.WaitForExit(20000) Then _proxy.Kill()
+        If _proxy IsNot Nothing Then StopProxy(_proxy, Instance.ProxyClient.CallerID)
     End Sub
 End Class
 

@@ -17,13 +17,7 @@ Public Class SetupProxyFixture
     Public ReadOnly Session As New Dictionary(Of String, Object)
 
     Public Sub New()
-        If Not MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then
-            _proxy = Process.Start(New ProcessStartInfo(Path.Combine(Path.GetDirectoryName(GetType(SetupProxyFixture).Assembly.Location), "PowershellProxy.exe")) With {.UseShellExecute = False})
-            For i = 1 To 300
-                If MailSlotWriter.SlotExists(ProxyClient.ProxySlotName) Then Exit For
-                Thread.Sleep(100)
-            Next
-        End If
+        _proxy = ProxyFixture.StartProxy()
         Using wiz As New frmSetupAndConfig
             wiz.Show()
             Dim sel = Field(Of ADCredentialSelector)(ctlPageTemplate.ShowPage(Of pageSourceOffice365_02_EnvironmentCredentials)(Field(Of KryptonHeaderGroup)(wiz, "_grpMain").Panel), "_credsOffice365")
@@ -42,8 +36,7 @@ Public Class SetupProxyFixture
         Dim client = TryCast(If(Session.ContainsKey("SourcePowershellProxy"), Session("SourcePowershellProxy"), Nothing), ProxyClient)
         ' The proxy drops requests from a caller that has disconnected, so a Shutdown must come before any disconnect.
         If _proxy Is Nothing OrElse client Is Nothing Then client?.DisconnectFromProxy() : Return
-        Call New MailSlotWriter(ProxyClient.ProxySlotName, 0).WriteData(New Method(Method.Methods.Shutdown, client.CallerID, True), False)
-        If Not _proxy.WaitForExit(20000) Then _proxy.Kill()
+        ProxyFixture.StopProxy(_proxy, client.CallerID)
     End Sub
 End Class
 
