@@ -22,7 +22,7 @@ Public Module HelperClass
         User = Control
         MagicString = Control
         MSS = Control
-        [String]
+        [String] = 2
         Str = [String]
         Text = [String]
         StringSetting = [String]
@@ -31,7 +31,7 @@ Public Module HelperClass
         IsString = [String]
         AppSettingString = [String]
         alphabetical = [String]
-        [Boolean]
+        [Boolean] = 1
         Bool = [Boolean]
         gbl_Bool = [Boolean]
         Flag = [Boolean]
@@ -41,7 +41,7 @@ Public Module HelperClass
         TypeBoolean = [Boolean]
         BooleanType = [Boolean]
         IsBoolean = [Boolean]
-        Number
+        Number = 3
         Int = Number
         [Integer] = Number
         IntegerSetting = Number
