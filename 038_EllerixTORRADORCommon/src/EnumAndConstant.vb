@@ -335,7 +335,6 @@ Public Module EnumAndConstant
         NewlyCreated
         JustMailboxCreated
         JustMailUserCreated
-        Mailboxenabled
         Present
         TargetMailboxPickedBySystem
         Merge
@@ -385,6 +384,7 @@ Public Module EnumAndConstant
         TargetAlreadyExists = Merge
         AlreadyExists = Merge
         MailboxBound = Merge
+        Mailboxenabled = Merge
         SourceMailboxNoTargetMailbox = Merge
         StubOnly = Reprovision
         ReprovisionandMerge = Reprovision
