@@ -14,7 +14,7 @@ Module WizardSteps
         Return Field(Of UltraTabControl)(f, "_UltraTab_Wizard").SelectedTab.TabPage.Name
     End Function
 
-    Function Creds(f As FormMigration, name As String, Optional domain As String = "", Optional server As String = "") As ADCredentialSelector
+    Function Creds(f As Form, name As String, Optional domain As String = "", Optional server As String = "") As ADCredentialSelector
         Dim c = Field(Of ADCredentialSelector)(f, "_" & name)
         c.Server = server : c.Port = 389 : c.Domain = domain : c.Username = "Administrator" : c.Password = "P@ssw0rd"
         Return c
@@ -72,15 +72,15 @@ Module WizardSteps
     End Function
 
     ' Beyond the licence count on Source Selections' Next: the page is brought up as the wizard's own move does.
-    Sub MoveTo(f As FormMigration, pageName As String)
+    Sub MoveTo(f As Form, pageName As String)
         Dim tabs = Field(Of UltraTabControl)(f, "_UltraTab_Wizard")
-        Dim allow = GetType(FormMigration).GetField("AllowTabChange", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim allow = f.GetType().GetField("AllowTabChange", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         allow.SetValue(f, True)
         tabs.SelectedTab = tabs.Tabs.Cast(Of UltraTab).First(Function(t) t.TabPage.Name = pageName)
         allow.SetValue(f, False)
     End Sub
 
-    Function Pack(f As FormMigration) As MigrationPackage
+    Function Pack(f As Form) As MigrationPackage
         Return Field(Of MigrationPackage)(f, "migrationPack")
     End Function
 
@@ -107,7 +107,7 @@ Module WizardSteps
     End Function
 
     ' Source selections from a TAB file (display name, DN) through the page's Import button.
-    Sub Import(f As FormMigration, ParamArray names() As String)
+    Sub Import(f As Form, ParamArray names() As String)
         Dim tab = Path.GetTempFileName() & ".TAB"
         File.WriteAllLines(tab, {"DISPLAYNAME" & vbTab & "DISTINGUISHEDNAME"}.Concat(names.Select(Function(n) n & vbTab & "CN=" & n & ",OU=Staff,DC=source,DC=local")))
         Using fd = OnFileDialog(tab), done = OnDialog(Function(d) TypeOf d Is FormImportUserBar AndAlso d.Text = "Importing from TAB completed", Sub(d) Invoke(d, "butPause_Click", Nothing, EventArgs.Empty))
@@ -355,6 +355,38 @@ Public Class WizardLightTests
                 NextPage(f)
             End Using
             Assert.Equal("pagePlatformSelections", Page(f))
+        End Using
+    End Sub
+
+    ' Target Environment passes (the app settings it reads as Boolean), and a mailbox matched to a mailbox-enabled target passes Target Matching into the batch.
+    <Fact>
+    Sub TheTargetPagePassesAndAMatchedMailboxIsWrittenToABatch()
+        Using f As New FormMigrationLight(), ok As New DialogAnswerer("OK"), go As New DialogAnswerer("Continue"), close As New DialogAnswerer("Close")
+            f.Show()
+            NextPage(f)
+            Field(Of ComboBox)(f, "_cboSourceExchangeVersion").SelectedItem = "Microsoft Exchange 2010"
+            Field(Of ComboBox)(f, "_cbotargetExchangeVersion").SelectedItem = "Microsoft Exchange 2016"
+            NextPage(f)
+            Creds(f, "credsSourceAD", "SOURCE", "dc1.source.local")
+            Creds(f, "credsSourceMAPI", "SOURCE")
+            NextPage(f)
+            Creds(f, "credsTargetAD", "TARGET", "dc1.target.local")
+            Creds(f, "credsTargetMapi", "TARGET")
+            JoinTarget()
+            Try
+                NextPage(f)
+            Finally
+                Environment.SetEnvironmentVariable("ELLERIX_DEFAULT_DC", Nothing)
+            End Try
+            Assert.Equal("pageSourceSelections", Page(f))
+            Import(f, "Alice Able")
+            MoveTo(f, "pageTargetMatching")
+            Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
+            NextPage(f)
+            Assert.Equal("pageMailDataOptions", Page(f))
+            Dim batch = CStr(Invoke(f, "DoExtraction", Pack(f), Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString), True, False))
+            Dim sel = CType(MigrationPackage.LoadFromFile(Directory.GetFiles(batch, "*.mp").Single).MigrationSelections.Cast(Of MigrationSelection).Single, MigrationSelection)
+            Assert.Equal({"alice", "CN=Alice Able,OU=Staff,DC=target,DC=local"}, {sel.SourceRecipient.SamAccountName, sel.TargetRecipient.TargetDN})
         End Using
     End Sub
 End Class
