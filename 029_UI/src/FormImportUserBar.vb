@@ -87,10 +87,10 @@ Public Class FormImportUserBar
             End If
 
             ' Nothing from the parser is treated as a locked file or a wrong header row. The form
-            ' is disposed before any work starts.
+            ' is closed before any work starts.
             If _Entrys Is Nothing Then
                 MessageBox.Show("The TAB delimited Import file is open in another application or the first row does not contain the field headers in the following order (DisplayName DistinguishedName)", "Import file error")
-                Me.Dispose()
+                Me.Close()
                 Return
             End If
             ' Starts the failure count that RunWorkerCompleted reads back.
@@ -102,7 +102,7 @@ Public Class FormImportUserBar
     End Sub
 
     Private Sub butPause_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPause.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private et As Regex

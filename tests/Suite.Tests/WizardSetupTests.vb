@@ -72,9 +72,9 @@ Module WizardSteps
     End Function
 
     ' Beyond the licence count on Source Selections' Next: the page is brought up as the wizard's own move does.
-    Sub MoveTo(f As FormMigration, pageName As String)
+    Sub MoveTo(f As Form, pageName As String)
         Dim tabs = Field(Of UltraTabControl)(f, "_UltraTab_Wizard")
-        Dim allow = GetType(FormMigration).GetField("AllowTabChange", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim allow = f.GetType().GetField("AllowTabChange", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         allow.SetValue(f, True)
         tabs.SelectedTab = tabs.Tabs.Cast(Of UltraTab).First(Function(t) t.TabPage.Name = pageName)
         allow.SetValue(f, False)
@@ -246,6 +246,18 @@ Public Class WizardSourceSelectionsTests
             Import(f, "Alice Able", "Bob Baker")
             Assert.Equal({"alice", "bob"}, Selected(f))
             Assert.Equal(2, ListView(f, "lstvSourceSelectionsLV").Items.Count)
+            Assert.True(Field(Of Button)(f, "_btnNext").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ATabFileWithoutItsHeaderRowIsRefusedAndTheWizardStaysUsable()
+        Dim tab = Path.GetTempFileName() & ".TAB"
+        File.WriteAllLines(tab, {"Alice Able" & vbTab & "CN=Alice Able,OU=Staff,DC=source,DC=local"})
+        Using f = Open(lastPage:="pageSourceSelections"), fd = OnFileDialog(tab), ok As New DialogAnswerer("OK")
+            Invoke(f, "butImportSourceObjectsFromCVS_Click", Nothing, EventArgs.Empty)
+            Assert.Contains(ok.Seen, Function(m) m.StartsWith("Import file error:"))
+            Assert.True(f.Enabled)
         End Using
     End Sub
 
