@@ -10,10 +10,10 @@ Friend Module MapiConnectionTests
         Dim env = If(source, pack.SourceEnvironment, pack.TargetEnvironment)
         Dim cloud = If(source, pack.IsOffice365BasedSource, pack.IsOffice365BasedTarget)
         Dim cred As New Net.NetworkCredential(If(cloud, If(source, pack.SourceOffice365Info, pack.TargetOffice365Info).Office365UserName, env.MapiAccount), If(cloud, If(source, pack.SourceOffice365Info, pack.TargetOffice365Info).Office365Password, env.MapiPassword))
-        ' One entry per mailbox: server, server DN, database, mailbox (legacyExchangeDN, or UPN in Office 365), RPC over HTTP in use.
+        ' One entry per mailbox: server, server DN, database (CN=<name> from the DN where only the DN is set, as a TAB import sets it), mailbox (legacyExchangeDN, or UPN in Office 365), RPC over HTTP in use.
         Dim boxes = pack.MigrationSelections.Select(Function(s) If(source,
             New With {.Server = If(cloud, Office365Host, s.SourceRecipient.SourceServerName), .ServerDN = CStr(If(s.SourceRecipient.AdditionalProperties.ContainsKey("SourceSysMbxDN"), s.SourceRecipient.AdditionalProperties("SourceSysMbxDN"), "")).Replace("/cn=Microsoft System Attendant", ""),
-                      .Db = s.SourceRecipient.SourceMailStore, .Mailbox = If(cloud, s.SourceRecipient.UPN, s.SourceRecipient.LegacyExchangeDN), .Roh = s.SourceRecipient.ROHSettings <> ""},
+                      .Db = If(s.SourceRecipient.SourceMailStore <> "", s.SourceRecipient.SourceMailStore, s.SourceRecipient.SourceMailStoreDN.Split(","c)(0)), .Mailbox = If(cloud, s.SourceRecipient.UPN, s.SourceRecipient.LegacyExchangeDN), .Roh = s.SourceRecipient.ROHSettings <> ""},
             New With {.Server = If(cloud, Office365Host, s.TargetRecipient.TargetServerName), .ServerDN = s.TargetRecipient.TargetExchangeServerDN,
                       .Db = s.TargetRecipient.TargetMailStore, .Mailbox = If(cloud, s.TargetRecipient.TargetUpn, s.TargetRecipient.TargetLegacyExchangeDN), .Roh = s.TargetRecipient.ROHSettings <> ""})).
             Where(Function(b) Not String.IsNullOrEmpty(b.Server)).ToList

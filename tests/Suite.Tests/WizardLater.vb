@@ -1,6 +1,7 @@
 Imports Xunit
 Imports System.DirectoryServices
 Imports System.Reflection
+Imports Microsoft.VisualBasic
 Imports Ellerix.TORRADORCommon.DomainObjects
 Imports AD = Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper
 
@@ -34,12 +35,17 @@ Module WizardLater
         Field(Of ComboBox)(f, "_cbotargetExchangeVersion").SelectedIndex = 2
     End Sub
 
+    ' The wizard's own folder for My.Application.Info, as when it runs as MigrationWizard.exe (under the test runner it names the runner's).
+    Sub AsWizardExe()
+        Dim app = GetType(UI.FormMigration).Assembly.GetType("UI.My.MyProject").GetProperty("Application", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(app, New ApplicationServices.AssemblyInfo(GetType(UI.FormMigration).Assembly))
+    End Sub
+
     ' The selection and matching pages' result for one source user.
     Function Matched(f As UI.FormMigration, sam As String) As MigrationSelection
         Dim p = Pack(f), err As Exception = Nothing, text = ""
         Dim root = AD.GetAdObject("LDAP://" & Src & ":389/DC=source,DC=local", "", "Administrator", "P@ssw0rd", False, False, err)
         Dim ms As New MigrationSelection(New DirectorySearcher(root, "(sAMAccountName=" & sam & ")").FindOne().GetDirectoryEntry())
-        ms.SourceRecipient.SourceMailStore = ms.SourceRecipient.SourceMailStoreDN.Split(","c)(0)
         Assert.True(AD.MatchUser(False, p.SourceEnvironment, p.TargetEnvironment, ms, False, Nothing, "", text, False), text)
         p.MigrationSelections.Add(ms)
         Return ms
