@@ -36,7 +36,7 @@ Partial Public Class FormMigration
 
         ' Each file is looked for in the application's own directory. The first missing file ends
         ' the check with an error and the rest are not tested.
-        Dim filesTocheck() = {"ExchangeDelegatesProcessor.exe", "MigConsole.exe", "MigrationManagerProcess.exe", "Ellerix.TORRADORMigration.Base.dll", "Ellerix.CommonClasses.Exchange.Migration.dll"}
+        Dim filesTocheck() = {"ExchangeDelegatesProcessor.exe", "MigConsole.exe", "MigrationManagerProcess.exe", "Migration.Base.dll", "Migration.Common.dll"}
 
         For Each mFile In filesTocheck
             lblMigStart_Environ_Deatil.Text = "Checking " & mFile
