@@ -27,6 +27,46 @@ Public Class WizardLaterReviewTests
     End Sub
 
     <Fact>
+    Sub TheSourceMapiTestReachesTheDatabaseOfTabImportedMailboxes()
+        Using f = Open(lastPage:="pageSourceSelections")
+            Import(f, "Alice Able", "Bob Baker")
+            For Each s In Pack(f).MigrationSelections.Cast(Of MigrationSelection).Select(Function(m) m.SourceRecipient)
+                Mapi.NET.Store.CreateMailboxStore(s.LegacyExchangeDN, Guid.Empty, s.SourceServerName, s.PrimarySmtp, s.DisplayName)
+            Next
+            MoveTo(f, "pageLast")
+            Dim r = Invoke(f, "CheckSourceMapiConnections")
+            Assert.Equal({"CN=DB01 True"}, CType(r.DBList, IEnumerable(Of Object)).Select(Function(i) i.Name & " " & i.Success))
+        End Using
+    End Sub
+
+    ' Next on the page: the key files are found and the mailboxes' Exchange server resolves, so the MAPI tests start.
+    <Fact>
+    Sub StartFindsTheKeyFilesAndResolvesTheExchangeServer()
+        AsWizardExe()
+        Using f = AtPage("pageLast"), no As New DialogAnswerer("No"), ok As New DialogAnswerer("OK")
+            Environments(f)
+            Matched(f, "alice")
+            NextPage(f)
+            Assert.Empty(no.Seen.Concat(ok.Seen))
+            Dim tests = Field(Of Threading.Thread)(f, "thMapiTests")
+            WaitFor(Function() Not tests.IsAlive)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub TheLightWizardsStartFindsTheKeyFiles()
+        AsWizardExe()
+        Using f As New UI.FormMigrationLight(), ok As New DialogAnswerer("OK")
+            f.Show()
+            MoveTo(f, "pageLast")
+            NextPage(f)
+            Assert.Empty(ok.Seen)
+            Dim tests = Field(Of Threading.Thread)(f, "thMapiTests")
+            WaitFor(Function() Not tests.IsAlive)
+        End Using
+    End Sub
+
+    <Fact>
     Sub TheBatchFolderHoldsTheMasterAndOnePackagePerMailbox()
         Using f = AtPage("pageLast")
             Dim ms = Ready(f)
