@@ -56,7 +56,7 @@ Partial Public Class FormMigration
                                 objMigMap.TargetRecipient.AdditionalProperties("TargetSysMbxDatabaseDistinguishedName") = systemmbxinfo.SystemMailboxDatabaseDistinguishedName
                                 systemmbxinfo = Nothing
                                 ' AlreadyExists becomes StubOnly and gets the reprovision fields.
-                                ' Unassigned and StubExists become StubExists and get the
+                                ' MergeWithMaster and StubExists become StubExists and get the
                                 ' target fields with a "CN=" prefix. Any other state is left as it
                                 ' was.
                                 If objMigMap.MailboxMergeState = MailboxState.AlreadyExists Then
@@ -66,7 +66,7 @@ Partial Public Class FormMigration
                                     objMigMap.TargetRecipient.TargetReprovisionServerName = storebrowse.Server
                                     objMigMap.TargetRecipient.TargetReprovisionStorageGroup = storebrowse.Group
                                     objMigMap.TargetRecipient.TargetServeraddresses = storebrowse.Exserver.NetworkAddress
-                                ElseIf objMigMap.MailboxMergeState = MailboxState.Unassigned Or objMigMap.MailboxMergeState = MailboxState.StubExists Then
+                                ElseIf objMigMap.MailboxMergeState = MailboxState.MergeWithMaster Or objMigMap.MailboxMergeState = MailboxState.StubExists Then
                                     objMigMap.MailboxMergeState = MailboxState.StubExists
                                     objMigMap.TargetRecipient.TargetMailStore = "CN=" & storebrowse.MailStore
                                     objMigMap.TargetRecipient.TargetMailStoreDN = storebrowse.Store.DistinguishedName
@@ -133,9 +133,9 @@ Partial Public Class FormMigration
     Private Function GetMBXAssignedCount() As Integer
         Dim intAssigned As Integer = 0
         For Each obj As MigrationSelection In migrationPack.MigrationSelections
-            ' Every state other than Unassigned and None counts as assigned, so StubOnly and
+            ' Every state other than MergeWithMaster and None counts as assigned, so StubOnly and
             ' StubExists both count.
-            If obj.MailboxMergeState <> MailboxState.Unassigned AndAlso obj.MailboxMergeState <> MailboxState.None Then intAssigned = intAssigned + 1
+            If obj.MailboxMergeState <> MailboxState.MergeWithMaster AndAlso obj.MailboxMergeState <> MailboxState.None Then intAssigned = intAssigned + 1
         Next
         Return intAssigned
     End Function

@@ -103,14 +103,14 @@ Partial Public Class FormMigration
     End Sub
 
     ''' <summary>
-    ''' Only selected items in the StubExists (assigned) state are unassigned. Other selected items are left
+    ''' Only selected items in the MailboxMerged state are unassigned. Other selected items are left
     ''' unchanged.
     ''' </summary>
     Private Sub TsUnassignUsers_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TsUnassignUsers.Click
         Dim ittemsCollecion As Infragistics.Win.UltraWinListView.UltraListViewSelectedItemsCollection = lstvMailStoreAssigments.SelectedItems
 
         For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In ittemsCollecion
-            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.StubExists Then
+            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.MailboxMerged Then
                 'Unassigne it only
                 Try
                     CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.AdditionalProperties.Remove("TargetSysMbxServer")
@@ -137,9 +137,9 @@ Partial Public Class FormMigration
                 Catch
                 End Try
 
-                ' Puts the selection back to Unassigned and blanks every target store field so it
+                ' Puts the selection back to NotSelected and blanks every target store field so it
                 ' no longer counts as assigned.
-                CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.Unassigned
+                CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.NotSelected
                 CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.TargetMailStore = ""
                 CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.TargetMailStoreDN = ""
                 CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).TargetRecipient.TargetServerName = ""
@@ -168,7 +168,7 @@ Partial Public Class FormMigration
         Dim cntmbxnotmerged As Integer = 0
 
         For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In lstvMailStoreAssigments.SelectedItems
-            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState <> EnumAndConstant.MailboxState.StubExists Then
+            If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState <> EnumAndConstant.MailboxState.MailboxMerged Then
                 cntmbxnotmerged += 1
             End If
         Next
@@ -430,7 +430,7 @@ Partial Public Class FormMigration
             Try
                 ' The script maps the application's identifier URI to "Low", "Medium" or "High".
                 ' If no URI matches, it returns nothing, and the level later falls back to Low.
-                Dim valuerestuls As Ellerix.Proxies.Powershell.Return = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
+                Dim valuerestuls As Ellerix.Proxies.Powershell.Return = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch($appLevel){ 'Ellerix/ScriptAccessLevel-Low' {'Low'} 'Ellerix/ScriptAccessLevel-Medium'{'Medium'} 'Ellerix/ScriptAccessLevel-High'{'High'} }", True)
                 ' Only a successful reply that holds a plain value is used. Any other reply leaves
                 ' the target level empty, which also becomes Low.
                 If valuerestuls.Code = System.Net.HttpStatusCode.OK AndAlso valuerestuls.Value.IsCoreType = True Then

@@ -23,7 +23,7 @@ Partial Public Class FormMigration
         Try
 
             'Step One:  Check if the path we are sending has a prof.config.. If it doesd, show a config dialog
-            If Not File.Exists(ProfileManagerPath & "\prof.Config") Then
+            If Not File.Exists(ProfileManagerPath & "\prof.config") Then
                 ' When ShowMsgBoxAlert is False, the file is generated without asking.
                 If Not ShowMsgBoxAlert OrElse MsgBox("A Profile Manager configuration file is required and the location provided does not contain one. Would you like to launch the Profile Manager Configuration Editor to build one?", MsgBoxStyle.YesNo, "Missing Profile Manager Config settings") = MsgBoxResult.Yes Then
 TryAgain:
