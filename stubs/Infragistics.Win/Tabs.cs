@@ -106,7 +106,8 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public UltraExplorerBarItem() { }
         public UltraExplorerBarItem(string key) { Key = key; }
         public string Key { get; set; }
-        public string Text { get; set; }
+        internal LinkLabel Label; string text;
+        public string Text { get => text; set { text = value; if (Label != null) Label.Text = value ?? Key; } }
         public string ToolTipText { get; set; }
         public bool Checked { get; set; }
         public object Settings { get; } = new Bag();
@@ -158,7 +159,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
                 if (!g.Expanded) continue;
                 foreach (var i in g.Items)
                 {
-                    var l = new LinkLabel { Text = i.Text ?? i.Key, AutoSize = true, Enabled = g.Enabled };
+                    var l = i.Label = new LinkLabel { Text = i.Text ?? i.Key, AutoSize = true, Enabled = g.Enabled };
                     l.LinkClicked += (s, e) => ItemClick?.Invoke(this, new ItemEventArgs(i));
                     Controls.Add(l);
                 }

@@ -144,6 +144,17 @@ Module WizardSteps
 End Module
 
 Public Class WizardSetupTests
+    ' The Licensing group shows the count the wizard read at start (the licence stand-in refuses every licence).
+    <Fact>
+    Sub TheLicensingGroupShowsTheLicenceCount()
+        Using f As New FormMigration
+            SetField(f, "_PromptFormClose", False)
+            f.Show()
+            Dim item = Field(Of Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)(f, "_UltraBar_MigSteps").Groups("licensing").Items("licensecount")
+            Assert.Contains(item.Text, Field(Of Control)(f, "_UltraBar_MigSteps").Controls.OfType(Of LinkLabel).Select(Function(l) l.Text))
+        End Using
+    End Sub
+
     <Fact>
     Sub PlatformChoiceSetsTheMigrationTypeAndTheTargetCredentialTabs()
         Using f = Open("Microsoft Office 365", "pagePlatformSelections")
