@@ -267,7 +267,7 @@ Partial Public Class FormMigration
 
         Dim MigDate As Date = cboMigStartDate.Value
         Dim MigTime As Date = cboMigStarttime.Value
-        If rdoMigStartTime.CheckedIndex = 1 Then
+        If cboMigStartDate.Enabled And cboMigStarttime.Enabled Then
             ' Only a start on today's date is checked against the clock.
             If Date.Compare(MigDate.Date, Date.Now.Date) = 0 Then
 

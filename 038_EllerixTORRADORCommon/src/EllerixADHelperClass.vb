@@ -418,7 +418,7 @@ Public Module EllerixADHelperClass
                 .IsOffice365Based = IsOffice365
             End With
             Selection.Matched = True
-            Selection.MailboxMergeState = If(Selection.TargetRecipient.TargetMailStoreDN <> "", MailboxState.Merge, MailboxState.Assigned)
+            Selection.MailboxMergeState = If(Selection.TargetRecipient.TargetMailStoreDN <> "", MailboxState.Merge, MailboxState.Unassigned)
             Return True
         End Function
 

@@ -102,7 +102,7 @@ Public Module EnumAndConstant
     Public Const Office365LinkAttributeUserDisplay As String = "Migration Calendar Link Account"
 
     Public Const RecipientSelectedForMigration As String = "Recipients selected for migration: {0}"
-    Public Const RecipientsAssigned As String = "Recipients assigned: {0}"
+    Public Const RecipientsAssigned As String = "{0} recipients assigned"
     Public Const MatchedRecipients As String = "Matched Recipients ({0})"
     Public Const UnmatchedRecipients As String = "Unmatched Recipients ({0})"
     Public Const ProgressBarAutoScanTotal As String = "Total: {0}"
@@ -325,7 +325,6 @@ Public Module EnumAndConstant
         None
         Unassigned
         UnassignedMailbox = Unassigned
-        NotSelected
         NotYetSpecified
         Assigned
         AutoAssign
@@ -342,9 +341,7 @@ Public Module EnumAndConstant
         MailboxMerge = Merge
         MergeMailbox = Merge
         DATAMERGE = Merge
-        MergeWithMaster
         MailboxReadyForMerge
-        MailboxMerged
         AlreadyMerged
         NotMerged
         NoMergeOverwrite
@@ -374,11 +371,14 @@ Public Module EnumAndConstant
         UsePSTExportInfo
         AddedViaCsvOnBoarding
         TypelessObject
-        ' The wizards' selection states and the engine's names for them: Assigned = the target user is prepared and gets a new mailbox on TargetMailStore;
+        ' The wizards' selection states and the engine's names for them: Unassigned = the target user has no mailbox and waits for a store on the store page; Assigned = the target user is prepared and gets a new mailbox on TargetMailStore;
         ' Merge = the data goes into the target's existing mailbox (no clean-up, no create); Reprovision = the target's mailbox is cleared and re-created on TargetReprovisionMailStore.
+        NotSelected = Unassigned
+        MergeWithMaster = Unassigned
         Create = Assigned
         FreshProvision = Assigned
         StubExists = Assigned
+        MailboxMerged = Assigned
         NewMailbox = Assigned
         HasNoExchangeMailbox = Assigned
         TargetExists = Merge

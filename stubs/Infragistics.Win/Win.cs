@@ -260,7 +260,8 @@ namespace Infragistics.Win.UltraWinEditors
     {
         bool initializing;
         void ISupportInitialize.BeginInit() { initializing = true; }
-        void ISupportInitialize.EndInit() { initializing = false; }
+        // A choice set while the designer initialises is raised once its items are in, so handlers see the form's start state.
+        void ISupportInitialize.EndInit() { initializing = false; if (idx >= 0) ValueChanged?.Invoke(this, EventArgs.Empty); }
         public new UIElementBorderStyle BorderStyle { get; set; }
         public class ItemsCollection : List<ValueListItem>
         {

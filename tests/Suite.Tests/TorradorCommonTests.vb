@@ -40,17 +40,17 @@ Public Class TorradorCommonTests
         End Try
     End Sub
 
-    ' The wizard's auto match (FormProgressBar's scan): a target user without a mailbox is matched as Assigned (not Merge); a source contact,
+    ' The wizard's auto match (FormProgressBar's scan): a target user without a mailbox is matched as Unassigned (it waits for a store, not Merge); a source contact,
     ' which has no target user, stays unmatched.
     <Fact>
-    Sub AutoMatchAssignsAMailboxlessTargetAndLeavesAContactUnmatched()
+    Sub AutoMatchLeavesAMailboxlessTargetUnassignedAndAContactUnmatched()
         Dim dan = Selection("127.0.0.2", "CN=Dan Dunn,OU=Staff,DC=source,DC=local"), erin = Selection("127.0.0.2", "CN=Erin External,OU=Staff,DC=source,DC=local")
         Dim p As New UI.FormProgressBar With {.SourceAccounts = New MigrationSelections From {dan, erin}, .SourceEnvironment = Env("127.0.0.2", "SOURCE", False),
             .TargetEnvironment = Env("127.0.0.3", "TARGET", True), .MigrationType = MigrationType.ExchangeVersion.Exchange2010}
         Invoke(p, "BackgroundWorker1_DoWork", New BackgroundWorker With {.WorkerReportsProgress = True}, New DoWorkEventArgs(Nothing))
         Assert.True(dan.Matched)
         Assert.Equal({"CN=Dan Dunn,OU=Staff,DC=target,DC=local", "dan", "OU=Staff,DC=target,DC=local"}, {dan.TargetRecipient.TargetDN, dan.TargetRecipient.TargetSamAccount, dan.TargetRecipient.TargetContainer})
-        Assert.Equal(EnumAndConstant.MailboxState.Assigned, dan.MailboxMergeState)
+        Assert.Equal(EnumAndConstant.MailboxState.Unassigned, dan.MailboxMergeState)
         Assert.False(erin.Matched)
         Assert.Equal("", erin.TargetRecipient.TargetDN)
     End Sub

@@ -82,6 +82,41 @@ Public Class WizardLaterStoreTests
         End Using
     End Sub
 
+    ' Two matched users whose target mailboxes exist: Next on Target Matching lists both, counted as assigned.
+    <Fact>
+    Sub NextOnTargetMatchingListsEveryMatchedMailbox()
+        Using f = AtPage("pageTargetMatching"), ok As New DialogAnswerer("OK")
+            Environments(f)
+            Matched(f, "alice")
+            Matched(f, "bob")
+            Field(Of Button)(f, "_btnNext").PerformClick()
+            Assert.Equal("pageStoreAssignments", Page(f))
+            Assert.Equal(2, Field(Of UltraListView)(f, "_lstvMailStoreAssigments").Items.Count)
+            Assert.Equal(String.Format(RecipientsAssigned, 2), Field(Of Control)(f, "_lblAssignedRecipientsCount").Text)
+            Assert.Empty(ok.Seen)
+        End Using
+    End Sub
+
+    ' A target user without a mailbox (as a created account is) waits for a store, and automatic distribution gives it one.
+    <Fact>
+    Sub AMailboxlessTargetWaitsForAStoreUntilAutomaticDistributionGivesOne()
+        Using f = AtPage("pageStoreAssignments"), ok As New DialogAnswerer("OK")
+            Environments(f)
+            Dim ms = Matched(f, "dan")
+            Invoke(f, "DoWizardSourceTargetMatching")
+            Assert.Equal(String.Format(RecipientsAssigned, 0), Field(Of Control)(f, "_lblAssignedRecipientsCount").Text)
+            Field(Of UltraListView)(f, "_lstvMailStoreAssigments").Items(0).Selected = True
+            Dim ps As New Ellerix.TORRADORMigration.Base.PowerShellHelper(Tgt, Pack(f).TargetEnvironment.DomainController.Credentials)
+            ps.Connect()
+            SetField(f, "_Exchange2010Databases", ps.GetDatabases())
+            SetField(f, "_Exchange2010Servers", ps.GetServers())
+            Invoke(f, "ButAutoAssignExchangeDatabase_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(DB01, ms.TargetRecipient.TargetMailStoreDN)
+            Assert.Equal(String.Format(RecipientsAssigned, 1), Field(Of Control)(f, "_lblAssignedRecipientsCount").Text)
+            Assert.True(Field(Of Button)(f, "_btnNext").Enabled)
+        End Using
+    End Sub
+
     <Fact>
     Sub NextChecksTheAssignmentsAndMovesToTheDataOptions()
         Using f = AtPage("pageStoreAssignments")
