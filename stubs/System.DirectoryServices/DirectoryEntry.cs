@@ -79,7 +79,8 @@ namespace System.DirectoryServices
                 IEnumerable<object> values = (e.getAttribute(attr)?.ByteValueArray ?? new sbyte[0][]).Select(v => LdapLink.FromLdap(v, LdapLink.KindOf(c, p, attr)));
                 if (range.Success)
                     values = values.Skip(int.Parse(range.Groups[1].Value)).Take(range.Groups[2].Value == "*" ? int.MaxValue : int.Parse(range.Groups[2].Value) - int.Parse(range.Groups[1].Value) + 1);
-                map[attr] = new PropertyValueCollection(attr, values.ToArray());
+                if (map.TryGetValue(attr, out var held)) held.Reload(values.ToArray()); // as ADSI's, a collection the caller holds stays live
+                else map[attr] = new PropertyValueCollection(attr, values.ToArray());
             }
             if (dn.Length > 0 && !(map.TryGetValue("distinguishedName", out var dnv) && dnv.Count > 0) && (names == null || request.Contains("distinguishedName", StringComparer.OrdinalIgnoreCase)))
                 map["distinguishedName"] = new PropertyValueCollection("distinguishedName", new object[] { LdapLink.Pretty(e.DN) });
@@ -295,6 +296,7 @@ namespace System.DirectoryServices
             }
         }
 
+        internal void Reload(object[] values) { InnerList.Clear(); InnerList.AddRange(values); changed = false; }
         public int Add(object value) => List.Add(value);
         public void AddRange(object[] value) { foreach (object o in value) List.Add(o); }
         public void Remove(object value) => List.Remove(value);
