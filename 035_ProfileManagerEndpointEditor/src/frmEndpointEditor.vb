@@ -67,9 +67,8 @@ Public Class frmEndpointEditor
     Private Sub btnReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReload.Click
 
         Dim raw() As Byte = File.ReadAllBytes(txtProfileManagerExe.Text)
-        ' The string index of the marker is used as a byte offset, which holds only while
-        ' Encoding.Default maps each byte to one char.
-        Dim s As String = Encoding.Default.GetString(raw)
+        ' The string index of the marker is used as a byte offset: Latin-1 maps each byte to one char.
+        Dim s As String = Encoding.GetEncoding(28591).GetString(raw)
 
         Dim tempPos As Integer = -1
 

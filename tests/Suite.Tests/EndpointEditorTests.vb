@@ -5,10 +5,12 @@ Imports Xunit
 Public Class EndpointEditorTests
     Private Const Marker As String = "//////////-//////////-//////////"
 
+    ' Bytes that are not ASCII come before the marker, as in a built executable: the URL's place is a byte offset.
     <Fact>
     Sub ReloadReadsTheUrlAfterTheMarkerAndApplyOverwritesTheBlock()
         Dim exe = Path.GetTempFileName()
-        File.WriteAllBytes(exe, Encoding.Default.GetBytes("MZheader" & Marker & "https://old.example/ep" & Space(2048) & "tail"))
+        Dim head As Byte() = {&H4D, &H5A, &H90, 0, &HC3, &HA9, &HE2, &H82, &HAC, &HFF}
+        File.WriteAllBytes(exe, head.Concat(Encoding.ASCII.GetBytes(Marker & "https://old.example/ep" & Space(2048) & "tail")).ToArray())
         Using frm As New ProfileManagerEndpointEditor.frmEndpointEditor()
             Field(Of TextBox)(frm, "_txtProfileManagerExe").Text = exe
             Invoke(frm, "btnReload_Click", Nothing, EventArgs.Empty)
@@ -20,8 +22,8 @@ Public Class EndpointEditorTests
             Invoke(frm, "btnApply_Click", Nothing, EventArgs.Empty)
         End Using
         Dim after = File.ReadAllBytes(exe)
-        Dim pos = Encoding.Default.GetString(after).IndexOf(Marker) + Marker.Length
-        Assert.Equal("https://new.example/ep", Encoding.UTF8.GetString(after, pos, 2048).Trim())
-        Assert.EndsWith("tail", Encoding.Default.GetString(after))
+        Assert.Equal(Marker, Encoding.ASCII.GetString(after, head.Length, Marker.Length))
+        Assert.Equal("https://new.example/ep", Encoding.UTF8.GetString(after, head.Length + Marker.Length, 2048).Trim())
+        Assert.EndsWith("tail", Encoding.ASCII.GetString(after))
     End Sub
 End Class
