@@ -93,14 +93,17 @@ Public Class EngineTests
     End Function
 
     ' The target account has no mailbox: the provisioning pass mailbox-enables it and is recorded in the package's .dat, so the
-    ' next pass copies the data; the source account is left marked as migrated.
+    ' next pass copies the data and the source's sending size limit (the package's "copy from source" choice); the source account
+    ' is left marked as migrated.
     <Fact>
     Sub ACrossOrgMigrationMailboxEnablesTheTargetAndCopiesTheMailbox()
-        Dim target = Entry(TgtDN)
+        Dim target = Entry(TgtDN), source = Entry(SrcDN)
         For Each a In {"homeMDB", "homeMTA", "msExchHomeServerName", "msExchMailboxGuid", "legacyExchangeDN", "msExchRecipientTypeDetails", "msExchRecipientDisplayType", "msExchVersion", "mail", "mailNickname", "proxyAddresses", "showInAddressBook"}
             target.Properties(a).Clear()
         Next
         target.CommitChanges()
+        source.Properties("submissionContLength").Value = 10240
+        source.CommitChanges()
         Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
 
         Assert.Equal(".Provisioned", Outcome(Claim("mp")))
@@ -112,7 +115,8 @@ Public Class EngineTests
         target = Entry(TgtDN)
         Assert.Equal("CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups,CN=TargetOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration,DC=target,DC=local", Common.GetStringProp(target, "homeMDB"), ignoreCase:=True)
         Assert.Contains("X500:/o=SourceOrg" & Recip, Common.GetStringArray(target, "proxyAddresses"))
-        Dim source = Entry(SrcDN)
+        Assert.Equal(10240, CInt(target.Properties("submissionContLength").Value))
+        source = Entry(SrcDN)
         Assert.Equal("MIG$alice", Common.GetStringProp(source, "mailNickname"))
         Assert.Contains("MIGRATED:" & TgtDN, Common.GetStringArray(source, "proxyAddresses"))
     End Sub
