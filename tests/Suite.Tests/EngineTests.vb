@@ -169,4 +169,33 @@ Public Class EngineTests
         Assert.InRange(target.ContentCount, 10, 500)
         Assert.Contains("The migration was canceled", File.ReadAllText(Path.Combine(Work, "home", "Migration Logs", "Production", "Alice Able (alice@source.local).hta")))
     End Sub
+
+    ' A data copy cancelled part way and restarted as the console restarts a failed mailbox: the rerun copies only what the copy history
+    ' lacks, so each message is in the target once, and the detail log's totals count the rest as previously copied.
+    <Fact>
+    Sub ARestartAfterACancelCopiesOnlyTheMissingMessages()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Dim inbox = Mailbox("SourceOrg").GetInboxFolder()
+        For i = 1 To 60
+            Dim m = inbox.NewItem(0, 0, "IPM.Note")
+            m.Subject = "Bulk " & i
+            m.SaveChanges()
+        Next
+        Dim target = Mailbox("TargetOrg"), worker = Claim("Provisioned")
+        While target.ContentCount < 10 AndAlso Not worker.HasExited
+            Threading.Thread.Sleep(10)
+        End While
+        File.WriteAllText(Path.Combine(Batch, "ALICE.Cancel"), "")
+        Assert.Equal(".MigrationFailed", Outcome(worker))
+        Dim copied = target.ContentCount
+        Assert.InRange(copied, 10, 64)
+        File.Delete(Path.Combine(Batch, "ALICE.Cancel"))
+        File.Move(Path.Combine(Batch, "ALICE.MigrationFailed"), Path.Combine(Batch, "ALICE.mp"))
+
+        Assert.Equal(".MigrationCompleted", Outcome(Claim("mp")))
+        Assert.Equal(Seeded.Concat(Enumerable.Range(1, 60).Select(Function(i) "Inbox: Bulk " & i)).OrderBy(Function(s) s, StringComparer.Ordinal).ToArray(), TargetInbox())
+        Dim totals = File.ReadAllLines(Path.Combine(Work, "home", "Migration Logs", "Production", "Data Detail Logs", "Alice Able (alice@source.local).detail.txt")).Single(Function(l) l.StartsWith("Totals")).Split({vbTab}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal({(65 - copied).ToString(), "0", copied.ToString()}, totals.Skip(3).Take(3).ToArray())
+    End Sub
 End Class
