@@ -190,7 +190,7 @@ Partial Public Class FrmNewConsole
     Private NumOfWorkers As Integer
     Private NumOfWorkersLock As New Object
 
-    Private MemTooHighMessage As String
+    Private MemTooHighMessage As String = "Memory use is too high: dispatching waits until memory is freed."
     Private RefreshNeeded As Boolean
 #Region "Memory Graph Vars"
     Private GuageHeight As Integer
