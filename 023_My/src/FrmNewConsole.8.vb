@@ -268,7 +268,7 @@ endfunc:
                         If PSFileProps.ContainsKey("ProcessPID") Then
                             Try
                                 Dim txt As String = System.Diagnostics.Process.GetProcessById(CInt(PSFileProps.Item("ProcessPID"))).MainModule.ModuleName
-                                If txt = "MigrationManagerProcess.exe" Then Continue For ' The file is not stale.
+                                If txt = "MigrationManagerProcess.exe" OrElse txt Like "mono*" Then Continue For ' The file is not stale (under Mono a worker's main module is the runtime, mono-sgen).
                             Catch exa As ArgumentException
                             Catch ssx As Exception
                                 Continue For
