@@ -16,6 +16,8 @@ Public Class ConsoleBatch
     ' startedBefore: console.dat says the batch was started before, so it opens paused.
     Public Sub New(startedBefore As Boolean, ParamArray files() As String)
         Directory.CreateDirectory(Folder)
+        ' The wizard's per-user work queue, where the console marks itself running while work is queued.
+        Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Ellerix", "MBMM", "WorkQueue"))
         Dim master = Path.Combine(Folder, "Master.dat")
         Dim mp As New MigrationPackage With {.BatchName = "Batch1"}
         mp.PackageVersion = mp.PackageVersionConstantInternal

@@ -68,6 +68,40 @@ Public Class ConsoleTests
         End Using
     End Sub
 
+    ' With one worker at a time, MigConsole.exe dispatches the second provisioned mailbox once the first one's
+    ' worker is done: the dispatch pass that stopped at the limit starts the dispatch timer again.
+    <Fact>
+    Sub KeepsDispatchingQueuedMailboxesPastTheConcurrencyLimit()
+        HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 1)
+        Using b As New ConsoleBatch(False, "ALICE.Provisioned", "BOB.Provisioned")
+            Dim exe = Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")
+            Dim console = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" ""$$={b.Folder}""") With {.UseShellExecute = False})
+            Dim done = ConsoleBatch.WaitFor(Function() Not b.Files.Any(Function(n) n.EndsWith(".Provisioned") OrElse n.EndsWith(".NextItem") OrElse n.EndsWith(".Processing")), 120)
+            console.Kill()
+            console.WaitForExit()
+            HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 0)
+            Assert.True(done, String.Join(" ", b.Files))
+        End Using
+    End Sub
+
+    ' A package claimed by a worker that has not yet taken it (a live MigrationManagerProcess.exe, held before it
+    ' starts) stays claimed when MigConsole.exe starts on the batch: the dispatcher waits for it instead of queueing it again.
+    <Fact>
+    Sub LeavesAPackageClaimedByAStartingWorker()
+        Using b As New ConsoleBatch(False, "ALICE.mp", "BOB.NextItem")
+            Dim bin = Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location)
+            Dim worker = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(bin, "MigrationManagerProcess.exe")}"" ""$$={Path.Combine(b.Folder, "BOB.NextItem")}""") With {.UseShellExecute = False})
+            Process.Start("kill", "-STOP " & worker.Id).WaitForExit()
+            b.Dat("BOB", "ProcessPID", worker.Id)
+            Dim console = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(bin, "MigConsole.exe")}"" ""$$={b.Folder}""") With {.UseShellExecute = False})
+            Dim requeued = ConsoleBatch.WaitFor(Function() Not b.Files.Contains("BOB.NextItem"), 15)
+            console.Kill()
+            worker.Kill()
+            Assert.False(requeued, String.Join(" ", b.Files))
+            Assert.Contains("ALICE.mp", b.Files)
+        End Using
+    End Sub
+
     <Fact>
     Sub PausesAndResumesDispatching()
         ConsoleBatch.Run(Sub()
