@@ -257,7 +257,7 @@ Partial Public Class Migration
                                     var.Value = h
                                 Case "dstmbxinfo"
                                     Dim h As New Hashtable(StringComparer.OrdinalIgnoreCase)
-                                    If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+                                    If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                         If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserData") Then
                                             Dim sour As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
                                             h("DisplayName") = sour.DisplayName
@@ -367,13 +367,13 @@ Partial Public Class Migration
                                     If Not Selection.TargetRecipient.IsOffice365Based Then var.Value = CommonClasses.LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, "", "")
                                 Case "o365exo"
                                     ' The Office 365 runners are built only for an
-                                    ' Exchange2016 target. For any other target the variable
+                                    ' Office 365 target. For any other target the variable
                                     ' is not assigned here.
-                                    If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+                                    If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                         var.Value = New EllerixEXOProxyScriptRunner(Ellerix365Proxy.ExchSessionID, Ellerix365Proxy.ProxyClient)
                                     End If
                                 Case "o365mso"
-                                    If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+                                    If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                         var.Value = New EllerixMSOProxyScriptRunner(Ellerix365Proxy.MsolSessionID, Ellerix365Proxy.ProxyClient)
                                     End If
                                 Case "mbxstate"
@@ -908,7 +908,7 @@ Partial Public Class Migration
                                 var.Value = h
                             Case "dstmbxinfo"
                                 Dim h As New Hashtable(StringComparer.OrdinalIgnoreCase)
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                     If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserData") Then
                                         Dim sour As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
                                         h("DisplayName") = sour.DisplayName
@@ -1004,11 +1004,11 @@ Partial Public Class Migration
                             Case "dstdirentry"
                                 If Not Selection.TargetRecipient.IsOffice365Based Then var.Value = CommonClasses.LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, "", "")
                             Case "o365exo"
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                     var.Value = New EllerixEXOProxyScriptRunner(Ellerix365Proxy.ExchSessionID, Ellerix365Proxy.ProxyClient)
                                 End If
                             Case "o365mso"
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                     var.Value = New EllerixMSOProxyScriptRunner(Ellerix365Proxy.MsolSessionID, Ellerix365Proxy.ProxyClient)
                                 End If
                             Case "mbxstate"
