@@ -1,4 +1,4 @@
-' FZ: freezes objects to bytes and thaws them back (binary serialisation, optionally deflated); types named in IgnoredTypeNames travel empty.
+' FZ: freezes objects to bytes and thaws them back (binary serialisation, optionally deflated); types named in IgnoredTypeNames travel empty, a SecureString as its text.
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Runtime.Serialization
@@ -36,6 +36,7 @@ Public Module FZ
         Inherits SurrogateSelector
         Public Overrides Function GetSurrogate(type As Type, context As StreamingContext, ByRef selector As ISurrogateSelector) As ISerializationSurrogate
             If IgnoredTypeNames.Contains(type.FullName) Then selector = Me : Return New EmptySurrogate
+            If type Is GetType(Security.SecureString) Then selector = Me : Return New SecureStringSurrogate
             Return MyBase.GetSurrogate(type, context, selector)
         End Function
     End Class
@@ -46,6 +47,17 @@ Public Module FZ
         End Sub
         Public Function SetObjectData(obj As Object, info As SerializationInfo, context As StreamingContext, selector As ISurrogateSelector) As Object Implements ISerializationSurrogate.SetObjectData
             Return obj
+        End Function
+    End Class
+
+    ' A SecureString (not serialisable) travels as its text and arrives as a new SecureString.
+    Private Class SecureStringSurrogate
+        Implements ISerializationSurrogate
+        Public Sub GetObjectData(obj As Object, info As SerializationInfo, context As StreamingContext) Implements ISerializationSurrogate.GetObjectData
+            info.AddValue("s", New Net.NetworkCredential("", CType(obj, Security.SecureString)).Password)
+        End Sub
+        Public Function SetObjectData(obj As Object, info As SerializationInfo, context As StreamingContext, selector As ISurrogateSelector) As Object Implements ISerializationSurrogate.SetObjectData
+            Return New Net.NetworkCredential("", info.GetString("s")).SecurePassword
         End Function
     End Class
 End Module
