@@ -1,7 +1,10 @@
+Imports System.ComponentModel
 Imports System.IO
 Imports Ellerix.CommonClasses.LDAP
 Imports Ellerix.TORRADORCommon
 Imports Mapi.NET
+Imports PowershellScriptExcecutor
+Imports PowershellScriptingConfigurator
 Imports Xunit
 
 ' 024/027: alice moved from the source org (127.0.0.2) to the target org (127.0.0.3) by the worker, MigrationManagerProcess.exe,
@@ -164,5 +167,22 @@ Public Class EngineTests
         Assert.Equal(".MigrationFailed", Outcome(worker))
         Assert.InRange(target.ContentCount, 10, 500)
         Assert.Contains("The migration was canceled", File.ReadAllText(Path.Combine(Work, "home", "Migration Logs", "Production", "Alice Able (alice@source.local).hta")))
+    End Sub
+
+    ' A mailbox event script in the batch folder that reads the target mailbox ($dstMbxInfo) and the Office 365 runner ($o365exo)
+    ' runs in a migration to the on-premises 2016 target: it sees the target user and no runner, and the mailbox completes.
+    <Fact>
+    Sub AMailboxEventScriptRunsInAMigrationToAnOnPremisesTarget()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Dim ev As New ScriptEvent With {.EventName = "Before mailbox", .EventID = "PreMailboxStart", .EventDescription = "", .EventEnabled = True, .AppVariables = New ScriptVariableCollection,
+                                        .EventScript = "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Alice Able'; if ($o365exo) { $cancelMigration = $true }"}
+        ev.AppVariables.Add("dstMbxInfo", "target mailbox", Nothing, "Hashtable", ScriptingLevels.Low)
+        ev.AppVariables.Add("o365exo", "runner", Nothing, "EllerixEXOProxyScriptRunner", ScriptingLevels.Advanced)
+        ev.AppVariables.Add("cancelMigration", "cancel", False, "bool", ScriptingLevels.Low)
+        Call New ctlScriptPicker With {.ScriptPackageIdentifier = "TORRADOR", .PersistedStorageFileLocation = Path.Combine(Batch, "EventScripts.sdf"), .DesignerEventsList = New BindingList(Of ScriptEvent) From {ev}}.SaveScripts()
+
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))
+        Assert.Contains("Before mailbox: Executing configured script", File.ReadAllText(Path.Combine(Work, "home", "Migration Logs", "Production", "Alice Able (alice@source.local).hta")))
     End Sub
 End Class
