@@ -109,6 +109,7 @@ Partial Public Class DataStore(Of ObjectType)
         End Get
     End Property
 
+    ' The name stays in the text, as in Upsert: SQLite uses the index on this expression only for the same text, not for a parameter.
     Private Function ValueSql(propName As String) As String
         Dim m = PropField(propName)
         Return $"GetValue([OBJ], '{If(m Is Nothing, propName, m.Name).Replace("'", "''")}')"
@@ -277,7 +278,9 @@ Partial Public Class DataStore(Of ObjectType)
                 cm.CommandText = $"SELECT count(*) FROM {Schema}[{Name}]{filter}"
                 total = CInt(cm.ExecuteScalar())
             End If
-            cm.CommandText = $"SELECT ID, OBJ, State, {meta} FROM {Schema}[{Name}]{filter}{orderBy} LIMIT {limit} OFFSET {offset}"
+            cm.CommandText = $"SELECT ID, OBJ, State, {meta} FROM {Schema}[{Name}]{filter}{orderBy} LIMIT @limit OFFSET @offset"
+            cm.Parameters.Add(New SQLiteParameter("@limit", limit))
+            cm.Parameters.Add(New SQLiteParameter("@offset", offset))
             Dim n = 0
             Using r = cm.ExecuteReader()
                 While r.Read()
