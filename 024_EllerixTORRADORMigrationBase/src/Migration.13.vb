@@ -1046,7 +1046,6 @@ Partial Public Class Migration
             End Try
         End If
 
-        Return RunState.OK
     End Function
 
 End Class

@@ -107,8 +107,8 @@ Partial Public Class Migration
 
     ' Outcome of a migration step; the first member is the default of an unset result.
     Public Enum RunState
-        Failed
         OK
+        Failed
         Failed_RollBack
         TargetMailboxNotReady
         RemotePowerShellNotReady
