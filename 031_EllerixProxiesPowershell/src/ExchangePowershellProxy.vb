@@ -242,7 +242,7 @@ Public Class ExchangePowershellProxy
         '   - wait if restart pending has been signaled.
         Threading.Interlocked.Increment(_activeCallCount)
         Try
-            Return _ps.Variable(name)
+            Return If(_ps.Variable(name), DefaultValue)
         Catch
             Return Nothing
         Finally

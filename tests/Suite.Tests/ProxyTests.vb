@@ -71,6 +71,17 @@ Public Class ProxyTests
         Assert.Equal("Bob Baker", r.Value?.Value)
     End Sub
 
+    ' A variable removed (set to Nothing) reads back as the caller's default; one that is set, as its value.
+    <Fact>
+    Sub AVariableThatIsNotThereReadsAsTheDefault()
+        Pc.SetVariable(F.Connect.SessionID, "gone", "here")
+        Assert.Equal("here", Pc.GetVariable(F.Connect.SessionID, "gone", "none").Value?.Value)
+        Pc.SetVariable(F.Connect.SessionID, "gone", Nothing)
+        Dim r = Pc.GetVariable(F.Connect.SessionID, "gone", "none")
+        Assert.Equal(HttpStatusCode.OK, r.Code)
+        Assert.Equal("none", r.Value?.Value)
+    End Sub
+
     ' As the migration does: the event script gets the proxy's runner in $o365exo and calls it.
     <Fact>
     Sub AnEventScriptRunsCmdletsThroughTheRunner()
