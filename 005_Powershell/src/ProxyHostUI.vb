@@ -76,7 +76,7 @@ Friend Class ProxyHostUI
                 optionString = optionString & curChoice & " = " & choice.Label & vbTab & vbTab & choice.HelpMessage & vbNewLine
                 curChoice += 1
             Next
-            Return InputBox(message & vbNewLine & optionString, "Choose", "")
+            Return InputBox(message & vbNewLine & optionString, "Choose", Constants.vbDefault)
         End If
 
     End Function
