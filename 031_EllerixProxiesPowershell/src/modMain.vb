@@ -1145,7 +1145,9 @@ Module modMain
         End Function
 
         Public Function CloseMSOLPowershellSession(method As Method) As [Return]
-            Return DoMethodCall(method)
+            CloseMSOLPowershellSession = DoMethodCall(method)
+            ' The worker exits once its session is closed; until it has, a new connect for the user would join the closing session.
+            _msolProcess?.WaitForExit()
         End Function
 
         Public Function Shutdown(ByVal m As Method) As [Return]

@@ -120,3 +120,24 @@ Public Class SetupOffice365Tests
         End Try
     End Sub
 End Class
+
+' A new wizard run against the proxy that still holds the fixture's tenant session: its credentials page closes that session and signs in anew.
+Public Class SetupOffice365SignInAgainTests
+    Inherits SetupWizardTest
+    Implements IClassFixture(Of SetupProxyFixture)
+
+    Sub New(f As SetupProxyFixture)
+        Wiz.Show()
+    End Sub
+
+    <Fact>
+    Sub ASecondSignInReplacesTheSessionAndNamesTheTenant()
+        Dim sel = Field(Of ADCredentialSelector)(ctlPageTemplate.ShowPage(Of pageSourceOffice365_02_EnvironmentCredentials)(Panel), "_credsOffice365")
+        sel.Account = "administrator@tenant.local" : sel.Password = "P@ssw0rd"
+        Using answer As New DialogAnswerer("OK")
+            NextButton.PerformClick()
+            Assert.IsType(Of pageSourceOffice365_03_CreateGlobalAdmin)(ctlPageTemplate.CurrentPage)
+            Assert.Contains(answer.Seen, Function(s) s.Contains("Name: Tenant Org"))
+        End Using
+    End Sub
+End Class
