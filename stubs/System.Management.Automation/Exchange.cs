@@ -103,6 +103,10 @@ namespace System.Management.Automation
             return c;
         }
 
+        // Novell's Disconnect sends the unbind and then aborts its reader thread, which may have stopped and cleared itself in between (the server closes
+        // the socket on the unbind): Connection.shutdown then throws a NullReferenceException though the work is done and the socket closed.
+        private static void Disconnect(dynamic c) { try { c.Disconnect(); } catch (NullReferenceException) { } }
+
         private static byte[] Unsigned(sbyte[] v) { var b = new byte[v.Length]; Buffer.BlockCopy(v, 0, b, 0, v.Length); return b; }
 
         internal Dictionary<string, byte[]> Binary(string dn, params string[] attrs)
@@ -115,7 +119,7 @@ namespace System.Management.Automation
                 foreach (var a in attrs) { var v = e.getAttribute(a); result[a] = v == null ? null : Unsigned((sbyte[])v.ByteValue); }
                 return result;
             }
-            finally { c.Disconnect(); }
+            finally { Disconnect(c); }
         }
 
         internal void Write(string dn, params (string attr, object value)[] changes)
@@ -130,7 +134,7 @@ namespace System.Management.Automation
                     mods.SetValue(Activator.CreateInstance(modType, changes[k].value == null ? 1 : 2, Attr(asm, changes[k].attr, changes[k].value)), k);
                 c.Modify(dn, (dynamic)mods);
             }
-            finally { c.Disconnect(); }
+            finally { Disconnect(c); }
         }
 
         private static object Attr(Reflection.Assembly asm, string name, object v)

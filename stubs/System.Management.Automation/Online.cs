@@ -18,7 +18,7 @@ namespace System.Management.Automation
         private const string Groups = "(objectClass=group)(mailNickname=*)";
         private static readonly Guid SendAsRight = new Guid("ab721a54-1e2f-11d0-9819-00aa0040529b");
 
-        private void Ldap(Action<dynamic> op) { var c = Ldap(); try { op(c); } finally { c.Disconnect(); } }
+        private void Ldap(Action<dynamic> op) { var c = Ldap(); try { op(c); } finally { Disconnect(c); } }
 
         internal void Add(string dn, params (string attr, object value)[] attrs) => Ldap(c =>
         {
