@@ -91,7 +91,16 @@ namespace Ellerix.TORRADORCommon.DomainObjects
     }
 
     [Serializable]
-    public class O365JumpMailbox { public object JumpMailbox, AutoDiscoverInfo; }
+    public class O365JumpMailbox { public IO365JumpMailboxUser JumpMailbox; public object AutoDiscoverInfo; }
+
+    // The tenant user that serves as the jump mailbox (010's MsolUser): the members its callers read.
+    public interface IO365JumpMailboxUser
+    {
+        string DisplayName { get; }
+        string ID { get; }
+        string UserPrincipalName { get; }
+        List<string> ProxyAddresses { get; }
+    }
 
     [Serializable]
     public class O365SecurityGroup { public object Group; }

@@ -436,8 +436,8 @@ Public Module EnumAndConstant
         CrossPremToO365 = Office365
         O365Migration = Office365
         ExchangeOnPremises_To_Office365 = Office365
-        MailContactBased
-        DirSyncBased
+        MailContactBased = Staged
+        DirSyncBased = Office365
         SharePointExchange
         TargetPreMigration
         KeepMailboxButConvertToUser
