@@ -221,7 +221,7 @@ Partial Public Class Migration
         ' The result is "" for a plain Active Directory source, when there is no target DC name,
         ' when no setting is found, or on any swallowed error.
         If _MigrationPackage.MigrationType.SourceExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.ActiveDirectory Then
-            If String.IsNullOrEmpty(_MigrationPackage.TargetEnvironment.DomainController.DomainControllerName) = False Then
+            If String.IsNullOrEmpty(_MigrationPackage.TargetEnvironment.DomainController?.DomainControllerName) = False Then
                 'this part gets the default link attribute from SSP
                 If Not _MigrationPackage.IsOffice365BasedTarget Then
                     Try
