@@ -46,7 +46,7 @@ Partial Public Class PowershellProxyInstance
     End Function
 
     Public Function GetMailUser(Username As String, Password As String, Optional Identity As String = "", Optional AnrSearchString As String = "", Optional GetALLMailUsers As Boolean = False) As List(Of Office365MailUser) Implements ImsOnLineProxy.GetMailUser
-        Return ExchangeList(Username, Password, "Get-MailUser" & Selector(Identity, AnrSearchString, GetALLMailUsers), Function(o) CType(o, Office365MailUser))
+        Return ExchangeList(Username, Password, "Get-MailUser" & Selector(Identity, AnrSearchString, GetALLMailUsers) & " -ErrorAction SilentlyContinue", Function(o) CType(o, Office365MailUser))
     End Function
 
     Public Function GetRecipient(Username As String, Password As String, Identity As String) As List(Of Office365MailUser) Implements ImsOnLineProxy.GetRecipient
