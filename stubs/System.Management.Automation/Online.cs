@@ -56,10 +56,12 @@ namespace System.Management.Automation
             var org = One("(objectClass=msExchOrganizationContainer)", "organization", "");
             var smtp = alias + "@" + AcceptedDomain();
             var dn = $"CN={RdnEsc(name)},{i.Str("OrganizationalUnit") ?? "CN=Users," + DomainNC}";
-            Add(dn, ("objectClass", "group"), ("objectCategory", "group"), ("cn", name), ("name", name), ("sAMAccountName", alias), ("objectGUID", Guid.NewGuid().ToByteArray()),
+            var g = Guid.NewGuid();
+            Add(dn, ("objectClass", "group"), ("objectCategory", "group"), ("cn", name), ("name", name), ("sAMAccountName", alias), ("objectGUID", g.ToByteArray()),
                 ("whenCreated", Now), ("groupType", security ? -2147483640 : 8), ("displayName", i.Str("DisplayName") ?? name), ("mailNickname", alias), ("mail", smtp), ("proxyAddresses", "SMTP:" + smtp),
                 ("legacyExchangeDN", (Str(org, "legacyExchangeDN") ?? "/o=" + Cn(Dn(org.Path))) + "/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" + alias),
                 ("msExchRecipientTypeDetails", security ? 1024 : 256), ("msExchRecipientDisplayType", security ? 1073741833 : 1));
+            if (Server == CloudServer) Write(dn, ("objectSid", CloudSid(g)));
             return GroupObject(Search(dn, "(objectClass=*)", SearchScope.Base).First());
         }
 
