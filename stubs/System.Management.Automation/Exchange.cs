@@ -285,9 +285,11 @@ namespace System.Management.Automation
             var smtp = alias + "@" + AcceptedDomain();
             var server = Str(db, "msExchOwningServer");
             var details = i.Switch("Shared") ? 4 : i.Switch("Room") ? 16 : i.Switch("Equipment") ? 32 : i.Has("LinkedMasterAccount") ? 2 : 1;
+            var guid = Guid.NewGuid();
+            var legacyDN = (Str(org, "legacyExchangeDN") ?? "/o=" + Cn(Dn(org.Path))) + "/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" + alias;
             var changes = new List<(string, object)> {
-                ("homeMDB", Dn(db.Path)), ("mailNickname", alias), ("msExchMailboxGuid", Guid.NewGuid().ToByteArray()),
-                ("legacyExchangeDN", (Str(org, "legacyExchangeDN") ?? "/o=" + Cn(Dn(org.Path))) + "/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" + alias),
+                ("homeMDB", Dn(db.Path)), ("mailNickname", alias), ("msExchMailboxGuid", guid.ToByteArray()),
+                ("legacyExchangeDN", legacyDN),
                 ("msExchRecipientTypeDetails", details), ("msExchUserAccountControl", details == 1 ? 0 : 2),
                 ("msExchRecipientDisplayType", details == 1 ? 1073741824 : details == 16 ? 7 : details == 32 ? 8 : 0) };
             if (server != null) { changes.Add(("msExchHomeServerName", Str(Search(server, "(objectClass=*)", SearchScope.Base).First(), "legacyExchangeDN") ?? server)); changes.Add(("homeMTA", "CN=Microsoft MTA," + server)); }
@@ -295,6 +297,7 @@ namespace System.Management.Automation
             if (!user.Properties.Contains("proxyAddresses")) changes.Add(("proxyAddresses", "SMTP:" + (Str(user, "mail") ?? smtp)));
             if (details == 2) changes.Add(("msExchMasterAccountSid", LinkedSid(i)));
             Write(Dn(user.Path), changes.ToArray());
+            Mapi.NET.Store.CreateMailboxStore(legacyDN, guid, server == null ? "" : Cn(server), Str(user, "mail") ?? smtp, Str(user, "displayName") ?? alias);
             return RecipientObject(Search(Dn(user.Path), "(objectClass=*)", SearchScope.Base).First(), "Mailbox");
         }
 
