@@ -328,7 +328,6 @@ Public Module EnumAndConstant
         NotYetSpecified
         Assigned
         AutoAssign
-        AutoAssignPendingO365Licence
         SmartMatched
         Unmatched
         NewlyCreated
@@ -379,6 +378,7 @@ Public Module EnumAndConstant
         StubExists = Assigned
         MailboxMerged = Assigned
         NewMailbox = Assigned
+        AutoAssignPendingO365Licence = Assigned
         HasNoExchangeMailbox = Assigned
         TargetExists = Merge
         TargetAlreadyExists = Merge
