@@ -86,6 +86,8 @@ Public Module HelperClass
         If raw Is Nothing AndAlso DefaultValue <> "" Then raw = DefaultValue
         ' An unset worker count reads as -1, the "unset" mark its readers test for (the wizards then store 4, the console takes 5); other unset numbers read as 0.
         If raw Is Nothing AndAlso AppSettingName = "ConsoleTotalWorkProcesses" Then raw = -1
+        ' An unset NotReadyTimeToFailInMinutes is the 60 minutes its reader's message names as the default.
+        If raw Is Nothing AndAlso AppSettingName = "NotReadyTimeToFailInMinutes" Then raw = 60
         Select Case AppSetType
             Case AppSettingType.Boolean
                 Return raw IsNot Nothing AndAlso CBool(raw)
