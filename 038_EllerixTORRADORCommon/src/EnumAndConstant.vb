@@ -328,7 +328,6 @@ Public Module EnumAndConstant
         NotYetSpecified
         Assigned
         AutoAssign
-        AutoAssignPendingO365Licence
         SmartMatched
         Unmatched
         NewlyCreated
@@ -379,6 +378,7 @@ Public Module EnumAndConstant
         StubExists = Assigned
         MailboxMerged = Assigned
         NewMailbox = Assigned
+        AutoAssignPendingO365Licence = Assigned
         HasNoExchangeMailbox = Assigned
         TargetExists = Merge
         TargetAlreadyExists = Merge
@@ -436,8 +436,8 @@ Public Module EnumAndConstant
         CrossPremToO365 = Office365
         O365Migration = Office365
         ExchangeOnPremises_To_Office365 = Office365
-        MailContactBased
-        DirSyncBased
+        MailContactBased = Staged
+        DirSyncBased = Office365
         SharePointExchange
         TargetPreMigration
         KeepMailboxButConvertToUser
