@@ -150,26 +150,30 @@ Public Class EngineTests
         Assert.StartsWith("Failed to connect to the source Windows account. Please make sure it exists", CStr(Dat("LastErrorMessage")))
     End Sub
 
-    ' A .Cancel file beside the package, dropped once ten messages reached the target (past the engine's one-message write test), stops the copy of 1005.
-    <Fact>
-    Sub ACancelFileStopsTheDataCopy()
+    ' Provisions alice, adds `count` bulk messages to her source inbox, and drops a .Cancel file beside the package once ten
+    ' messages reached the target (past the engine's one-message write test); gives the target's message count once the worker stopped.
+    Private Function CopyAndCancel(count As Integer) As Integer
         Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
         Assert.Equal(".Provisioned", Outcome(Claim("mp")))
         Dim inbox = Mailbox("SourceOrg").GetInboxFolder()
-        For i = 1 To 1000
+        For i = 1 To count
             Dim m = inbox.NewItem(0, 0, "IPM.Note")
             m.Subject = "Bulk " & i
             m.SaveChanges()
         Next
-
         Dim target = Mailbox("TargetOrg"), worker = Claim("Provisioned")
         While target.ContentCount < 10 AndAlso Not worker.HasExited
             Threading.Thread.Sleep(10)
         End While
         File.WriteAllText(Path.Combine(Batch, "ALICE.Cancel"), "")
-
         Assert.Equal(".MigrationFailed", Outcome(worker))
-        Assert.InRange(target.ContentCount, 10, 500)
+        Return target.ContentCount
+    End Function
+
+    ' A .Cancel file beside the package, dropped once ten messages reached the target (past the engine's one-message write test), stops the copy of 1005.
+    <Fact>
+    Sub ACancelFileStopsTheDataCopy()
+        Assert.InRange(CopyAndCancel(1000), 10, 500)
         Assert.Contains("The migration was canceled", File.ReadAllText(Path.Combine(Work, "home", "Migration Logs", "Production", "Alice Able (alice@source.local).hta")))
     End Sub
 
@@ -177,21 +181,7 @@ Public Class EngineTests
     ' lacks, so each message is in the target once, and the detail log's totals count the rest as previously copied.
     <Fact>
     Sub ARestartAfterACancelCopiesOnlyTheMissingMessages()
-        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
-        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
-        Dim inbox = Mailbox("SourceOrg").GetInboxFolder()
-        For i = 1 To 60
-            Dim m = inbox.NewItem(0, 0, "IPM.Note")
-            m.Subject = "Bulk " & i
-            m.SaveChanges()
-        Next
-        Dim target = Mailbox("TargetOrg"), worker = Claim("Provisioned")
-        While target.ContentCount < 10 AndAlso Not worker.HasExited
-            Threading.Thread.Sleep(10)
-        End While
-        File.WriteAllText(Path.Combine(Batch, "ALICE.Cancel"), "")
-        Assert.Equal(".MigrationFailed", Outcome(worker))
-        Dim copied = target.ContentCount
+        Dim copied = CopyAndCancel(60)
         Assert.InRange(copied, 10, 64)
         File.Delete(Path.Combine(Batch, "ALICE.Cancel"))
         File.Move(Path.Combine(Batch, "ALICE.MigrationFailed"), Path.Combine(Batch, "ALICE.mp"))
