@@ -10,7 +10,7 @@ Namespace ExchangeAutoDiscover.Ellerix.Exchange
 
         <Serializable>
         Public Class CasInfo
-            Public RPCoverHTTPExchangeProxyServer As String = "", RPCoverHTTPProxyAuthticationMode As String = "Basic"
+            Public RPCoverHTTPExchangeProxyServer As String = "", RPCoverHTTPProxyAuthticationMode As String = "Basic", ServerName As String = "", UserDN As String = ""
         End Class
 
         Private ReadOnly _Creds As NetworkCredential
@@ -29,7 +29,8 @@ Namespace ExchangeAutoDiscover.Ellerix.Exchange
 
         Public Function GetOffice365CasInfo(Upn As String) As CasInfo
             If _Xml Is Nothing Then ResolveUser(Upn, True)
-            Return New CasInfo With {.RPCoverHTTPExchangeProxyServer = Mapi.NET.AutoDiscoverUtils.ServerExprFromADXml(_Xml)}
+            Return New CasInfo With {.RPCoverHTTPExchangeProxyServer = Mapi.NET.AutoDiscoverUtils.ServerExprFromADXml(_Xml), .ServerName = Mapi.NET.AutoDiscoverUtils.ServerFromADXml(_Xml),
+                .UserDN = Xml.Linq.XElement.Parse(_Xml).Descendants("LegacyDN").First().Value}
         End Function
     End Class
 End Namespace

@@ -166,7 +166,27 @@ namespace Mapi.NET
         public static string GetO365AutodiscoverXML(string upn, NetworkCredential creds, bool x) =>
             GetAutodiscoverXML(upn, "outlook.office365.com", creds, true, "", false, false, null) is string s && !s.StartsWith("AUTODISCOVER ERROR") ? s : throw new MapiException("Autodiscover failed for " + upn, Mapi_Error.MAPI_E_NOT_FOUND);
         public static AutoDiscoverInfo GetAutoDiscoverInfo(string address, string url, NetworkCredential creds, bool mapiHttp, string x, bool y) => AutoDiscoverInfo.FromXML(GetAutodiscoverXML(address, url, creds, mapiHttp, x, y, false, null), address, null);
-        public static object GetModernAuthToken(string upn, string account, object x) => throw new MapiException("Modern authentication is not available", Mapi_Error.MAPI_E_NO_SUPPORT);
+        public class ModernAuthToken { public string UPN { get; internal set; } public string AuthToken { get; internal set; } }
+        // A token for a tenant user whose password the tenant directory stand-in accepts on a bind (an empty password would bind anonymously).
+        public static ModernAuthToken GetModernAuthToken(string upn, string password, object x)
+        {
+            dynamic c = Activator.CreateInstance(System.Reflection.Assembly.Load("Novell.Directory.Ldap, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756").GetType("Novell.Directory.Ldap.LdapConnection"));
+            try
+            {
+                if (string.IsNullOrEmpty(password)) throw new ArgumentException("no password");
+                c.Connect(Environment.GetEnvironmentVariable("ELLERIX_TENANT_IP") ?? "127.0.0.4", int.TryParse(Environment.GetEnvironmentVariable("ELLERIX_LDAP_PORT"), out int port) ? port : 389);
+                string dn = null;
+                foreach (string nc in c.Read("", new[] { "namingContexts" }).getAttribute("namingContexts").StringValueArray)
+                {
+                    var r = c.Search(nc, 2, "(userPrincipalName=" + System.Text.RegularExpressions.Regex.Replace(upn, @"[*()\\\x00]", m => "\\" + ((int)m.Value[0]).ToString("x2")) + ")", new[] { "1.1" }, false);
+                    if (r.hasMore()) { dn = r.next().DN; break; }
+                }
+                c.Bind(3, dn ?? upn, password);
+            }
+            catch (Exception e) { throw new MapiException("Modern authentication failed for " + upn + ": " + e.Message, Mapi_Error.MAPI_E_LOGON_FAILED); }
+            finally { try { c.Disconnect(); } catch (Exception) { } }
+            return new ModernAuthToken { UPN = upn, AuthToken = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(upn)) };
+        }
 
         static string Val(string xml, string name) => XElement.Parse(xml).Descendants(name).Select(e => e.Value).FirstOrDefault() ?? "";
         public static bool ExchangeSupportsMapiHttp(string xml) => !xml.StartsWith("AUTODISCOVER ERROR") && XElement.Parse(xml).Descendants("MailStore").Any();
