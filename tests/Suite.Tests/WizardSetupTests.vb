@@ -24,8 +24,9 @@ Module WizardSteps
         Invoke(f, If(TypeOf f Is FormMigration, "btnNext_Click", "butNext_Click"), Nothing, EventArgs.Empty)
     End Sub
 
-    ' This computer joined to the target domain: its computer object, and the stand-in's DC for server-less paths (ELLERIX_DEFAULT_DC).
-    Sub JoinTarget()
+    ' Next on the target environment page with this computer joined to the target domain: its computer object, and the stand-in's
+    ' DC for server-less paths (ELLERIX_DEFAULT_DC) while the page checks.
+    Sub NextAsTargetDomainMember(f As Form)
         Dim users = Ellerix.CommonClasses.LDAP.Common.GetAdObject("LDAP://dc1.target.local/CN=Users,DC=target,DC=local", "TARGET", "Administrator", "P@ssw0rd")
         Try
             users.Children.Find("CN=" & Environment.MachineName)
@@ -36,6 +37,11 @@ Module WizardSteps
             pc.CommitChanges()
         End Try
         Environment.SetEnvironmentVariable("ELLERIX_DEFAULT_DC", "127.0.0.3")
+        Try
+            NextPage(f)
+        Finally
+            Environment.SetEnvironmentVariable("ELLERIX_DEFAULT_DC", Nothing)
+        End Try
     End Sub
 
     Function Open(Optional target As String = "Microsoft Exchange 2016", Optional lastPage As String = "pageCoexistence") As FormMigration
@@ -59,12 +65,7 @@ Module WizardSteps
                 Creds(f, "credsTargetMapi", "TARGET")
             End If
             If lastPage = "pageTargetEnvironment" Then Return f
-            JoinTarget()
-            Try
-                NextPage(f)
-            Finally
-                Environment.SetEnvironmentVariable("ELLERIX_DEFAULT_DC", Nothing)
-            End Try
+            NextAsTargetDomainMember(f)
             If lastPage = "pageCoexistence" Then Return f
             NextPage(f)
         End Using
@@ -194,12 +195,7 @@ Public Class WizardSetupTests
     <Fact>
     Sub OnPremisesTargetCredentialsRecordThisHostAndFindTheExchangeServer()
         Using f = Open(lastPage:="pageTargetEnvironment"), go As New DialogAnswerer("Continue")
-            JoinTarget()
-            Try
-                NextPage(f)
-            Finally
-                Environment.SetEnvironmentVariable("ELLERIX_DEFAULT_DC", Nothing)
-            End Try
+            NextAsTargetDomainMember(f)
             Assert.Equal("pageCoexistence", Page(f))
             Assert.Equal("EX1", Pack(f).TargetEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost.ServerName)
             Dim host = Find("target", "TARGET", "(&(objectClass=msExchStorageGroup)(cn=Mailbox Migration Manager))")
@@ -395,12 +391,7 @@ Public Class WizardLightTests
             NextPage(f)
             Creds(f, "credsTargetAD", "TARGET", "dc1.target.local")
             Creds(f, "credsTargetMapi", "TARGET")
-            JoinTarget()
-            Try
-                NextPage(f)
-            Finally
-                Environment.SetEnvironmentVariable("ELLERIX_DEFAULT_DC", Nothing)
-            End Try
+            NextAsTargetDomainMember(f)
             Assert.Equal("pageSourceSelections", Page(f))
             Import(f, "Alice Able")
             MoveTo(f, "pageTargetMatching")
