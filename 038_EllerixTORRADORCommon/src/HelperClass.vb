@@ -75,6 +75,11 @@ Public Module HelperClass
         Return If(LocalMachine, Microsoft.Win32.Registry.LocalMachine, Microsoft.Win32.Registry.CurrentUser)
     End Function
 
+    ' What an unset setting reads as where its readers expect more than the type's empty value (other unset numbers read as 0):
+    ' the worker count's -1 is the "unset" mark its readers test for (the wizards then store 4, the console takes 5);
+    ' NotReadyTimeToFailInMinutes is the 60 minutes its reader's message names as the default.
+    Private ReadOnly UnsetValues As New Dictionary(Of String, Object) From {{"ConsoleTotalWorkProcesses", -1}, {"NotReadyTimeToFailInMinutes", 60}}
+
     Public Function ObtainAppSetting(AppSettingName As String, Optional AppSetType As AppSettingType = AppSettingType.Control, Optional Section As String = "Control", Optional LocalMachine As Boolean = False, Optional DefaultValue As String = "") As Object
         Dim raw As Object = Nothing
         If AppSetType <> AppSettingType.Registry Then raw = ConfigurationManager.AppSettings(AppSettingName)
@@ -84,10 +89,7 @@ Public Module HelperClass
             End Using
         End If
         If raw Is Nothing AndAlso DefaultValue <> "" Then raw = DefaultValue
-        ' An unset worker count reads as -1, the "unset" mark its readers test for (the wizards then store 4, the console takes 5); other unset numbers read as 0.
-        If raw Is Nothing AndAlso AppSettingName = "ConsoleTotalWorkProcesses" Then raw = -1
-        ' An unset NotReadyTimeToFailInMinutes is the 60 minutes its reader's message names as the default.
-        If raw Is Nothing AndAlso AppSettingName = "NotReadyTimeToFailInMinutes" Then raw = 60
+        If raw Is Nothing AndAlso UnsetValues.ContainsKey(AppSettingName) Then raw = UnsetValues(AppSettingName)
         Select Case AppSetType
             Case AppSettingType.Boolean
                 Return raw IsNot Nothing AndAlso CBool(raw)
