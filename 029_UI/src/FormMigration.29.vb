@@ -1101,9 +1101,7 @@ Partial Public Class FormMigration
                     ' Next clicks on this page skip the whole query.
                     If Me.migrationPack.IsOffice365BasedTarget AndAlso migrationPack.TargetOffice365Info.JumpMailbox.AutoDiscoverInfo Is Nothing Then
 
-                        Dim defaultAccount As String = "PASSWORD_PREFIX_PLACEHOLDER"
-
-                        Dim command As String = "get-OrganizationConfig | select guid"
+                        Dim command As String = "get-OrganizationConfig | select -expandproperty guid"
                         Dim output = Ellerix365Proxy.ProxyClient.CallExchangePowershellScript(Ellerix365Proxy.ExchSessionID, command, True)
 
                         Dim orgGuid As Guid
@@ -1118,7 +1116,7 @@ Partial Public Class FormMigration
                         End If
                         'Guids are 16 bytes long, we're only using 8.....
 
-                        defaultAccount &= Encoding.Default.GetString((From b As Byte In orgGuid.ToByteArray() Select If(b < 33, CByte(b + 33), If(b > 127, CByte(b \ 2), b))).ToArray(), 0, 8).Replace(vbNullChar, "!").Replace(Chr(127), "?").Replace("'", "&").Replace("""", "#").Replace("`", "T")
+                        Dim defaultAccount As String = PowershellProxyInstance.Office365CalculatedPassword(orgGuid)
 
                         ' The alternate password form is used only when the per-user Control key
                         ' holds UseAlternateO365CalculatedPassword as true. If the key is missing,

@@ -112,7 +112,7 @@ Partial Public Class FormMigration
                             End Using
                         Else
                             Using sourceEntry_SourceMailStoreDirEnt As DirectoryServices.DirectoryEntry = Common.CloneDirEntry(sourceBrowser._PublicItems.RootEntry, sourceEntry.SourceRecipient.SourceMailStoreDN, String.Empty)
-                                Dim migwizSystemMailboxDetails As Utilities.SystemMailboxDetails = Utilities.SystemMailboxDetailsFromDatabase(sourceEntry_SourceMailStoreDirEnt, migrationPack.IsOffice365BasedTarget)
+                                Dim migwizSystemMailboxDetails As Utilities.SystemMailboxDetails = Utilities.SystemMailboxDetailsFromDatabase(sourceEntry_SourceMailStoreDirEnt, migrationPack.IsOffice365BasedSource)
                                 ' A reported error is rethrown so the inner handler below stops
                                 ' the whole rebuild.
                                 If migwizSystemMailboxDetails.HadError Then

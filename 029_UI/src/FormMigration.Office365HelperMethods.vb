@@ -289,13 +289,7 @@ Partial Public Class FormMigration
             'Ok, found a license to assign - now create the MSOL User.
             Dim upn As String = EnumAndConstant.Office365JumpMailboxUserName & "@" & GetInitialOffice365Domain()
             Dim displayname = EnumAndConstant.Office365JumpMailboxDisplayName
-            Dim pw = "PASSWORD_PREFIX"
-            ' Only the first 8 of the GUID's 16 bytes are used, and each byte is pushed into the
-            ' printable range 33 to 127: bytes under 33 gain 33 (10 becomes 43) and bytes over 127
-            ' are halved (200 becomes 100). The replacements then remove the single quote, double
-            ' quote and backtick, which delimit or escape PowerShell strings.
-            pw &= System.Text.Encoding.Default.GetString(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID).ToByteArray().Select(Function(__) CByte(If(__ < 33, __ + 33, If(__ > 127, __ \ 2, __)))).ToArray(), 0, 8).Replace(vbNullChar, "!"). _
-                Replace(Chr(127), "?").Replace("'", "&").Replace(Chr(34), "#").Replace(Chr(96), "T")
+            Dim pw = PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID))
             ' The alternate password form is opt-in per user through this registry value. If the
             ' key or value is missing, pw is left as calculated above.
             Using hkcu As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\Control")
