@@ -102,11 +102,14 @@ Public Class ConsoleBatch
     End Sub
 
     ' Runs a test on its own UI thread, as the console runs on the main thread of its own process (its Load
-    ' names that thread, which can be done once per thread).
+    ' names that thread, which can be done once per thread). That thread is the only one that pumps: two
+    ' threads reading one X connection crash in Xlib or hang waiting for an event the other one took.
     Public Shared Sub Run(body As Action)
         Dim err As Exception = Nothing
         Dim t As New Thread(Sub()
                                 Try
+                                    WindowsFormsSynchronizationContext.AutoInstall = False
+                                    SynchronizationContext.SetSynchronizationContext(New ThreadContext)
                                     body()
                                 Catch ex As Exception
                                     err = ex
@@ -114,12 +117,28 @@ Public Class ConsoleBatch
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        ' Mono posts every thread's background-worker progress to the first UI thread: keep pumping it.
-        Do Until t.Join(20)
-            Application.DoEvents()
-        Loop
+        t.Join()
         If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
     End Sub
+
+    ' Mono's WindowsFormsSynchronizationContext posts every thread's background-worker progress to the first
+    ' UI thread; this one posts it to the thread that made it, which owns the console.
+    Private Class ThreadContext
+        Inherits SynchronizationContext
+        Private ReadOnly _target As New Control
+
+        Public Sub New()
+            _target.CreateControl()
+        End Sub
+
+        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+            _target.BeginInvoke(d, state)
+        End Sub
+
+        Public Overrides Sub Send(d As SendOrPostCallback, state As Object)
+            _target.Invoke(d, state)
+        End Sub
+    End Class
 
     Public Shared Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
         Dim till = Now.AddSeconds(seconds)
