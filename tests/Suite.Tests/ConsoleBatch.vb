@@ -118,6 +118,9 @@ Public Class ConsoleBatch
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         t.Join()
+        ' A closed console's CPU sampler ends after its half-second sleep; one still asleep when the runner exits is
+        ' aborted, and its handler appends to UnhandledExceptions.txt (two at once fail the run) and opens a box.
+        Thread.Sleep(1000)
         If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
     End Sub
 
