@@ -296,9 +296,10 @@ Partial Public Class FrmNewConsole
         Return System.IO.Directory.GetFiles(Workingpath, "*.ProvisioningCompleted").Length
     End Function
     Private Function GetPendingCount() As Integer
-        ' Pending is the sum of Provisioned, .mp and .processing files, so it overlaps
-        ' GetPendingOnlyCount and GetActiveCount.
-        Return System.IO.Directory.GetFiles(Workingpath, "*.Provisioned").Length + System.IO.Directory.GetFiles(Workingpath, "*.mp").Length + System.IO.Directory.GetFiles(Workingpath, "*.Processing").Length
+        ' Pending is the sum of Provisioned, .mp, claimed (.NextItem) and .processing files, so it
+        ' overlaps GetPendingOnlyCount and GetActiveCount. A package claimed by a worker that has not
+        ' started yet is still pending: the dispatcher must not stop on it.
+        Return System.IO.Directory.GetFiles(Workingpath, "*.Provisioned").Length + System.IO.Directory.GetFiles(Workingpath, "*.mp").Length + System.IO.Directory.GetFiles(Workingpath, "*.NextItem").Length + System.IO.Directory.GetFiles(Workingpath, "*.Processing").Length
     End Function
     Private Function GetBackfillReadyCount() As Integer
         Return System.IO.Directory.GetFiles(Workingpath, "*.StageOneCompleted").Length

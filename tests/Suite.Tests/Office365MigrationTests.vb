@@ -7,8 +7,8 @@ Imports UI
 Imports Xunit
 
 ' A batch to the Office 365 tenant stand-in written by the wizard (Office 365 target credentials, a tenant user chosen as the match,
-' a licence from the licence chooser, the service accounts applied) and run by the worker as the console starts it: the tenant user
-' gets its mailbox and the source's message, and a mailbox event script sees the tenant user and the Office 365 runner.
+' a licence from the licence chooser, the service accounts applied) and run by the console: the tenant user gets its mailbox
+' and the source's message, and a mailbox event script sees the tenant user and the Office 365 runner.
 Public Class Office365MigrationTests
     Implements IClassFixture(Of ProxyFixture)
     Public Sub New(p As ProxyFixture)
@@ -82,17 +82,14 @@ Public Class Office365MigrationTests
         ev.AppVariables.Add("o365exo", "runner", Nothing, "EllerixEXOProxyScriptRunner", ScriptingLevels.Advanced)
         ev.AppVariables.Add("cancelMigration", "cancel", False, "bool", ScriptingLevels.Low)
         Call New ctlScriptPicker With {.ScriptPackageIdentifier = "TORRADOR", .PersistedStorageFileLocation = Path.Combine(batch, "EventScripts.sdf"), .DesignerEventsList = New BindingList(Of ScriptEvent) From {ev}}.SaveScripts()
-        ' The provisioning pass, the data pass (which grants the service account access and queues the package again), and the copy.
+        ' The console (at the concurrency the wizard set, one) runs the provisioning pass, the data pass (which grants the service
+        ' account access and queues the package again) and the copy.
         Dim key = Path.GetFileNameWithoutExtension(Directory.GetFiles(batch, "*.mp").Single)
-        For Each queued In {key & ".mp", key & ".Provisioned", "zzz_" & key & ".mp"}
-            Dim item = Path.Combine(batch, Path.ChangeExtension(queued, ".NextItem"))
-            File.Move(Path.Combine(batch, queued), item)
-            Dim psi As New ProcessStartInfo("mono", $"bin/MigrationManagerProcess.exe ""$$={item}""") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Office365MigrationTests).Assembly.Location), ".."))}
-            psi.EnvironmentVariables("MONO_IOMAP") = "all"
-            Using w = Process.Start(psi)
-                Assert.True(w.WaitForExit(240000))
-            End Using
-        Next
+        Dim console = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")}"" ""$$={batch}""") With {.UseShellExecute = False})
+        ConsoleBatch.WaitFor(Function() File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")) OrElse Directory.GetFiles(batch, "*.*Failed*").Any, 300)
+        console.Kill()
+        console.WaitForExit()
+        Ellerix.TORRADORCommon.HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 0)
         Assert.True(File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")))
         Dim inbox = Mailbox("TNTEX01", "/o=TenantOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=gina").GetInboxFolder()
         Assert.Contains("Tenant bound", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
