@@ -1,8 +1,5 @@
-Imports System.ComponentModel
 Imports System.IO
 Imports Ellerix.TORRADORCommon.DomainObjects
-Imports PowershellScriptExcecutor
-Imports PowershellScriptingConfigurator
 Imports UI
 Imports Xunit
 
@@ -44,7 +41,7 @@ Public Class Office365MigrationTests
             m.Subject = "Tenant bound"
             m.SaveChanges()
             MoveTo(f, "pageTargetMatching")
-            ConsoleBatch.WaitFor(Function() Not Field(Of BackgroundWorker)(f, "_BgwOffice365UserCollection").IsBusy, 60)
+            ConsoleBatch.WaitFor(Function() Not Field(Of System.ComponentModel.BackgroundWorker)(f, "_BgwOffice365UserCollection").IsBusy, 60)
             Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
             Dim tm = Field(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "_tabMatchedRecipients")
             tm.SelectedTab = tm.Tabs(1)
@@ -76,12 +73,7 @@ Public Class Office365MigrationTests
         End Using
         licence.Dispose()
 
-        Dim ev As New ScriptEvent With {.EventName = "Before mailbox", .EventID = "PreMailboxStart", .EventDescription = "", .EventEnabled = True, .AppVariables = New ScriptVariableCollection,
-                                        .EventScript = "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Gina Gray'; if (-not $o365exo) { $cancelMigration = $true }"}
-        ev.AppVariables.Add("dstMbxInfo", "target mailbox", Nothing, "Hashtable", ScriptingLevels.Low)
-        ev.AppVariables.Add("o365exo", "runner", Nothing, "EllerixEXOProxyScriptRunner", ScriptingLevels.Advanced)
-        ev.AppVariables.Add("cancelMigration", "cancel", False, "bool", ScriptingLevels.Low)
-        Call New ctlScriptPicker With {.ScriptPackageIdentifier = "TORRADOR", .PersistedStorageFileLocation = Path.Combine(batch, "EventScripts.sdf"), .DesignerEventsList = New BindingList(Of ScriptEvent) From {ev}}.SaveScripts()
+        EngineTests.SaveMailboxEventScript(batch, "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Gina Gray'; if (-not $o365exo) { $cancelMigration = $true }")
         ' The console (at the concurrency the wizard set, one) runs the provisioning pass, the data pass (which grants the service
         ' account access and queues the package again) and the copy.
         Dim key = Path.GetFileNameWithoutExtension(Directory.GetFiles(batch, "*.mp").Single)
