@@ -170,21 +170,14 @@ namespace Mapi.NET
         // A token for a tenant user whose password the tenant directory stand-in accepts on a bind (an empty password would bind anonymously).
         public static ModernAuthToken GetModernAuthToken(string upn, string password, object x)
         {
-            dynamic c = Activator.CreateInstance(System.Reflection.Assembly.Load("Novell.Directory.Ldap, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756").GetType("Novell.Directory.Ldap.LdapConnection"));
             try
             {
                 if (string.IsNullOrEmpty(password)) throw new ArgumentException("no password");
-                c.Connect(Environment.GetEnvironmentVariable("ELLERIX_TENANT_IP") ?? "127.0.0.4", int.TryParse(Environment.GetEnvironmentVariable("ELLERIX_LDAP_PORT"), out int port) ? port : 389);
-                string dn = null;
-                foreach (string nc in c.Read("", new[] { "namingContexts" }).getAttribute("namingContexts").StringValueArray)
-                {
-                    var r = c.Search(nc, 2, "(userPrincipalName=" + System.Text.RegularExpressions.Regex.Replace(upn, @"[*()\\\x00]", m => "\\" + ((int)m.Value[0]).ToString("x2")) + ")", new[] { "1.1" }, false);
-                    if (r.hasMore()) { dn = r.next().DN; break; }
-                }
-                c.Bind(3, dn ?? upn, password);
+                string host = "://" + (Environment.GetEnvironmentVariable("ELLERIX_TENANT_IP") ?? "127.0.0.4") + ":" + (int.TryParse(Environment.GetEnvironmentVariable("ELLERIX_LDAP_PORT"), out int port) ? port : 389);
+                var user = new System.DirectoryServices.DirectorySearcher(new System.DirectoryServices.DirectoryEntry("GC" + host), "(userPrincipalName=" + System.Text.RegularExpressions.Regex.Replace(upn, @"[*()\\\x00]", m => "\\" + ((int)m.Value[0]).ToString("x2")) + ")").FindOne() ?? throw new ArgumentException("no tenant user");
+                new System.DirectoryServices.DirectoryEntry("LDAP" + host + "/RootDSE", (string)user.Properties["distinguishedName"][0], password).RefreshCache();
             }
             catch (Exception e) { throw new MapiException("Modern authentication failed for " + upn + ": " + e.Message, Mapi_Error.MAPI_E_LOGON_FAILED); }
-            finally { try { c.Disconnect(); } catch (Exception) { } }
             return new ModernAuthToken { UPN = upn, AuthToken = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(upn)) };
         }
 
