@@ -79,7 +79,7 @@ Public Class Office365MigrationTests
         Dim key = Path.GetFileNameWithoutExtension(Directory.GetFiles(batch, "*.mp").Single)
         Dim console = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")}"" ""$$={batch}""") With {.UseShellExecute = False})
         ConsoleBatch.WaitFor(Function() File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")) OrElse Directory.GetFiles(batch, "*.*Failed*").Any, 300)
-        console.Kill()
+        If Not console.HasExited Then console.Kill()
         console.WaitForExit()
         Ellerix.TORRADORCommon.HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 0)
         Assert.True(File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")))
