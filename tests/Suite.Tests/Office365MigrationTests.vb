@@ -7,8 +7,15 @@ Imports Xunit
 ' a licence from the licence chooser, the service accounts applied) and run by the console: the tenant user gets its mailbox
 ' and the source's message, and a mailbox event script sees the tenant user and the Office 365 runner.
 Public Class Office365MigrationTests
-    Implements IClassFixture(Of ProxyFixture)
+    Implements IClassFixture(Of ProxyFixture), IDisposable
     Public Sub New(p As ProxyFixture)
+    End Sub
+
+    ' The migration changed the source, target and tenant directories: the next classes start from the seed.
+    Sub Dispose() Implements IDisposable.Dispose
+        Using reset = Process.Start(New ProcessStartInfo("bash", "stubs/directory/directory.sh reset") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Office365MigrationTests).Assembly.Location), ".."))})
+            reset.WaitForExit()
+        End Using
     End Sub
 
     <Fact>
