@@ -53,6 +53,11 @@ Public Class ConsoleBatch
         End Using
     End Sub
 
+    ' MigConsole.exe started in its own process on a batch folder, as "MigConsole.exe $$=<folder>".
+    Public Shared Function StartConsole(folder As String) As Process
+        Return Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")}"" ""$$={folder}""") With {.UseShellExecute = False})
+    End Function
+
     Public Function Files() As String()
         Return Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
     End Function

@@ -42,8 +42,7 @@ Public Class ConsoleTests
     Sub DispatchesMailboxesToWorkersWithinTheConcurrencyAndShowsTheirOutcomes()
         HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 2)
         Using b As New ConsoleBatch(False, "ALICE.mp", "BOB.mp")
-            Dim exe = Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")
-            Dim console = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" ""$$={b.Folder}""") With {.UseShellExecute = False})
+            Dim console = ConsoleBatch.StartConsole(b.Folder)
             Dim most = 0
             Dim done = ConsoleBatch.WaitFor(Function()
                                                 Dim files = b.Files
@@ -74,8 +73,7 @@ Public Class ConsoleTests
     Sub KeepsDispatchingQueuedMailboxesPastTheConcurrencyLimit()
         HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 1)
         Using b As New ConsoleBatch(False, "ALICE.Provisioned", "BOB.Provisioned")
-            Dim exe = Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")
-            Dim console = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" ""$$={b.Folder}""") With {.UseShellExecute = False})
+            Dim console = ConsoleBatch.StartConsole(b.Folder)
             Dim done = ConsoleBatch.WaitFor(Function() Not b.Files.Any(Function(n) n.EndsWith(".Provisioned") OrElse n.EndsWith(".NextItem") OrElse n.EndsWith(".Processing")), 120)
             console.Kill()
             console.WaitForExit()
@@ -93,7 +91,7 @@ Public Class ConsoleTests
             Dim worker = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(bin, "MigrationManagerProcess.exe")}"" ""$$={Path.Combine(b.Folder, "BOB.NextItem")}""") With {.UseShellExecute = False})
             Process.Start("kill", "-STOP " & worker.Id).WaitForExit()
             b.Dat("BOB", "ProcessPID", worker.Id)
-            Dim console = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(bin, "MigConsole.exe")}"" ""$$={b.Folder}""") With {.UseShellExecute = False})
+            Dim console = ConsoleBatch.StartConsole(b.Folder)
             Dim requeued = ConsoleBatch.WaitFor(Function() Not b.Files.Contains("BOB.NextItem"), 15)
             console.Kill()
             worker.Kill()

@@ -84,7 +84,7 @@ Public Class Office365MigrationTests
         ' The console (at the concurrency the wizard set, one) runs the provisioning pass, the data pass (which grants the service
         ' account access and queues the package again) and the copy.
         Dim key = Path.GetFileNameWithoutExtension(Directory.GetFiles(batch, "*.mp").Single)
-        Dim console = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")}"" ""$$={batch}""") With {.UseShellExecute = False})
+        Dim console = ConsoleBatch.StartConsole(batch)
         ConsoleBatch.WaitFor(Function() File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")) OrElse Directory.GetFiles(batch, "*.*Failed*").Any, 300)
         If Not console.HasExited Then console.Kill()
         console.WaitForExit()
