@@ -199,8 +199,9 @@ namespace System.Management.Automation
             var primary = proxies.FirstOrDefault(p => p.StartsWith("SMTP:", StringComparison.Ordinal))?.Substring(5) ?? Str(r, "mail");
             int.TryParse(Str(r, "msExchRecipientTypeDetails"), out var details);
             var mailbox = Val(r, "homeMDB") != null;
+            var server = Str(r, "msExchHomeServerName");
             o.Note("Identity", Dn(r.Path)).Note("Id", Cn(Dn(r.Path))).Note("EmailAddresses", proxies).Note("PrimarySmtpAddress", primary)
-             .Note("Database", Cn(Str(r, "homeMDB"))).Note("ServerLegacyDN", Str(r, "msExchHomeServerName")).Note("ServerName", Str(r, "msExchHomeServerName")?.Split('=').Last().ToLowerInvariant()).Note("IsMailboxEnabled", mailbox).Note("ExchangeGuid", GuidOf(r, "msExchMailboxGuid") ?? Guid.Empty)
+             .Note("Database", Cn(Str(r, "homeMDB"))).Note("ServerLegacyDN", server).Note("ServerName", server?.Split('=').Last().ToLowerInvariant()).Note("IsMailboxEnabled", mailbox).Note("ExchangeGuid", GuidOf(r, "msExchMailboxGuid") ?? Guid.Empty)
              .Note("HiddenFromAddressListsEnabled", string.Equals(Str(r, "msExchHideFromAddressLists"), "TRUE", StringComparison.OrdinalIgnoreCase))
              .Note("RecipientType", mailbox ? "UserMailbox" : Val(r, "targetAddress") != null ? "MailUser" : "User")
              .Note("RecipientTypeDetails", details == 4 ? "SharedMailbox" : details == 16 ? "RoomMailbox" : details == 32 ? "EquipmentMailbox" : details == 2 ? "LinkedMailbox" : mailbox ? "UserMailbox" : Val(r, "targetAddress") != null ? "MailUser" : "User")
