@@ -88,7 +88,7 @@ Public Module EnumAndConstant
     Public Const Props_ResetExchange As String = "homeMDB,homeMTA,msExchHomeServerName,mDBUseDefaults,msExchMailboxGuid,msExchMailboxSecurityDescriptor,msExchRecipientTypeDetails,msExchRecipientDisplayType,msExchVersion,mailNickname,legacyExchangeDN,proxyAddresses,textEncodedORAddress,targetAddress,showInAddressBook,mail"
     Public Const Props_ContactDefaultDisplay As String = "displayName,givenName,sn,initials,title,department,company,physicalDeliveryOfficeName,telephoneNumber,mobile,facsimileTelephoneNumber,streetAddress,l,st,postalCode,co"
     Public Const Props_E55ContactDefaultDisplay As String = "cn:displayName,Given-Name:givenName,Surname:sn,Initials:initials,Title:title,Department:department,Company:company,Physical-Delivery-Office-Name:physicalDeliveryOfficeName,Telephone-Number:telephoneNumber"
-    Public Const Const_MsExchangePoliciesExcludedGUID As String = "{26491cfc-9e50-4857-861b-0cb8df22b5d7}"
+    Public Const Const_MsExchangePoliciesExcludedGUID As String = "{26491CFC-9E50-4857-861B-0CB8DF22B5D7}"
     Public Const Const_SystemDirectoryServicesPropertyValueCollection As String = "System.DirectoryServices.PropertyValueCollection"
     Public Const DefaultPasswordCreatedAccounts As String = "P@ssw0rd-Migrated1"
     Public Const MatchUsersDataSetName As String = "MatchUsers"

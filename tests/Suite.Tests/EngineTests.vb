@@ -97,10 +97,12 @@ Public Class EngineTests
 
     ' The target account has no mailbox: the provisioning pass mailbox-enables it and is recorded in the package's .dat, so the
     ' next pass copies the data and the source's sending size limit (the package's "copy from source" choice); the source account
-    ' is left marked as migrated.
+    ' is left marked as migrated, and the rollback utility then finds it and puts its addresses back.
     <Fact>
     Sub ACrossOrgMigrationMailboxEnablesTheTargetAndCopiesTheMailbox()
         Dim target = Entry(TgtDN), source = Entry(SrcDN)
+        Dim addresses = Function(e As DirectoryServices.DirectoryEntry) {"mailNickname", "mail", "legacyExchangeDN", "proxyAddresses", "msExchPoliciesExcluded"}.Select(Function(a) String.Join("|", Common.GetStringArray(e, a))).ToArray()
+        Dim before = addresses(source)
         For Each a In {"homeMDB", "homeMTA", "msExchHomeServerName", "msExchMailboxGuid", "legacyExchangeDN", "msExchRecipientTypeDetails", "msExchRecipientDisplayType", "msExchVersion", "mail", "mailNickname", "proxyAddresses", "showInAddressBook"}
             target.Properties(a).Clear()
         Next
@@ -122,6 +124,14 @@ Public Class EngineTests
         source = Entry(SrcDN)
         Assert.Equal("MIG$alice", Common.GetStringProp(source, "mailNickname"))
         Assert.Contains("MIGRATED:" & TgtDN, Common.GetStringArray(source, "proxyAddresses"))
+
+        Dim f As New ellerix.utils.FrmRollBack
+        Try
+            Assert.Contains("Completed rollback of mailbox Alice Able - " & SrcDN, File.ReadAllText(RollbackTests.SearchAndRollBack(f, SrcDN, SrcDN & "|InterOrg")))
+        Finally
+            f.Close()
+        End Try
+        Assert.Equal(before, addresses(Entry(SrcDN)))
     End Sub
 
     ' The target keeps its mailbox (the same mailbox GUID) and what it held; the source data is added to it.

@@ -31,9 +31,9 @@ proxyAddresses: SMTP:{nick}.HasBeenMigratedTo.Exchange2016@source.local
 "
     End Function
 
-    ' Searches the source org with the form, checks that the accounts under Ou it lists are the expected ones ("<DN>|<type>"), selects them
+    ' Searches the source org with the form, checks that the accounts under `under` it lists are the expected ones ("<DN>|<type>"), selects them
     ' and rolls them back (answering Yes); returns the rollback log's path.
-    Private Shared Function SearchAndRollBack(f As ellerix.utils.FrmRollBack, ParamArray expected() As String) As String
+    Friend Shared Function SearchAndRollBack(f As ellerix.utils.FrmRollBack, under As String, ParamArray expected() As String) As String
         Dim creds = Field(Of Ellerix.Components.ADCredentialSelector)(f, "_creds2000"), list = Field(Of UltraListView)(f, "_RollBackObjects")
         Dim items = Field(Of Control)(f, "_GBMain_Items")
         f.Show()
@@ -44,7 +44,7 @@ proxyAddresses: SMTP:{nick}.HasBeenMigratedTo.Exchange2016@source.local
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
-        Dim mine = Function() list.Items.Cast(Of UltraListViewItem).Where(Function(i) i.Key.EndsWith(Ou)).ToList()
+        Dim mine = Function() list.Items.Cast(Of UltraListViewItem).Where(Function(i) i.Key.EndsWith(under)).ToList()
         Assert.Equal(expected, mine().Select(Function(i) i.Key & "|" & i.SubItems("Type").Value).OrderBy(Function(s) s).ToArray())
 
         For Each i In mine()
@@ -80,7 +80,7 @@ otherMailbox:: {Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("RBSIAB:" & g
 otherMailbox: EOR:TRUE") & Migrated("Rae Two", "rb2", "$MIGRATED", "otherMailbox: RBHFAL:True
 otherMailbox: SRCGUID:11111111-2222-3333-4444-555555555555"))
 
-            logFile = SearchAndRollBack(f, "CN=Rae One," & Ou & "|InterOrg", "CN=Rae Two," & Ou & "|InterOrg")
+            logFile = SearchAndRollBack(f, Ou, "CN=Rae One," & Ou & "|InterOrg", "CN=Rae Two," & Ou & "|InterOrg")
             Assert.Contains("Completed rollback of mailbox Rae Two - CN=Rae Two," & Ou, File.ReadAllText(logFile))
 
             Assert.Equal("SMTP:rb1@source.local|smtp:rb1.alt@source.local", Read("Rae One", "proxyAddresses"))
@@ -115,7 +115,7 @@ ou: RollbackTest
 
 " & Migrated("Rae Three", "rb3", "MIGRATED", "otherMailbox: RBHFAL:False
 otherMailbox: EOR:TRUE"))
-            logFile = SearchAndRollBack(f, "CN=Rae Three," & Ou & "|InterOrg")
+            logFile = SearchAndRollBack(f, Ou, "CN=Rae Three," & Ou & "|InterOrg")
 
             Assert.Equal("512", Read("Rae Three", "userAccountControl"))
             Assert.Equal("EOR:FALSE|RBHFAL:False", Read("Rae Three", "otherMailbox"))
