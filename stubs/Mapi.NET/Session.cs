@@ -22,13 +22,13 @@ namespace Mapi.NET
         public COM.IMAPISession IMapiSession => this;
         public string GETLASTERROR() => lastError;
 
-        // Logon succeeds when the profile's mailbox has a store on the profile's server
+        // Logon succeeds when the profile's mailbox has a store on the profile's server (by name or address)
         // (a server's System Attendant needs only some store on that server).
         public HResult Logon(MapiLogonFlags flags)
         {
             var e = Disk.Find(Profile.MailboxDN) ?? Disk.Find(Profile.Smtp);
-            var ok = e != null ? Disk.SameServer(e[1], Profile.Server) || Profile.Server == ""
-                : (Profile.MailboxDN ?? "").EndsWith("/cn=Microsoft System Attendant", StringComparison.OrdinalIgnoreCase) && Disk.Entries().Any(x => Disk.SameServer(x[1], Profile.Server));
+            var ok = e != null ? Disk.OnServer(e, Profile.Server) || Profile.Server == ""
+                : (Profile.MailboxDN ?? "").EndsWith("/cn=Microsoft System Attendant", StringComparison.OrdinalIgnoreCase) && Disk.Entries().Any(x => Disk.OnServer(x, Profile.Server));
             lastError = ok ? "" : $": no mailbox {Profile.MailboxDN} on server {Profile.Server}";
             LoggedOn = ok;
             return new HResult { Code = ok ? 0 : (int)Mapi_Error.MAPI_E_LOGON_FAILED };
@@ -41,7 +41,7 @@ namespace Mapi.NET
         {
             Check();
             var e = Disk.Find(mailbox) ?? throw MapiException.NotFound("Mailbox " + mailbox);
-            return Disk.SameServer(e[1], server) ? new Store(this, e) : throw new MapiException($"Mailbox {mailbox} is not on server {server}", Mapi_Error.MAPI_E_LOGON_FAILED);
+            return Disk.OnServer(e, server) ? new Store(this, e) : throw new MapiException($"Mailbox {mailbox} is not on server {server}", Mapi_Error.MAPI_E_LOGON_FAILED);
         }
         public Store OpenExchangeMailbox(string mailbox, string autoDiscoverHost, NetworkCredential creds, PR_PROFILE_OPEN_FLAGS profileFlags, OpenMsgStoreFlags storeFlags, object x, bool y)
         {
@@ -145,7 +145,7 @@ namespace Mapi.NET.Utils
 
 namespace Mapi.NET
 {
-    // Autodiscover answers come from the store index; Outlook facts from MAPI_OUTLOOK_VERSION (default 16.0.0.0).
+    // Autodiscover answers come from the store index (and the directories, see Disk.Find); Outlook facts from MAPI_OUTLOOK_VERSION (default 16.0.0.0).
     public static class AutoDiscoverUtils
     {
         public static Tuple<string, Version> OutlookExe => Tuple.Create("OUTLOOK.EXE", new Version(Environment.GetEnvironmentVariable("MAPI_OUTLOOK_VERSION") is string v && v.Length > 0 ? v : "16.0.0.0"));
@@ -158,9 +158,10 @@ namespace Mapi.NET
         {
             var e = Disk.Find(address);
             if (e == null) return "AUTODISCOVER ERROR: no mailbox for " + address;
-            var proto = new XElement("Account", new XElement("Protocol", new XElement("Type", "EXCH"), new XElement("Server", e[1]), new XElement("ServerDN", "")),
-                new XElement("Protocol", new XElement("Type", "EXPR"), new XElement("Server", e[1])));
-            if (mapiHttp) proto.Add(new XElement("Protocol", new XAttribute("Type", "mapiHttp"), new XElement("MailStore", new XElement("InternalUrl", $"https://{e[1]}/mapi/emsmdb/?MailboxId={e[3]}"), new XElement("ExternalUrl", $"https://{e[1]}/mapi/emsmdb/?MailboxId={e[3]}"))));
+            var host = e.Length > 6 && e[6] != "" ? e[6] : e[1]; // the server's address where the store index knows it
+            var proto = new XElement("Account", new XElement("Protocol", new XElement("Type", "EXCH"), new XElement("Server", host), new XElement("ServerDN", "")),
+                new XElement("Protocol", new XElement("Type", "EXPR"), new XElement("Server", host)));
+            if (mapiHttp) proto.Add(new XElement("Protocol", new XAttribute("Type", "mapiHttp"), new XElement("MailStore", new XElement("InternalUrl", $"https://{host}/mapi/emsmdb/?MailboxId={e[3]}"), new XElement("ExternalUrl", $"https://{host}/mapi/emsmdb/?MailboxId={e[3]}"))));
             return new XElement("Autodiscover", new XElement("Response", new XElement("User", new XElement("DisplayName", e[5]), new XElement("LegacyDN", e[2]), new XElement("AutoDiscoverSMTPAddress", e[4])), proto)).ToString();
         }
         public static string GetO365AutodiscoverXML(string upn, NetworkCredential creds, bool x) =>
@@ -173,8 +174,8 @@ namespace Mapi.NET
             try
             {
                 if (string.IsNullOrEmpty(password)) throw new ArgumentException("no password");
-                string host = "://" + (Environment.GetEnvironmentVariable("ELLERIX_TENANT_IP") ?? "127.0.0.4") + ":" + (int.TryParse(Environment.GetEnvironmentVariable("ELLERIX_LDAP_PORT"), out int port) ? port : 389);
-                var user = new System.DirectoryServices.DirectorySearcher(new System.DirectoryServices.DirectoryEntry("GC" + host), "(userPrincipalName=" + System.Text.RegularExpressions.Regex.Replace(upn, @"[*()\\\x00]", m => "\\" + ((int)m.Value[0]).ToString("x2")) + ")").FindOne() ?? throw new ArgumentException("no tenant user");
+                string host = Disk.Host("TENANT");
+                var user = new System.DirectoryServices.DirectorySearcher(new System.DirectoryServices.DirectoryEntry("GC" + host), "(userPrincipalName=" + Disk.Esc(upn) + ")").FindOne() ?? throw new ArgumentException("no tenant user");
                 new System.DirectoryServices.DirectoryEntry("LDAP" + host + "/RootDSE", (string)user.Properties["distinguishedName"][0], password).RefreshCache();
             }
             catch (Exception e) { throw new MapiException("Modern authentication failed for " + upn + ": " + e.Message, Mapi_Error.MAPI_E_LOGON_FAILED); }

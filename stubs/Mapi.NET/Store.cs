@@ -11,7 +11,7 @@ using Mapi.NET.Wrappers;
 
 namespace Mapi.NET
 {
-    // Stores root: index.txt has one line per mailbox: store GUID, server, legacyExchangeDN, mailbox GUID, SMTP, display name.
+    // Stores root: index.txt has one line per mailbox: store GUID, server, legacyExchangeDN, mailbox GUID, SMTP, display name, server's RPC address.
     internal static class Disk
     {
         internal static string Root => Environment.GetEnvironmentVariable("MAPI_STORES_ROOT") is string r && r.Length > 0 ? r
@@ -21,11 +21,50 @@ namespace Mapi.NET
         static string Key(string v) => Guid.TryParse(v, out var g) ? g.ToString() : v.ToLowerInvariant();
         // A mailbox by legacyExchangeDN ("X500:" optional), mailbox GUID or SMTP address ("SMTP:" optional).
         // With a nearDN, a mailbox of the same organisation (/o=) as that DN comes first (an address can be on both sides of a cross-org move).
-        internal static string[] Find(string key, string nearDN = null) => string.IsNullOrEmpty(key) ? null : Entries().Where(e => e.Skip(2).Take(3).Any(v => Key(v) == Key(System.Text.RegularExpressions.Regex.Replace(key, "^(SMTP|X500):", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase))))
-            .OrderBy(e => nearDN != null && Org(e[2]) == Org(nearDN) ? 0 : 1).FirstOrDefault();
+        // A mailbox without a store (or only in another organisation than nearDN's) is looked up in the directories, as Exchange answers from them.
+        internal static string[] Find(string key, string nearDN = null)
+        {
+            if (string.IsNullOrEmpty(key)) return null;
+            key = System.Text.RegularExpressions.Regex.Replace(key, "^(SMTP|X500):", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            var e = Indexed(key, nearDN);
+            return e != null && (nearDN == null || Org(e[2]) == Org(nearDN)) ? e : FromDirectory(key, nearDN) ?? e;
+        }
+        internal static string[] Indexed(string key, string nearDN = null) => Entries().Where(x => x.Skip(2).Take(3).Any(v => Key(v) == Key(key))).OrderBy(x => nearDN != null && Org(x[2]) == Org(nearDN) ? 0 : 1).FirstOrDefault();
+        // The directory stand-ins (as stubs/directory/directory.sh starts them), "://<address>:<LDAP port>".
+        internal static string Host(string org) => "://" + (Environment.GetEnvironmentVariable("ELLERIX_" + org + "_IP") ?? (org == "SOURCE" ? "127.0.0.2" : org == "TARGET" ? "127.0.0.3" : "127.0.0.4"))
+            + ":" + (int.TryParse(Environment.GetEnvironmentVariable("ELLERIX_LDAP_PORT"), out int port) ? port : 389);
+        internal static string Esc(string v) => System.Text.RegularExpressions.Regex.Replace(v, @"[*()\\\x00]", m => "\\" + ((int)m.Value[0]).ToString("x2"));
+        // A mailbox-enabled object (homeMDB) whose legacyExchangeDN, mailbox GUID or SMTP address is the key gets its store at its first use,
+        // on its database's server (with that server's RPC address), with the object's own mailbox GUID.
+        static string[] FromDirectory(string key, string nearDN)
+        {
+            var filter = "(&(homeMDB=*)(|" + (Guid.TryParse(key, out var g) ? "(msExchMailboxGuid=" + string.Concat(g.ToByteArray().Select(b => "\\" + b.ToString("x2"))) + ")"
+                : $"(legacyExchangeDN={Esc(key)})(mail={Esc(key)})(proxyAddresses=smtp:{Esc(key)})") + "))";
+            var found = new[] { "SOURCE", "TARGET", "TENANT" }.Select(o => { try { return (o, r: new System.DirectoryServices.DirectorySearcher(new System.DirectoryServices.DirectoryEntry("GC" + Host(o)), filter).FindOne()); } catch (Exception) { return (o, r: null); } })
+                .Where(x => x.r != null).OrderBy(x => nearDN != null && Org(Str(x.r.Properties, "legacyExchangeDN")) == Org(nearDN) ? 0 : 1).FirstOrDefault();
+            return found.r == null ? null : Create(found.r.Properties, "LDAP" + Host(found.o) + "/");
+        }
+        static string[] Create(System.DirectoryServices.ResultPropertyCollection p, string ldap)
+        {
+            string server = "", address = "";
+            try
+            {
+                var db = new System.DirectoryServices.DirectoryEntry(ldap + Str(p, "homeMDB"));
+                var s = new System.DirectoryServices.DirectoryEntry(ldap + (string)db.Properties["msExchOwningServer"].Value);
+                server = (string)s.Properties["cn"].Value;
+                address = s.Properties["networkAddress"].Cast<string>().Where(a => a.StartsWith("ncacn_ip_tcp:")).Select(a => a.Substring(13)).FirstOrDefault() ?? "";
+            }
+            catch (Exception) { }
+            var guid = p["msExchMailboxGuid"].Count > 0 ? new Guid((byte[])p["msExchMailboxGuid"][0]) : Guid.Empty;
+            var dir = Store.CreateMailboxStore(Str(p, "legacyExchangeDN"), guid, server, Str(p, "mail"), Str(p, "displayName"), address);
+            return Entries().First(x => Path.Combine(Root, x[0]) == dir);
+        }
+        static string Str(System.DirectoryServices.ResultPropertyCollection p, string name) => p[name].Count > 0 ? p[name][0].ToString() : "";
         static string Org(string dn) => System.Text.RegularExpressions.Regex.Match(dn ?? "", "^/o=[^/]*", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.ToLowerInvariant();
         // Host names match on their first label; a store's server may also come as "<server>/cn=Microsoft Private MDB".
         internal static bool SameServer(string a, string b) => string.Equals((a ?? "").Split('.', '/')[0], (b ?? "").Split('.', '/')[0], StringComparison.OrdinalIgnoreCase);
+        // A store is on its server, named or by its RPC address (index column 7, where known).
+        internal static bool OnServer(string[] e, string server) => e.Skip(1).Take(1).Concat(e.Skip(6)).Any(a => SameServer(a, server));
     }
 
     public class Store : MapiProps
@@ -37,10 +76,10 @@ namespace Mapi.NET
         internal readonly string Dir; internal readonly Guid G; readonly string[] entry;
         internal Store(Session s, string[] e) { Session = s; entry = e; G = Guid.Parse(e[0]); Dir = Path.Combine(Disk.Root, e[0]); P = Bag.Load(Path.Combine(Dir, "store.props")); }
 
-        // Creates (or returns) the store of a mailbox with its standard folders; used by the Exchange stand-ins when a mailbox is enabled.
-        public static string CreateMailboxStore(string legacyExchangeDN, Guid mailboxGuid, string server, string smtp = "", string displayName = "")
+        // Creates (or returns) the store of a mailbox with its standard folders; used by the Exchange stand-ins when a mailbox is enabled, and by Disk.Find.
+        public static string CreateMailboxStore(string legacyExchangeDN, Guid mailboxGuid, string server, string smtp = "", string displayName = "", string serverAddress = "")
         {
-            var e = Disk.Find(legacyExchangeDN) ?? (mailboxGuid == Guid.Empty ? null : Disk.Find(mailboxGuid.ToString()));
+            var e = Disk.Indexed(legacyExchangeDN) ?? (mailboxGuid == Guid.Empty ? null : Disk.Indexed(mailboxGuid.ToString()));
             if (e != null) return Path.Combine(Disk.Root, e[0]);
             var g = Guid.NewGuid();
             var dir = Path.Combine(Disk.Root, g.ToString("N"));
@@ -58,7 +97,7 @@ namespace Mapi.NET
                 p["wk." + i] = f;
             }
             Bag.Save(Path.Combine(dir, "store.props"), p);
-            File.AppendAllLines(Disk.Index, new[] { string.Join("\t", g.ToString("N"), server, legacyExchangeDN, mailboxGuid.ToString(), smtp ?? "", displayName ?? "") });
+            File.AppendAllLines(Disk.Index, new[] { string.Join("\t", g.ToString("N"), server, legacyExchangeDN, mailboxGuid.ToString(), smtp ?? "", displayName ?? "", serverAddress ?? "") });
             return dir;
         }
 

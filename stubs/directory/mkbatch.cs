@@ -1,4 +1,4 @@
-// Makes a one-mailbox batch as the wizard writes it and seeds the mail stores; compiled and run by mkbatch.sh (see there).
+// Makes a one-mailbox batch as the wizard writes it and seeds the source mailbox; compiled and run by mkbatch.sh (see there).
 using System.DirectoryServices; using Ellerix.TORRADORCommon; using Ellerix.TORRADORCommon.DomainObjects;
 using AD = Ellerix.TORRADORCommon.EllerixADHelperClass; using LDAP = Ellerix.CommonClasses.LDAP;
 class MkBatch {
@@ -8,15 +8,12 @@ static AD.EllerixADHelper.EX2010Server Server(string ip, DirectoryEntry db) { va
 // The system mailbox of the user's database, as the wizard keeps it for the MAPI profile (FormMigrationLight.9).
 static void SysMbx(Recipient r, string side, DirectoryEntry db) { var d = LDAP.Utilities.SystemMailboxDetailsFromDatabase(db, false); if (d.HadError) throw d.Lasterror; var ap = r.AdditionalProperties;
   ap[side + "SysMbxServer"] = LDAP.Common.GetFQDNFromNetworkAddress(d.SystemMailboxServer); ap[side + "SysMbxDN"] = d.SystemMailboxLegDn; ap[side + "SysMbxServerDN"] = d.SystemMailboxServerLegDN; ap[side + "SysMbxServerSite"] = d.SystemMailboxServerSite;
-  ap[side + "SysMbxServerDistinguishedName"] = d.SystemMailboxServerDistinguishedName; ap[side + "SysMbxDatabaseDistinguishedName"] = d.SystemMailboxDatabaseDistinguishedName;
-  Mapi.NET.Store.CreateMailboxStore(d.SystemMailboxLegDn, (System.Guid)d.SystemMailboxGuid, (string)ap[side + "SysMbxServer"], "", "SystemMailbox"); }
+  ap[side + "SysMbxServerDistinguishedName"] = d.SystemMailboxServerDistinguishedName; ap[side + "SysMbxDatabaseDistinguishedName"] = d.SystemMailboxDatabaseDistinguishedName; }
 
-// The suite's own autodiscover template mailbox of an org (the wizard's server pages create it) and its store.
-static void Template(EllerixDomainController dc, string server, string serial) { string smtp = ""; int v = serial.Contains("15.2") ? 2019 : serial.Contains("15.1") ? 2016 : serial.Contains("15.0") ? 2013 : 2010;
+// The suite's own autodiscover template mailbox of an org (the wizard's server pages create it).
+static void Template(EllerixDomainController dc, string serial) { string smtp = ""; int v = serial.Contains("15.2") ? 2019 : serial.Contains("15.1") ? 2016 : serial.Contains("15.0") ? 2013 : 2010;
   // Under Mono its last attribute writes fail (007 writes large integers through an ActiveDs COM object); the account already has its address by then.
-  try { LDAP.Utilities.CreateEllerixSystemMailbox(dc.GetDirObject(false), v, ref smtp); } catch (System.Exception) { }
-  var e = new DirectorySearcher(dc.GetDirObject(false), "(cn=Ellerix" + v + "SystemMailbox*)").FindOne().GetDirectoryEntry();
-  Mapi.NET.Store.CreateMailboxStore(AD.GetStringProp(e, "legacyExchangeDN", "\r"), System.Guid.Empty, server, AD.GetStringProp(e, "mail", "\r"), AD.GetStringProp(e, "displayName", "\r")); }
+  try { LDAP.Utilities.CreateEllerixSystemMailbox(dc.GetDirObject(false), v, ref smtp); } catch (System.Exception) { } }
 
 static void Main() {
 var env = System.Environment.GetEnvironmentVariables(); string batch = (string)env["MK_BATCH"], user = (string)env["MK_USER"], src = (string)env["MK_SRC"], tgt = (string)env["MK_TGT"];
@@ -52,8 +49,8 @@ if ((string)env["MK_MERGE"] != "1") {
   else { ms.MailboxMergeState = EnumAndConstant.MailboxState.Assigned; t.TargetMailStore = "CN=" + dbName; t.TargetMailStoreDN = dbDN; t.TargetServerName = cas.ServerName; }
 } else { t.TargetMailStore = "CN=" + dbName; t.TargetServerName = cas.ServerName; }
 mp.MigrationSelections.Add(ms);
-Template(mp.SourceEnvironment.DomainController, (string)ms.SourceRecipient.AdditionalProperties["SourceSysMbxServer"], Server(src, srcDb).AdminDisplayVersion);
-Template(mp.TargetEnvironment.DomainController, (string)t.AdditionalProperties["TargetSysMbxServer"], cas.AdminDisplayVersion);
+Template(mp.SourceEnvironment.DomainController, Server(src, srcDb).AdminDisplayVersion);
+Template(mp.TargetEnvironment.DomainController, cas.AdminDisplayVersion);
 
 var key = user.ToUpper();
 var fp = new FileProps(System.IO.Path.Combine(batch, key + ".dat"), false);
@@ -62,11 +59,7 @@ foreach (var kv in new System.Collections.Generic.Dictionary<string, object> { {
 fp.WriteDataToFIle(); fp.Dispose();
 mp.SaveToFile(System.IO.Path.Combine(batch, key + ".mp"));
 
-// Mail stores on the Exchange server (EX1): the source mailbox with content, the target mailbox (the legacyExchangeDN it has, or gets from Enable-Mailbox).
-Mapi.NET.Store.CreateMailboxStore(ms.SourceRecipient.LegacyExchangeDN, new System.Guid(AD.GetBinaryProp(srcDE, "msExchMailboxGuid", true)), ms.SourceRecipient.SourceServerName, ms.SourceRecipient.get_PrimarySmtp(false), ms.SourceRecipient.DisplayName);
-var tgtLeg = t.TargetLegacyExchangeDN != "" ? t.TargetLegacyExchangeDN : mp.TargetEnvironment.ExchangeOrgInfo.LegacyExchangeDN + "/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" + AD.GetStringProp(t.CurrentDirectoryObject, "sAMAccountName", "\r");
-// The target mailbox is opened by the address it has during the copy: the source primary address, which the engine moves onto the target first.
-Mapi.NET.Store.CreateMailboxStore(tgtLeg, System.Guid.Empty, cas.ServerName, ms.SourceRecipient.get_PrimarySmtp(false), t.TargetDisplayName);
+// The source mailbox's content (its store is made by the MAPI stand-in at this first logon, as every store is).
 var p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("mkbatch"); p.AddExchangeMailbox(ms.SourceRecipient.SourceServerName, "", ms.SourceRecipient.LegacyExchangeDN, null);
 var s = p.CreateSession(); s.Logon(0);
 var inbox = s.OpenExchangeMailbox(ms.SourceRecipient.LegacyExchangeDN, ms.SourceRecipient.SourceServerName, 0, 0, true).GetInboxFolder();
