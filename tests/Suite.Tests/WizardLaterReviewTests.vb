@@ -7,11 +7,7 @@ Imports Xunit
 Public Class WizardLaterReviewTests
     Private Shared Function Ready(f As UI.FormMigration) As MigrationSelection
         Environments(f)
-        Dim ms = Matched(f, "alice")
-        Dim s = ms.SourceRecipient, t = ms.TargetRecipient
-        Mapi.NET.Store.CreateMailboxStore(s.LegacyExchangeDN, Guid.Empty, s.SourceServerName, s.PrimarySmtp, s.DisplayName)
-        Mapi.NET.Store.CreateMailboxStore(t.TargetLegacyExchangeDN, Guid.Empty, t.TargetServerName, s.PrimarySmtp, t.TargetDisplayName)
-        Return ms
+        Return Matched(f, "alice")
     End Function
 
     <Fact>
@@ -30,9 +26,6 @@ Public Class WizardLaterReviewTests
     Sub TheSourceMapiTestReachesTheDatabaseOfTabImportedMailboxes()
         Using f = Open(lastPage:="pageSourceSelections")
             Import(f, "Alice Able", "Bob Baker")
-            For Each s In Pack(f).MigrationSelections.Cast(Of MigrationSelection).Select(Function(m) m.SourceRecipient)
-                Mapi.NET.Store.CreateMailboxStore(s.LegacyExchangeDN, Guid.Empty, s.SourceServerName, s.PrimarySmtp, s.DisplayName)
-            Next
             MoveTo(f, "pageLast")
             Dim r = Invoke(f, "CheckSourceMapiConnections")
             Assert.Equal({"CN=DB01 True"}, CType(r.DBList, IEnumerable(Of Object)).Select(Function(i) i.Name & " " & i.Success))
