@@ -82,7 +82,6 @@ legacyExchangeDN: {Tgt}/cn=Recipients/cn=sharedgroup
 proxyAddresses: X500:{Src}shared
 ")
             For Each m In {({"dlg1", "Dee One", "calendar", "dlg2", "zed", "shared"}), ({"dlg2", "Dee Two", "inbox", "dlg1"})}
-                Store.CreateMailboxStore(Tgt & "/cn=Recipients/cn=" & m(0), Guid.NewGuid(), "EX1", m(0) & "@target.local", m(1))
                 Using st = OpenStore(m(0)), f = If(m(2) = "calendar", st.GetCalendarFolder(), st.GetInboxFolder())
                     Dim dc As New DelegateCacheManager(st)
                     dc.LoadCache()
