@@ -61,8 +61,9 @@ namespace Mapi.NET
         }
         static string Str(System.DirectoryServices.ResultPropertyCollection p, string name) => p[name].Count > 0 ? p[name][0].ToString() : "";
         static string Org(string dn) => System.Text.RegularExpressions.Regex.Match(dn ?? "", "^/o=[^/]*", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.ToLowerInvariant();
-        // Host names match on their first label; a store's server may also come as "<server>/cn=Microsoft Private MDB".
-        internal static bool SameServer(string a, string b) => string.Equals((a ?? "").Split('.', '/')[0], (b ?? "").Split('.', '/')[0], StringComparison.OrdinalIgnoreCase);
+        // Host names match on their first label, addresses whole; a store's server may also come as "<server>/cn=Microsoft Private MDB".
+        internal static bool SameServer(string a, string b) => string.Equals(Label(a), Label(b), StringComparison.OrdinalIgnoreCase);
+        static string Label(string host) => System.Net.IPAddress.TryParse(host ?? "", out _) ? host : (host ?? "").Split('.', '/')[0];
         // A store is on its server, named or by its RPC address (index column 7, where known).
         internal static bool OnServer(string[] e, string server) => e.Skip(1).Take(1).Concat(e.Skip(6)).Any(a => SameServer(a, server));
     }
