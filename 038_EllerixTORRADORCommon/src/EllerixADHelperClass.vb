@@ -142,6 +142,8 @@ Public Module EllerixADHelperClass
             _Thread = New Threading.Thread(Sub()
                                                For Each h In Hosts.ToList
                                                    Dim line As String
+                                                   ' An Office 365 target's server is the placeholder "Auto-Assignment" (the tenant assigns it): no host to resolve.
+                                                   If String.Equals(h, "Auto-Assignment", StringComparison.OrdinalIgnoreCase) Then Continue For
                                                    Try
                                                        Dim ip = Net.Dns.GetHostAddresses(h).First
                                                        If New Net.NetworkInformation.Ping().Send(ip, 2000).Status = Net.NetworkInformation.IPStatus.Success Then
