@@ -10,12 +10,13 @@ Friend Module MapiConnectionTests
         Dim env = If(source, pack.SourceEnvironment, pack.TargetEnvironment)
         Dim cloud = If(source, pack.IsOffice365BasedSource, pack.IsOffice365BasedTarget)
         Dim cred As New Net.NetworkCredential(If(cloud, If(source, pack.SourceOffice365Info, pack.TargetOffice365Info).Office365UserName, env.MapiAccount), If(cloud, If(source, pack.SourceOffice365Info, pack.TargetOffice365Info).Office365Password, env.MapiPassword))
-        ' One entry per mailbox: server, server DN, database (CN=<name> from the DN where only the DN is set, as a TAB import sets it), mailbox (legacyExchangeDN, or UPN in Office 365), RPC over HTTP in use.
+        ' One entry per mailbox: server, server DN, database (CN=<name> from the DN where only the DN is set, as a TAB import sets it), mailbox (legacyExchangeDN, or UPN in Office 365;
+        ' an Office 365 target is tested through the service mailbox the engine logs on with, as its users get their mailboxes only when the console licenses them), RPC over HTTP in use.
         Dim boxes = pack.MigrationSelections.Select(Function(s) If(source,
             New With {.Server = If(cloud, Office365Host, s.SourceRecipient.SourceServerName), .ServerDN = CStr(If(s.SourceRecipient.AdditionalProperties.ContainsKey("SourceSysMbxDN"), s.SourceRecipient.AdditionalProperties("SourceSysMbxDN"), "")).Replace("/cn=Microsoft System Attendant", ""),
                       .Db = If(s.SourceRecipient.SourceMailStore <> "", s.SourceRecipient.SourceMailStore, s.SourceRecipient.SourceMailStoreDN.Split(","c)(0)), .Mailbox = If(cloud, s.SourceRecipient.UPN, s.SourceRecipient.LegacyExchangeDN), .Roh = s.SourceRecipient.ROHSettings <> ""},
             New With {.Server = If(cloud, Office365Host, s.TargetRecipient.TargetServerName), .ServerDN = s.TargetRecipient.TargetExchangeServerDN,
-                      .Db = s.TargetRecipient.TargetMailStore, .Mailbox = If(cloud, s.TargetRecipient.TargetUpn, s.TargetRecipient.TargetLegacyExchangeDN), .Roh = s.TargetRecipient.ROHSettings <> ""})).
+                      .Db = s.TargetRecipient.TargetMailStore, .Mailbox = If(cloud, pack.TargetOffice365Info.JumpMailbox.JumpMailbox.UserPrincipalName, s.TargetRecipient.TargetLegacyExchangeDN), .Roh = s.TargetRecipient.ROHSettings <> ""})).
             Where(Function(b) Not String.IsNullOrEmpty(b.Server)).ToList
         Dim sessions As New Dictionary(Of String, Session)(StringComparer.OrdinalIgnoreCase)
         Try
