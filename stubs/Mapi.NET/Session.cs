@@ -22,12 +22,12 @@ namespace Mapi.NET
         public COM.IMAPISession IMapiSession => this;
         public string GETLASTERROR() => lastError;
 
-        // Logon succeeds when the profile's mailbox has a store on the profile's server
+        // Logon succeeds when the profile's mailbox has a store on the profile's server, or Office 365's host, which serves each tenant mailbox
         // (a server's System Attendant needs only some store on that server).
         public HResult Logon(MapiLogonFlags flags)
         {
             var e = Disk.Find(Profile.MailboxDN) ?? Disk.Find(Profile.Smtp);
-            var ok = e != null ? Disk.SameServer(e[1], Profile.Server) || Profile.Server == ""
+            var ok = e != null ? Disk.SameServer(e[1], Profile.Server) || Profile.Server == "" || Profile.Server.Equals("outlook.office365.com", StringComparison.OrdinalIgnoreCase)
                 : (Profile.MailboxDN ?? "").EndsWith("/cn=Microsoft System Attendant", StringComparison.OrdinalIgnoreCase) && Disk.Entries().Any(x => Disk.SameServer(x[1], Profile.Server));
             lastError = ok ? "" : $": no mailbox {Profile.MailboxDN} on server {Profile.Server}";
             LoggedOn = ok;
