@@ -77,8 +77,11 @@ Public Module HelperClass
 
     ' What an unset setting reads as where its readers expect more than the type's empty value (other unset numbers read as 0):
     ' the worker count's -1 is the "unset" mark its readers test for (the wizards then store 4, the console takes 5);
-    ' NotReadyTimeToFailInMinutes is the 60 minutes its reader's message names as the default.
-    Private ReadOnly UnsetValues As New Dictionary(Of String, Object) From {{"ConsoleTotalWorkProcesses", -1}, {"NotReadyTimeToFailInMinutes", 60}}
+    ' NotReadyTimeToFailInMinutes is the 60 minutes its reader's message names as the default;
+    ' BackupMailUserCopyProps is the default list its readers' messages name (a coexistence backup mailbox user takes the source's
+    ' adminDescription, which its reader handles by name, and the person's address-book details).
+    Private ReadOnly UnsetValues As New Dictionary(Of String, Object) From {{"ConsoleTotalWorkProcesses", -1}, {"NotReadyTimeToFailInMinutes", 60},
+        {"BackupMailUserCopyProps", "adminDescription,givenName,sn,initials,title,department,company,physicalDeliveryOfficeName,telephoneNumber,streetAddress,l,st,postalCode,co,description"}}
 
     Public Function ObtainAppSetting(AppSettingName As String, Optional AppSetType As AppSettingType = AppSettingType.Control, Optional Section As String = "Control", Optional LocalMachine As Boolean = False, Optional DefaultValue As String = "") As Object
         Dim raw As Object = Nothing
