@@ -318,7 +318,8 @@ Partial Public Class Migration
                     Else
 
                         'larger backup emaiID used to avoid collisions
-                        newsmtp = CStr(Selection.SourceRecipient.ParsedSMTPforSourceMods) & ".HasBeenMigratedTo." & [Enum].GetName(GetType(Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString & "@" & Selection.SourceRecipient.AdditionalProperties("SourceExProxy")
+                        ' A source before Exchange 2013 is given no CAS name (SourceExProxy): its domain is then the source's own, as on the source object.
+                        newsmtp = CStr(Selection.SourceRecipient.ParsedSMTPforSourceMods) & ".HasBeenMigratedTo." & [Enum].GetName(GetType(Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString & "@" & If(Selection.SourceRecipient.AdditionalProperties.ContainsKey("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.ParsedSMTP(1))
 
 
                     End If
