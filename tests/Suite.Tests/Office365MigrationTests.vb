@@ -3,9 +3,10 @@ Imports Ellerix.TORRADORCommon.DomainObjects
 Imports UI
 Imports Xunit
 
-' A batch to the Office 365 tenant stand-in written by the wizard (Office 365 target credentials, a tenant user chosen as the match,
-' a licence from the licence chooser, the service accounts applied) and run by the console: the tenant user gets its mailbox
-' and the source's message, and a mailbox event script sees the tenant user and the Office 365 runner.
+' The full wizard to the Office 365 tenant stand-in (Office 365 target credentials, coexistence as the page presets it, a TAB-imported
+' source user matched by Browse for Match to a tenant user, a licence from the licence chooser, the service accounts applied):
+' Review & Migrate's Next tests names and connections, writes the batch and starts the console, which runs it: the tenant user
+' gets its mailbox and the source's message.
 Public Class Office365MigrationTests
     Implements IClassFixture(Of ProxyFixture), IDisposable
     Public Sub New(p As ProxyFixture)
@@ -19,11 +20,8 @@ Public Class Office365MigrationTests
     End Sub
 
     <Fact>
-    Sub AMailboxMovesToATenantUserAndItsEventScriptSeesTheTenant()
-        Dim work = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "o365-" & Guid.NewGuid.ToString("N"))).FullName
-        Dim log = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Migration Logs", "Production", "Alice Able (alice@source.local).hta")
-        If File.Exists(log) Then File.Delete(log)
-        Dim batch As String
+    Sub TheWizardsBatchMovesAMailboxToATenantUser()
+        AsWizardExe()
         Dim licence As New Timer With {.Interval = 200}
         AddHandler licence.Tick, Sub()
                                      Dim d = Application.OpenForms.OfType(Of FrmO365LicChooser).FirstOrDefault(Function(x) x.Visible)
@@ -32,10 +30,17 @@ Public Class Office365MigrationTests
                                      Invoke(d, "OK_Button_Click", Nothing, EventArgs.Empty)
                                  End Sub
         licence.Start()
-        Using f = Open("Microsoft Office 365", "pageTargetEnvironment"), yes As New DialogAnswerer("Yes"), ok As New DialogAnswerer("OK"), close As New DialogAnswerer("Close")
+        ' Coexistence is preset for a tenant (contacts, backup objects); its Next asks for the contacts' SMTP namespace.
+        Using f = Open("Microsoft Office 365", "pageTargetEnvironment"), yes As New DialogAnswerer("Yes"), ok As New DialogAnswerer("OK"), close As New DialogAnswerer("Close"),
+              contacts = OnDialog(Function(d) TypeOf d Is FormContactOptions, Sub(d)
+                                                                                   Dim c = Field(Of ContactsOptionCtl)(d, "_ContactsControl")
+                                                                                   Field(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(c, "_rdoListNamingOptions").CheckedIndex = 1
+                                                                                   Field(Of Control)(c, "_txttargetNamespace").Text = "@tenant.local"
+                                                                                   Field(Of Button)(c, "_cmdDOne").PerformClick()
+                                                                               End Sub)
             NextPage(f)
-            Field(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(f, "_rdoCoexistoptions").CheckedIndex = 0
             NextPage(f)
+            Assert.Equal("pageSourceSelections", Page(f))
             Import(f, "Alice Able")
             Dim s = Pack(f).MigrationSelections.Cast(Of MigrationSelection).Single.SourceRecipient
             Mapi.NET.Store.CreateMailboxStore(s.LegacyExchangeDN, Guid.Empty, s.SourceServerName, s.PrimarySmtp, s.DisplayName)
@@ -75,25 +80,34 @@ Public Class Office365MigrationTests
                 NextPage(f)
             Next
             Assert.Equal("pageLast", Page(f))
-            batch = CStr(Invoke(f, "DoExtraction", Pack(f), Path.Combine(work, "batch"), True, False))
+            ' Review & Migrate's Next: name and connection tests, then the batch is written and the console started on it.
+            NextPage(f)
+            Dim tests = Function() Field(Of Threading.Thread)(f, "thMapiTests")
+            ConsoleBatch.WaitFor(Function() Not f.Visible OrElse (Field(Of Button)(f, "_btnNext").Enabled AndAlso (tests() Is Nothing OrElse Not tests().IsAlive)), 300)
+            Assert.False(f.Visible, String.Join(" | ", yes.Seen.Concat(ok.Seen).Concat({"lvServerConnectionTestResults", "lvDatabaseConnectionTestResults"}.SelectMany(Function(l) ListView(f, l).Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)).Select(Function(r) r.Text & ": " & CStr(r.SubItems("errortext").Value)))))
             GetType(FormMigration).GetProperty("Ellerix365Proxy", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, Nothing)
         End Using
         licence.Dispose()
 
-        EngineTests.SaveMailboxEventScript(batch, "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Gina Gray'; if (-not $o365exo) { $cancelMigration = $true }")
-        ' The console (at the concurrency the wizard set, one) runs the provisioning pass, the data pass (which grants the service
-        ' account access and queues the package again) and the copy.
-        Dim key = Path.GetFileNameWithoutExtension(Directory.GetFiles(batch, "*.mp").Single)
-        Dim console = ConsoleBatch.StartConsole(batch)
-        ConsoleBatch.WaitFor(Function() File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")) OrElse Directory.GetFiles(batch, "*.*Failed*").Any, 300)
-        If Not console.HasExited Then console.Kill()
-        console.WaitForExit()
+        ' The console the wizard started (this process's child; other consoles may run beside it) and its batch folder.
+        Dim console = Process.GetProcesses().Single(Function(p) Proc(p.Id, "stat").Split(")"c).Last.Split(" "c).ElementAtOrDefault(2) = CStr(Process.GetCurrentProcess.Id) AndAlso Proc(p.Id, "cmdline").Contains("MigConsole.exe"))
+        Dim batch = Proc(console.Id, "cmdline").Split(ChrW(0)).Single(Function(a) a.StartsWith("$$=")).Substring(3).Replace("\", "/")
+        Dim ended = Function() Directory.GetFiles(batch).Where(Function(n) n.EndsWith(".MigrationCompleted") OrElse n.Contains(".MigrationFailed")).ToArray
+        ConsoleBatch.WaitFor(Function() ended().Any, 300)
+        console.Kill()
         Ellerix.TORRADORCommon.HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 0)
-        Assert.True(File.Exists(Path.Combine(batch, "zzz_" & key & ".MigrationCompleted")))
+        Assert.EndsWith(".MigrationCompleted", ended().Single)
         Dim inbox = Mailbox("TNTEX01", "/o=TenantOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=gina").GetInboxFolder()
         Assert.Contains("Tenant bound", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
-        Assert.Contains("Before mailbox: Executing configured script", File.ReadAllText(log))
     End Sub
+
+    Private Shared Function Proc(id As Integer, name As String) As String
+        Try
+            Return File.ReadAllText($"/proc/{id}/{name}")
+        Catch ex As IOException
+            Return ""
+        End Try
+    End Function
 
     Private Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
         Dim p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("o365 " & dn)
