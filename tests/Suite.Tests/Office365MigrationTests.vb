@@ -9,11 +9,14 @@ Imports Xunit
 ' gets its mailbox and the source's message.
 Public Class Office365MigrationTests
     Implements IClassFixture(Of ProxyFixture), IDisposable
+    Private ReadOnly _runner As String() = Environment.GetCommandLineArgs()
+
     Public Sub New(p As ProxyFixture)
     End Sub
 
     ' The migration changed the source, target and tenant directories: the next classes start from the seed.
     Sub Dispose() Implements IDisposable.Dispose
+        SetProcessArgs(_runner.Length, _runner)
         Using reset = Process.Start(New ProcessStartInfo("bash", "stubs/directory/directory.sh reset") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Office365MigrationTests).Assembly.Location), ".."))})
             reset.WaitForExit()
         End Using
@@ -22,6 +25,8 @@ Public Class Office365MigrationTests
     <Fact>
     Sub TheWizardsBatchMovesAMailboxToATenantUser()
         AsWizardExe()
+        ' The folder the wizard starts MigConsole.exe from, as when it runs as MigrationWizard.exe.
+        SetProcessArgs(_runner.Length, {GetType(FormMigration).Assembly.Location}.Concat(_runner.Skip(1)).ToArray)
         Dim licence As New Timer With {.Interval = 200}
         AddHandler licence.Tick, Sub()
                                      Dim d = Application.OpenForms.OfType(Of FrmO365LicChooser).FirstOrDefault(Function(x) x.Visible)
@@ -89,9 +94,8 @@ Public Class Office365MigrationTests
         End Using
         licence.Dispose()
 
-        ' The console the wizard started (this process's child; other consoles may run beside it) and its batch folder.
-        Dim console = Process.GetProcesses().Single(Function(p) Proc(p.Id, "stat").Split(")"c).Last.Split(" "c).ElementAtOrDefault(2) = CStr(Process.GetCurrentProcess.Id) AndAlso Proc(p.Id, "cmdline").Contains("MigConsole.exe"))
-        Dim batch = Proc(console.Id, "cmdline").Split(ChrW(0)).Single(Function(a) a.StartsWith("$$=")).Substring(3).Replace("\", "/")
+        Dim console = ConsoleBatch.StartedConsole()
+        Dim batch = ConsoleBatch.BatchOf(console)
         Dim ended = Function() Directory.GetFiles(batch).Where(Function(n) n.EndsWith(".MigrationCompleted") OrElse n.Contains(".MigrationFailed")).ToArray
         ConsoleBatch.WaitFor(Function() ended().Any, 300)
         console.Kill()
@@ -101,15 +105,7 @@ Public Class Office365MigrationTests
         Assert.Contains("Tenant bound", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
     End Sub
 
-    Private Shared Function Proc(id As Integer, name As String) As String
-        Try
-            Return File.ReadAllText($"/proc/{id}/{name}")
-        Catch ex As IOException
-            Return ""
-        End Try
-    End Function
-
-    Private Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
+    Friend Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
         Dim p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("o365 " & dn)
         p.AddExchangeMailbox(server, "", dn, Nothing)
         Dim s = p.CreateSession()
