@@ -48,12 +48,6 @@ Public Class Office365MigrationTests
             Assert.Equal("pageSourceSelections", Page(f))
             Import(f, "Alice Able")
             Dim s = Pack(f).MigrationSelections.Cast(Of MigrationSelection).Single.SourceRecipient
-            Mapi.NET.Store.CreateMailboxStore(s.LegacyExchangeDN, Guid.Empty, s.SourceServerName, s.PrimarySmtp, s.DisplayName)
-            ' The source's system mailbox and the suite's template mailbox (made on the source page) get their stores.
-            For Each sys As DirectoryServices.SearchResult In New DirectoryServices.DirectorySearcher(Ellerix.CommonClasses.LDAP.Common.GetAdObject("LDAP://dc1.source.local/DC=source,DC=local", "SOURCE", "Administrator", "P@ssw0rd"), "(|(cn=Ellerix2010SystemMailbox*)(objectClass=msExchSystemMailbox))").FindAll()
-                Dim v = Function(n As String) Ellerix.CommonClasses.LDAP.Common.GetSRStringProp(sys, n, vbCr, False)
-                Mapi.NET.Store.CreateMailboxStore(v("legacyExchangeDN"), Guid.Empty, s.SourceServerName, v("mail"), v("displayName"))
-            Next
             Dim m = Mailbox(s.SourceServerName, s.LegacyExchangeDN).GetInboxFolder().NewItem(0, 0, "IPM.Note")
             m.Subject = "Tenant bound"
             m.SaveChanges()
