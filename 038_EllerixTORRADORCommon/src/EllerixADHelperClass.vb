@@ -419,6 +419,20 @@ Public Module EllerixADHelperClass
             End With
             Selection.Matched = True
             Selection.MailboxMergeState = If(Selection.TargetRecipient.TargetMailStoreDN <> "", MailboxState.Merge, MailboxState.Unassigned)
+            If Selection.MailboxMergeState = MailboxState.Merge AndAlso Not IsOffice365 Then
+                ' The merge target's database gives the system mailbox details the engine reads, as the store page gives an assigned store's.
+                Dim dc = TargetEnv.DomainController
+                Dim sys = Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetailsFromDatabase(GetAdObject("LDAP://" & dc.DomainControllerName & ":" & dc.LdapPort & "/" & Selection.TargetRecipient.TargetMailStoreDN, dc.Domain, dc.UserName, dc.Password), False)
+                If sys.HadError Then Throw sys.Lasterror
+                With Selection.TargetRecipient.AdditionalProperties
+                    .Item("TargetSysMbxServer") = LdapCommon.GetFQDNFromNetworkAddress(sys.SystemMailboxServer)
+                    .Item("TargetSysMbxDN") = sys.SystemMailboxLegDn
+                    .Item("TargetSysMbxServerDN") = sys.SystemMailboxServerLegDN
+                    .Item("TargetSysMbxServerSite") = sys.SystemMailboxServerSite
+                    .Item("TargetSysMbxServerDistinguishedName") = sys.SystemMailboxServerDistinguishedName
+                    .Item("TargetSysMbxDatabaseDistinguishedName") = sys.SystemMailboxDatabaseDistinguishedName
+                End With
+            End If
             Return True
         End Function
 

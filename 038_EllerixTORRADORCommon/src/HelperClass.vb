@@ -96,7 +96,8 @@ Public Module HelperClass
             Case AppSettingType.Number
                 Return If(raw Is Nothing, 0L, CLng(raw))
             Case AppSettingType.String
-                Return If(raw Is Nothing, "", CStr(raw))
+                ' Unset reads as Nothing, which its readers take as "", 0, False and an empty String() alike (Not gives True).
+                Return CStr(raw)
             Case AppSettingType.StringArray
                 If raw Is Nothing Then Return New String() {}
                 If TypeOf raw Is String() Then Return raw

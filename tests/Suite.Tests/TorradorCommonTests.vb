@@ -30,7 +30,7 @@ Public Class TorradorCommonTests
             Invoke(f, "LoadPerfSettings")
             Assert.Equal({7D, True}, {count.Value, dupe.Checked})
             Dim none = "NoSuchSetting" & Guid.NewGuid.ToString("N")
-            Assert.Equal({0L, False, ""}, {HelperClass.ObtainAppSetting(none, HelperClass.AppSettingType.Number), HelperClass.ObtainAppSetting(none, HelperClass.AppSettingType.Boolean), HelperClass.ObtainAppSetting(none, HelperClass.AppSettingType.String)})
+            Assert.Equal({0L, False, Nothing}, {HelperClass.ObtainAppSetting(none, HelperClass.AppSettingType.Number), HelperClass.ObtainAppSetting(none, HelperClass.AppSettingType.Boolean), HelperClass.ObtainAppSetting(none, HelperClass.AppSettingType.String)})
         Finally
             Using key = HelperClass.GetAppSettingContainerFromRegistry("Control")
                 For i = 0 To names.Length - 1
