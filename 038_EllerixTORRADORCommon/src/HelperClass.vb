@@ -96,7 +96,7 @@ Public Module HelperClass
             Case AppSettingType.Number
                 Return If(raw Is Nothing, 0L, CLng(raw))
             Case AppSettingType.String
-                ' Unset reads as Nothing, which its readers take as "", 0, False and an empty String() alike (Not gives True).
+                ' Unset reads as Nothing, which its readers take with Not (True), = 1 and = True (False), = String.Empty (True) and as a String(); "" threw in the first three.
                 Return CStr(raw)
             Case AppSettingType.StringArray
                 If raw Is Nothing Then Return New String() {}

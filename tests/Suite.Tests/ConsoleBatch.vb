@@ -58,6 +58,13 @@ Public Class ConsoleBatch
         Return Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")}"" ""$$={folder}""") With {.UseShellExecute = False})
     End Function
 
+    ' The directories back to the seed, for the classes after one that migrated.
+    Public Shared Sub ResetDirectories()
+        Using reset = Process.Start(New ProcessStartInfo("bash", "stubs/directory/directory.sh reset") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ConsoleBatch).Assembly.Location), ".."))})
+            reset.WaitForExit()
+        End Using
+    End Sub
+
     Public Function Files() As String()
         Return Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
     End Function
@@ -156,6 +163,24 @@ Public Class ConsoleBatch
             Thread.Sleep(50)
         Loop
         Return True
+    End Function
+
+    ' The MigConsole.exe that this process (a wizard in it) started, found by its parent; Nothing till then.
+    Public Shared Function StartedConsole() As Process
+        Return Process.GetProcesses().FirstOrDefault(Function(p) ProcFile(p, "status").Contains($"PPid:{vbTab}{Process.GetCurrentProcess.Id}{vbLf}") AndAlso ProcFile(p, "cmdline").Contains("MigConsole.exe"))
+    End Function
+
+    ' The batch folder a console was started on ("$$=<folder>", the wizard's backslashes as the file system's separators).
+    Public Shared Function BatchOf(console As Process) As String
+        Return ProcFile(console, "cmdline").Split(ChrW(0)).First(Function(a) a.StartsWith("$$=")).Substring(3).Replace("\"c, "/"c)
+    End Function
+
+    Private Shared Function ProcFile(p As Process, name As String) As String
+        Try
+            Return File.ReadAllText($"/proc/{p.Id}/{name}")
+        Catch ex As IOException
+            Return ""
+        End Try
     End Function
 
     ' Closes the console as the user does, answering its prompts (close with mailboxes pending: yes).

@@ -13,9 +13,7 @@ Public Class Office365MigrationTests
 
     ' The migration changed the source, target and tenant directories: the next classes start from the seed.
     Sub Dispose() Implements IDisposable.Dispose
-        Using reset = Process.Start(New ProcessStartInfo("bash", "stubs/directory/directory.sh reset") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Office365MigrationTests).Assembly.Location), ".."))})
-            reset.WaitForExit()
-        End Using
+        ConsoleBatch.ResetDirectories()
     End Sub
 
     <Fact>
@@ -95,7 +93,7 @@ Public Class Office365MigrationTests
         Assert.Contains("Before mailbox: Executing configured script", File.ReadAllText(log))
     End Sub
 
-    Private Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
+    Friend Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
         Dim p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("o365 " & dn)
         p.AddExchangeMailbox(server, "", dn, Nothing)
         Dim s = p.CreateSession()

@@ -1,0 +1,85 @@
+Imports System.IO
+Imports Ellerix.TORRADORCommon.DomainObjects
+Imports Infragistics.Win.UltraWinTree
+Imports UI
+Imports Xunit
+
+' The full wizard from its start, source 2010 -> target 2016, on a batch of Alice (merged into her target's existing mailbox) and
+' Hana (a new source mailbox whose target account is made on Target Matching and given a store by automatic distribution):
+' Review & Migrate's Next tests the connections and names, writes the batch and starts the console, which moves each mailbox's message.
+Public Class WizardMigrationTests
+    Implements IDisposable
+
+    Private ReadOnly _runner As String() = Environment.GetCommandLineArgs()
+
+    Sub Dispose() Implements IDisposable.Dispose
+        SetProcessArgs(_runner.Length, _runner)
+        ConsoleBatch.ResetDirectories()
+    End Sub
+
+    <Fact>
+    Sub AMergedAndACreatedMailboxMoveThroughTheConsoleTheWizardStarts()
+        Ldif.Add("127.0.0.2", "DC=source,DC=local", "dn: CN=Hana Hill,OU=Staff,DC=source,DC=local
+objectClass: user
+objectCategory: person
+cn: Hana Hill
+sAMAccountName: hana
+displayName: Hana Hill
+givenName: Hana
+sn: Hill
+mail: hana@source.local
+mailNickname: hana
+proxyAddresses: SMTP:hana@source.local
+legacyExchangeDN: /o=SourceOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=hana
+homeMDB: CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups,CN=SourceOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration,DC=source,DC=local
+msExchHomeServerName: /o=SourceOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Configuration/cn=Servers/cn=EX1
+msExchRecipientTypeDetails: 1
+
+")
+        AsWizardExe()
+        ' The folder the wizard starts MigConsole.exe from, as when it runs as MigrationWizard.exe.
+        SetProcessArgs(_runner.Length, {GetType(FormMigration).Assembly.Location}.Concat(_runner.Skip(1)).ToArray)
+        Using f = Open(lastPage:="pageSourceSelections"), ok As New DialogAnswerer("OK"), close As New DialogAnswerer("Close")
+            Import(f, "Alice Able", "Hana Hill")
+            For Each s In Pack(f).MigrationSelections.Cast(Of MigrationSelection).Select(Function(m) m.SourceRecipient)
+                Dim m = Office365MigrationTests.Mailbox(s.SourceServerName, s.LegacyExchangeDN).GetInboxFolder().NewItem(0, 0, "IPM.Note")
+                m.Subject = s.DisplayName & "'s own"
+                m.SaveChanges()
+            Next
+            MoveTo(f, "pageTargetMatching")
+            Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
+            Dim tm = Field(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "_tabMatchedRecipients")
+            tm.SelectedTab = tm.Tabs(1)
+            SelectRows(ListView(f, "lstvUnmatchedRecipients"), "Hana Hill")
+            Using OnDialog(Function(d) TypeOf d Is FormBrowseAD, Sub(d)
+                                                                     Dim tree = Field(Of UltraTree)(Field(Of Object)(d, "_AdBrowser1"), "_treeview2")
+                                                                     tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of UltraTreeNode).Single(Function(n) n.Text = "Staff")
+                                                                     Invoke(d, "CmdSelect_Click", Nothing, EventArgs.Empty)
+                                                                 End Sub)
+                Invoke(f, "butCreateADAccountForSelected_Click", Nothing, EventArgs.Empty)
+            End Using
+            NextPage(f)
+            SelectRows(ListView(f, "lstvMailStoreAssigments"), "Hana Hill")
+            Invoke(f, "ButAutoAssignExchangeDatabase_Click", Nothing, EventArgs.Empty)
+            For i = 1 To 8
+                If Page(f) = "pageTargetProperties" Then Field(Of Infragistics.Win.UltraWinEditors.UltraCheckEditor)(f, "_chkApplyLanguageSettingToBatch").Checked = False
+                If Page(f) = "pageProfileManager" Then Field(Of CheckBox)(f, "_chkUseProfileManager").Checked = False
+                If Page(f) <> "pageLast" Then NextPage(f)
+            Next
+            Assert.Equal("pageLast", Page(f))
+            NextPage(f)
+            ConsoleBatch.WaitFor(Function() ConsoleBatch.StartedConsole() IsNot Nothing, 120)
+        End Using
+        Dim console = ConsoleBatch.StartedConsole()
+        Assert.NotNull(console)
+        Dim batch = ConsoleBatch.BatchOf(console)
+        ConsoleBatch.WaitFor(Function() Directory.GetFiles(batch, "*.MigrationCompleted").Length + Directory.GetFiles(batch, "*.*Failed*").Length = 2, 400)
+        If Not console.HasExited Then console.Kill()
+        console.WaitForExit()
+        Assert.Equal(2, Directory.GetFiles(batch, "*.MigrationCompleted").Length)
+        For Each m In {({"Alice Able", "alice"}), ({"Hana Hill", "hana"})}
+            Dim inbox = Office365MigrationTests.Mailbox("EX1", "/o=TargetOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" & m(1)).GetInboxFolder()
+            Assert.Contains(m(0) & "'s own", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
+        Next
+    End Sub
+End Class
