@@ -99,7 +99,8 @@ Public Module HelperClass
             Case AppSettingType.Number
                 Return If(raw Is Nothing, 0L, CLng(raw))
             Case AppSettingType.String
-                Return If(raw Is Nothing, "", CStr(raw))
+                ' Unset reads as Nothing, which its readers take with Not (True), = 1 and = True (False), = String.Empty (True) and as a String(); "" threw in the first three.
+                Return CStr(raw)
             Case AppSettingType.StringArray
                 If raw Is Nothing Then Return New String() {}
                 If TypeOf raw Is String() Then Return raw
