@@ -46,6 +46,18 @@ Module WizardLater
     Function SetProcessArgs(argc As Integer, argv() As String) As Integer
     End Function
 
+    ' Runs body with the process's arguments as when the wizard runs as MigrationWizard.exe: Application.StartupPath then names
+    ' the wizard's folder, which it starts MigConsole.exe from.
+    Sub AsWizardProcess(body As Action)
+        Dim runner = Environment.GetCommandLineArgs()
+        SetProcessArgs(runner.Length, {GetType(UI.FormMigration).Assembly.Location}.Concat(runner.Skip(1)).ToArray)
+        Try
+            body()
+        Finally
+            SetProcessArgs(runner.Length, runner)
+        End Try
+    End Sub
+
     ' The selection and matching pages' result for one source user.
     Function Matched(f As UI.FormMigration, sam As String) As MigrationSelection
         Dim p = Pack(f), err As Exception = Nothing, text = ""
