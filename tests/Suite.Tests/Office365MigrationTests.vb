@@ -12,9 +12,13 @@ Public Class Office365MigrationTests
     Public Sub New(p As ProxyFixture)
     End Sub
 
-    ' The migration changed the source, target and tenant directories: the next classes start from the seed.
+    ' The migration changed the source, target and tenant directories, and the wizard stored the worker count chosen on Migration
+    ' Options: the next classes start from the seed, the count unset.
     Sub Dispose() Implements IDisposable.Dispose
         ConsoleBatch.ResetDirectories()
+        Using key = Ellerix.TORRADORCommon.HelperClass.GetAppSettingContainerFromRegistry("Control")
+            key.DeleteValue("ConsoleTotalWorkProcesses", False)
+        End Using
     End Sub
 
     <Fact>
@@ -88,7 +92,6 @@ Public Class Office365MigrationTests
         Dim ended = Function() Directory.GetFiles(batch).Where(Function(n) n.EndsWith(".MigrationCompleted") OrElse n.Contains(".MigrationFailed")).ToArray
         ConsoleBatch.WaitFor(Function() ended().Any, 300)
         console.Kill()
-        Ellerix.TORRADORCommon.HelperClass.PersistAppSetting("ConsoleTotalWorkProcesses", 0)
         Assert.EndsWith(".MigrationCompleted", ended().Single)
         Dim inbox = Mailbox("TNTEX01", "/o=TenantOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=gina").GetInboxFolder()
         Assert.Contains("Tenant bound", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
