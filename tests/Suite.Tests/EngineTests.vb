@@ -202,14 +202,14 @@ Public Class EngineTests
         Assert.Equal({(65 - copied).ToString(), "0", copied.ToString()}, totals.Skip(3).Take(3).ToArray())
     End Sub
 
-    ' A batch's mailbox event script run before each mailbox, with the target mailbox ($dstMbxInfo), the Office 365 runner
-    ' ($o365exo) and the cancel flag as its variables.
-    Friend Shared Sub SaveMailboxEventScript(folder As String, script As String)
+    ' A mailbox event script run before each mailbox, with the target mailbox ($dstMbxInfo), the Office 365 runner ($o365exo) and
+    ' the cancel flag as its variables, saved as a script picker saves it (a batch's EventScripts.sdf, or the wizard's own file).
+    Friend Shared Sub SaveMailboxEventScript(file As String, script As String)
         Dim ev As New ScriptEvent With {.EventName = "Before mailbox", .EventID = "PreMailboxStart", .EventDescription = "", .EventEnabled = True, .AppVariables = New ScriptVariableCollection, .EventScript = script}
         ev.AppVariables.Add("dstMbxInfo", "target mailbox", Nothing, "Hashtable", ScriptingLevels.Low)
         ev.AppVariables.Add("o365exo", "runner", Nothing, "EllerixEXOProxyScriptRunner", ScriptingLevels.Advanced)
         ev.AppVariables.Add("cancelMigration", "cancel", False, "bool", ScriptingLevels.Low)
-        Call New ctlScriptPicker With {.ScriptPackageIdentifier = "TORRADOR", .PersistedStorageFileLocation = Path.Combine(folder, "EventScripts.sdf"), .DesignerEventsList = New BindingList(Of ScriptEvent) From {ev}}.SaveScripts()
+        Call New ctlScriptPicker With {.ScriptPackageIdentifier = "TORRADOR", .PersistedStorageFileLocation = file, .DesignerEventsList = New BindingList(Of ScriptEvent) From {ev}}.SaveScripts()
     End Sub
 
     ' A mailbox event script in the batch folder that reads the target mailbox ($dstMbxInfo) and the Office 365 runner ($o365exo)
@@ -217,7 +217,7 @@ Public Class EngineTests
     <Fact>
     Sub AMailboxEventScriptRunsInAMigrationToAnOnPremisesTarget()
         Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
-        SaveMailboxEventScript(Batch, "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Alice Able'; if ($o365exo) { $cancelMigration = $true }")
+        SaveMailboxEventScript(Path.Combine(Batch, "EventScripts.sdf"), "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Alice Able'; if ($o365exo) { $cancelMigration = $true }")
 
         Assert.Equal(".Provisioned", Outcome(Claim("mp")))
         Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))

@@ -6,15 +6,20 @@ Imports Xunit
 ' The full wizard to the Office 365 tenant stand-in (Office 365 target credentials, coexistence as the page presets it, a TAB-imported
 ' source user matched by Browse for Match to a tenant user, a licence from the licence chooser, the service accounts applied):
 ' Review & Migrate's Next tests names and connections, writes the batch and starts the console, which runs it: the tenant user
-' gets its mailbox and the source's message.
+' gets its mailbox and the source's message, and the mailbox event script in the wizard's script file (which it copies into the
+' batch) sees the tenant user and the Office 365 runner.
 Public Class Office365MigrationTests
     Implements IClassFixture(Of ProxyFixture), IDisposable
     Public Sub New(p As ProxyFixture)
     End Sub
 
+    ' The wizard's script file, which the test wrote.
+    Private scripts As String
+
     ' The migration changed the source, target and tenant directories, and the wizard stored the worker count chosen on Migration
-    ' Options: the next classes start from the seed, the count unset.
+    ' Options: the next classes start from the seed, the count unset and no event script.
     Sub Dispose() Implements IDisposable.Dispose
+        If scripts IsNot Nothing Then File.Delete(scripts)
         ConsoleBatch.ResetDirectories()
         Using key = Ellerix.TORRADORCommon.HelperClass.GetAppSettingContainerFromRegistry("Control")
             key.DeleteValue("ConsoleTotalWorkProcesses", False)
@@ -23,6 +28,8 @@ Public Class Office365MigrationTests
 
     <Fact>
     Sub TheWizardsBatchMovesAMailboxToATenantUser()
+        Dim log = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Migration Logs", "Production", "Alice Able (alice@source.local).hta")
+        If File.Exists(log) Then File.Delete(log)
         AsWizardExe()
         AsWizardProcess(Sub()
             Dim licence As New Timer With {.Interval = 200}
@@ -77,6 +84,12 @@ Public Class Office365MigrationTests
                     NextPage(f)
                 Next
                 Assert.Equal("pageLast", Page(f))
+                ' The Scripting tab of Migration Options, as a user opens it: its script picker loads the wizard's script file.
+                Dim picker = Field(Of PowershellScriptingConfigurator.ctlScriptPicker)(f, "_ScriptPickerControl"), options = Field(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "_MigOptions")
+                options.SelectedTab = options.Tabs.Cast(Of Infragistics.Win.UltraWinTabControl.UltraTab).First(Function(t) t.TabPage Is picker.Parent)
+                Application.DoEvents()
+                scripts = picker.PersistedStorageFileLocation
+                EngineTests.SaveMailboxEventScript(scripts, "$cancelMigration = $dstMbxInfo['DisplayName'] -ne 'Gina Gray'; if (-not $o365exo) { $cancelMigration = $true }")
                 ' Review & Migrate's Next: name and connection tests, then the batch is written and the console started on it.
                 NextPage(f)
                 Dim tests = Function() Field(Of Threading.Thread)(f, "thMapiTests")
@@ -95,6 +108,7 @@ Public Class Office365MigrationTests
         Assert.EndsWith(".MigrationCompleted", ended().Single)
         Dim inbox = Mailbox("TNTEX01", "/o=TenantOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=gina").GetInboxFolder()
         Assert.Contains("Tenant bound", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
+        Assert.Contains("Before mailbox: Executing configured script", File.ReadAllText(log))
     End Sub
 
     Friend Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
