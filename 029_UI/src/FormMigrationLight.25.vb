@@ -458,7 +458,7 @@ Partial Public Class FormMigrationLight
             ' The quotes keep the path as one argument, since batch folder names contain spaces.
             .Arguments = "$$=" & Chr(34) + migrationPackagePath + Chr(34)
             .ErrorDialog = False
-            .FileName = Application.StartupPath & "\MigConsole.exe"
+            .FileName = Path.Combine(Application.StartupPath, "MigConsole.exe")
             .LoadUserProfile = True
             .UseShellExecute = True
             .WindowStyle = WinStyle
