@@ -442,8 +442,7 @@ Partial Public Class FormMigrationLight
                     If cboExch2013Languages.Items.Count = 0 Then
 
                         Dim cultureInfoSet As CultureInfo() = CultureInfo.GetCultures(CultureTypes.AllCultures)
-                        ' Sorted by display name ignoring case. Add requires each display name to
-                        ' be distinct under that comparison.
+                        ' Sorted by display name ignoring case.
                         Dim lookUp As New SortedDictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
                         For Each info In cultureInfoSet
                             ' Neutral cultures and the invariant culture (empty name) are left
@@ -452,7 +451,7 @@ Partial Public Class FormMigrationLight
                                 Continue For
                             End If
 
-                            lookUp.Add(info.DisplayName, info.Name)
+                            lookUp(info.DisplayName) = info.Name
                         Next
 
                         For Each dic As KeyValuePair(Of String, String) In lookUp
