@@ -443,7 +443,7 @@ Partial Public Class FormMigrationLight
                         ' sourceBrowser must already hold a root entry here. Every selection in
                         ' the package is refreshed, not just the ones just imported.
                         Using sysenv As System.DirectoryServices.DirectoryEntry = Ellerix.CommonClasses.LDAP.Common.CloneDirEntry(sourceBrowser._PublicItems.RootEntry, msel.SourceRecipient.SourceMailStoreDN, "")
-                            Dim resobj As Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetails = Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetailsFromDatabase(sysenv, migrationPack.IsOffice365BasedTarget)
+                            Dim resobj As Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetails = Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetailsFromDatabase(sysenv, migrationPack.IsOffice365BasedSource)
 
                             ' One failed lookup throws out of the whole loop. The inner Catch only
                             ' ends the update, so the list keeps whatever it held at that point,
