@@ -45,12 +45,23 @@ Module WizardSteps
     End Sub
 
     Function Open(Optional target As String = "Microsoft Exchange 2016", Optional lastPage As String = "pageCoexistence") As FormMigration
-        Dim f As New FormMigration()
+        Return CType(FromStart(New FormMigration(), target, lastPage), FormMigration)
+    End Function
+
+    ' The light wizard from its start to Source Selections (its page after the target's).
+    Function OpenLight(Optional target As String = "Microsoft Exchange 2016") As FormMigrationLight
+        Return CType(FromStart(New FormMigrationLight(), target, "pageSourceSelections"), FormMigrationLight)
+    End Function
+
+    Private Function FromStart(f As Form, target As String, lastPage As String) As Form
         f.Show()
         Using ok As New DialogAnswerer("OK"), yes As New DialogAnswerer("Yes"), go As New DialogAnswerer("Continue")
             NextPage(f)
             Field(Of ComboBox)(f, "_cboSourceExchangeVersion").SelectedItem = "Microsoft Exchange 2010"
-            Field(Of ComboBox)(f, "_cbotargetExchangeVersion").SelectedItem = target
+            Dim targets = Field(Of ComboBox)(f, "_cbotargetExchangeVersion")
+            ' The light wizard's choice of Office 365 checks for the Windows WinRM service, which Mono's ServiceController can't list (NotImplementedException).
+            If TypeOf f Is FormMigrationLight AndAlso target.Contains("Office 365") Then targets.GetType.GetEvent("SelectedIndexChanged").RemoveEventHandler(targets, [Delegate].CreateDelegate(GetType(EventHandler), f, "cbotargetExchangeVersion_SelectedIndexChanged"))
+            targets.SelectedItem = target
             If lastPage = "pagePlatformSelections" Then Return f
             NextPage(f)
             Creds(f, "credsSourceAD", "SOURCE", "dc1.source.local")
@@ -66,7 +77,7 @@ Module WizardSteps
             End If
             If lastPage = "pageTargetEnvironment" Then Return f
             NextAsTargetDomainMember(f)
-            If lastPage = "pageCoexistence" Then Return f
+            If lastPage = "pageCoexistence" OrElse TypeOf f Is FormMigrationLight Then Return f
             NextPage(f)
         End Using
         Return f
@@ -380,18 +391,7 @@ Public Class WizardLightTests
     ' Target Environment passes (the app settings it reads as Boolean), and a mailbox matched to a mailbox-enabled target passes Target Matching into the batch.
     <Fact>
     Sub TheTargetPagePassesAndAMatchedMailboxIsWrittenToABatch()
-        Using f As New FormMigrationLight(), ok As New DialogAnswerer("OK"), go As New DialogAnswerer("Continue"), close As New DialogAnswerer("Close")
-            f.Show()
-            NextPage(f)
-            Field(Of ComboBox)(f, "_cboSourceExchangeVersion").SelectedItem = "Microsoft Exchange 2010"
-            Field(Of ComboBox)(f, "_cbotargetExchangeVersion").SelectedItem = "Microsoft Exchange 2016"
-            NextPage(f)
-            Creds(f, "credsSourceAD", "SOURCE", "dc1.source.local")
-            Creds(f, "credsSourceMAPI", "SOURCE")
-            NextPage(f)
-            Creds(f, "credsTargetAD", "TARGET", "dc1.target.local")
-            Creds(f, "credsTargetMapi", "TARGET")
-            NextAsTargetDomainMember(f)
+        Using f = OpenLight(), ok As New DialogAnswerer("OK"), go As New DialogAnswerer("Continue"), close As New DialogAnswerer("Close")
             Assert.Equal("pageSourceSelections", Page(f))
             Import(f, "Alice Able")
             MoveTo(f, "pageTargetMatching")
@@ -401,6 +401,24 @@ Public Class WizardLightTests
             Dim batch = CStr(Invoke(f, "DoExtraction", Pack(f), Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString), True, False))
             Dim sel = CType(MigrationPackage.LoadFromFile(Directory.GetFiles(batch, "*.mp").Single).MigrationSelections.Cast(Of MigrationSelection).Single, MigrationSelection)
             Assert.Equal({"alice", "CN=Alice Able,OU=Staff,DC=target,DC=local"}, {sel.SourceRecipient.SamAccountName, sel.TargetRecipient.TargetDN})
+        End Using
+    End Sub
+End Class
+
+' The light wizard with an Office 365 target: a TAB-imported on-premises source gets its source system mailbox.
+Public Class WizardLightOffice365TargetTests
+    Implements IClassFixture(Of ProxyFixture)
+    Public Sub New(p As ProxyFixture)
+    End Sub
+
+    <Fact>
+    Sub ATabImportFindsTheSourceSystemMailbox()
+        Using f = OpenLight("Microsoft Office 365")
+            Assert.Equal("pageSourceSelections", Page(f))
+            Import(f, "Alice Able")
+            Dim s = Pack(f).MigrationSelections.Cast(Of MigrationSelection).Single.SourceRecipient
+            Assert.Equal("/o=SourceOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=SystemMailbox{ac42ff6e-5569-4d00-9366-a980bac66ada}", s.AdditionalProperties("SourceSysMbxDN"))
+            GetType(FormMigrationLight).GetProperty("Ellerix365Proxy", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, Nothing)
         End Using
     End Sub
 End Class
