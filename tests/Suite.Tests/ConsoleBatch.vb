@@ -158,6 +158,24 @@ Public Class ConsoleBatch
         Return True
     End Function
 
+    ' The MigConsole.exe that this process (a wizard in it) started, found by its parent; Nothing till then.
+    Public Shared Function StartedConsole() As Process
+        Return Process.GetProcesses().FirstOrDefault(Function(p) ProcFile(p, "status").Contains($"PPid:{vbTab}{Process.GetCurrentProcess.Id}{vbLf}") AndAlso ProcFile(p, "cmdline").Contains("MigConsole.exe"))
+    End Function
+
+    ' The batch folder a console was started on ("$$=<folder>", the wizard's backslashes as the file system's separators).
+    Public Shared Function BatchOf(console As Process) As String
+        Return ProcFile(console, "cmdline").Split(ChrW(0)).First(Function(a) a.StartsWith("$$=")).Substring(3).Replace("\"c, "/"c)
+    End Function
+
+    Private Shared Function ProcFile(p As Process, name As String) As String
+        Try
+            Return File.ReadAllText($"/proc/{p.Id}/{name}")
+        Catch ex As IOException
+            Return ""
+        End Try
+    End Function
+
     ' Closes the console as the user does, answering its prompts (close with mailboxes pending: yes).
     Public Sub Close()
         If Console IsNot Nothing AndAlso Not Console.IsDisposed Then

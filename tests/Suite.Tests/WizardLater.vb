@@ -41,6 +41,11 @@ Module WizardLater
         GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(app, New ApplicationServices.AssemblyInfo(GetType(UI.FormMigration).Assembly))
     End Sub
 
+    ' The process's arguments (mono_runtime_set_main_args): under Mono, Application.StartupPath is the folder of the first one.
+    <Runtime.InteropServices.DllImport("__Internal", EntryPoint:="mono_runtime_set_main_args")>
+    Function SetProcessArgs(argc As Integer, argv() As String) As Integer
+    End Function
+
     ' The selection and matching pages' result for one source user.
     Function Matched(f As UI.FormMigration, sam As String) As MigrationSelection
         Dim p = Pack(f), err As Exception = Nothing, text = ""
