@@ -95,7 +95,7 @@ Public Class Office365MigrationTests
         Assert.Contains("Before mailbox: Executing configured script", File.ReadAllText(log))
     End Sub
 
-    Private Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
+    Friend Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
         Dim p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("o365 " & dn)
         p.AddExchangeMailbox(server, "", dn, Nothing)
         Dim s = p.CreateSession()

@@ -29,7 +29,7 @@ Public Class WizardLightMigrationTests
             Invoke(f, "butBack_Click", Nothing, EventArgs.Empty)
             Import(f, "Alice Able")
             Dim s = Pack(f).MigrationSelections.Cast(Of MigrationSelection).Single.SourceRecipient
-            Dim m = Mailbox(s.SourceServerName, s.LegacyExchangeDN).GetInboxFolder().NewItem(0, 0, "IPM.Note")
+            Dim m = Office365MigrationTests.Mailbox(s.SourceServerName, s.LegacyExchangeDN).GetInboxFolder().NewItem(0, 0, "IPM.Note")
             m.Subject = "Alice's own"
             m.SaveChanges()
             MoveTo(f, "pageTargetMatching")
@@ -49,15 +49,7 @@ Public Class WizardLightMigrationTests
         If Not console.HasExited Then console.Kill()
         console.WaitForExit()
         Assert.Single(Directory.GetFiles(batch, "*.MigrationCompleted"))
-        Dim inbox = Mailbox("EX1", "/o=TargetOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=alice").GetInboxFolder()
+        Dim inbox = Office365MigrationTests.Mailbox("EX1", "/o=TargetOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=alice").GetInboxFolder()
         Assert.Contains("Alice's own", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
     End Sub
-
-    Private Shared Function Mailbox(server As String, dn As String) As Mapi.NET.Store
-        Dim p = Mapi.NET.Profiles.Profiles.GetOrCreateProfile("o365 " & dn)
-        p.AddExchangeMailbox(server, "", dn, Nothing)
-        Dim s = p.CreateSession()
-        s.Logon(0)
-        Return s.OpenExchangeMailbox(dn, server, 0, 0, True)
-    End Function
 End Class
