@@ -58,6 +58,13 @@ Public Class ConsoleBatch
         Return Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "MigConsole.exe")}"" ""$$={folder}""") With {.UseShellExecute = False})
     End Function
 
+    ' The directories back to the seed, for the classes after one that migrated.
+    Public Shared Sub ResetDirectories()
+        Using reset = Process.Start(New ProcessStartInfo("bash", "stubs/directory/directory.sh reset") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ConsoleBatch).Assembly.Location), ".."))})
+            reset.WaitForExit()
+        End Using
+    End Sub
+
     Public Function Files() As String()
         Return Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
     End Function

@@ -13,9 +13,7 @@ Public Class Office365MigrationTests
 
     ' The migration changed the source, target and tenant directories: the next classes start from the seed.
     Sub Dispose() Implements IDisposable.Dispose
-        Using reset = Process.Start(New ProcessStartInfo("bash", "stubs/directory/directory.sh reset") With {.UseShellExecute = False, .WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Office365MigrationTests).Assembly.Location), ".."))})
-            reset.WaitForExit()
-        End Using
+        ConsoleBatch.ResetDirectories()
     End Sub
 
     <Fact>
