@@ -4,9 +4,10 @@ Imports Infragistics.Win.UltraWinTree
 Imports UI
 Imports Xunit
 
-' The full wizard from its start, source 2010 -> target 2016, on a batch of Alice (merged into her target's existing mailbox) and
-' Hana (a new source mailbox whose target account is made on Target Matching and given a store by automatic distribution):
-' Review & Migrate's Next tests the connections and names, writes the batch and starts the console, which moves each mailbox's message.
+' Each wizard from its start, source 2010 -> target 2016: Review & Migrate's Next tests the connections and names, writes the batch
+' and starts the console, which moves each mailbox's own message. The full wizard on Alice (merged into her target's existing mailbox)
+' and Hana (a new source mailbox whose target account is made on Target Matching and given a store by automatic distribution); the
+' light wizard on Alice.
 Public Class WizardMigrationTests
     Implements IDisposable
 
@@ -36,16 +37,10 @@ msExchHomeServerName: /o=SourceOrg/ou=Exchange Administrative Group (FYDIBOHF23S
 msExchRecipientTypeDetails: 1
 
 ")
-        AsWizardExe()
-        ' The folder the wizard starts MigConsole.exe from, as when it runs as MigrationWizard.exe.
-        SetProcessArgs(_runner.Length, {GetType(FormMigration).Assembly.Location}.Concat(_runner.Skip(1)).ToArray)
+        AsWizardProcess()
         Using f = Open(lastPage:="pageSourceSelections"), ok As New DialogAnswerer("OK"), close As New DialogAnswerer("Close")
             Import(f, "Alice Able", "Hana Hill")
-            For Each s In Pack(f).MigrationSelections.Cast(Of MigrationSelection).Select(Function(m) m.SourceRecipient)
-                Dim m = Office365MigrationTests.Mailbox(s.SourceServerName, s.LegacyExchangeDN).GetInboxFolder().NewItem(0, 0, "IPM.Note")
-                m.Subject = s.DisplayName & "'s own"
-                m.SaveChanges()
-            Next
+            OwnMessages(f)
             MoveTo(f, "pageTargetMatching")
             Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
             Dim tm = Field(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "_tabMatchedRecipients")
@@ -66,18 +61,64 @@ msExchRecipientTypeDetails: 1
                 If Page(f) = "pageProfileManager" Then Field(Of CheckBox)(f, "_chkUseProfileManager").Checked = False
                 If Page(f) <> "pageLast" Then NextPage(f)
             Next
-            Assert.Equal("pageLast", Page(f))
-            NextPage(f)
-            ConsoleBatch.WaitFor(Function() ConsoleBatch.StartedConsole() IsNot Nothing, 120)
+            NextOnReview(f)
         End Using
+        ConsoleMoves({"Alice Able", "alice"}, {"Hana Hill", "hana"})
+    End Sub
+
+    <Fact>
+    Sub TheLightWizardsMergedMailboxMovesThroughTheConsoleItStarts()
+        AsWizardProcess()
+        Using f = OpenLight(), close As New DialogAnswerer("Close")
+            ' Next with nothing selected (the licence count passes at 0) fills the page's Exchange 2016 language list.
+            NextPage(f)
+            Assert.Equal("pageTargetMatching", Page(f))
+            Invoke(f, "butBack_Click", Nothing, EventArgs.Empty)
+            Import(f, "Alice Able")
+            OwnMessages(f)
+            MoveTo(f, "pageTargetMatching")
+            Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
+            For i = 1 To 5
+                If Page(f) <> "pageLast" Then NextPage(f)
+            Next
+            NextOnReview(f)
+        End Using
+        ConsoleMoves({"Alice Able", "alice"})
+    End Sub
+
+    ' The wizard's own folder, where it starts MigConsole.exe from, as when it runs as MigrationWizard.exe.
+    Private Sub AsWizardProcess()
+        AsWizardExe()
+        SetProcessArgs(_runner.Length, {GetType(FormMigration).Assembly.Location}.Concat(_runner.Skip(1)).ToArray)
+    End Sub
+
+    ' Review & Migrate's Next: the connection and name tests, the batch and the console it starts.
+    Private Shared Sub NextOnReview(f As Form)
+        Assert.Equal("pageLast", Page(f))
+        NextPage(f)
+        ConsoleBatch.WaitFor(Function() ConsoleBatch.StartedConsole() IsNot Nothing, 120)
+    End Sub
+
+    ' Each selected source mailbox gets a message of its own.
+    Private Shared Sub OwnMessages(f As Form)
+        For Each s In Pack(f).MigrationSelections.Cast(Of MigrationSelection).Select(Function(m) m.SourceRecipient)
+            Dim m = Office365MigrationTests.Mailbox(s.SourceServerName, s.LegacyExchangeDN).GetInboxFolder().NewItem(0, 0, "IPM.Note")
+            m.Subject = s.DisplayName & "'s own"
+            m.SaveChanges()
+        Next
+    End Sub
+
+    ' The console the wizard started runs each mailbox (display name, target nickname) of its batch to MigrationCompleted, with its
+    ' source's message in its target store; the console is then stopped.
+    Private Shared Sub ConsoleMoves(ParamArray users As String()())
         Dim console = ConsoleBatch.StartedConsole()
         Assert.NotNull(console)
         Dim batch = ConsoleBatch.BatchOf(console)
-        ConsoleBatch.WaitFor(Function() Directory.GetFiles(batch, "*.MigrationCompleted").Length + Directory.GetFiles(batch, "*.*Failed*").Length = 2, 400)
+        ConsoleBatch.WaitFor(Function() Directory.GetFiles(batch, "*.MigrationCompleted").Length + Directory.GetFiles(batch, "*.*Failed*").Length = users.Length, 400)
         If Not console.HasExited Then console.Kill()
         console.WaitForExit()
-        Assert.Equal(2, Directory.GetFiles(batch, "*.MigrationCompleted").Length)
-        For Each m In {({"Alice Able", "alice"}), ({"Hana Hill", "hana"})}
+        Assert.Equal(users.Length, Directory.GetFiles(batch, "*.MigrationCompleted").Length)
+        For Each m In users
             Dim inbox = Office365MigrationTests.Mailbox("EX1", "/o=TargetOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn=" & m(1)).GetInboxFolder()
             Assert.Contains(m(0) & "'s own", inbox.IterateContents().Select(Function(r) inbox.ItemFromID(r.EntryID).Subject))
         Next
