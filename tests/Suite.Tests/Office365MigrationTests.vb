@@ -30,7 +30,6 @@ Public Class Office365MigrationTests
     Sub TheWizardsBatchMovesAMailboxToATenantUser()
         Dim log = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Migration Logs", "Production", "Alice Able (alice@source.local).hta")
         If File.Exists(log) Then File.Delete(log)
-        AsWizardExe()
         AsWizardProcess(Sub()
             Dim licence As New Timer With {.Interval = 200}
             AddHandler licence.Tick, Sub()

@@ -46,9 +46,10 @@ Module WizardLater
     Function SetProcessArgs(argc As Integer, argv() As String) As Integer
     End Function
 
-    ' Runs body with the process's arguments as when the wizard runs as MigrationWizard.exe: Application.StartupPath then names
-    ' the wizard's folder, which it starts MigConsole.exe from.
+    ' Runs body as the wizard runs as MigrationWizard.exe (AsWizardExe, and the process's arguments: Application.StartupPath then
+    ' names the wizard's folder, which it starts MigConsole.exe from).
     Sub AsWizardProcess(body As Action)
+        AsWizardExe()
         Dim runner = Environment.GetCommandLineArgs()
         SetProcessArgs(runner.Length, {GetType(UI.FormMigration).Assembly.Location}.Concat(runner.Skip(1)).ToArray)
         Try

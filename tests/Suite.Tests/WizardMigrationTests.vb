@@ -11,10 +11,7 @@ Imports Xunit
 Public Class WizardMigrationTests
     Implements IDisposable
 
-    Private ReadOnly _runner As String() = Environment.GetCommandLineArgs()
-
     Sub Dispose() Implements IDisposable.Dispose
-        SetProcessArgs(_runner.Length, _runner)
         ConsoleBatch.ResetDirectories()
     End Sub
 
@@ -37,59 +34,55 @@ msExchHomeServerName: /o=SourceOrg/ou=Exchange Administrative Group (FYDIBOHF23S
 msExchRecipientTypeDetails: 1
 
 ")
-        AsWizardProcess()
-        Using f = Open(lastPage:="pageSourceSelections"), ok As New DialogAnswerer("OK"), close As New DialogAnswerer("Close")
-            Import(f, "Alice Able", "Hana Hill")
-            OwnMessages(f)
-            MoveTo(f, "pageTargetMatching")
-            Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
-            Dim tm = Field(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "_tabMatchedRecipients")
-            tm.SelectedTab = tm.Tabs(1)
-            SelectRows(ListView(f, "lstvUnmatchedRecipients"), "Hana Hill")
-            Using OnDialog(Function(d) TypeOf d Is FormBrowseAD, Sub(d)
-                                                                     Dim tree = Field(Of UltraTree)(Field(Of Object)(d, "_AdBrowser1"), "_treeview2")
-                                                                     tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of UltraTreeNode).Single(Function(n) n.Text = "Staff")
-                                                                     Invoke(d, "CmdSelect_Click", Nothing, EventArgs.Empty)
-                                                                 End Sub)
-                Invoke(f, "butCreateADAccountForSelected_Click", Nothing, EventArgs.Empty)
+        AsWizardProcess(Sub()
+            Using f = Open(lastPage:="pageSourceSelections"), ok As New DialogAnswerer("OK"), close As New DialogAnswerer("Close")
+                Import(f, "Alice Able", "Hana Hill")
+                OwnMessages(f)
+                MoveTo(f, "pageTargetMatching")
+                Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
+                Dim tm = Field(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "_tabMatchedRecipients")
+                tm.SelectedTab = tm.Tabs(1)
+                SelectRows(ListView(f, "lstvUnmatchedRecipients"), "Hana Hill")
+                Using OnDialog(Function(d) TypeOf d Is FormBrowseAD, Sub(d)
+                                                                         Dim tree = Field(Of UltraTree)(Field(Of Object)(d, "_AdBrowser1"), "_treeview2")
+                                                                         tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of UltraTreeNode).Single(Function(n) n.Text = "Staff")
+                                                                         Invoke(d, "CmdSelect_Click", Nothing, EventArgs.Empty)
+                                                                     End Sub)
+                    Invoke(f, "butCreateADAccountForSelected_Click", Nothing, EventArgs.Empty)
+                End Using
+                NextPage(f)
+                SelectRows(ListView(f, "lstvMailStoreAssigments"), "Hana Hill")
+                Invoke(f, "ButAutoAssignExchangeDatabase_Click", Nothing, EventArgs.Empty)
+                For i = 1 To 8
+                    If Page(f) = "pageTargetProperties" Then Field(Of Infragistics.Win.UltraWinEditors.UltraCheckEditor)(f, "_chkApplyLanguageSettingToBatch").Checked = False
+                    If Page(f) = "pageProfileManager" Then Field(Of CheckBox)(f, "_chkUseProfileManager").Checked = False
+                    If Page(f) <> "pageLast" Then NextPage(f)
+                Next
+                NextOnReview(f)
             End Using
-            NextPage(f)
-            SelectRows(ListView(f, "lstvMailStoreAssigments"), "Hana Hill")
-            Invoke(f, "ButAutoAssignExchangeDatabase_Click", Nothing, EventArgs.Empty)
-            For i = 1 To 8
-                If Page(f) = "pageTargetProperties" Then Field(Of Infragistics.Win.UltraWinEditors.UltraCheckEditor)(f, "_chkApplyLanguageSettingToBatch").Checked = False
-                If Page(f) = "pageProfileManager" Then Field(Of CheckBox)(f, "_chkUseProfileManager").Checked = False
-                If Page(f) <> "pageLast" Then NextPage(f)
-            Next
-            NextOnReview(f)
-        End Using
+        End Sub)
         ConsoleMoves({"Alice Able", "alice"}, {"Hana Hill", "hana"})
     End Sub
 
     <Fact>
     Sub TheLightWizardsMergedMailboxMovesThroughTheConsoleItStarts()
-        AsWizardProcess()
-        Using f = OpenLight(), close As New DialogAnswerer("Close")
-            ' Next with nothing selected (the licence count passes at 0) fills the page's Exchange 2016 language list.
-            NextPage(f)
-            Assert.Equal("pageTargetMatching", Page(f))
-            Invoke(f, "butBack_Click", Nothing, EventArgs.Empty)
-            Import(f, "Alice Able")
-            OwnMessages(f)
-            MoveTo(f, "pageTargetMatching")
-            Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
-            For i = 1 To 5
-                If Page(f) <> "pageLast" Then NextPage(f)
-            Next
-            NextOnReview(f)
-        End Using
+        AsWizardProcess(Sub()
+            Using f = OpenLight(), close As New DialogAnswerer("Close")
+                ' Next with nothing selected (the licence count passes at 0) fills the page's Exchange 2016 language list.
+                NextPage(f)
+                Assert.Equal("pageTargetMatching", Page(f))
+                Invoke(f, "butBack_Click", Nothing, EventArgs.Empty)
+                Import(f, "Alice Able")
+                OwnMessages(f)
+                MoveTo(f, "pageTargetMatching")
+                Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
+                For i = 1 To 5
+                    If Page(f) <> "pageLast" Then NextPage(f)
+                Next
+                NextOnReview(f)
+            End Using
+        End Sub)
         ConsoleMoves({"Alice Able", "alice"})
-    End Sub
-
-    ' The wizard's own folder, where it starts MigConsole.exe from, as when it runs as MigrationWizard.exe.
-    Private Sub AsWizardProcess()
-        AsWizardExe()
-        SetProcessArgs(_runner.Length, {GetType(FormMigration).Assembly.Location}.Concat(_runner.Skip(1)).ToArray)
     End Sub
 
     ' Review & Migrate's Next: the connection and name tests, the batch and the console it starts.
