@@ -41,7 +41,7 @@ namespace Powershell.EXOv3
             if (installedAssemblies != null)
                 foreach (var installedAssembly in installedAssemblies)
                 {
-                    var currentVersion = Regex.Match(installedAssembly, @"[0-9]+\.[0-9]+\.[0-9]+\.[0-9]+(?=\.txt)", RegexOptions.IgnoreCase);
+                    var currentVersion = Regex.Match(installedAssembly, @"[0-9]+\.[0-9]+\.[0-9]+(\.[0-9]+)?(?=\.txt)", RegexOptions.IgnoreCase);
                     if (currentVersion.Success)
                     {
                         var version = new Version(currentVersion.Value);
@@ -222,13 +222,13 @@ namespace Powershell.EXOv3
 
         public void Connect(IEnumerable<string> ImportedCommands)
         {
-            // A null sequence becomes an array holding a single null entry, not an empty array.
-            Connect(ExchangeOnlineEnvironment.O365Default, new NetworkCredential(), ImportedCommands?.ToArray() ?? new string[] { null });
+            // A null sequence becomes an empty array.
+            Connect(ExchangeOnlineEnvironment.O365Default, new NetworkCredential(), ImportedCommands?.ToArray() ?? new string[] { });
         }
 
         public void Connect(ExchangeOnlineEnvironment Environment, IEnumerable<string> ImportedCommands)
         {
-            Connect(Environment, new NetworkCredential(), ImportedCommands?.ToArray() ?? new string[] { null });
+            Connect(Environment, new NetworkCredential(), ImportedCommands?.ToArray() ?? new string[] { });
         }
 
         public void Connect(NetworkCredential Credential, params string[] ImportedCommands)
