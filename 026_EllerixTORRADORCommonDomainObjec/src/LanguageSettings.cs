@@ -145,11 +145,11 @@ namespace Ellerix.TORRADORCommon.DomainObjects
 
 			/// <summary>
 			/// Returns false at the first known folder name with an empty translation; an early
-			/// return leaves the reader open. Missing names are not checked.
+			/// return also closes the reader. Missing names are not checked.
 			/// </summary>
 			public bool VerifyTranslationFile(string fileName)
 			{
-				System.IO.StreamReader reader; 
+				System.IO.StreamReader reader = null; 
 
 				string lineData = string.Empty;
 				string actual = string.Empty;
@@ -225,6 +225,11 @@ namespace Ellerix.TORRADORCommon.DomainObjects
 				catch(Exception exception)
 				{
 					throw exception;
+				}
+				finally
+				{
+					if(reader!=null)
+						reader.Close();
 				}
 
 			}
