@@ -4,7 +4,7 @@ Imports Infragistics.Win.UltraWinTree
 Imports Xunit
 
 Public Class AdBrowserTests
-    ' As the wizard's recipient picker opens the browser on the source domain controller (FormMigration.7).
+    ' As the wizard's recipient picker opens the browser on the source domain controller (FormMigration.RecipientBrowseAndPlatform.vb).
     <Fact>
     Sub RecipientModeListsTheMailEnabledUsersAndFillsThePickedOne()
         Using f As New Form, browser As New AdBrowser With {.Dock = DockStyle.Fill}

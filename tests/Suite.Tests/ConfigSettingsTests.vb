@@ -12,7 +12,7 @@ Public Class ConfigSettingsTests
         Return m
     End Function
 
-    ' As the wizard saves its settings file (FormMigration.12) and loads it back (FormMigration.22).
+    ' As the wizard saves its settings file (FormMigration.SavedSelectionsAndSettings.vb) and loads it back (FormMigration.WizardWelcomeAndCredentials.vb).
     <Fact>
     Sub ControlValuesAndContactOptionsComeBackFromTheSettingsFile()
         Dim file = Path.GetTempFileName.Replace(".tmp", ".mmp")

@@ -3,7 +3,7 @@ Imports Ellerix.Applications.Exchange
 Imports Xunit
 
 Public Class ProfConfigTests
-    ' Opened as the wizard's profile-update page opens it (FormMigration.8.vb).
+    ' Opened as the wizard's profile-update page opens it (FormMigration.ProfileManagerConfig.vb).
     Private Shared Function Open(path As String) As frmProfConfig
         Dim f As New frmProfConfig()
         Dim text = File.ReadAllText(path)

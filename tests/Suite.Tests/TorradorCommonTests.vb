@@ -16,7 +16,7 @@ Public Class TorradorCommonTests
         Return New MigrationSelection(EllerixADHelper.GetAdObject("LDAP://" & ip & ":389/" & dn, "", "Administrator", "P@ssw0rd"))
     End Function
 
-    ' The wizard's performance page saves the worker count and dupe-table switch and loads them back (FormMigration.27); unset values read as 0/False/"".
+    ' The wizard's performance page saves the worker count and dupe-table switch and loads them back (FormMigration.MigrationConsoleAndType.vb); unset values read as 0/False/"".
     <Fact>
     Sub PerformanceSettingsRoundTripThroughTheRegistry()
         Dim names = {"ConsoleTotalWorkProcesses", "UseFileBackingForDupeTable"}
