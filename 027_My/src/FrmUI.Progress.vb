@@ -17,7 +17,7 @@ Partial Public Class FrmUI
                 For Each lg As Ellerix.CommonClasses.Logging.HTML.htmlLogger In {htmlLogger, remoteHtmlLogger}
                     If lg Is Nothing Then Continue For
                     Select Case Status.StatusType
-                        ' The copy errors 23-33 of MailboxMigration arrive as event IDs 9023-9033, typed ExportRecordData..ManualRenameFolderPermission (024 Migration.30.vb).
+                        ' The copy errors 23-33 of MailboxMigration arrive as event IDs 9023-9033, typed ExportRecordData..ManualRenameFolderPermission (024 Migration.StatusEventsAndPropLists.vb).
                         Case ST.Error, ST.ErrorOccured, ST.ExportRecordData, ST.EllerixMoved, ST.MailboxPermissionsGranted, ST.MailboxPermissionsRetracted, ST.MailboxSentItemsDeleted,
                              ST.NicknameSet, ST.NicknameRetrieved, ST.NicknameRetracted, ST.EnableMapi, ST.EnableAlias, ST.ManualRenameFolderPermission : lg.LogError(Status.Status)
                         Case ST.UserWarning : lg.LogWarning(Status.Status)
@@ -28,7 +28,7 @@ Partial Public Class FrmUI
         End If
 
         If _CanClose Then Return
-        ' The engine reports its outcome with these status types (024 Migration.3.vb, RunState cases).
+        ' The engine reports its outcome with these status types (024 Migration.MigrateObject.vb, RunState cases).
         Select Case Status.StatusType
             Case ST.Microsoft_Management_Release_Projects_Mail_Exchange_IntSiteEndpoint_Add
                 FinalStats(sel, False)
