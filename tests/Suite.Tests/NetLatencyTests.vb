@@ -3,7 +3,7 @@ Imports Ellerix.UI.Controls.CtlNetLatency
 Imports Xunit
 
 Public Class NetLatencyTests
-    ' As the console adds and removes latency hosts (FrmNewConsole.5).
+    ' As the console adds and removes latency hosts (FrmNewConsole.RegistryLatencyAndSpns.vb).
     <Fact>
     Sub AProbeToLocalhostReportsUntilItsHostIsRemoved()
         Using f As New Form, hosts As New NetControlHost With {.Dock = DockStyle.Fill}
