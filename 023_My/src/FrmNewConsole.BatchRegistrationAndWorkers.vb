@@ -73,17 +73,17 @@ Partial Public Class FrmNewConsole
     End Sub
     Private Sub DoRemoteRegistryExcludePaths(ByVal BatchName As String)
         Try
-            Dim arr As New List(Of String)
+            Dim allowedPaths As New List(Of String)
             ' Paths listed in the Machine value of AllowedPaths can be read through the remote
             ' registry service. The Contains checks keep the list free of duplicates when the
             ' method runs again for the same batch.
             Dim pathvalue As Object = Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\SecurePipeServers\Winreg\AllowedPaths", False).GetValue("Machine", String.Empty)
-            arr.AddRange(pathvalue)
-            If Not arr.Contains(ConsoleRegPath) Then arr.Add(ConsoleRegPath)
-            If Not arr.Contains(ConsoleRegBatchPath) Then arr.Add(ConsoleRegBatchPath)
-            If Not arr.Contains(ConsoleRegBatchPath & "\" & BatchName) Then arr.Add(ConsoleRegBatchPath & "\" & BatchName)
+            allowedPaths.AddRange(pathvalue)
+            If Not allowedPaths.Contains(ConsoleRegPath) Then allowedPaths.Add(ConsoleRegPath)
+            If Not allowedPaths.Contains(ConsoleRegBatchPath) Then allowedPaths.Add(ConsoleRegBatchPath)
+            If Not allowedPaths.Contains(ConsoleRegBatchPath & "\" & BatchName) Then allowedPaths.Add(ConsoleRegBatchPath & "\" & BatchName)
             ' A String() passed to SetValue is written as REG_MULTI_SZ.
-            Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\SecurePipeServers\Winreg\AllowedPaths", True).SetValue("Machine", arr.ToArray)
+            Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\SecurePipeServers\Winreg\AllowedPaths", True).SetValue("Machine", allowedPaths.ToArray)
         Catch ex As Exception
             Throw ex
         End Try
@@ -157,14 +157,14 @@ Partial Public Class FrmNewConsole
         End Try
     End Sub
     Private Sub DoRegisterBatchInAD(ByVal path As String, ByVal TDC As EllerixDomainController)
-        Dim dntimpersorg As DirectoryServices.DirectoryEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject(path, TDC.Domain, TDC.UserName, TDC.Password, False, True, Nothing)
-        If Not dntimpersorg Is Nothing Then
+        Dim hostEntry As DirectoryServices.DirectoryEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject(path, TDC.Domain, TDC.UserName, TDC.Password, False, True, Nothing)
+        If Not hostEntry Is Nothing Then
             Try
                 'Write url in console regkey to ad object, so that external scripts can query ad reg and get the url for active console
                 _RegisterString = Process.GetCurrentProcess.Id & "|" & Process.GetCurrentProcess.ProcessName & "|" & Workingpath
-                Dim coll As Array = EllerixADHelperClass.GetProp(dntimpersorg, "url", True)
+                Dim coll As Array = EllerixADHelperClass.GetProp(hostEntry, "url", True)
                 If Not IsArrayValid(coll) Then
-                    EllerixADHelperClass.SetProp(dntimpersorg, "url", _RegisterString, True)
+                    EllerixADHelperClass.SetProp(hostEntry, "url", _RegisterString, True)
                 Else
                     Dim UrlList = New List(Of String)
                     For Each cc In coll
@@ -174,9 +174,9 @@ Partial Public Class FrmNewConsole
                     ' The attribute is cleared and committed before the full list is written back,
                     ' so entries from other consoles survive only because they are copied into
                     ' UrlList first.
-                    dntimpersorg.Properties("url").Clear()
-                    dntimpersorg.CommitChanges()
-                    EllerixADHelperClass.SetProp(dntimpersorg, "url", UrlList.ToArray, True)
+                    hostEntry.Properties("url").Clear()
+                    hostEntry.CommitChanges()
+                    EllerixADHelperClass.SetProp(hostEntry, "url", UrlList.ToArray, True)
                 End If
             Catch
                 ' After a failed register this run has no entry of its own for
@@ -184,18 +184,18 @@ Partial Public Class FrmNewConsole
                 _RegisterString = String.Empty
             Finally
                 Try
-                    dntimpersorg.Close()
-                    dntimpersorg.Dispose()
+                    hostEntry.Close()
+                    hostEntry.Dispose()
                 Catch
                 End Try
             End Try
         End If
     End Sub
     Private Sub DoUnRegisterBatchInAD(ByVal path As String, ByVal TDC As EllerixDomainController)
-        Dim dntimpersorg As DirectoryServices.DirectoryEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject(path, TDC.Domain, TDC.UserName, TDC.Password, False, True, Nothing)
-        If Not dntimpersorg Is Nothing Then
+        Dim hostEntry As DirectoryServices.DirectoryEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject(path, TDC.Domain, TDC.UserName, TDC.Password, False, True, Nothing)
+        If Not hostEntry Is Nothing Then
             Try
-                Dim coll As Array = EllerixADHelperClass.GetProp(dntimpersorg, "url", True)
+                Dim coll As Array = EllerixADHelperClass.GetProp(hostEntry, "url", True)
                 If IsArrayValid(coll) Then
                     Dim UrlList = New List(Of String)
                     For Each cc In coll
@@ -205,15 +205,15 @@ Partial Public Class FrmNewConsole
                             UrlList.Add(cc.ToString)
                         End If
                     Next
-                    dntimpersorg.Properties("url").Clear()
-                    dntimpersorg.CommitChanges()
-                    EllerixADHelperClass.SetProp(dntimpersorg, "url", UrlList.ToArray, True)
+                    hostEntry.Properties("url").Clear()
+                    hostEntry.CommitChanges()
+                    EllerixADHelperClass.SetProp(hostEntry, "url", UrlList.ToArray, True)
                 End If
             Catch
             Finally
                 Try
-                    dntimpersorg.Close()
-                    dntimpersorg.Dispose()
+                    hostEntry.Close()
+                    hostEntry.Dispose()
                 Catch
                 End Try
             End Try
@@ -328,17 +328,17 @@ Partial Public Class FrmNewConsole
     Private Function GetNextO365Host() As O365EndPoint
         ' Makes at most Office365EndPoints.Count attempts and returns Nothing when the list is
         ' empty or no attempt yields an endpoint.
-        Dim IPAddress As O365EndPoint = Nothing
-        Dim arr As Integer = 0
+        Dim endPoint As O365EndPoint = Nothing
+        Dim attempts As Integer = 0
         While True
-            arr += 1
-            If arr > Office365EndPoints.Count Then Return Nothing
+            attempts += 1
+            If attempts > Office365EndPoints.Count Then Return Nothing
             Try
-                IPAddress = Office365EndPoints(NextHostIndex)
-                If Not IPAddress.IsValid Then
-                    If IPAddress.DateTimeNextCheckIfInvalid > Date.Now Then
-                        IPAddress.DateTimeNextCheckIfInvalid = Nothing
-                        Return IPAddress
+                endPoint = Office365EndPoints(NextHostIndex)
+                If Not endPoint.IsValid Then
+                    If endPoint.DateTimeNextCheckIfInvalid > Date.Now Then
+                        endPoint.DateTimeNextCheckIfInvalid = Nothing
+                        Return endPoint
                     Else
                         NextHostIndex += 1
                         Continue While
@@ -361,7 +361,7 @@ Partial Public Class FrmNewConsole
             '*************Be sure to breakout after initial run of while loop set for initial if condition
             Exit While
         End While
-        Return IPAddress
+        Return endPoint
     End Function
     Private Function KickOffProcess(ByVal FileName As String, ByVal WinStyle As AppWinStyle, Optional ByVal CommandLine As String = "") As Process
         Dim myP As Process

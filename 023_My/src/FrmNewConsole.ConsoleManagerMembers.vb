@@ -91,13 +91,13 @@ Partial Public Class FrmNewConsole
     Function DoPurgeBatchUser(ByVal User As ConsoleManager.BatchUser) As Boolean
         If User Is Nothing Then Return False
         Try
-            Dim UsrAnkor As Infragistics.Win.UltraWinDataSource.UltraDataRow
+            Dim userRow As Infragistics.Win.UltraWinDataSource.UltraDataRow
             ' An unknown FileKey is not an error: nothing is removed and True is still returned.
             If DataRows.ContainsKey(User.FileKey) Then
-                UsrAnkor = DataRows.Item(User.FileKey)
+                userRow = DataRows.Item(User.FileKey)
                 ' The grid row is removed before the dictionary entry and the files. An exception
                 ' part-way returns False with the earlier steps already done.
-                FileDB.Rows.Remove(UsrAnkor, True)
+                FileDB.Rows.Remove(userRow, True)
                 DataRows.Remove(User.FileKey)
                 ' Deletes every file named after the key with any extension, e.g. key "jdoe"
                 ' removes jdoe.dat and jdoe.mp.
@@ -112,28 +112,28 @@ Partial Public Class FrmNewConsole
         End Try
     End Function
     Function DoGetStatsData() As ConsoleManager.statsData
-        Dim imanager As New ConsoleManager.statsData
-        imanager.GBPerHr = Stats_GBPerHr.Values.Description
-        imanager.TotalMBMigrated = stats_MBMig.Values.Description
-        imanager.TotalMsgMigrated = stats_MsgMig.Values.Description
-        imanager.MemoryPCtInUse = MemCommitChr.Values.Description
-        imanager.MemoryInUse = memorypercentTotal.Values.Description
-        imanager.MsgPerSec = MessagePerSec.SetPoint
-        imanager.KbitsPerSec = kbitspersec.SetPoint
+        Dim currentStats As New ConsoleManager.statsData
+        currentStats.GBPerHr = Stats_GBPerHr.Values.Description
+        currentStats.TotalMBMigrated = stats_MBMig.Values.Description
+        currentStats.TotalMsgMigrated = stats_MsgMig.Values.Description
+        currentStats.MemoryPCtInUse = MemCommitChr.Values.Description
+        currentStats.MemoryInUse = memorypercentTotal.Values.Description
+        currentStats.MsgPerSec = MessagePerSec.SetPoint
+        currentStats.KbitsPerSec = kbitspersec.SetPoint
         ' With no CountData the status counts keep their default values.
         If Not CountData Is Nothing Then
             With CountData
-                imanager.Failed = .Failed
-                imanager.Pending = .Pending
-                imanager.Processing = .Processing
-                imanager.Provisioned = .Provisioned
-                imanager.stageOneComplete = .stageOneComplete
-                imanager.MigrationCompleted = .MigrationCompleted
+                currentStats.Failed = .Failed
+                currentStats.Pending = .Pending
+                currentStats.Processing = .Processing
+                currentStats.Provisioned = .Provisioned
+                currentStats.stageOneComplete = .stageOneComplete
+                currentStats.MigrationCompleted = .MigrationCompleted
             End With
 
         End If
-        imanager.IsBackFill = _IsBackGround
-        Return imanager
+        currentStats.IsBackFill = _IsBackGround
+        Return currentStats
     End Function
     ''' <summary>
     ''' Returns only the users that failed; an empty list means every user was written. A Nothing
@@ -209,12 +209,12 @@ Partial Public Class FrmNewConsole
         Return returnList
     End Function
     Sub DoNewRemoteUserMoveRequest(ByVal Requestedby As String, ByVal HostBy As String)
-        Dim brc As New MoveRequest
-        brc._RequestingUser = Requestedby
-        brc._RequestingHost = HostBy
+        Dim moveRequestDialog As New MoveRequest
+        moveRequestDialog._RequestingUser = Requestedby
+        moveRequestDialog._RequestingHost = HostBy
         ' The move flags are set only on OK. Any other result throws, so the remote caller sees
         ' the refusal as an exception.
-        Select Case brc.ShowDialog(Me)
+        Select Case moveRequestDialog.ShowDialog(Me)
             Case System.Windows.Forms.DialogResult.OK
                 _RemoteUserMoveInProcess = True
                 _RemoteUserMoveRequestedBy = Requestedby

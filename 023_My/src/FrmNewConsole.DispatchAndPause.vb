@@ -100,8 +100,8 @@ Partial Public Class FrmNewConsole
                 ' pending .NextItem and renaming a package to .NextItem can therefore never
                 ' interleave.
                 Using New MutexThis("Ellerix.Migrator.GetNextItem")
-                    Dim AreTheRE() As String = Directory.GetFiles(Workingpath, "*.NextItem")
-                    If AreTheRE.Length <> 0 Then
+                    Dim pendingNextItems() As String = Directory.GetFiles(Workingpath, "*.NextItem")
+                    If pendingNextItems.Length <> 0 Then
                         PauseCounter += 1
                         BGW.ReportProgress(33, "Waiting for dispatched item to startup...")
                         ' Only one item may sit in .NextItem at a time. Each pass here costs one
@@ -110,7 +110,7 @@ Partial Public Class FrmNewConsole
                         If PauseCounter < 60 Then Continue Do
                         PauseCounter = 0
                         BGW.ReportProgress(33, "Canceling NextItem due to timeout...")
-                        Dim fi As New IO.FileInfo(AreTheRE(0))
+                        Dim fi As New IO.FileInfo(pendingNextItems(0))
                         If fi.Exists Then
                             ' The file is stamped with the time of the timeout before the rename,
                             ' so the failed file shows when it was given up.
@@ -119,18 +119,18 @@ Partial Public Class FrmNewConsole
                         Try
                             ' RenameFile takes a bare new name and keeps the file in its folder,
                             ' so item.NextItem becomes item.MigrationFailed.
-                            My.Computer.FileSystem.RenameFile(AreTheRE(0), IO.Path.GetFileNameWithoutExtension(AreTheRE(0)) & ".MigrationFailed")
+                            My.Computer.FileSystem.RenameFile(pendingNextItems(0), IO.Path.GetFileNameWithoutExtension(pendingNextItems(0)) & ".MigrationFailed")
                         Catch ex As Exception
                             ' This fallback makes the name unique with the exception type and tick
                             ' count, e.g. item.MigrationFailed.IOException.<ticks>. If this rename
                             ' also throws, the outer handler ends the whole dispatch session.
-                            My.Computer.FileSystem.RenameFile(AreTheRE(0), IO.Path.GetFileNameWithoutExtension(AreTheRE(0)) & ".MigrationFailed." & ex.GetType().Name & "." & DateTime.Now.Ticks)
+                            My.Computer.FileSystem.RenameFile(pendingNextItems(0), IO.Path.GetFileNameWithoutExtension(pendingNextItems(0)) & ".MigrationFailed." & ex.GetType().Name & "." & DateTime.Now.Ticks)
                         End Try
                         ' This path is built from the file name alone, so it resolves against the
                         ' process's current directory, not Workingpath.
-                        If IO.File.Exists(IO.Path.GetFileNameWithoutExtension(AreTheRE(0)) & ".Cancel") Then
+                        If IO.File.Exists(IO.Path.GetFileNameWithoutExtension(pendingNextItems(0)) & ".Cancel") Then
                             Try
-                                IO.File.Delete(IO.Path.GetFileNameWithoutExtension(AreTheRE(0)) & ".Cancel")
+                                IO.File.Delete(IO.Path.GetFileNameWithoutExtension(pendingNextItems(0)) & ".Cancel")
                             Catch ex As Exception
                                 Try
                                     IO.File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & Process.GetCurrentProcess().ProcessName & " - " & ex.Message & vbNewLine & Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text) & vbNewLine + vbNewLine)
@@ -214,12 +214,12 @@ Partial Public Class FrmNewConsole
                     Using New MutexThis("Ellerix.Migrator.GetNextItem")
                         ' Path.Combine: the worker takes its key (and mailslot) from this path's file name, which a "\" would break on Mono.
                         NextItemPath = Path.Combine(Path.GetDirectoryName(pfp), NextItemPath & ".NextItem")
-                        Dim claimwhoiam As New FileInfo(pfp)
+                        Dim claimedFile As New FileInfo(pfp)
                         Try
-                            If claimwhoiam.Exists Then
-                                claimwhoiam.MoveTo(NextItemPath)
-                                claimwhoiam = New FileInfo(NextItemPath)
-                                claimwhoiam.LastWriteTime = DateTime.Now
+                            If claimedFile.Exists Then
+                                claimedFile.MoveTo(NextItemPath)
+                                claimedFile = New FileInfo(NextItemPath)
+                                claimedFile.LastWriteTime = DateTime.Now
                             End If
                         Catch ex As Exception
                             Try
@@ -321,9 +321,9 @@ Partial Public Class FrmNewConsole
     Public Function DoKickOffEngine(ByVal FullPathtoEngine As String, ByVal FullPathToPackage As String) As Process
         ' Shell with Wait False returns the new PID. GetProcessById throws if that process has
         ' already exited. The quotes keep paths with spaces intact.
-        Dim proc2check = Process.GetProcessById(Shell("""" + FullPathtoEngine + """" + " $$=" + """" + FullPathToPackage + """", AppWinStyle.Hide, False, -1))
-        proc2check.EnableRaisingEvents = True
-        Return proc2check
+        Dim workerProcess = Process.GetProcessById(Shell("""" + FullPathtoEngine + """" + " $$=" + """" + FullPathToPackage + """", AppWinStyle.Hide, False, -1))
+        workerProcess.EnableRaisingEvents = True
+        Return workerProcess
     End Function
     ''' <summary>
     ''' Tracks worker compeletions
@@ -350,10 +350,10 @@ Partial Public Class FrmNewConsole
             Dim mignameext As String = Path.GetExtension(theprocessfile)
             ' The pattern also matches prefixed names. With exactly two matches, a .dat and one
             ' other, a bottom-of-queue named file switches the row key to that name.
-            Dim findthewatcher() As String = Directory.GetFiles(Path.GetDirectoryName(theprocessfile), "*" + MigItemName + ".*")
-            If findthewatcher IsNot Nothing Then
-                If findthewatcher.Length = 2 Then
-                    For Each foundfile As String In findthewatcher
+            Dim itemFiles() As String = Directory.GetFiles(Path.GetDirectoryName(theprocessfile), "*" + MigItemName + ".*")
+            If itemFiles IsNot Nothing Then
+                If itemFiles.Length = 2 Then
+                    For Each foundfile As String In itemFiles
                         If foundfile.EndsWith(".dat") Then Continue For
                         If Path.GetFileNameWithoutExtension(foundfile).StartsWith(Ellerix.TORRADORCommon.EnumAndConstant.BottomOfQueuePrefix) Then
 
@@ -513,29 +513,29 @@ Partial Public Class FrmNewConsole
     End Sub
     Private Function GetEllerixAppsMem() As Long
         Dim accumulatedMemUsage As Long = 0
-        Dim piss() As Process = Process.GetProcesses
+        Dim processes() As Process = Process.GetProcesses
         Try
 
 
-            Dim siuFullName As String = HelperClass.GetShortName(AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "MigConsole.exe")
-            If siuFullName = "" Then
-                siuFullName = "MigConsole"
+            Dim consoleShortName As String = HelperClass.GetShortName(AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "MigConsole.exe")
+            If consoleShortName = "" Then
+                consoleShortName = "MigConsole"
             Else
-                siuFullName = Path.GetFileNameWithoutExtension(siuFullName)
+                consoleShortName = Path.GetFileNameWithoutExtension(consoleShortName)
             End If
-            Dim iwdfName As String = HelperClass.GetShortName(AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "MigrationManagerProcess.exe")
-            If iwdfName = "" Then
-                iwdfName = "MigrationManagerProcess"
+            Dim workerShortName As String = HelperClass.GetShortName(AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "MigrationManagerProcess.exe")
+            If workerShortName = "" Then
+                workerShortName = "MigrationManagerProcess"
             Else
-                iwdfName = Path.GetFileNameWithoutExtension(iwdfName)
+                workerShortName = Path.GetFileNameWithoutExtension(workerShortName)
             End If
-            For Each thisProcess As Process In piss
+            For Each thisProcess As Process In processes
 
                 ' Worker and console processes are matched by long name, by 8.3 short name, or by
                 ' a lowercase name starting with "mp" and a no-break space. Like is case-sensitive
                 ' here, hence ToLower.
-                If thisProcess.ProcessName.Equals("MigConsole", StringComparison.OrdinalIgnoreCase) OrElse thisProcess.ProcessName.Equals(siuFullName, StringComparison.OrdinalIgnoreCase) OrElse _
-                    thisProcess.ProcessName.Equals("MigrationManagerProcess", StringComparison.OrdinalIgnoreCase) OrElse thisProcess.ProcessName.Equals(iwdfName, StringComparison.OrdinalIgnoreCase) _
+                If thisProcess.ProcessName.Equals("MigConsole", StringComparison.OrdinalIgnoreCase) OrElse thisProcess.ProcessName.Equals(consoleShortName, StringComparison.OrdinalIgnoreCase) OrElse _
+                    thisProcess.ProcessName.Equals("MigrationManagerProcess", StringComparison.OrdinalIgnoreCase) OrElse thisProcess.ProcessName.Equals(workerShortName, StringComparison.OrdinalIgnoreCase) _
                     OrElse thisProcess.ProcessName.ToLower Like "mp" & ChrW(160) & "*" Then
                     accumulatedMemUsage = accumulatedMemUsage + thisProcess.PrivateMemorySize64
                 End If

@@ -283,12 +283,12 @@ Partial Public Class FrmNewConsole
 
 
         'start CPU thread
-        Dim CPUte As New Thread(AddressOf CalcCPU)
+        Dim cpuThread As New Thread(AddressOf CalcCPU)
         ' Running as a background thread keeps it from holding the process open after the form
         ' closes.
-        CPUte.IsBackground = True
-        CPUte.Name = "CPU Calculator"
-        CPUte.Start()
+        cpuThread.IsBackground = True
+        cpuThread.Name = "CPU Calculator"
+        cpuThread.Start()
 
 
         'Load master

@@ -286,21 +286,21 @@ Partial Public Class FrmNewConsole
 
     Private Sub RemoveLatencyHost(ByVal Hostname As String)
         'handle the .nl but not the nl
-        Dim netting As String = Hostname
+        Dim keyname As String = Hostname
         If Hostname.Contains(".") Then
             ' Only the first-label form of the key is derived here, e.g. "outlook.office365.com"
             ' gives "outlook".
-            netting = Split(Hostname, ".")(0)
+            keyname = Split(Hostname, ".")(0)
         End If
-        If _hosts.ContainsKey(netting.ToLower) Then
+        If _hosts.ContainsKey(keyname.ToLower) Then
             ' Pinging stops before the control is detached and forgotten.
-            _hosts(netting.ToLower).stopICMP()
+            _hosts(keyname.ToLower).stopICMP()
             If _UsingHostPannel = True Then
-                _HostPannel.Controls.Remove(_hosts(netting.ToLower))
+                _HostPannel.Controls.Remove(_hosts(keyname.ToLower))
             Else
-                keystatsPanel.Controls.Remove(_hosts(netting.ToLower))
+                keystatsPanel.Controls.Remove(_hosts(keyname.ToLower))
             End If
-            _hosts.Remove(netting.ToLower)
+            _hosts.Remove(keyname.ToLower)
         End If
     End Sub
 
