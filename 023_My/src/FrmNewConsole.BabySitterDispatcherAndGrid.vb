@@ -402,10 +402,9 @@ Partial Public Class FrmNewConsole
                 If Not lblStatus.Text.Contains("A required file, MigrationManagerProcess.exe, is missing. Please replace this file or reinstall the application.") Then
                     lblStatus.Text = "Migration Paused"
                 End If
-                Dim CV As String = ConsoleRegPath
                 ' OpenSubKey returns Nothing when the key does not exist, so the ConsolePaused
                 ' write needs the key under ConsoleRegPath to exist already and to be writable.
-                Registry.LocalMachine.OpenSubKey(CV, True).SetValue("ConsolePaused", True)
+                Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True).SetValue("ConsolePaused", True)
 
                 _MigPaused = True
 
@@ -427,8 +426,7 @@ Partial Public Class FrmNewConsole
             DoRefeshFromGridTimer = True
             PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
             UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
-            Dim CV As String = ConsoleRegPath
-            Registry.LocalMachine.OpenSubKey(CV, True).SetValue("ConsolePaused", True)
+            Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True).SetValue("ConsolePaused", True)
             _MigPaused = True
 
         End If

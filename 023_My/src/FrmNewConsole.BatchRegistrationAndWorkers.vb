@@ -104,7 +104,7 @@ Partial Public Class FrmNewConsole
         End Try
         If KeyAcl IsNot Nothing Then
             Try
-                Dim rs As New RegistrySecurity
+                Dim rs As RegistrySecurity
                 rs = Registry.LocalMachine.OpenSubKey(ConsoleRegPathRoot, True).GetAccessControl()
                 ' SetAccessRule replaces any existing Allow rule for the same identity instead of
                 ' adding a second one.
@@ -115,7 +115,7 @@ Partial Public Class FrmNewConsole
                 Throw ex
             End Try
             Try
-                Dim rs As New RegistrySecurity
+                Dim rs As RegistrySecurity
                 rs = Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True).GetAccessControl()
                 rs.SetAccessRule(KeyAcl)
                 Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True).SetAccessControl(rs)
@@ -124,7 +124,7 @@ Partial Public Class FrmNewConsole
                 Throw ex
             End Try
             Try
-                Dim rs As New RegistrySecurity
+                Dim rs As RegistrySecurity
                 rs = Registry.LocalMachine.OpenSubKey(ConsoleRegBatchPath, True).GetAccessControl()
                 rs.SetAccessRule(KeyAcl)
                 Registry.LocalMachine.OpenSubKey(ConsoleRegBatchPath, True).SetAccessControl(rs)
@@ -133,7 +133,7 @@ Partial Public Class FrmNewConsole
                 Throw ex
             End Try
             Try
-                Dim rs As New RegistrySecurity
+                Dim rs As RegistrySecurity
                 rs = Registry.LocalMachine.OpenSubKey(ConsoleRegBatchPath & "\" & BatchName, True).GetAccessControl()
                 rs.SetAccessRule(KeyAcl)
                 Registry.LocalMachine.OpenSubKey(ConsoleRegBatchPath & "\" & BatchName, True).SetAccessControl(rs)

@@ -347,7 +347,6 @@ Partial Public Class FrmNewConsole
             ' gives C:\w\item.NextItem.
             Dim theprocessfile As String = caller.StartInfo.Arguments.Replace("$$=", "").Replace("""", "")
             Dim MigItemName As String = Path.GetFileNameWithoutExtension(theprocessfile)
-            Dim mignameext As String = Path.GetExtension(theprocessfile)
             ' The pattern also matches prefixed names. With exactly two matches, a .dat and one
             ' other, a bottom-of-queue named file switches the row key to that name.
             Dim itemFiles() As String = Directory.GetFiles(Path.GetDirectoryName(theprocessfile), "*" + MigItemName + ".*")
