@@ -33,7 +33,7 @@ Partial Public Class FrmNewConsole
                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                 UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
                 Try
-                    Dim RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(CType(Ellerix.TORRADORCommon.EnumAndConstant.ConsoleRegPath, String), True)
+                    Dim RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Ellerix.TORRADORCommon.EnumAndConstant.ConsoleRegPath, True)
                     RegKey.SetValue("ConsolePaused", True)
                 Catch ex As Exception
 
@@ -484,7 +484,7 @@ Partial Public Class FrmNewConsole
             UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Pause"
             lblStatus.Text = "Idle - Waiting for next dispatch session"
             ' Resume clears ConsolePaused. The pause branch makes no registry write.
-            Dim rk1 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(CType(Ellerix.TORRADORCommon.EnumAndConstant.ConsoleRegPath, String), True)
+            Dim rk1 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Ellerix.TORRADORCommon.EnumAndConstant.ConsoleRegPath, True)
             rk1.SetValue("ConsolePaused", False)
             If _MigrationPackage.IsDryRunMode = False Then
                 Try

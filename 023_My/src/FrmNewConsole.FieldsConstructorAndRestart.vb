@@ -135,7 +135,7 @@ Partial Public Class FrmNewConsole
                         ' old name before being moved. The file under its new .Provisioned name
                         ' therefore already holds the Provisioned state.
                         Dim pkg As MigrationPackage = MigrationPackage.LoadFromFile(CStr(row.Cells("Tag").Value))
-                        CType(pkg.MigrationSelections(0), MigrationSelection).MigratedState.CurrentState = MigrationState.Provisioned
+                        pkg.MigrationSelections(0).MigratedState.CurrentState = MigrationState.Provisioned
                         pkg.SaveToFile(CStr(row.Cells("Tag").Value))
                         File.Move(CStr(row.Cells("Tag").Value), Path.GetDirectoryName(CStr(row.Cells("Tag").Value)) & "\" & fileKey & ".Provisioned")
                         If DataRows.ContainsKey(fileKey) Then
@@ -161,7 +161,7 @@ Partial Public Class FrmNewConsole
                 Try
                     ' Clears the persisted pause flag. A missing key or lack of write access to
                     ' HKLM is ignored, and the in-memory flags are still reset below.
-                    Registry.LocalMachine.OpenSubKey(CStr(EnumAndConstant.ConsoleRegPath), True).SetValue("ConsolePaused", False)
+                    Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", False)
                 Catch ex As Exception
                 End Try
                 ' A short interval makes the first dispatch pass run soon after the timer is
@@ -242,7 +242,7 @@ Partial Public Class FrmNewConsole
                 PauseMigrationToolStripMenuItem.Text = "&Pause Migration"
                 UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Pause"
                 Try
-                    Registry.LocalMachine.OpenSubKey(CStr(EnumAndConstant.ConsoleRegPath), True).SetValue("ConsolePaused", False)
+                    Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", False)
                 Catch ex As Exception
                 End Try
                 ' Settings are reloaded from disk before the flag is removed, so the write does
@@ -282,13 +282,13 @@ Partial Public Class FrmNewConsole
                 ' Only the first selected row's log is shown.
                 Dim pkg As MigrationPackage = MigrationPackage.LoadFromFile(FailedSelections(0).Cells("Tag").Value.ToString())
                 If pkg IsNot Nothing Then
-                    Dim selection As MigrationSelection = CType(pkg.MigrationSelections(0), MigrationSelection)
+                    Dim selection As MigrationSelection = pkg.MigrationSelections(0)
                     ' The UsePlainTextLogging setting chooses between a .txt log opened in Notepad
                     ' and an .hta log started by its file association.
                     If CBool(HelperClass.ObtainAppSetting("UsePlainTextLogging", HelperClass.AppSettingType.System, "Control", False, "")) Then
                         Dim logFileName As String = DirectCast(selection.SourceRecipient, Recipient).DisplayName & " (" & DirectCast(selection.SourceRecipient, Recipient).PrimarySmtp(False) & ").txt"
                         If Not File.Exists(Path.Combine(logDir, logFileName)) Then
-                            BuildLogFile(logDir, CType(pkg.MigrationSelections(0), MigrationSelection))
+                            BuildLogFile(logDir, pkg.MigrationSelections(0))
                         Else
                             logDir &= logFileName
                         End If

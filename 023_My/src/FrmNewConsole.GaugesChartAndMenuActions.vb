@@ -448,7 +448,7 @@ Partial Public Class FrmNewConsole
                 ' DataRows is keyed by file name without extension. Clearing the times blanks
                 ' those columns for the restarted row.
                 If DataRows.ContainsKey(FYLF) Then
-                    Dim dr As UltraDataRow = CType(DataRows(FYLF), UltraDataRow)
+                    Dim dr As UltraDataRow = DataRows(FYLF)
                     dr.SetCellValue("Start Time", Nothing)
                     dr.SetCellValue("Completed Time", Nothing)
                 End If
