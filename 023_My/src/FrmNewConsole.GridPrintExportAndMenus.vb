@@ -229,13 +229,12 @@ Partial Public Class FrmNewConsole
                             ' Int64 before it becomes an IntPtr; a value that fails to convert is
                             ' logged below rather than shown.
                             Dim WinHandle As System.IntPtr = New System.IntPtr(CLng(dat.GetProp("WinHandle")))
-                            ' 9 is the Win32 SW_RESTORE command, which restores a minimized window
-                            ' before it is raised.
-                            ShowWindow(WinHandle, 9)
-                            ShowWindow(WinHandle, &H9)
-                            ' Flags &H40 Or &H3 combine SWP_SHOWWINDOW, SWP_NOMOVE and SWP_NOSIZE,
-                            ' so the zero position and size arguments are ignored.
-                            SetWindowPos(WinHandle, HWND_.HWND_TOPMOST, 0, 0, 0, 0, &H40 Or &H3)
+                            ' SW_RESTORE restores a minimized window before it is raised.
+                            ShowWindow(WinHandle, SW_RESTORE)
+                            ShowWindow(WinHandle, SW_RESTORE)
+                            ' SWP_NOMOVE and SWP_NOSIZE make SetWindowPos ignore the zero position
+                            ' and size arguments.
+                            SetWindowPos(WinHandle, HWND_.HWND_TOPMOST, 0, 0, 0, 0, SWP_.SWP_SHOWWINDOW Or SWP_.SWP_NOMOVE Or SWP_.SWP_NOSIZE)
                         Catch ex As Exception
                             Try
                                 ' A failure while writing the log is swallowed so the worker
