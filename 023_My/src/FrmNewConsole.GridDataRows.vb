@@ -292,7 +292,6 @@ Partial Public Class FrmNewConsole
                                 Datarow.SetCellValue("AvgMBPS", fp.GetProp("AvgBPS"))
                             End If
 
-                            ' MTM-1055
 
                             If _MigrationPackage.UseBackgroundMigrator = True Then
                                 ' The StageOneCompleted property is set only when the background
@@ -304,7 +303,6 @@ Partial Public Class FrmNewConsole
                                     End If
                                 End If
                             End If
-                            ' End MTM-1055
 
 
                             If _IsBackGround = True AndAlso State = "Cutover stage complete, ready for backfill pass" Then
