@@ -63,8 +63,6 @@ Public Class AcctLockout
 
     Private Sub InitUser(ByVal UserName As String, ByVal Domain As String, ByVal password As String)
         Dim ado As Object = Nothing
-        Dim GuestUser As String = String.Empty
-        Dim AdministratorUser As String = String.Empty
 
         ' The PDC lookup must succeed before binding; an empty result means no controller was
         ' found, so construction fails.
