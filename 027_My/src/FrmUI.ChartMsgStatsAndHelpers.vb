@@ -174,9 +174,9 @@ Partial Public Class FrmUI
     Private Sub DoChart(TotalItems As Integer, ItemsProcesses As Integer, ItemsSkipped As Integer)
         Try
             StatsChart.SuspendLayout()
-            mydata.Rows.Clear()
-            If Not mydata.Columns.Contains("Label") Then mydata.Columns.Add("Label", GetType(String))
-            If Not mydata.Columns.Contains("Value") Then mydata.Columns.Add("Value", GetType(Integer))
+            statsChartData.Rows.Clear()
+            If Not statsChartData.Columns.Contains("Label") Then statsChartData.Columns.Add("Label", GetType(String))
+            If Not statsChartData.Columns.Contains("Value") Then statsChartData.Columns.Add("Value", GetType(Integer))
             Dim migPer As Double = 0 'ItemsProcesses/TotalItems * 100
             ' Example: 200 of 1000 processed and 50 skipped give 20, 5 and 75 percent remaining.
             ' The Value column is Integer, so each share is rounded when stored.
@@ -192,30 +192,30 @@ Partial Public Class FrmUI
                 CType(_PerfCounters(PerfCounter_PercentComplete), PerformanceCounter).RawValue = CLng(migPer + SkpPer)
             End If
 
-            mydata.Rows.Add(MigPct, migPer)
-            mydata.Rows.Add(RemPct, rempercent)
-            mydata.Rows.Add(SkpPct, SkpPer)
+            statsChartData.Rows.Add(MigPct, migPer)
+            statsChartData.Rows.Add(RemPct, rempercent)
+            statsChartData.Rows.Add(SkpPct, SkpPer)
 
             StatsChart.PieChart.OthersCategoryPercent = 0
 
             ' The chart is bound once; later calls refill the same table in place.
             If StatsChart.DataSource Is Nothing Then
-                StatsChart.DataSource = mydata
+                StatsChart.DataSource = statsChartData
                 StatsChart.DataBind()
                 StatsChart.TitleBottom.Text = String.Empty
             End If
 
         Catch
             ' On any error the chart shows three zero slices rather than stale data.
-            mydata.Rows.Add(MigPct, 0)
-            mydata.Rows.Add(RemPct, 0)
-            mydata.Rows.Add(SkpPct, 0)
+            statsChartData.Rows.Add(MigPct, 0)
+            statsChartData.Rows.Add(RemPct, 0)
+            statsChartData.Rows.Add(SkpPct, 0)
 
 
             StatsChart.PieChart.OthersCategoryPercent = 0
 
             If StatsChart.DataSource Is Nothing Then
-                StatsChart.DataSource = mydata
+                StatsChart.DataSource = statsChartData
                 StatsChart.DataBind()
                 StatsChart.TitleBottom.Text = String.Empty
             End If

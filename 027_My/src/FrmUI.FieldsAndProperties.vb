@@ -42,7 +42,7 @@ Partial Public Class FrmUI
 
     Dim PctValue As String = String.Empty
     Dim SummayDataWritten As Boolean = False
-    Dim mydata As New Data.DataTable
+    Dim statsChartData As New Data.DataTable
     Dim LastPct As Double = 0
 
     Dim BtSecHigh As Single = 0
