@@ -46,9 +46,9 @@ Partial Public Class FrmUI
                                 ' The raw count is shown first. If it cannot be parsed as a Long,
                                 ' for example because it has a fractional part, the unformatted
                                 ' text stays.
-                                lbltotalmessages.Text = String.Copy(_TotalItems.ToString)
+                                lbltotalmessages.Text = _TotalItems.ToString
                                 Try
-                                    lbltotalmessages.Text = String.Copy(Long.Parse(lbltotalmessages.Text).ToString("N0"))
+                                    lbltotalmessages.Text = Long.Parse(lbltotalmessages.Text).ToString("N0")
 
                                 Catch ex As Exception
 
@@ -79,10 +79,10 @@ Partial Public Class FrmUI
                                 ' If mailboxsize cannot be converted to a Long, the error is
                                 ' appended to UnhandledExceptions.txt. The limit check and the
                                 ' saving of the size below still run.
-                                lbltotalSize.Text = String.Copy(CLng(ht("mailboxsize")).ToString("N0"))
-                                If Not _UsePlainTextLogging Then htmlLogger.LogInfo(String.Copy("Source mailbox data size: " & CLng(ht("mailboxsize")).ToString), False)
+                                lbltotalSize.Text = CLng(ht("mailboxsize")).ToString("N0")
+                                If Not _UsePlainTextLogging Then htmlLogger.LogInfo("Source mailbox data size: " & CLng(ht("mailboxsize")).ToString, False)
                                 If remoteHtmlLogger IsNot Nothing Then
-                                    If Not _UsePlainTextLogging Then remoteHtmlLogger.LogInfo(String.Copy("Source mailbox data size: " & lbltotalSize.Text), False)
+                                    If Not _UsePlainTextLogging Then remoteHtmlLogger.LogInfo("Source mailbox data size: " & lbltotalSize.Text, False)
                                 End If
                             Catch ex As Exception
                                 Try
@@ -230,10 +230,10 @@ Partial Public Class FrmUI
                                 End If
                             End If
                             Try
-                                lbltotalmessages.Text = String.Copy(CInt(ht("messagecount")).ToString("N0"))
-                                If Not _UsePlainTextLogging Then htmlLogger.LogInfo(String.Copy("Source mailbox item count: " & CInt(ht("messagecount")).ToString), False)
+                                lbltotalmessages.Text = CInt(ht("messagecount")).ToString("N0")
+                                If Not _UsePlainTextLogging Then htmlLogger.LogInfo("Source mailbox item count: " & CInt(ht("messagecount")).ToString, False)
                                 If remoteHtmlLogger IsNot Nothing Then
-                                    If Not _UsePlainTextLogging Then remoteHtmlLogger.LogInfo(String.Copy("Source mailbox item count: " & lbltotalmessages.Text), False)
+                                    If Not _UsePlainTextLogging Then remoteHtmlLogger.LogInfo("Source mailbox item count: " & lbltotalmessages.Text, False)
                                 End If
                             Catch ex As Exception
 
@@ -285,7 +285,7 @@ Partial Public Class FrmUI
                         migrationPackage.MigratedState.TotalMigratedMessages = _TotalMigrated
                         ' The processed count shown includes skipped items; _TotalSkipped is only
                         ' read here.
-                        lblmessagesmiged.Text = String.Copy((_TotalMigrated + _TotalSkipped).ToString("N0"))
+                        lblmessagesmiged.Text = (_TotalMigrated + _TotalSkipped).ToString("N0")
                         DoFolderPercentage()
 
 
@@ -352,7 +352,7 @@ Partial Public Class FrmUI
                         'update UI title
                         BolDontLog = True
                         ' The status bar mirrors the window title.
-                        Me.Text = String.Copy("Mailbox Migrator Process - " & (_TotalMigrated + _TotalSkipped).ToString("N0") & " of " & _TotalItems.ToString("N0") & " items processed")
+                        Me.Text = "Mailbox Migrator Process - " & (_TotalMigrated + _TotalSkipped).ToString("N0") & " of " & _TotalItems.ToString("N0") & " items processed"
 
                         UltraStatusBar1.Panels(0).Text = Me.Text
 
@@ -381,7 +381,7 @@ Partial Public Class FrmUI
                         End Try
 
                         If ht.ContainsKey("messagecount") AndAlso ht.ContainsKey("foldersize") Then
-                            Status.Status = String.Copy(Status.Status & " - Total size: " & ht("foldersize") & " Total Messages: " & ht("messagecount"))
+                            Status.Status = Status.Status & " - Total size: " & ht("foldersize") & " Total Messages: " & ht("messagecount")
                             ' Per-folder progress restarts at each folder start that carries both
                             ' the size and the count.
                             _FolderMessagesProcessed = 0
@@ -392,7 +392,7 @@ Partial Public Class FrmUI
                             ' Replace starts at position 1 and removes only the first occurrence
                             ' of the prefix, ignoring case. The space after the colon stays, so
                             ' "Current Folder is: Inbox" leaves " Inbox".
-                            lblfolderName.Text = String.Copy(Replace(Status.Status, "Current Folder is:", "", 1, 1, CompareMethod.Text))
+                            lblfolderName.Text = Replace(Status.Status, "Current Folder is:", "", 1, 1, CompareMethod.Text)
                             lblCurrentFolder.Text = CurFolder
                             lblCurrentFolder.Values.ExtraText = String.Empty
                         End If

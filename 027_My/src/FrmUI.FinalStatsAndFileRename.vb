@@ -236,7 +236,7 @@ Partial Public Class FrmUI
                         ' E.g. 37 of 200 gives 0.185, shown with the culture's percent format
                         ' (18.50 % in en-US).
                         PctValue = (pct / 100).ToString("P")
-                        Me.lblCurrentFolder.Values.ExtraText = String.Copy(PctValue)
+                        Me.lblCurrentFolder.Values.ExtraText = PctValue
                         PctValue = String.Empty
                     End If
                 End If
