@@ -6,7 +6,7 @@ Imports ST = Ellerix.TORRADORCommon.MigrationEventStatus.StatusEventType
 Partial Public Class FrmUI
 
     Public Sub DoThreadProgress(ByVal Status As MigrationEventStatus)
-        Dim sel As MigrationSelection = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection)
+        Dim sel As MigrationSelection = _Migpackage.MigrationSelections(0)
         Dim isBps As Boolean = False, dontLog As Boolean = False
         DoExtendedStatus(Status, sel, isBps, dontLog)
         If Not isBps Then lblstatus.Text = Status.Status

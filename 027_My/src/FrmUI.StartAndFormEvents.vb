@@ -101,23 +101,23 @@ Partial Public Class FrmUI
         ' Only the first selection drives the labels, so the package must hold at least one.
         ' Export and PST states show the reprovision server and store. CSV onboarding has no
         ' server data.
-        Select Case DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).MailboxMergeState
+        Select Case _Migpackage.MigrationSelections(0).MailboxMergeState
             Case EnumAndConstant.MailboxState.UseExportInfo, EnumAndConstant.MailboxState.UsePSTExportInfo
-                Me.SourceExchangesvr.Values.ExtraText = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).SourceRecipient.SourceServerName
-                Me.TargetExchangeSvr.Values.ExtraText = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).TargetRecipient.TargetReprovisionServerName
-                Me.lblTargetDataBase.Values.ExtraText = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).TargetRecipient.TargetReprovisionMailStore
+                Me.SourceExchangesvr.Values.ExtraText = _Migpackage.MigrationSelections(0).SourceRecipient.SourceServerName
+                Me.TargetExchangeSvr.Values.ExtraText = _Migpackage.MigrationSelections(0).TargetRecipient.TargetReprovisionServerName
+                Me.lblTargetDataBase.Values.ExtraText = _Migpackage.MigrationSelections(0).TargetRecipient.TargetReprovisionMailStore
             Case EnumAndConstant.MailboxState.AddedViaCsvOnBoarding
                 Me.SourceExchangesvr.Values.ExtraText = "Unknown"
                 Me.TargetExchangeSvr.Values.ExtraText = "Unknown"
                 Me.lblTargetDataBase.Values.ExtraText = "Unknown"
             Case Else
-                Me.SourceExchangesvr.Values.ExtraText = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).SourceRecipient.SourceServerName
-                Me.TargetExchangeSvr.Values.ExtraText = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).TargetRecipient.TargetServerName
-                Me.lblTargetDataBase.Values.ExtraText = DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).TargetRecipient.TargetMailStore
+                Me.SourceExchangesvr.Values.ExtraText = _Migpackage.MigrationSelections(0).SourceRecipient.SourceServerName
+                Me.TargetExchangeSvr.Values.ExtraText = _Migpackage.MigrationSelections(0).TargetRecipient.TargetServerName
+                Me.lblTargetDataBase.Values.ExtraText = _Migpackage.MigrationSelections(0).TargetRecipient.TargetMailStore
         End Select
 
         ' Shows the enum member name. A value not defined in the enum gives Nothing.
-        Me.lblMergeType.Values.ExtraText = System.Enum.GetName(GetType(EnumAndConstant.MailboxState), DirectCast(_Migpackage.MigrationSelections(0), MigrationSelection).MailboxMergeState)
+        Me.lblMergeType.Values.ExtraText = System.Enum.GetName(GetType(EnumAndConstant.MailboxState), _Migpackage.MigrationSelections(0).MailboxMergeState)
 
         ' The local folder is not wrapped in Try, so a failure here ends Start. Enterprise folder
         ' failures below only get logged.
