@@ -563,17 +563,17 @@ SkipMigration:
     Private Sub RenameMP(FileName As String)
         If FileName <> String.Empty Then
 
-            Dim fined = New System.IO.FileInfo(Filepath)
+            Dim packageFile = New System.IO.FileInfo(Filepath)
             Try
                 If System.IO.File.Exists(Filepath & ".bak") Then System.IO.File.Delete(Filepath & ".bak")
                 If System.IO.File.Exists(FileName) Then System.IO.File.Delete(FileName)
-                fined.MoveTo(FileName)
+                packageFile.MoveTo(FileName)
             Catch
                 Try
-                    fined.Delete()
+                    packageFile.Delete()
                 Catch
                     Try
-                        fined.MoveTo(FileName)
+                        packageFile.MoveTo(FileName)
                     Catch
                         'give up
                         Exit Sub
