@@ -459,7 +459,7 @@ Partial Public Class frmProfConfig
         txtOSTLocation.Enabled = optOSTLocationCustom.Checked
     End Sub
 
-    Private Sub KryptonCheckButton1_Click(sender As Object, e As EventArgs) Handles chkOSTFileLocation.Click
+    Private Sub chkOSTFileLocation_Click(sender As Object, e As EventArgs) Handles chkOSTFileLocation.Click
         tabsMain.SelectedTab = page_OSTLocation.Tab
     End Sub
 
