@@ -375,7 +375,7 @@ Partial Public Class FormMigration
         ' so every later step, including the default settings snapshot, is skipped with no
         ' message.
         Try
-            'see case C5622, we are force saving the default value to prevent the setvalue error from the native API
+            'We are force saving the default value to prevent the setvalue error from the native API
             Using regKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Ellerix\AutoDiscover")
                 ' The existing value is written back unchanged, so the value exists after this
                 ' call and a user's own setting is preserved. CreateSubKey opens the key if
@@ -401,8 +401,8 @@ Partial Public Class FormMigration
             ' Office\16.0\Common\Identity. Keys are opened writable but never created, so a
             ' missing key is left missing.
             If outlookExe.Item2.Major >= 15 Then
-                'C5623 - Extra Login Prompts when running ADLDS Setup Tool
-                'C5624 - ADLDS Setup tool will not run unless space in the name 
+                'Extra Login Prompts when running ADLDS Setup Tool
+                'ADLDS Setup tool will not run unless space in the name 
                 '.. Disable ADAL see https://technet.microsoft.com/en-us/library/dn720473(v=office.16).aspx
                 'MS Branding Guidelines does not allow us to disable ADAL. This may change.
 
@@ -418,7 +418,7 @@ Partial Public Class FormMigration
 
                 End Using
 
-                'C5627 - AutoDiscover Error when passing wrong credentials
+                'AutoDiscover Error when passing wrong credentials
                 Using MapiBauteruUnlockerSubKey As RegistryKey = Registry.CurrentUser.OpenSubKey($"Software\Microsoft\Exchange", True)
                     If MapiBauteruUnlockerSubKey IsNot Nothing Then
                         MapiBauteruUnlockerSubKey.SetValue("AlwaysUseMSOAuthForAutoDiscover", 1)
@@ -444,7 +444,6 @@ Partial Public Class FormMigration
             lblFileVersion.Text = myFileVersionInfo.FileVersion
 
             migrationPack.PackageVersion = migrationPack.PackageVersionConstantInternal
-            'C5192
             BGwCheckForUpdates.RunWorkerAsync()
 
             With UltraLabel9

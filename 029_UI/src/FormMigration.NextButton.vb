@@ -318,7 +318,7 @@ Partial Public Class FormMigration
                                 KryptonMessageBox.Show(Me, "Exchange 2019 prefers the use of mapiHTTP for mailbox connections. MapiHTTP requires a compatible version of Outlook to be installed. Migrations can still continue, but the older RPC-over-HTTP (Outlook Anywhere) protocol may be deprecated in a future update to Exchange 2019." & ControlChars.NewLine & "Current Outlook version is: " & Mapi.NET.AutoDiscoverUtils.OutlookExe.Item2.ToString & ControlChars.NewLine & "MapiHttpDisabled in registry = " & Mapi.NET.AutoDiscoverUtils.MapiHttpDisabled.ToString & ControlChars.NewLine & "Minimum required for mapiHTTP is: Outlook 2010 (32bit) - version 14.0.7140.0, Outlook 2013 (32bit) 15.0.4569.0" & "", "Outlook version requirement.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
                             End If
-                            'Per TKT #909362 - Enable TLS1.2 for binary connections to Office 365
+                            'Enable TLS1.2 for binary connections to Office 365
 
                             Dim wr As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\WinHttp")
                             wr.SetValue("DefaultSecureProtocols", &HA80)
@@ -354,7 +354,7 @@ Partial Public Class FormMigration
                             If Not Mapi.NET.AutoDiscoverUtils.OutlookSupportsMapiHttp() AndAlso Not HelperClass.ObtainAppSetting("AllowOutlookAnywhere", HelperClass.AppSettingType.Bool, "Control", False, "") Then
                                 KryptonMessageBox.Show(Me, "Exchange 2019 prefers the use of mapiHTTP for mailbox connections. MapiHTTP requires a compatible version of Outlook to be installed. Migrations can still continue, but the older RPC-over-HTTP (Outlook Anywhere) protocol may be deprecated in a future update to Exchange 2019." & ControlChars.NewLine & "Current Outlook version is: " & Mapi.NET.AutoDiscoverUtils.OutlookExe.Item2.ToString & ControlChars.NewLine & "MapiHttpDisabled in registry = " & Mapi.NET.AutoDiscoverUtils.MapiHttpDisabled.ToString & ControlChars.NewLine & "Minimum required for mapiHTTP is: Outlook 2010 (32bit) - version 14.0.7140.0, Outlook 2013 (32bit) 15.0.4569.0" & "", "Outlook version requirement.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             End If
-                            'Per TKT #909362 - Enable TLS1.2 for binary connections to Office 365
+                            'Enable TLS1.2 for binary connections to Office 365
 
                             Dim wr As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\WinHttp")
                             wr.SetValue("DefaultSecureProtocols", &HA80)

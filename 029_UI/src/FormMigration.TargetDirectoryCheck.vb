@@ -54,7 +54,6 @@ Partial Public Class FormMigration
                 Return False
             End If
 
-            ' CR 9546 and 9549
             If Not EllerixDomainController.IsAdBasedLdapServer(credsTargetAD.Server, credsTargetAD.Port.ToString(), credsTargetAD.Username, credsTargetAD.Domain, credsTargetAD.Password, False) Then
                 MsgBox(EnumAndConstant.ValidationChecked, MsgBoxStyle.Information, "DC failed checks")
                 moveNext = False
