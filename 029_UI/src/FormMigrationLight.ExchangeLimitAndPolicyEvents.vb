@@ -562,7 +562,7 @@ Partial Public Class FormMigrationLight
 
             If chkProhibitSendAtKB.Checked = True Then
                 If chkProhibitSendnRreceiveAtKB.Checked = True Then
-                    'MW-93 Storage values - issue warning : prohibit send : prohibit send and receive
+                    'Storage values - issue warning : prohibit send : prohibit send and receive
                     If issuewarning > prohibitSendValue Then
                         'the Prohibit Sendvalue <= issuewarning
                         MsgBox("The value of Issue warning must be less than or equal to the value of Prohibit Send", MsgBoxStyle.Exclamation, "Error")

@@ -239,7 +239,7 @@ Partial Public Class FormMigrationLight
             migrationPack.UISettings.UIDataMigrationOptions.RestrictedMessagesSize = txtMessageSize.Value
             migrationPack.UISettings.UIDataMigrationOptions.DoNotMigrateMsgOverDays = chkDoNotMigOverMSGDays.Checked
             migrationPack.UISettings.UIDataMigrationOptions.RestrictedMessagesLifeDays = CInt(txtMessageDays.Value)
-            ' 1.2.7.1  make sure the check box value of use background migrator is saved 
+            ' make sure the check box value of use background migrator is saved 
             migrationPack.UseBackgroundMigrator = chkUseBackgroundMigrator.Checked
         End Sub
 

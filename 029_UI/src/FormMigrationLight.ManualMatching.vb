@@ -54,7 +54,7 @@ Partial Public Class FormMigrationLight
             ' this call.
             PopulateMatchUnmatchedGrid(True)
 
-            ' Lance le fix PR-SP-411 - Gestion du bouton next et y du bouton créer des comptes
+            ' Gestion du bouton next et y du bouton créer des comptes
             If lstvUnmatchedRecipients.Items.Count = 0 Then
                 ' Next is allowed only when no recipient remains unmatched.
                 btnNext.Enabled = True
@@ -80,7 +80,6 @@ Partial Public Class FormMigrationLight
                 butReportMatched.Enabled = True
             End If
             ' Fin Gestion du bouton next et y du bouton créer des comptes
-            ' Fin du fix PR-SP-411
 
             If tabMatchedRecipients.SelectedTab.Index = 0 Then
                 ' This runs after the count-based block above, so the tab decides last. Auto match
@@ -89,12 +88,10 @@ Partial Public Class FormMigrationLight
             Else
                 btnAutoMatch.Enabled = True
             End If
-            ' FIX PR-GS-317
             tabMatchedRecipients.Tabs(0).Text = String.Format(Ellerix.TORRADORCommon.EnumAndConstant.MatchedRecipients, lstvMatchedRecipientsLV.Items.Count)
             ' Tabs(0) is the matched list and Tabs(1) the unmatched one. Each caption shows its
             ' current count.
             tabMatchedRecipients.Tabs(1).Text = String.Format(Ellerix.TORRADORCommon.EnumAndConstant.UnmatchedRecipients, lstvUnmatchedRecipients.Items.Count)
-            ' FIN PR-GS-317
             selItems.Clear()
         Catch myError As Exception
             Cursor = Cursors.Default
@@ -169,7 +166,7 @@ Partial Public Class FormMigrationLight
                                                     String.Format(Ellerix.TORRADORCommon.EnumAndConstant.AlreadyMatchedUserError,
                                                                   ms.SourceRecipient.DisplayName),
                                                     "User already matched", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                                ' This Exit Sub, like those at 234 and 240, still
+                                                ' This Exit Sub, like the two further down, still
                                                 ' runs the Finally block, so the grid is rebuilt and
                                                 ' the buttons and tab captions are recomputed even
                                                 ' when no match was made.
@@ -283,14 +280,12 @@ done_o365:
                             butReportMatched.Enabled = True
                         End If
 
-                        ' FIX PR-GS-317
                         tabMatchedRecipients.Tabs(0).Text = _
                             String.Format(Ellerix.TORRADORCommon.EnumAndConstant.MatchedRecipients,
                                           lstvMatchedRecipientsLV.Items.Count)
                         tabMatchedRecipients.Tabs(1).Text = _
                             String.Format(Ellerix.TORRADORCommon.EnumAndConstant.UnmatchedRecipients,
                                           lstvUnmatchedRecipients.Items.Count)
-                        ' END PR-GS-317
                     End Try
                 End If
             End If
@@ -407,13 +402,11 @@ done_o365:
                 Else
                     butReportMatched.Enabled = True
                 End If
-                ' FIX PR-GS-317
                 tabMatchedRecipients.Tabs(0).Text = _
                     String.Format(Ellerix.TORRADORCommon.EnumAndConstant.MatchedRecipients, lstvMatchedRecipientsLV.Items.Count)
                 tabMatchedRecipients.Tabs(1).Text = _
                     String.Format(Ellerix.TORRADORCommon.EnumAndConstant.UnmatchedRecipients,
                                   lstvUnmatchedRecipients.Items.Count)
-                ' END PR-GS-317
 
 
                 If selItems IsNot Nothing Then selItems.Clear()
@@ -437,7 +430,6 @@ done_o365:
 
         Call DoShowHideCustomMatchLabel()
 
-        ' Lance le fix PR-GS-339
         If autoScanDone = False Then
             ' If the operator answers No, nothing happens on this click.
             If _
@@ -452,7 +444,6 @@ done_o365:
         Else
             CreateAccounts()
         End If
-        ' Fin du fix PR-GS-339
 
     End Sub
 
