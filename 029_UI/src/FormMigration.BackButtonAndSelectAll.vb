@@ -4,7 +4,7 @@ Imports Ellerix.TORRADORCommon.DomainObjects
 Partial Public Class FormMigration
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
+#Region " Back Button, Page Events and Select All/None Handlers "
 
     Private Sub DoExchange55UIMods()
         lblSourceValidate.Text = "Please wait, validating server, Exchange configuration, and credentials"

@@ -171,7 +171,7 @@ Partial Public Class FormMigration
         End If
     End Sub
 
-#Region " Windows Form Designer generated code "
+#Region " Settings Read and Write "
 
     Public Function ReadFromSettings() As MigrationPackage
         Me.migrationPack.SourceEnvironment = Me.migrationPack.SourceEnvironment.FromSerializedString(My.Settings.sourceCredentials)

@@ -26,7 +26,7 @@ Partial Public Class FormMigrationLight
 
 #End Region
 
-#Region "from design page 2"
+#Region "Migration Console Start Checks"
     ''' <summary>
     ''' Runs the pre-start checks, then launches the connection-test thread. shouldReturn comes
     ''' back True when a check blocks the batch, and the UI is then put back so the user can go
