@@ -188,7 +188,7 @@ Partial Public Class FormMigration
     Private Sub cbotargetExchangeVersion_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbotargetExchangeVersion.SelectedIndexChanged
        
         ' Kept so each early exit can put the cursor back as it was.
-        Dim CrsorCrnt As Cursor = Cursor.Current
+        Dim previousCursor As Cursor = Cursor.Current
 
         If Not (Me.cbotargetExchangeVersion.Text.EndsWith("2007")) Then
             If Regex.IsMatch(Me.cbotargetExchangeVersion.Text, "201[0369]$|365$") Then
@@ -216,7 +216,7 @@ Partial Public Class FormMigration
                     Dim psMinVersionRequired As New Version("5.1.0.0")
                     If psInstalledVersion < psMinVersionRequired Then
                         Me.lblPowerShell.Visible = False
-                        Cursor.Current = CrsorCrnt
+                        Cursor.Current = previousCursor
                         ' Clearing the index makes the user pick the target again.
                         ' SelectedIndexChanged then runs this handler again with empty text, which
                         ' turns Next off unless a settings file is given.
@@ -228,7 +228,7 @@ Partial Public Class FormMigration
 
                 Else
                     Me.lblPowerShell.Visible = False
-                    Cursor.Current = CrsorCrnt
+                    Cursor.Current = previousCursor
                     Me.cbotargetExchangeVersion.SelectedIndex = -1
 
                     MsgBox($"No compatible version of Windows Powershell was found on the host.{vbCrLf}Microsoft Windows Powershell v5.1 or later is required. {vbCrLf}Note: Powershell 6, 7, or higher will not work as those are .NET core based versions.{vbCrLf}Please verify install and try again.", MsgBoxStyle.Exclamation, "Exchange Requirements Not Met:")
@@ -237,7 +237,7 @@ Partial Public Class FormMigration
 
             Catch ex As Exception
                 Me.lblPowerShell.Visible = False
-                Cursor.Current = CrsorCrnt
+                Cursor.Current = previousCursor
                 Me.cbotargetExchangeVersion.SelectedIndex = -1
                 MsgBox("Could not verify Microsoft Windows Powershell V2.0 or WinRM as installed. The error was: " & ex.ToString, MsgBoxStyle.Exclamation, "Exchange Requirements Not Met:")
                 Exit Sub
