@@ -58,18 +58,18 @@ Partial Public Class FormMigration
         ' name.
         Dim BatchFilename As String = BatchName & Now.ToShortDateString & "." & Now.ToLongTimeString
 
-        Dim sb2 As New Text.StringBuilder(BatchFilename)
+        Dim batchFolderName As New Text.StringBuilder(BatchFilename)
 
         ' Slashes and colons from the date and time become underscores, so the text can be used as
         ' a folder name.
         For Each c As Char In IO.Path.GetInvalidFileNameChars
-            sb2.Replace(c, "_"c)
+            batchFolderName.Replace(c, "_"c)
         Next c
 
         Dim BatchPath As String = String.Empty
 
         If MakeDir Then
-            BatchPath = SaveToPath & "\" & sb2.ToString
+            BatchPath = SaveToPath & "\" & batchFolderName.ToString
         Else
             BatchPath = SaveToPath
         End If
@@ -129,7 +129,7 @@ Partial Public Class FormMigration
                 ' The batch object is created before Master.dat is saved, so its DN is stored in
                 ' the master and in every user package. On failure the DN is left empty, which
                 ' turns off all later per-user and member updates.
-                MP.ADLDSSettings.ADLDS_BatchDN = _ADLds.MakeBatchObject(migrationPack.ADLDSSettings, sb2.ToString, q.Count)
+                MP.ADLDSSettings.ADLDS_BatchDN = _ADLds.MakeBatchObject(migrationPack.ADLDSSettings, batchFolderName.ToString, q.Count)
             Catch ex As Exception
                 MP.ADLDSSettings.ADLDS_BatchDN = String.Empty
 
@@ -389,15 +389,15 @@ Partial Public Class FormMigration
                     ' A match row is recorded only when both sides carry a GUID. Any earlier row
                     ' for the same source is replaced.
                     If ms.SourceRecipient.AdditionalProperties.ContainsKey("GUID") AndAlso ms.TargetRecipient.AdditionalProperties.ContainsKey("GUID") Then
-                        Dim test1 As DataRow()
+                        Dim existingMatchRows As DataRow()
                         If migrationPack.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Exchange2000 Then
                             ' Exchange 2000 sources are matched by DN. Quotes are doubled for the
                             ' DataTable filter syntax.
-                            test1 = MTBLSynch.Tables(MatchUsersDataSetName).Select(String.Concat("SourceDistinguishedName = '", Replace(ms.SourceRecipient.DN, "'", "''"), "'"))
+                            existingMatchRows = MTBLSynch.Tables(MatchUsersDataSetName).Select(String.Concat("SourceDistinguishedName = '", Replace(ms.SourceRecipient.DN, "'", "''"), "'"))
                         Else
-                            test1 = MTBLSynch.Tables(MatchUsersDataSetName).Select("SourceGUID = '" & ms.SourceRecipient.AdditionalProperties("GUID") & "'")
+                            existingMatchRows = MTBLSynch.Tables(MatchUsersDataSetName).Select("SourceGUID = '" & ms.SourceRecipient.AdditionalProperties("GUID") & "'")
                         End If
-                        For Each r As DataRow In test1
+                        For Each r As DataRow In existingMatchRows
                             r.Delete()
                         Next
                         ' Rows.Add with no values adds a row with column defaults and returns it
