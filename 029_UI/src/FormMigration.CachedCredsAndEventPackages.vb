@@ -165,16 +165,16 @@ Partial Public Class FormMigration
         If lstvMailStoreAssigments.SelectedItems.Count = 0 Then
             e.Cancel = True
         End If
-        Dim cntmbxnotmerged As Integer = 0
+        Dim notMergedCount As Integer = 0
 
         For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In lstvMailStoreAssigments.SelectedItems
             If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState <> EnumAndConstant.MailboxState.MailboxMerged Then
-                cntmbxnotmerged += 1
+                notMergedCount += 1
             End If
         Next
         ' A nonzero count converts to True, so Unassign is enabled only when every selected item
         ' is merged.
-        If cntmbxnotmerged Then
+        If notMergedCount Then
             TsUnassignUsers.Enabled = False
         Else
             TsUnassignUsers.Enabled = True
