@@ -252,15 +252,15 @@ Partial Public Class FormMigration
             ' type name. Every numeric case returns a boxed Integer 0, even for Double or Decimal.
             Select Case expectedType.Name.Substring(0, 3)
                 Case "Str"
-                    Return CType("", String) ' Return empty string
+                    Return "" ' Return empty string
                 Case "Int", "UIn" ' Replace Int32, Int64, UInt32, etc. with 0
-                    Return CType(0, Integer)
+                    Return 0
                 Case "Byt", "SBy" ' Replace Byte and SByte with zero
-                    Return CType(0, Integer)
+                    Return 0
                 Case "Sin", "Dou" ' Replace Singles and Doubles with zero
-                    Return CType(0, Integer)
+                    Return 0
                 Case "Cur", "Dec" ' Replace Currency and Decimals with zero
-                    Return CType(0, Integer)
+                    Return 0
                 Case "Dat"
                     ' Converting a null string gives DateTime.MinValue.
                     Return System.Convert.ToDateTime(CType(Nothing, String))
