@@ -140,7 +140,6 @@ Partial Public Class FormMigration
                         For i As Integer = 0 To lstvMailStoreAssigments.SelectedItems.Count - 1
                             lit = .Item(i)
                             For y As Integer = 0 To migrationPack.MigrationSelections.Count - 1
-                                moMig = New MigrationSelection
                                 moMig = migrationPack.MigrationSelections.Item(y)
                                 ' Each selected row is matched to its selection by source DN, and
                                 ' only the first match is changed. Rows with no matching selection

@@ -400,7 +400,6 @@ Partial Public Class FormMigration
             Dim migrationSelection As MigrationSelection
             Dim i As Integer
             For i = 0 To Me.migrationPack.MigrationSelections.Count - 1
-                migrationSelection = New MigrationSelection
                 migrationSelection = Me.migrationPack.MigrationSelections.Item(i)
 
                 If migrationSelection.Matched Then
