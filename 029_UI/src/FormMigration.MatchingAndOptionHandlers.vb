@@ -249,7 +249,6 @@ Partial Public Class FormMigration
 
     Private Sub butShowParameters_Click(sender As Object, e As EventArgs) _
     Handles butPreShowParameters.Click, butPostShowParameters.Click, butFinalizeScriptParameter.Click
-        Dim butSender As UltraButton = CType(sender, UltraButton)
         Dim frmParameters As FormScriptParameters = New FormScriptParameters()
         frmParameters.StartPosition = FormStartPosition.CenterParent
         frmParameters.Show()
