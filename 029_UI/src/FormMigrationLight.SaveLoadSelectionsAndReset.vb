@@ -61,8 +61,6 @@ Partial Public Class FormMigrationLight
     End Sub
 
     Private Sub butShowParameters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPostShowParameters.Click, butFinalizeScriptParameter.Click, butPreShowParameters.Click
-        Dim thisbutton As Infragistics.Win.Misc.UltraButton = DirectCast(sender, Infragistics.Win.Misc.UltraButton)
-
         Dim ScriptParameters As New UI.FormScriptParameters()
         ScriptParameters.StartPosition = FormStartPosition.CenterParent
         ScriptParameters.Show()
@@ -405,8 +403,6 @@ Partial Public Class FormMigrationLight
     End Function
 
     Private Sub SaveMigrationPackage(ByVal migrationPackageFilePath As String)
-
-        Dim startTimeOption = rdoMigStartTime.CheckedItem
 
         Dim xmlDoc As New XmlDocument()
         Dim formatterS As New BinaryFormatter
