@@ -26,7 +26,7 @@ Partial Public Class FormMigration
     Private Sub btnManageSourceCASExclusions_Click(sender As Object, e As EventArgs) Handles btnManageSourceCASExclusions.Click
         ' A dialog result other than Cancel re-reads the exclusions and refreshes the warning
         ' label. The label is hidden first and shown again only if an exclusion is still found.
-        If Not frmCASSelector.ShowDialog(Me, LDAP.Common.GetDirectoryEntry(credsSourceAD.Server & ":" & CInt(credsSourceAD.Port), CStr(credsSourceAD.Domain & "\" & credsSourceAD.Username), credsSourceAD.Password, "/RootDSE"), migrationPack.MigrationType.SourceExchangeVersion) = DialogResult.Cancel Then
+        If Not frmCASSelector.ShowDialog(Me, LDAP.Common.GetDirectoryEntry(credsSourceAD.Server & ":" & CInt(credsSourceAD.Port), credsSourceAD.Domain & "\" & credsSourceAD.Username, credsSourceAD.Password, "/RootDSE"), migrationPack.MigrationType.SourceExchangeVersion) = DialogResult.Cancel Then
             Me.lblSourceCASExclusionsExist.Hide()
 
             Using s As New SolutionSettings(migrationPack.SourceEnvironment.DomainController.GetDirObject(False))
@@ -81,7 +81,7 @@ Partial Public Class FormMigration
         End If
     End Sub
     Private Sub btnManageTargetCASExclusions_Click(sender As Object, e As EventArgs) Handles btnManageTargetCASExclusions.Click
-        If Not frmCASSelector.ShowDialog(Me, LDAP.Common.GetDirectoryEntry(credsTargetAD.Server & ":" & CInt(credsTargetAD.Port), CStr(credsTargetAD.Domain & "\" & credsTargetAD.Username), credsTargetAD.Password, "/RootDSE"), migrationPack.MigrationType.TargetExchangeVersion) = DialogResult.Cancel Then
+        If Not frmCASSelector.ShowDialog(Me, LDAP.Common.GetDirectoryEntry(credsTargetAD.Server & ":" & CInt(credsTargetAD.Port), credsTargetAD.Domain & "\" & credsTargetAD.Username, credsTargetAD.Password, "/RootDSE"), migrationPack.MigrationType.TargetExchangeVersion) = DialogResult.Cancel Then
             Me.lblTargetCASExclusionsExist.Hide()
             Using s As New SolutionSettings(migrationPack.TargetEnvironment.DomainController.GetDirObject(False))
                 Dim sev As SolutionSettings.Utility.ExServerVersion
