@@ -81,7 +81,6 @@ Partial Public Class FormMigrationLight
             lblAssignedRecipientsCount.Text = "0 recipients assigned"
             Dim selection As MigrationSelection
             For i As Integer = 0 To migrationPack.MigrationSelections.Count - 1
-                selection = New MigrationSelection()
                 selection = CType(migrationPack.MigrationSelections.Item(i), MigrationSelection)
                 If selection.Matched Then
                     ' In VB, Nothing compares equal to "", so a DN that is still Nothing is
