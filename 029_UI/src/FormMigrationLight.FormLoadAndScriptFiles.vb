@@ -499,7 +499,7 @@ Partial Public Class FormMigrationLight
                     For i As Integer = 0 To lstvMailStoreAssigments.SelectedItems.Count - 1
                         item = srlic(i)
                         For j As Integer = 0 To migrationPack.MigrationSelections.Count - 1
-                            m = CType(migrationPack.MigrationSelections.Item(j), MigrationSelection)
+                            m = migrationPack.MigrationSelections.Item(j)
 
                             ' Rows are matched to selections by source DN, and only the first
                             ' matching selection is updated (Exit For).

@@ -434,7 +434,7 @@ done_o365:
             ' If the operator answers No, nothing happens on this click.
             If _
                 MessageBox.Show(
-                    CStr(Ellerix.TORRADORCommon.EnumAndConstant.CreateUsersPreMessage), "Create users",
+                    Ellerix.TORRADORCommon.EnumAndConstant.CreateUsersPreMessage, "Create users",
                     MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 ' The scan starts instead of account creation. Accounts are created on a later
                 ' click, once autoScanDone is set.

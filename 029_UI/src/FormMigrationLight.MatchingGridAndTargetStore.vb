@@ -81,7 +81,7 @@ Partial Public Class FormMigrationLight
             lblAssignedRecipientsCount.Text = "0 recipients assigned"
             Dim selection As MigrationSelection
             For i As Integer = 0 To migrationPack.MigrationSelections.Count - 1
-                selection = CType(migrationPack.MigrationSelections.Item(i), MigrationSelection)
+                selection = migrationPack.MigrationSelections.Item(i)
                 If selection.Matched Then
                     ' In VB, Nothing compares equal to "", so a DN that is still Nothing is
                     ' not counted as assigned. It is only normalised to an empty string below,
