@@ -502,8 +502,7 @@ Partial Public Class FormMigration
                     Me.WindowState = FormWindowState.Normal
                 End If
 
-                Dim coreCount As Integer = 1
-                coreCount = Environment.ProcessorCount
+                Dim coreCount As Integer = Environment.ProcessorCount
                 ' Application.Exit returns to this method, so the rest of the load still runs
                 ' before the application closes. Setting SkipCPUMinCheck to True skips the core
                 ' check entirely.
