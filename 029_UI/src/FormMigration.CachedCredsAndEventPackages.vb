@@ -148,8 +148,7 @@ Partial Public Class FormMigration
 
             End If
         Next
-        Dim UsersAssignedUpdater As Integer = 0
-        UsersAssignedUpdater = GetMBXAssignedCount()
+        Dim UsersAssignedUpdater As Integer = GetMBXAssignedCount()
         lblAssignedRecipientsCount.Text = String.Format(EnumAndConstant.RecipientsAssigned, UsersAssignedUpdater)
         ' Next is enabled only when every item in the list is assigned.
         If UsersAssignedUpdater = lstvMailStoreAssigments.Items.Count Then
