@@ -117,24 +117,24 @@ Partial Public Class FormMigration
                             ' selection goes to validation as created.
                             If Not sourceBrowser._PublicItems.DirectoryIs55 Then
                                 With sel.SourceRecipient
-                                    .DisplayName = NZ(row.Item(("displayname")), GetType(System.String))
-                                    .FirstName = NZ(row.Item(("givenname")), GetType(System.String))
-                                    .LastName = NZ(row.Item(("sn")), GetType(System.String))
-                                    .Department = NZ(row.Item(("department")), GetType(System.String))
-                                    .Description = NZ(row.Item(("description")), GetType(System.String))
-                                    .WebPage = NZ(row.Item(("wwwhomepage")), GetType(System.String))
-                                    .Manager = NZ(row.Item(("manager")), GetType(System.String))
-                                    .Office = NZ(row.Item(("physicaldeliveryofficename")), GetType(System.String))
-                                    .Street = NZ(row.Item(("postaladdress")), GetType(System.String))
-                                    .POBox = NZ(row.Item(("postofficebox")), GetType(System.String))
-                                    .City = NZ(row.Item(("l")), GetType(System.String))
-                                    .Region = NZ(row.Item(("st")), GetType(System.String))
-                                    .ZipCode = NZ(row.Item(("postalcode")), GetType(System.String))
-                                    .Country = NZ(row.Item(("co")), GetType(System.String))
-                                    .UserAccountControl = NZ(row.Item(("useraccountcontrol")), GetType(System.Int32))
-                                    .DN = NZ(row.Item(("distinguishedname")), GetType(System.String))
+                                    .DisplayName = NZ(row.Item("displayname"), GetType(System.String))
+                                    .FirstName = NZ(row.Item("givenname"), GetType(System.String))
+                                    .LastName = NZ(row.Item("sn"), GetType(System.String))
+                                    .Department = NZ(row.Item("department"), GetType(System.String))
+                                    .Description = NZ(row.Item("description"), GetType(System.String))
+                                    .WebPage = NZ(row.Item("wwwhomepage"), GetType(System.String))
+                                    .Manager = NZ(row.Item("manager"), GetType(System.String))
+                                    .Office = NZ(row.Item("physicaldeliveryofficename"), GetType(System.String))
+                                    .Street = NZ(row.Item("postaladdress"), GetType(System.String))
+                                    .POBox = NZ(row.Item("postofficebox"), GetType(System.String))
+                                    .City = NZ(row.Item("l"), GetType(System.String))
+                                    .Region = NZ(row.Item("st"), GetType(System.String))
+                                    .ZipCode = NZ(row.Item("postalcode"), GetType(System.String))
+                                    .Country = NZ(row.Item("co"), GetType(System.String))
+                                    .UserAccountControl = NZ(row.Item("useraccountcontrol"), GetType(System.Int32))
+                                    .DN = NZ(row.Item("distinguishedname"), GetType(System.String))
 
-                                    .HomeServer = NZ(row.Item(("msexchhomeservername")), GetType(System.String))
+                                    .HomeServer = NZ(row.Item("msexchhomeservername"), GetType(System.String))
 
                                     ' GUID collection can be turned off by setting. The GUID
                                     ' column is "Object ID" in legacy browse mode and "ObjectGUID"
@@ -150,7 +150,7 @@ Partial Public Class FormMigration
                                     ' proxyaddresses may come back as an array or as a single
                                     ' string. Both forms become an ArrayList. Any other result
                                     ' leaves EmailAddresses as it was.
-                                    Dim oProx As Object = NZ(row.Item(("proxyaddresses")), GetType(System.Array))
+                                    Dim oProx As Object = NZ(row.Item("proxyaddresses"), GetType(System.Array))
 
                                     If TypeOf oProx Is [Array] Then
                                         .EmailAddresses = New ArrayList
@@ -159,14 +159,14 @@ Partial Public Class FormMigration
                                         .EmailAddresses = New ArrayList
                                         .EmailAddresses.Add(oProx)
                                     End If
-                                    .SamAccountName = NZ(row.Item(("samaccountname")), GetType(System.String))
+                                    .SamAccountName = NZ(row.Item("samaccountname"), GetType(System.String))
                                     ' A DOMAIN\name value keeps only the second segment, e.g.
                                     ' "CORP\jsmith" gives "jsmith".
                                     If .SamAccountName.Contains("\") Then
                                         .SamAccountName = .SamAccountName.Split("\"c)(1)
                                     End If
-                                    .PrimarySmtp(False) = NZ(row.Item(("mail")), GetType(System.String))
-                                    .SourcePath = NZ(row.Item(("adspath")), GetType(System.String))
+                                    .PrimarySmtp(False) = NZ(row.Item("mail"), GetType(System.String))
+                                    .SourcePath = NZ(row.Item("adspath"), GetType(System.String))
 
                                     .SourceMailStoreDN = NZ(row.Item("homemdb"), GetType(System.String))
 
@@ -204,7 +204,7 @@ Partial Public Class FormMigration
                                     ' Delegates get the same array-or-string handling as proxy
                                     ' addresses. HasDelegates is set from the NZ result before the
                                     ' type check.
-                                    Dim _delegates As Object = NZ(row.Item(("publicdelegates")), GetType(System.String))
+                                    Dim _delegates As Object = NZ(row.Item("publicdelegates"), GetType(System.String))
                                     .HasDelegates = _delegates IsNot Nothing
                                     If TypeOf _delegates Is [Array] Then
                                         .Delegates = New ArrayList
@@ -214,13 +214,13 @@ Partial Public Class FormMigration
                                         .Delegates.Add(_delegates)
                                     End If
 
-                                    .LegacyExchangeDN = NZ(row.Item(("legacyexchangedn")), GetType(System.String))
+                                    .LegacyExchangeDN = NZ(row.Item("legacyexchangedn"), GetType(System.String))
                                     ' The mailbox size comes from the first "url" value that
                                     ' starts with "MailboxSize:" in any case. The text after those
                                     ' 12 characters is parsed, e.g. "MailboxSize:2048" gives 2048.
                                     ' Text that is not numeric makes Long.Parse throw and fails
                                     ' the pick.
-                                    Dim _mailboxSize As Object = NZ(row.Item(("url")), GetType(System.Array))
+                                    Dim _mailboxSize As Object = NZ(row.Item("url"), GetType(System.Array))
                                     If TypeOf _mailboxSize Is Array Then
                                         For Each line As String In _mailboxSize
                                             If line.StartsWith("MailboxSize:", StringComparison.OrdinalIgnoreCase) Then
