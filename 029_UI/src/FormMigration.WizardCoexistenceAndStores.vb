@@ -100,7 +100,7 @@ Partial Public Class FormMigration
 
             If rdoContactCreationOptions.CheckedIndex = 1 Then
                 If txtContactCreateoption.Value Is Nothing OrElse txtContactCreateoption.Value = String.Empty Then
-                    MessageBox.Show(CStr(EnumAndConstant.ContactContainerError), "Target container required", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(EnumAndConstant.ContactContainerError, "Target container required", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     shouldReturn = True
                     Return
                 End If
