@@ -312,7 +312,7 @@ Partial Public Class FormMigrationLight
                     Catch eX As UnauthorizedAccessException
                         MessageBox.Show(eX.Message, "Access denied", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Catch s As Exception
-                        MessageBox.Show(CStr(EnumAndConstant.InvalidPmsmFile), "Invalid PMSM file", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(EnumAndConstant.InvalidPmsmFile, "Invalid PMSM file", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End Try
 
