@@ -374,7 +374,7 @@ Public Class FormImportUserBar
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         Dim rType As Object = e.UserState
         If rType = "IMPORTTOTAL" Then
-            lblTotal.Text = String.Format(CStr(EnumAndConstant.ProgressBarAutoScanTotal), e.ProgressPercentage)
+            lblTotal.Text = String.Format(EnumAndConstant.ProgressBarAutoScanTotal, e.ProgressPercentage)
             ProgressBar1.Maximum = e.ProgressPercentage
         ElseIf rType = "UNMATCH" Then
             lblFailure.Text = String.Format(EnumAndConstant.ProgressBarAutoScanFailureCount, e.ProgressPercentage.ToString)
