@@ -327,9 +327,7 @@ Partial Public Class FormMigrationLight
             Me.WindowState = FormWindowState.Normal
         End If
 
-        Dim CPUCount As Integer = 1
-
-        CPUCount = Environment.ProcessorCount
+        Dim CPUCount As Integer = Environment.ProcessorCount
         ' Application.Exit returns to this method, so the remaining setup below still runs after
         ' the single-CPU warning.
         If HelperClass.ObtainAppSetting("SkipCPUMinCheck", HelperClass.AppSettingType.Control, "Control", False, "") = False AndAlso CPUCount <= 1 Then

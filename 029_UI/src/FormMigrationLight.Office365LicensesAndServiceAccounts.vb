@@ -212,9 +212,7 @@ Partial Public Class FormMigrationLight
 
         End While
 
-        Dim Assigned As Integer = 0
-
-        Assigned = GetMBXAssignedCount()
+        Dim Assigned As Integer = GetMBXAssignedCount()
 
         ' RecipientsAssigned is used as a format string with the assigned count as {0}.
         lblAssignedRecipientsCount.Text = String.Format(RecipientsAssigned, Assigned)
