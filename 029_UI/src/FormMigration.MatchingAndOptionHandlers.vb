@@ -140,7 +140,6 @@ Partial Public Class FormMigration
                         For i As Integer = 0 To lstvMailStoreAssigments.SelectedItems.Count - 1
                             lit = .Item(i)
                             For y As Integer = 0 To migrationPack.MigrationSelections.Count - 1
-                                moMig = New MigrationSelection
                                 moMig = migrationPack.MigrationSelections.Item(y)
                                 ' Each selected row is matched to its selection by source DN, and
                                 ' only the first match is changed. Rows with no matching selection
@@ -250,7 +249,6 @@ Partial Public Class FormMigration
 
     Private Sub butShowParameters_Click(sender As Object, e As EventArgs) _
     Handles butPreShowParameters.Click, butPostShowParameters.Click, butFinalizeScriptParameter.Click
-        Dim butSender As UltraButton = CType(sender, UltraButton)
         Dim frmParameters As FormScriptParameters = New FormScriptParameters()
         frmParameters.StartPosition = FormStartPosition.CenterParent
         frmParameters.Show()

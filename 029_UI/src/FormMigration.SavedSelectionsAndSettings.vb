@@ -171,7 +171,7 @@ Partial Public Class FormMigration
         End If
     End Sub
 
-#Region " Windows Form Designer generated code "
+#Region " Settings Read and Write "
 
     Public Function ReadFromSettings() As MigrationPackage
         Me.migrationPack.SourceEnvironment = Me.migrationPack.SourceEnvironment.FromSerializedString(My.Settings.sourceCredentials)
@@ -400,7 +400,6 @@ Partial Public Class FormMigration
             Dim migrationSelection As MigrationSelection
             Dim i As Integer
             For i = 0 To Me.migrationPack.MigrationSelections.Count - 1
-                migrationSelection = New MigrationSelection
                 migrationSelection = Me.migrationPack.MigrationSelections.Item(i)
 
                 If migrationSelection.Matched Then

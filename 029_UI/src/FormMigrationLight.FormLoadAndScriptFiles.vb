@@ -327,9 +327,7 @@ Partial Public Class FormMigrationLight
             Me.WindowState = FormWindowState.Normal
         End If
 
-        Dim CPUCount As Integer = 1
-
-        CPUCount = Environment.ProcessorCount
+        Dim CPUCount As Integer = Environment.ProcessorCount
         ' Application.Exit returns to this method, so the remaining setup below still runs after
         ' the single-CPU warning.
         If HelperClass.ObtainAppSetting("SkipCPUMinCheck", HelperClass.AppSettingType.Control, "Control", False, "") = False AndAlso CPUCount <= 1 Then
@@ -499,8 +497,7 @@ Partial Public Class FormMigrationLight
                     For i As Integer = 0 To lstvMailStoreAssigments.SelectedItems.Count - 1
                         item = srlic(i)
                         For j As Integer = 0 To migrationPack.MigrationSelections.Count - 1
-                            m = New MigrationSelection
-                            m = CType(migrationPack.MigrationSelections.Item(j), MigrationSelection)
+                            m = migrationPack.MigrationSelections.Item(j)
 
                             ' Rows are matched to selections by source DN, and only the first
                             ' matching selection is updated (Exit For).
