@@ -186,7 +186,7 @@ Partial Public Class Migration
 	'''	in english.
 	''' </summary>
 	Private Sub _MapiClass_CreatedSourceMailboxFolderHash(ByVal folderPattern As String, ByVal sourceMailboxDN As String, ByRef cancel As Boolean) Handles _MapiClass.CreatedSourceMailboxFolderHash
-		' TORRADOR-1045 Only Exchange 2010 and above can set Regional Configuration with PowerShell
+		' Only Exchange 2010 and above can set Regional Configuration with PowerShell
 		If _Exchange10Helper Is Nothing OrElse Not Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "201[0369]$|365$") Then
 			' Skipped without cancelling unless the helper exists and the target version name ends
 			' in 2010, 2013, 2016, 2019 or 365.
@@ -199,7 +199,6 @@ Partial Public Class Migration
 			Dim folderLanguage As String = GetCultureTable()(folderPattern)
 
 			' Check if the culture has following characters ", 0" then remove the ", 0"
-			' Added per TORRADOR-779
 			If folderLanguage.Contains(",") Then
 				' Drops the first character and everything from the first comma after it, so a
 				' table value of "Xab-CD, 0" becomes "ab-CD". A value without a comma is kept

@@ -49,7 +49,6 @@ Partial Public Class Migration
         Dim Result As EXStore = Nothing
 
         '------------------------------------------------------------------------------------
-        'BUG#:          3.2/601
         'DATE:          07 March, 2013
         'CHANGE:        1.On the A2O/Upgrade scenario, the target database list can be empty.  
         '               Therefore, this change added a check if the Exchange Target Databases
@@ -69,7 +68,6 @@ Partial Public Class Migration
 
         End If
         '------------------------------------------------------------------------------------
-        'BUG#:          3.2/601
         'DATE:          07 March, 2013
         'CHANGE:        1.On the A2O/Upgrade scenario, the target database list can be empty.  
         '               Therefore, this change added a check if the Exchange Target Databases
@@ -132,8 +130,7 @@ Partial Public Class Migration
 
         'Add the source object's legacyexchangeDN to the target object's proxyaddresses list
         Try
-            'Feature#: 204
-            'Details: Try to find LegacyExchangeDN directly from the object. 
+            'Try to find LegacyExchangeDN directly from the object. 
             If Selection.SourceRecipient.LegacyExchangeDN = String.Empty Then
                 ' A plain Active Directory source has no Exchange LegacyExchangeDN, so one is
                 ' derived from distinguishedName by DNtoX500.

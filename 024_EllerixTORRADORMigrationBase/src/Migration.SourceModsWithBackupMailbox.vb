@@ -321,9 +321,8 @@ Partial Public Class Migration
 
                 Dim sourceproxystrings() As String = LDAP.Common.GetStringArray(selection.SourceRecipient.CurrentDirectoryObject, "proxyAddresses")
 
-                'XVD-68
                 If Not sourceproxystrings.Any(Function(str) str.Contains("@" & NewTargetAddress)) Then
-                    ' Fix issue, inbound e-mail to the same source mail nickname resolved to target mailbox, when set mail nickname the first time.
+                    ' Handles the case where inbound e-mail to the same source mail nickname resolved to the target mailbox, when the mail nickname was set the first time.
                     ' Set the new smtp address in proxyAddresses for the mailbox which will be migrated twice to target. 
                     srcPx.Add("smtp:" & NewTargetAddress)
                 End If
@@ -342,7 +341,7 @@ Partial Public Class Migration
             End If
 #Region " Setting Addresslists after Adding the co-existence object to the address books "
 
-            'XVD-1641 context menu data starts here
+            'Context menu data starts here
             If Regex.IsMatch(Me._MigrationPackage.MigrationType.SourceExchangeVersion.ToString, "201[0369]$|2007$") Then
 
                 Dim dnAllMailUsers As String = ""
@@ -382,7 +381,6 @@ Partial Public Class Migration
                     Next
                 End Using
                 Try
-                    'XVD-1278
                     LDAP.Common.SetProp(selection.SourceRecipient.CurrentDirectoryObject, "showInAddressBook",
                     AllAddressBookLists.ToArray, True)
                     StatusEvent(selection, "Added co-existence object to address books", True, 200, Nothing)
@@ -407,7 +405,6 @@ Partial Public Class Migration
                     Next
                 End Using
                 Try
-                    'XVD-1278
                     LDAP.Common.SetProp(selection.SourceRecipient.CurrentDirectoryObject, "showInAddressBook",
                     New String() {dnAllMailUsers, dnDefaulGAL}, True)
                     StatusEvent(selection, "Added co-existence object to address books", True, 200, Nothing)
