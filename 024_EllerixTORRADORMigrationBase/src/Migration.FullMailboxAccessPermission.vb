@@ -3,7 +3,7 @@ Imports Ellerix.TORRADORCommon
 Partial Public Class Migration
     Implements IDisposable
 
-#Region "FIX"
+#Region "Full Mailbox Access Permission"
     ''' <summary>
     ''' Gives the source user Full Access on the backup object, retrying until the
     ''' TotalPermissionAttempts limit. shouldReturn tells the caller whether to stop.

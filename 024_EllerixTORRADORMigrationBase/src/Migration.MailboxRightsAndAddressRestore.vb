@@ -15,7 +15,7 @@ Partial Public Class Migration
 
 #Region "office 365 related"
 
-#Region "Obsolate functions"
+#Region "Extension Attribute Restore"
 
     ''' <summary>
     ''' The GlobalLinkAttribute parameter hides the field of the same name. Any failure outside a
@@ -458,7 +458,7 @@ Partial Public Class Migration
 
     End Sub
 
-#Region "Restore Email Addresses Samples"
+#Region "Restore Email Addresses"
 
     Private Sub DoEmailAddressMigration(Selection As MigrationSelection, AdditionalAddresses() As String)
 
@@ -518,7 +518,7 @@ Partial Public Class Migration
 
     End Sub
 
-#End Region 'Restore Email Addresses Samples
+#End Region 'Restore Email Addresses
 
 #End Region 'office 365 related
 
