@@ -144,7 +144,7 @@ Partial Public Class Migration
 
     End Sub
 
-	Private Sub _MapiClass_StatusEvent1(ByVal EventType As MailboxMigration.EventTypes, ByVal EventMessage As String, ByVal EventData As System.Collections.Hashtable, ByRef CancelFurtherOperations As Boolean) Handles _MapiClass.StatusEvent
+	Private Sub _MapiClass_StatusEvent(ByVal EventType As MailboxMigration.EventTypes, ByVal EventMessage As String, ByVal EventData As System.Collections.Hashtable, ByRef CancelFurtherOperations As Boolean) Handles _MapiClass.StatusEvent
 		Select Case EventType
             Case MailboxMigration.EventTypes.InternalInformationEvent
 				' Event IDs are offset by kind: 900 plus the type for internal information, 9000
