@@ -12,9 +12,9 @@ Partial Public Class MailboxMigration
         Private dupeTable As Data.DataObjectStore.DataStore(Of DupeTableItem)
         Private storeID As Guid
         Private storeLastUse As DateTime
-        Private dtLoc As String
-        Private fn As String
-        Private d As Dictionary(Of String, DupeTableItem)
+        Private storeFolder As String
+        Private storeFileName As String
+        Private itemDictionary As Dictionary(Of String, DupeTableItem)
         Private dirty As Boolean
         Private _deleteDiskCacheOnDispose As Boolean
 
@@ -27,13 +27,13 @@ Partial Public Class MailboxMigration
         End Function
 
         Private Sub SetupClass(dtfilename As String)
-            d = New Dictionary(Of String, DupeTableItem)()
-            dtLoc = AppDomain.CurrentDomain.SetupInformation.ApplicationBase & "CopyHistoryTables"
-            fn = dtfilename & ".dtstg"
-            If Not IO.Directory.Exists(dtLoc) Then IO.Directory.CreateDirectory(dtLoc)
+            itemDictionary = New Dictionary(Of String, DupeTableItem)()
+            storeFolder = AppDomain.CurrentDomain.SetupInformation.ApplicationBase & "CopyHistoryTables"
+            storeFileName = dtfilename & ".dtstg"
+            If Not IO.Directory.Exists(storeFolder) Then IO.Directory.CreateDirectory(storeFolder)
             ' There is one file per table name, under CopyHistoryTables in the application folder.
             ' The folder is created on first use.
-            store = Data.DataObjectStore.StorageGroup.NewFileBasedStore(fn, dtLoc, "", True)
+            store = Data.DataObjectStore.StorageGroup.NewFileBasedStore(storeFileName, storeFolder, "", True)
             dupeTable = store.CreateStore(Of DupeTableItem)(True)
             dupeTable.SerializationOptions.AddSerializer(Of Mapi.NET.EntryID)("TargetEntryID", Function(e) e.ToString())
             dupeTable.DeserializationOptions.AddDeserializer(Of Mapi.NET.EntryID)("TargetEntryID", Function(s As String) CType(s, Mapi.NET.EntryID))
@@ -83,7 +83,7 @@ Partial Public Class MailboxMigration
                 GC.WaitForPendingFinalizers()
                 If _deleteDiskCacheOnDispose Then
                     Try
-                        IO.File.Delete(IO.Path.Combine(dtLoc, fn))
+                        IO.File.Delete(IO.Path.Combine(storeFolder, storeFileName))
                     Catch ex As Exception
                         'gonna do NOTHING
                     End Try
