@@ -150,12 +150,12 @@ Partial Public Class Migration : Implements IDisposable
                 ' MsolUserData must already be in AdditionalProperties. This lookup is outside
                 ' the Try, so a missing entry throws to the caller instead of becoming a
                 ' warning.
-                Dim targetMsolUser As MsolUser = CType(CType(Selection.TargetRecipient.AdditionalProperties, Collections.Generic.Dictionary(Of String, Object))("MsolUserData"), MsolUser)
+                Dim targetMsolUser As MsolUser = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserData"), MsolUser)
                 Try
                     StatusEvent(Selection, "Setting Hide from Address book for Office 365 user.", True, 4546)
                     ' The returned mailbox data is kept under MsolUserMailboxData for later
                     ' steps.
-                    CType(Selection.TargetRecipient.AdditionalProperties, Collections.Generic.Dictionary(Of String, Object))("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, targetMsolUser.ID, ParamHashTable)
+                    Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, targetMsolUser.ID, ParamHashTable)
                     StatusEvent(Selection, "Set Hide from Address book for Office 365 user.", True, 4547)
                 Catch ex As Exception
                     ' Office 365 failures are downgraded to the warning below, so the
@@ -286,7 +286,7 @@ Partial Public Class Migration : Implements IDisposable
             Try
 
                 'Check for Existing O365MailboxData 
-                O365UserMailboxCollection = Ellerix365Proxy.GetMailUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, CType(CType(Selection.TargetRecipient.AdditionalProperties, Collections.Generic.Dictionary(Of String, Object))("MsolUserData"), MsolUser).ID)
+                O365UserMailboxCollection = Ellerix365Proxy.GetMailUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, CType(Selection.TargetRecipient.AdditionalProperties("MsolUserData"), MsolUser).ID)
 
                 ' Any non-zero count counts as found. Only the first mail user returned is
                 ' changed.

@@ -314,12 +314,12 @@ Partial Public Class Migration
                         ' This form keeps the source domain and is used only when the primary
                         ' address contains "@". The other branch builds
                         ' "<local>.HasBeenMigratedTo.<target version name>@<SourceExProxy>".
-                        newsmtp = CStr(Selection.SourceRecipient.ParsedSMTPforSourceMods) & "@" & Selection.SourceRecipient.ParsedSMTP(1)
+                        newsmtp = Selection.SourceRecipient.ParsedSMTPforSourceMods & "@" & Selection.SourceRecipient.ParsedSMTP(1)
                     Else
 
                         'larger backup emaiID used to avoid collisions
                         ' A source before Exchange 2013 is given no CAS name (SourceExProxy): its domain is then the source's own, as on the source object.
-                        newsmtp = CStr(Selection.SourceRecipient.ParsedSMTPforSourceMods) & ".HasBeenMigratedTo." & [Enum].GetName(GetType(Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString & "@" & If(Selection.SourceRecipient.AdditionalProperties.ContainsKey("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.ParsedSMTP(1))
+                        newsmtp = Selection.SourceRecipient.ParsedSMTPforSourceMods & ".HasBeenMigratedTo." & [Enum].GetName(GetType(Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString & "@" & If(Selection.SourceRecipient.AdditionalProperties.ContainsKey("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.ParsedSMTP(1))
 
 
                     End If

@@ -103,8 +103,8 @@ Partial Public Class Migration : Implements IDisposable
                 ' Throws if AdditionalProperties has no "MsolUserData" entry; the Catch below
                 ' reports it and the mailbox is left unchanged. The SetMailbox result is stored
                 ' under "MsolUserMailboxData" for later steps to read.
-                Dim MsolUser As MsolUser = CType(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("MsolUserData"), MsolUser)
-                CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object)).Item("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, MsolUser.ID, CustomProps)
+                Dim MsolUser As MsolUser = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserData"), MsolUser)
+                Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, MsolUser.ID, CustomProps)
                 StatusEvent(Selection, TORRADORCommon.EnumAndConstant.STR_CompletedMigrationOfExchangeRelatedAttributes, True, 200, Nothing)
 
 

@@ -699,16 +699,16 @@ Partial Public Class Migration
 
 
                 'Attemping to set DNS Hijack Info before source logon so that user auth works
-                If CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object)).ContainsKey("SourceHijackIP") AndAlso CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceHijackIP") IsNot Nothing Then
+                If Selection.SourceRecipient.AdditionalProperties.ContainsKey("SourceHijackIP") AndAlso Selection.SourceRecipient.AdditionalProperties("SourceHijackIP") IsNot Nothing Then
                     _MapiClass.DNSHijackEnabled = True
-                    _MapiClass.DNSHijacker.Replacements.Add(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceExProxy"), CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceHijackIP"))
+                    _MapiClass.DNSHijacker.Replacements.Add(Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceHijackIP"))
                 End If
 
 
                 'Attemping to set DNS Hijack Info before target logon so that user auth works
-                If CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object)).ContainsKey("TargetHijackIP") AndAlso CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("TargetHijackIP") IsNot Nothing Then
+                If Selection.TargetRecipient.AdditionalProperties.ContainsKey("TargetHijackIP") AndAlso Selection.TargetRecipient.AdditionalProperties("TargetHijackIP") IsNot Nothing Then
                     _MapiClass.DNSHijackEnabled = True
-                    _MapiClass.DNSHijacker.Replacements.Add(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("TargetExProxy"), CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("TargetHijackIP"))
+                    _MapiClass.DNSHijacker.Replacements.Add(Selection.TargetRecipient.AdditionalProperties("TargetExProxy"), Selection.TargetRecipient.AdditionalProperties("TargetHijackIP"))
                 End If
                 If System.Text.RegularExpressions.Regex.IsMatch(trgExchangeVersion.ToString, "201[369]$") Then
                     _MapiClass.TargetIsExchange2013 = True
@@ -742,12 +742,12 @@ Partial Public Class Migration
                         If System.Text.RegularExpressions.Regex.IsMatch(_MigrationPackage.MigrationType.SourceExchangeVersion.ToString, "201[369]$") Then
                             _MapiClass.UseROHProfileSource = True
                             _MapiClass.SetSourceROHSettings(True,
-                                                            CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceExProxy"),
-                                                            CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceMsstd"),
-                                                            CBool(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceUseSSL")),
+                                                            Selection.SourceRecipient.AdditionalProperties("SourceExProxy"),
+                                                            Selection.SourceRecipient.AdditionalProperties("SourceMsstd"),
+                                                            CBool(Selection.SourceRecipient.AdditionalProperties("SourceUseSSL")),
                                                             True,
                                                             True,
-                                                            CType(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceROHAuthType"), ROHAuthMode))
+                                                            CType(Selection.SourceRecipient.AdditionalProperties("SourceROHAuthType"), ROHAuthMode))
                         End If
                     End If
                 Else
@@ -759,14 +759,14 @@ Partial Public Class Migration
 
                             If System.Text.RegularExpressions.Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "201[369]$") Then
                                 _MapiClass.UseROHProfileSource = True
-                                _MapiClass.SetSourceROHSettings(True, CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceExProxy"), CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceMsstd"), CBool(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceUseSSL")), True, True, CType(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceROHAuthType"), ROHAuthMode))
+                                _MapiClass.SetSourceROHSettings(True, Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceMsstd"), CBool(Selection.SourceRecipient.AdditionalProperties("SourceUseSSL")), True, True, CType(Selection.SourceRecipient.AdditionalProperties("SourceROHAuthType"), ROHAuthMode))
                             End If
                         Else
                             _MapiClass.UseROHProfileSource = True
-                            _MapiClass.SetSourceROHSettings(True, CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceExProxy"), CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceMsstd"), CBool(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceUseSSL")), True, True, CType(CType(Selection.SourceRecipient.AdditionalProperties, Dictionary(Of String, Object))("SourceROHAuthType"), ROHAuthMode))
+                            _MapiClass.SetSourceROHSettings(True, Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceMsstd"), CBool(Selection.SourceRecipient.AdditionalProperties("SourceUseSSL")), True, True, CType(Selection.SourceRecipient.AdditionalProperties("SourceROHAuthType"), ROHAuthMode))
                             If System.Text.RegularExpressions.Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "201[369]$") Then
                                 _MapiClass.UseROHProfileTarget = True
-                                _MapiClass.SetTargetROHSettings(True, CType(Selection.TargetRecipient.AdditionalProperties("TargetExProxy"), String), CType(Selection.TargetRecipient.AdditionalProperties("TargetMsstd"), String), CBool(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("TargetUseSSL")), True, True, CType(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("TargetROHAuthType"), ROHAuthMode))
+                                _MapiClass.SetTargetROHSettings(True, CType(Selection.TargetRecipient.AdditionalProperties("TargetExProxy"), String), CType(Selection.TargetRecipient.AdditionalProperties("TargetMsstd"), String), CBool(Selection.TargetRecipient.AdditionalProperties("TargetUseSSL")), True, True, CType(Selection.TargetRecipient.AdditionalProperties("TargetROHAuthType"), ROHAuthMode))
                             End If
                         End If
                     End If
@@ -1466,8 +1466,8 @@ Partial Public Class Migration
                                     If MigrationPackage.MigrationType.IntraOrgMigration AndAlso Not IntraOrgMailboxGUIDsFlipped Then
 
 
-                                        fp?.SetProp("SourceIPMSubtreeEntryID", CType(_MapiClass, MailboxMigration).SourceIPMSubtreeEntryID)
-                                        fp?.SetProp("TargetIPMSubTreeEntryID", CType(_MapiClass, MailboxMigration).TargetIPMSubTreeEntryID)
+                                        fp?.SetProp("SourceIPMSubtreeEntryID", _MapiClass.SourceIPMSubtreeEntryID)
+                                        fp?.SetProp("TargetIPMSubTreeEntryID", _MapiClass.TargetIPMSubTreeEntryID)
 
                                     End If
                                     fp?.WriteDataToFIle()

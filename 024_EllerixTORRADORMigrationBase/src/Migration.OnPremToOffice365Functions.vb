@@ -25,12 +25,12 @@ Partial Public Class Migration
                     ' MsolUserData must already be in AdditionalProperties, because this cast runs
                     ' outside the Try. It is read first so its UPN is still available for the
                     ' error message if the lookup fails.
-                    Dim ourMsolUser As MsolUser = CType(CType(CType(Selection.SourceRecipient, Recipient).AdditionalProperties, Dictionary(Of String, Object))("MsolUserData"), MsolUser)
+                    Dim ourMsolUser As MsolUser = CType(CType(Selection.SourceRecipient, Recipient).AdditionalProperties("MsolUserData"), MsolUser)
                     Try
                         StatusEvent(Selection, "Checking if source Office 365 MsolUser object still exists.", True, 44276, Nothing)
                         ' The cached MsolUser is replaced only on success. On an exception the old
                         ' object stays in AdditionalProperties.
-                        CType(CType(Selection.SourceRecipient, Recipient).AdditionalProperties, Dictionary(Of String, Object))("MsolUserData") = Ellerix365Proxy.GetMsolUser(MigrationPackage.SourceOffice365Info.Office365UserName, MigrationPackage.SourceOffice365Info.Office365Password, ourMsolUser.UserPrincipalName)
+                        CType(Selection.SourceRecipient, Recipient).AdditionalProperties("MsolUserData") = Ellerix365Proxy.GetMsolUser(MigrationPackage.SourceOffice365Info.Office365UserName, MigrationPackage.SourceOffice365Info.Office365Password, ourMsolUser.UserPrincipalName)
                         StatusEvent(Selection, "Verified source Office 365 MsolUser object still exists.", True, 44276, Nothing)
 
                         ' The flag is written only after a successful lookup, so a failed check is
@@ -64,10 +64,10 @@ Partial Public Class Migration
                 If Not props.HasProp("O365UserTestCompletedOnce_Target") OrElse ForceCheck Then
                     ' MsolUserData must already exist on the target recipient, because this cast
                     ' runs outside the Try.
-                    Dim ourMsolUser As MsolUser = CType(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("MsolUserData"), MsolUser)
+                    Dim ourMsolUser As MsolUser = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserData"), MsolUser)
                     Try
                         StatusEvent(Selection, "Checking if target Office 365 MsolUser object still exists.", True, 44276, Nothing)
-                        CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("MsolUserData") = Ellerix365Proxy.GetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, ourMsolUser.UserPrincipalName)
+                        Selection.TargetRecipient.AdditionalProperties("MsolUserData") = Ellerix365Proxy.GetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, ourMsolUser.UserPrincipalName)
                         StatusEvent(Selection, "Verified target Office 365 MsolUser object still exists.", True, 44276, Nothing)
 
                         props.SetProp("O365UserTestCompletedOnce_Target", True)
@@ -313,7 +313,7 @@ Partial Public Class Migration
                 If Not String.IsNullOrEmpty(GlobalLinkAttribute) Then
                     If Not _MigrationPackage.IsDryRunMode Then
                         Try
-                            Dim ourMsolUser As MsolUser = CType(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("MsolUserData"), MsolUser)
+                            Dim ourMsolUser As MsolUser = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserData"), MsolUser)
                             Dim customProps As New Dictionary(Of String, Object)
                             ' The key comes from ConvertCustomAttributeForO365, so a link
                             ' attribute outside extensionAttribute1-15 gives an empty key. The
@@ -322,7 +322,7 @@ Partial Public Class Migration
                             ' The returned mailbox data replaces MsolUserMailboxData, which
                             ' DoCollaborationSuiteLinkedObjectTests365 reads to find the link
                             ' value.
-                            CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, ourMsolUser.ID, customProps)
+                            Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, ourMsolUser.ID, customProps)
                         Catch ex As Exception
                             ' Failure to write the link only warns; the migration is not stopped.
                             WarningEvent(Selection, "Could not write Ellerix LinkAttribute to target directory property '" & GlobalLinkAttribute & "'. The error was:" & ex.Message.ToString, 11)
@@ -424,7 +424,7 @@ Partial Public Class Migration
             srcObjectGuid = New Guid(GetBinaryProp(Selection.SourceRecipient.CurrentDirectoryObject, "objectGuid", True)).ToString()
             ' MsolUserMailboxData must already be in AdditionalProperties, because the dictionary
             ' lookup is not guarded.
-            Dim tgtMDMailbox As Office365Mailbox = CType(CType(Selection.TargetRecipient.AdditionalProperties, Dictionary(Of String, Object))("MsolUserMailboxData"), Office365Mailbox)
+            Dim tgtMDMailbox As Office365Mailbox = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
             tgtObjectGuid = tgtMDMailbox.GetLinkAttribute(GlobalLinkAttribute)
             ' The pattern is not anchored, so any value that contains a GUID-shaped substring
             ' reaches the comparison below.

@@ -240,35 +240,35 @@ Partial Public Class Migration
                 ' Every option concatenates a local part with SmtpNamespace. A new GUID is the
                 ' fallback whenever the chosen local part is empty.
                 If CoExistence.SmtpNamespaceOption.GenerateNewGuid Then
-                    NewTargetAddress = CStr((Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                    NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                 ElseIf CoExistence.SmtpNamespaceOption.SourceAlias Then
                     Dim srctargetAddress As String = String.Empty
                     srctargetAddress = SourceMailNickName
                     If Not [String].IsNullOrEmpty(srctargetAddress) Then
-                        NewTargetAddress = CStr((srctargetAddress & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                        NewTargetAddress = srctargetAddress & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     Else
-                        NewTargetAddress = CStr((Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                        NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     End If
                 ElseIf CoExistence.SmtpNamespaceOption.UseTargetSamAccountName Then
                     Dim samAccountName As String = String.Empty
                     samAccountName = CStr(GetProp(selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True))
                     If samAccountName <> String.Empty Then
-                        NewTargetAddress = CStr((samAccountName & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                        NewTargetAddress = samAccountName & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     Else
-                        NewTargetAddress = CStr((Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                        NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     End If
                 ElseIf CoExistence.SmtpNamespaceOption.SameAsSource Then
                     If selection.SourceRecipient.PrimarySmtp(False).Contains("@") Then
-                        NewTargetAddress = CStr((selection.SourceRecipient.PrimarySmtp(False).Split("@"c)(0).Replace("SMTP:", String.Empty) & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                        NewTargetAddress = selection.SourceRecipient.PrimarySmtp(False).Split("@"c)(0).Replace("SMTP:", String.Empty) & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     Else
                         ' the source doesnt have a valid SMTP address to use...
-                        NewTargetAddress = CStr((Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                        NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     End If
                 Else
-                    NewTargetAddress = CStr((Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                    NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                 End If
                 If [String].IsNullOrEmpty(NewTargetAddress) Then
-                    NewTargetAddress = CStr((Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace))
+                    NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                 End If
                 CoExistence = Nothing
 #End Region
