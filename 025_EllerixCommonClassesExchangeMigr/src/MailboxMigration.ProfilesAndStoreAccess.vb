@@ -547,7 +547,6 @@ Partial Public Class MailboxMigration
 	''' Fetches the autodiscover XML and then builds the profile from it through the overload above.
 	''' </summary>
 	Public Function CreateProfile(ByVal Focus As Focus, ByVal AutoDiscoverHostOrURL As String, ByVal SmtpAddress As String, ByVal AutoDiscoverCreds As Net.NetworkCredential) As OperationResult
-		Dim OPSuccess As New OperationResult(False, "MailboxMigration.CreateProfile", "")
 		Dim ADXml As String = AutoDiscoverUtils.GetAutoDiscoverXML(SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds, AutoDiscoverUtils.OutlookSupportsMapiHttp(), "", False, False, Nothing)
 		Dim OP = CreateProfile(Focus, ADXml, SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds)
 		Return Op
