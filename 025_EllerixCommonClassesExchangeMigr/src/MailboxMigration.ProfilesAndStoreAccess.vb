@@ -540,7 +540,7 @@ Partial Public Class MailboxMigration
 				End If
 
 		End Select
-		Return Op
+		Return op
 	End Function
 
 	''' <summary>
@@ -549,7 +549,7 @@ Partial Public Class MailboxMigration
 	Public Function CreateProfile(ByVal Focus As Focus, ByVal AutoDiscoverHostOrURL As String, ByVal SmtpAddress As String, ByVal AutoDiscoverCreds As Net.NetworkCredential) As OperationResult
 		Dim ADXml As String = AutoDiscoverUtils.GetAutoDiscoverXML(SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds, AutoDiscoverUtils.OutlookSupportsMapiHttp(), "", False, False, Nothing)
 		Dim OP = CreateProfile(Focus, ADXml, SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds)
-		Return Op
+		Return OP
 	End Function
 	' IDisposable
 	Protected Overridable Sub Dispose(ByVal disposing As Boolean)
