@@ -26,8 +26,8 @@ Partial Public Class Migration
                     ' 0 and 43199. For example, at 10:00:00 it is 36000 \ 2 = 18000. It is stored
                     ' once per data file, and later runs reuse that value.
                     _EventCategoryID = CInt(New TimeSpan(Now.Hour, Now.Minute, Now.Second).TotalSeconds \ 2)
-                    If _EventCategoryID > 65535 Then _EventCategoryID = 65535
-                    If _EventCategoryID > 32767 Then _EventCategoryID = Convert.ToInt16(_EventCategoryID)
+                    If _EventCategoryID > UShort.MaxValue Then _EventCategoryID = UShort.MaxValue
+                    If _EventCategoryID > Short.MaxValue Then _EventCategoryID = Convert.ToInt16(_EventCategoryID)
                     fp.SetProp("EventCategoryID", _EventCategoryID)
                 Catch
                     ' If the ID cannot be computed, 0 is stored so later runs still find the key.
