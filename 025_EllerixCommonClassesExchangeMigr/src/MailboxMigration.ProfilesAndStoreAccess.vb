@@ -540,17 +540,16 @@ Partial Public Class MailboxMigration
 				End If
 
 		End Select
-		Return Op
+		Return op
 	End Function
 
 	''' <summary>
 	''' Fetches the autodiscover XML and then builds the profile from it through the overload above.
 	''' </summary>
 	Public Function CreateProfile(ByVal Focus As Focus, ByVal AutoDiscoverHostOrURL As String, ByVal SmtpAddress As String, ByVal AutoDiscoverCreds As Net.NetworkCredential) As OperationResult
-		Dim OPSuccess As New OperationResult(False, "MailboxMigration.CreateProfile", "")
 		Dim ADXml As String = AutoDiscoverUtils.GetAutoDiscoverXML(SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds, AutoDiscoverUtils.OutlookSupportsMapiHttp(), "", False, False, Nothing)
 		Dim OP = CreateProfile(Focus, ADXml, SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds)
-		Return Op
+		Return OP
 	End Function
 	' IDisposable
 	Protected Overridable Sub Dispose(ByVal disposing As Boolean)
