@@ -65,8 +65,7 @@ namespace Powershell.EXOv3
                 var embeddedResourceAssemblyPath = Path.Combine(hiddenAssembliesFolder, __embeddedResource.Substring(rootNamespace.Length + 7));
                 if (File.Exists(embeddedResourceAssemblyPath))
                 {
-                    global::System.IO.Stream resourceStream = null;
-                    resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
+                    global::System.IO.Stream resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
                     // FileMode.Create truncates an existing file, so stale files from an older
                     // extraction are overwritten in place.
                     using (FileStream fs = new(embeddedResourceAssemblyPath, FileMode.Create))
@@ -74,18 +73,15 @@ namespace Powershell.EXOv3
                         resourceStream.CopyTo(fs);
                     }
                     resourceStream.Dispose();
-                    resourceStream = null;
                 }
                 else
                 {
-                    global::System.IO.Stream resourceStream = null;
-                    resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
+                    global::System.IO.Stream resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
                     using (FileStream fs = new(embeddedResourceAssemblyPath, FileMode.Create))
                     {
                         resourceStream.CopyTo(fs);
                     }
                     resourceStream.Dispose();
-                    resourceStream = null;
                 }
             }
             // Old markers are removed only after every resource has been written. If extraction
