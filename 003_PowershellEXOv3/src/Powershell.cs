@@ -14,8 +14,8 @@ namespace Powershell.EXOv3
     {
         private AuthHook _authHook;
         private ExchangeOnlineEnvironment _environment;
-        private global::System.Reflection.EventInfo _hhpc;
-        private global::System.Delegate _hpc;
+        private global::System.Reflection.EventInfo _promptChoiceEvent;
+        private global::System.Delegate _promptChoiceHandler;
         private SessionOptions _sessionOptions;
         private bool _connected;
         private string[] _importedCommands;
@@ -160,9 +160,9 @@ namespace Powershell.EXOv3
             if (Host.GetType().Name == "HeadlessPowershellHost")
             {
                 var t = Host.GetType();
-                _hhpc = t.GetEvent("PromptChoice");
-                _hpc = Delegate.CreateDelegate(_hhpc.EventHandlerType, this, "HostPromptChoice");
-                _hhpc.AddEventHandler(Host, _hpc);
+                _promptChoiceEvent = t.GetEvent("PromptChoice");
+                _promptChoiceHandler = Delegate.CreateDelegate(_promptChoiceEvent.EventHandlerType, this, "HostPromptChoice");
+                _promptChoiceEvent.AddEventHandler(Host, _promptChoiceHandler);
             }
         }
 
@@ -361,7 +361,7 @@ namespace Powershell.EXOv3
                 {
                     // Unhooks the prompt handler before disconnecting. Errors are swallowed so
                     // that base disposal always runs.
-                    if (_hpc is not null) _hhpc.RemoveEventHandler(Host, _hpc);
+                    if (_promptChoiceHandler is not null) _promptChoiceEvent.RemoveEventHandler(Host, _promptChoiceHandler);
                     Disconnect();
                 }
                 catch (Exception)
