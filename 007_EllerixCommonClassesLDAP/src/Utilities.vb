@@ -277,9 +277,9 @@ Public Class Utilities
             Throw New MissingFieldException("External Host Name values on all CASs are null.  If clients are expected to connect from outside of the environment, the InternalHostname value must also be resolvable in the Public DNS.")
         End If
 
-        Dim AuthModeString As OutlookAnywhereSettings.IISAuthenticationMode
+        Dim CommonAuthMode As OutlookAnywhereSettings.IISAuthenticationMode
         ' Only Negotiate, Ntlm and Basic are tried, in that order. If none is set on every CAS,
-        ' AuthModeString keeps its default 0 (Unknown) and the check below throws.
+        ' CommonAuthMode keeps its default 0 (Unknown) and the check below throws.
         Dim OrderedAuthModes() As OutlookAnywhereSettings.IISAuthenticationMode = {OutlookAnywhereSettings.IISAuthenticationMode.Negotiate, OutlookAnywhereSettings.IISAuthenticationMode.Ntlm, OutlookAnywhereSettings.IISAuthenticationMode.Basic}
         For Each am As OutlookAnywhereSettings.IISAuthenticationMode In OrderedAuthModes
             Dim ExchAuth As Boolean = True
@@ -292,17 +292,17 @@ Public Class Utilities
                 End If
             Next
             If ExchAuth Then
-                AuthModeString = am
+                CommonAuthMode = am
                 Exit For
             End If
         Next
 
-        If AuthModeString = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
+        If CommonAuthMode = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
             Throw New InvalidOperationException("Unable to find a common Outlook Anywhere Authentication type across all CASs.")
         End If
 
         Dim ReturnSettings As New OutlookAnywhereSettings
-        ReturnSettings.AuthenticationType = AuthModeString.ToString
+        ReturnSettings.AuthenticationType = CommonAuthMode.ToString
         ' Exactly one distinct name remains at this point.
         ReturnSettings.ProxyServer = New List(Of String)(ExchangeHostNames.Keys).Item(0)
         ReturnSettings.PrincipalName = GetOutlookProviderMSSTD(OutlookProviders.EXPR, config)
@@ -365,7 +365,7 @@ Public Class Utilities
         Dim OrderedAuthModes() As OutlookAnywhereSettings.IISAuthenticationMode = CType([Enum].GetValues(GetType(OutlookAnywhereSettings.IISAuthenticationMode)), OutlookAnywhereSettings.IISAuthenticationMode())
         Array.Sort(OrderedAuthModes)
         Array.Reverse(OrderedAuthModes)
-        Dim AuthModeString As OutlookAnywhereSettings.IISAuthenticationMode
+        Dim CommonAuthMode As OutlookAnywhereSettings.IISAuthenticationMode
         For Each am As OutlookAnywhereSettings.IISAuthenticationMode In OrderedAuthModes
             Dim ExchAuth As Boolean = True
             For Each authitem As OutlookAnywhereSettings.IISAuthenticationMode In AuthModes
@@ -375,19 +375,19 @@ Public Class Utilities
                 End If
             Next
             If ExchAuth Then
-                AuthModeString = am
+                CommonAuthMode = am
                 Exit For
             End If
         Next
 
-        If AuthModeString = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
+        If CommonAuthMode = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
             Throw New InvalidOperationException("Unable to find a common Outlook Anywhere Authentication type across all 2013 CASs.")
         End If
 
         Dim ReturnSettings As New OutlookAnywhereSettings
         ' CStr on an enum gives its number, so AuthenticationType holds text such as "2" here. The
         ' external variant stores the name via ToString, e.g. "Ntlm".
-        ReturnSettings.AuthenticationType = CStr(AuthModeString)
+        ReturnSettings.AuthenticationType = CStr(CommonAuthMode)
         ReturnSettings.ProxyServer = New List(Of String)(ExchangeHostNames.Keys).Item(0)
         ReturnSettings.PrincipalName = GetOutlookProviderMSSTD(OutlookProviders.EXCH, config)
         Return ReturnSettings
