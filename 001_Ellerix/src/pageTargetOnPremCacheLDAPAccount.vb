@@ -32,7 +32,7 @@ Public Class pageTargetOnPremCacheLDAPAccount
             ' EditedFormattedValue also counts a tick still being edited and not yet committed.
             If _row.Cells(0).EditedFormattedValue Then
                 _AddedCredentials += 1
-                _CredentialsSet.AddCredential(CStr(CStr(DirectCast(_row.Tag, DomainControllerInfo).NetBiosDomain & "\") & _TargetLogonUser), CStr(_TargetLogonUserPassword), _row.Cells(1).Value.ToString())
+                _CredentialsSet.AddCredential(CStr(DirectCast(_row.Tag, DomainControllerInfo).NetBiosDomain & "\" & _TargetLogonUser), CStr(_TargetLogonUserPassword), _row.Cells(1).Value.ToString())
             End If
         Next
 
