@@ -140,7 +140,7 @@ Public Class MSOLPowershellProxy
                                 End If
                             End Sub
             ScriptLog("Preparing to call script: " & script)
-            Dim resultVar As New Collection(Of PSObject)
+            Dim resultVar As Collection(Of PSObject)
             resultVar = Me._ps.RunScript(script)
             If Me._ps.LastInvocationWarnings.Count <> 0 Then
                 For Each warn In Me._ps.LastInvocationWarnings
