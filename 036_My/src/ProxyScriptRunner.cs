@@ -106,8 +106,7 @@ public class EllerixMSOProxyScriptRunner : ProxyScriptRunner // Script call hand
 			// Sets and then clears the Visual Basic runtime error state, so the caught exception
 			// becomes the return value and nothing propagates to the caller.
 			ProjectData.SetProjectError(ex);
-			var ex2 = ex;
-			functionReturn = ex2;
+			functionReturn = ex;
 			ProjectData.ClearProjectError();
 		}
 
@@ -177,8 +176,7 @@ public class EllerixEXOProxyScriptRunner : ProxyScriptRunner // Script call hand
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			var ex2 = ex;
-			functionReturn = ex2;
+			functionReturn = ex;
 			ProjectData.ClearProjectError();
 		}
 
