@@ -59,7 +59,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                 If res.Code = System.Net.HttpStatusCode.OK Then
                     Invoke(Sub() lblSearching.Image = My.Resources.GreenCheck)
                     Invoke(Sub() lblCreating.Image = My.Resources.loadinfo)
-                    Dim EsgasUser As Proxies.ComplexType = TryCast(sourceProxy.GetVariable(psSessionID, "gauser", Nothing).Value, Proxies.ComplexType)
+                    Dim globalAdminUser As Proxies.ComplexType = TryCast(sourceProxy.GetVariable(psSessionID, "gauser", Nothing).Value, Proxies.ComplexType)
                     Dim oid As String = res.Value.ToCoreType.Value
 
                     res = sourceProxy.CallMSOLPowershellScript(psSessionID, $"if(Get-MgDirectoryRoleMember -DirectoryRoleId (Get-MgDirectoryRole|?{{$_.RoleTemplateId -eq '62e90394-69f5-4237-9190-012177145e10'}}).Id|?{{$_.id -eq '{oid.EscapePSSingleQuotes}'}}){{$true}}else{{$false}}", True)
@@ -151,28 +151,28 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
 
                 sourceProxy.SetVariable(psSessionID, "gapw", newUserPassword)
                 sourceProxy.GetVariable(psSessionID, "gapw", Nothing)
-                Dim EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, String.Format("(get-MgUser -Search 'userprincipalname:{0}@' -ConsistencyLevel eventual).ID", newUserUserName.EscapePSSingleQuotes), True)
-                If EsgasUser.Code = System.Net.HttpStatusCode.OK AndAlso EsgasUser.Value IsNot Nothing Then
+                Dim globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, String.Format("(get-MgUser -Search 'userprincipalname:{0}@' -ConsistencyLevel eventual).ID", newUserUserName.EscapePSSingleQuotes), True)
+                If globalAdminResult.Code = System.Net.HttpStatusCode.OK AndAlso globalAdminResult.Value IsNot Nothing Then
                     Invoke(Sub() lblSearching.Image = My.Resources.round_ok)
                     Invoke(Sub() lblCreating.Image = My.Resources.GreenCheck)
                     Invoke(Sub() lblSettingExpire.Image = My.Resources.loadinfo)
-                    Dim esgasOID As Guid
-                    If TypeOf EsgasUser.Value Is Proxies.CoreType AndAlso TypeOf EsgasUser.Value.ToCoreType.Value Is System.String Then
-                        esgasOID = Guid.Parse(EsgasUser.Value.ToCoreType.Value)
-                        EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{esgasOID}' -GivenName '{newUserUserName.EscapePSSingleQuotes}' -Surname '(THIS IS A SYSTEM OBJECT - DO NOT DELETE)' -AccountEnabled:$true -PasswordPolicies 'DisablePasswordExpiration' ", False)
-                        If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                    Dim globalAdminId As Guid
+                    If TypeOf globalAdminResult.Value Is Proxies.CoreType AndAlso TypeOf globalAdminResult.Value.ToCoreType.Value Is System.String Then
+                        globalAdminId = Guid.Parse(globalAdminResult.Value.ToCoreType.Value)
+                        globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{globalAdminId}' -GivenName '{newUserUserName.EscapePSSingleQuotes}' -Surname '(THIS IS A SYSTEM OBJECT - DO NOT DELETE)' -AccountEnabled:$true -PasswordPolicies 'DisablePasswordExpiration' ", False)
+                        If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                             Invoke(Sub() lblSettingExpire.Image = My.Resources.GreenCheck)
                         End If
 
                         Invoke(Sub() lblSettingPass.Image = My.Resources.loadinfo)
-                        EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{esgasOID}' -PasswordProfile @{{ForceChangePasswordNextSignIn=$false; Password=$gapw}}", False)
-                        If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                        globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{globalAdminId}' -PasswordProfile @{{ForceChangePasswordNextSignIn=$false; Password=$gapw}}", False)
+                        If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                             Invoke(Sub() lblSettingPass.Image = My.Resources.GreenCheck)
                         End If
                     End If
                     Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.loadinfo)
-                    EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"$user = get-mguser -UserId {esgasOID}; $gaRole=Get-MgDirectoryRole|?{{$_.RoleTemplateId -eq '62e90394-69f5-4237-9190-012177145e10'}}; New-MgDirectoryRoleMemberByRef -DirectoryRoleId $gaRole.id -OdataId ""https://graph.microsoft.com/v1.0/directoryObjects/{esgasOID}""", False)
-                    If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                    globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"$user = get-mguser -UserId {globalAdminId}; $gaRole=Get-MgDirectoryRole|?{{$_.RoleTemplateId -eq '62e90394-69f5-4237-9190-012177145e10'}}; New-MgDirectoryRoleMemberByRef -DirectoryRoleId $gaRole.id -OdataId ""https://graph.microsoft.com/v1.0/directoryObjects/{globalAdminId}""", False)
+                    If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                         Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.GreenCheck)
                         Dim conns = clsCredentials.Load
                         Dim SourceOffice365Name As String = PageData("SourceO365TenantName")
@@ -186,8 +186,8 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                         End If
                         conns.Save()
                         _validated = True
-                    ElseIf TypeOf EsgasUser.Value Is Proxies.TypelessException Then
-                        If EsgasUser.Value.ToSimplifiedException.Message.Contains("references already exist") Then
+                    ElseIf TypeOf globalAdminResult.Value Is Proxies.TypelessException Then
+                        If globalAdminResult.Value.ToSimplifiedException.Message.Contains("references already exist") Then
 
                             Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.GreenCheck)
                             Dim conns = clsCredentials.Load
@@ -206,7 +206,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
 
                         Else
                             Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.warning)
-                            Invoke(Sub() ValidatorError.SetError(lblAddingOrgMgmt, EsgasUser.Value.ToSimplifiedException.Message))
+                            Invoke(Sub() ValidatorError.SetError(lblAddingOrgMgmt, globalAdminResult.Value.ToSimplifiedException.Message))
                             Exit Sub
 
                         End If
@@ -223,25 +223,25 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                     End If
                     Invoke(Sub() lblCreating.Image = My.Resources.loadinfo)
 
-                    EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"new-MgUser -UsageLocation 'US' -MailNickName '{newUserUserName.EscapePSQuotes("'"c)}' -AccountEnabled:$true -PasswordProfile @{{Password=$gapw; ForceChangePasswordNextSignIn=$false }} -PasswordPolicies 'DisablePasswordExpiration,DisableStrongPassword' -OtherMails '{newUserLoginEmail.EscapePSSingleQuotes}' -UserPrincipalName '{newUserLoginEmail.EscapePSSingleQuotes}' -DisplayName 'Ellerix Global Admin Account (DO NOT DELETE)'|select -ExpandProperty ID", True)
+                    globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"new-MgUser -UsageLocation 'US' -MailNickName '{newUserUserName.EscapePSQuotes("'"c)}' -AccountEnabled:$true -PasswordProfile @{{Password=$gapw; ForceChangePasswordNextSignIn=$false }} -PasswordPolicies 'DisablePasswordExpiration,DisableStrongPassword' -OtherMails '{newUserLoginEmail.EscapePSSingleQuotes}' -UserPrincipalName '{newUserLoginEmail.EscapePSSingleQuotes}' -DisplayName 'Ellerix Global Admin Account (DO NOT DELETE)'|select -ExpandProperty ID", True)
 
-                    If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                    If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                         Invoke(Sub() lblCreating.Image = My.Resources.GreenCheck)
                         Invoke(Sub() lblSettingExpire.Image = My.Resources.loadinfo)
-                        Dim esgasOID As Guid
-                        If TypeOf EsgasUser.Value Is Proxies.CoreType Then
-                            If TypeOf EsgasUser.Value.ToCoreType.Value Is String Then
-                                esgasOID = Guid.Parse(EsgasUser.Value.ToCoreType.Value)
-                                EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{esgasOID}' -GivenName '{newUserUserName.EscapePSSingleQuotes}' -Surname '(THIS IS A SYSTEM OBJECT - DO NOT DELETE)' -AccountEnabled:$true -PasswordPolicies 'DisablePasswordExpiration' ", False)
-                                If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                        Dim globalAdminId As Guid
+                        If TypeOf globalAdminResult.Value Is Proxies.CoreType Then
+                            If TypeOf globalAdminResult.Value.ToCoreType.Value Is String Then
+                                globalAdminId = Guid.Parse(globalAdminResult.Value.ToCoreType.Value)
+                                globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{globalAdminId}' -GivenName '{newUserUserName.EscapePSSingleQuotes}' -Surname '(THIS IS A SYSTEM OBJECT - DO NOT DELETE)' -AccountEnabled:$true -PasswordPolicies 'DisablePasswordExpiration' ", False)
+                                If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                                     Invoke(Sub() lblSettingExpire.Image = My.Resources.GreenCheck)
                                 Else
                                     Invoke(Sub() lblSettingExpire.Image = My.Resources.warning)
 
                                 End If
                                 Invoke(Sub() lblSettingPass.Image = My.Resources.loadinfo)
-                                EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{esgasOID}' -PasswordProfile @{{ForceChangePasswordNextSignIn=$false; Password=$gapw}}", False)
-                                If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                                globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -userID '{globalAdminId}' -PasswordProfile @{{ForceChangePasswordNextSignIn=$false; Password=$gapw}}", False)
+                                If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                                     Invoke(Sub() lblSettingPass.Image = My.Resources.GreenCheck)
                                 Else
                                     Invoke(Sub() lblSettingPass.Image = My.Resources.warning)
@@ -255,8 +255,8 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                             Exit Sub
                         End If
                         Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.loadinfo)
-                        EsgasUser = sourceProxy.CallMSOLPowershellScript(psSessionID, $"$user = get-mguser -UserId {esgasOID}; $gaRole=Get-MgDirectoryRole|?{{$_.RoleTemplateId -eq '62e90394-69f5-4237-9190-012177145e10'}}; New-MgDirectoryRoleMemberByRef -DirectoryRoleId $gaRole.id -OdataId ""https://graph.microsoft.com/v1.0/directoryObjects/{esgasOID}""", False)
-                        If EsgasUser.Code = Net.HttpStatusCode.OK Then
+                        globalAdminResult = sourceProxy.CallMSOLPowershellScript(psSessionID, $"$user = get-mguser -UserId {globalAdminId}; $gaRole=Get-MgDirectoryRole|?{{$_.RoleTemplateId -eq '62e90394-69f5-4237-9190-012177145e10'}}; New-MgDirectoryRoleMemberByRef -DirectoryRoleId $gaRole.id -OdataId ""https://graph.microsoft.com/v1.0/directoryObjects/{globalAdminId}""", False)
+                        If globalAdminResult.Code = Net.HttpStatusCode.OK Then
                             Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.GreenCheck)
                             Dim conns = clsCredentials.Load
                             Dim SourceOffice365Name As String = PageData("SourceO365TenantName")
@@ -275,7 +275,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                             Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.warning)
                         End If
                     Else
-                        Invoke(Sub() ValidatorError.SetError(lblCreating, $"Failed to create the new account: {EsgasUser.Value.ToString}"))
+                        Invoke(Sub() ValidatorError.SetError(lblCreating, $"Failed to create the new account: {globalAdminResult.Value.ToString}"))
                         Invoke(Sub() lblCreating.Image = My.Resources.warning)
                     End If
                 End If
