@@ -1556,7 +1556,7 @@ Public Class rollback
             End If
 #End Region
 
-#Region "Rollback mso356RUS"
+#Region "Rollback RUS Exclusion (msExchPoliciesExcluded)"
 
             Try
 
