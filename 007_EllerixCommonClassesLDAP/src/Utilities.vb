@@ -876,7 +876,7 @@ Public Class Utilities
         Catch ex As DirectoryServices.DirectoryServicesCOMException
             ' -2147016656 is ErrorCode.NoSuchObjectOnServer. Only together with extended error
             ' 8333 is it read as "not found"; any other directory error is rethrown.
-            If ex.ErrorCode = -2147016656 AndAlso ex.ExtendedError = 8333 Then
+            If ex.ErrorCode = ErrorCode.NoSuchObjectOnServer AndAlso ex.ExtendedError = 8333 Then
                 ' Object NOT Found
                 Return False
             Else
@@ -1024,7 +1024,7 @@ Public Class Utilities
             NewDirEntry = ContainerDE.Children.Add(CN, "user")
             NewDirEntry.Properties("SamAccountName").Value = SamAccountName
             NewDirEntry.CommitChanges()
-        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = -2147019886
+        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ObjectAlreadyExist
             If SamAccountName.StartsWith("DRU_") Then
                 ' Is dry run object
                 Throw New Exception(String.Format(UserAlreadyExistInTargetDryRun, SamAccountName))
@@ -1037,7 +1037,7 @@ Public Class Utilities
                     Throw New Exception(String.Format(UserAlreadyExistInTarget, SamAccountName))
                 End If
             End If
-        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = -2147016651
+        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ServerIsUnwillingToProcessRequest
             Throw New Exception(CStr(ServerUnwillingToProcessRequest))
         Catch ex As Exception
             Throw New Exception(ex.Message.ToString, ex)
@@ -1051,7 +1051,7 @@ Public Class Utilities
             ' 546 (544 + 2 disabled).
             NewDirEntry.Properties("userAccountControl").Value = ADAccountStatus
             NewDirEntry.CommitChanges()
-        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = -2147016651
+        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ServerIsUnwillingToProcessRequest
             Throw New Exception(CStr(ServerUnwillingToProcessRequest))
         Catch ex As Exception
             Throw New Exception(ex.Message.ToString, ex)
