@@ -2146,7 +2146,7 @@ Public Class Common
             Catch ex As DirectoryServicesCOMException
                 ' Only this COM error code ends the paged loop normally. Any other directory error
                 ' is rethrown to the enumerating caller.
-                If ex.ErrorCode = -2147016656 Then
+                If ex.ErrorCode = Utilities.ErrorCode.NoSuchObjectOnServer Then
                     readRemainder = True
                 Else
                     Throw
