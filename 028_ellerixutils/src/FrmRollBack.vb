@@ -20,7 +20,7 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
     End Function
     Private Sub FrmRollBack_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRollBack_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Lg = New ArrayList
         lg55 = New ArrayList
         'NOTE: IF YOUR VM IS ON A CONSOLE AND YOU GET A DLL not found exception, run this line: LoadLibrary("Migration.ActiveDirectoryObjectManagement.dll")
