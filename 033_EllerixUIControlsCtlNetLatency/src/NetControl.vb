@@ -221,7 +221,7 @@ Public Class NetControl
 	End Function
 
 
-	Private Sub UserControl1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+	Private Sub NetControl_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 		NetLatency.Collapsed = True
 		NetLatency.HeaderVisibleSecondary = False
 
