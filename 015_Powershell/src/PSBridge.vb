@@ -26,8 +26,8 @@ Public Class PSBridge
     Private _rsp As RunspacePool
     Private _startupScript As String
     Private _host As PSHost
-    Private _hhwme As EventInfo
-    Private _hwm As [Delegate]
+    Private _writeMessageEvent As EventInfo
+    Private _writeMessageHandler As [Delegate]
 
 
     Public Sub New()
@@ -196,9 +196,9 @@ Public Class PSBridge
         ' not match the event's handler type.
         If host?.GetType.Name = "HeadlessPowershellHost" Then
             Dim hostType As Type = host.GetType()
-            _hhwme = hostType.GetEvent("WriteMessage")
-            _hwm = System.Delegate.CreateDelegate(_hhwme.EventHandlerType, Me, "HostWriteMessage")
-            _hhwme.AddEventHandler(host, _hwm)
+            _writeMessageEvent = hostType.GetEvent("WriteMessage")
+            _writeMessageHandler = System.Delegate.CreateDelegate(_writeMessageEvent.EventHandlerType, Me, "HostWriteMessage")
+            _writeMessageEvent.AddEventHandler(host, _writeMessageHandler)
         End If
     End Sub
 
@@ -900,8 +900,8 @@ Public Class PSBridge
                 Next
                 ' Unhooking the event stops the host from calling back into a disposed
                 ' instance.
-                If _hhwme IsNot Nothing Then
-                    _hhwme.RemoveEventHandler(Me.Host, _hwm)
+                If _writeMessageEvent IsNot Nothing Then
+                    _writeMessageEvent.RemoveEventHandler(Me.Host, _writeMessageHandler)
                 End If
                 _shells.Dispose()
                 ' After this, any call that reads _shells.Value throws, so check IsDisposed
