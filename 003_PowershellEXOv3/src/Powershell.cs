@@ -245,7 +245,7 @@ namespace Powershell.EXOv3
                 // Without a usable credential, a headless host falls back to its own stored
                 // credential.
                 if (Credential == null && Host is HeadlessPowershellHost)
-                    Credential = (NetworkCredential)((HeadlessPowershellHost)Host).Credential;
+                    Credential = ((HeadlessPowershellHost)Host).Credential;
                 // Stored in the session so that CreateDuplicateSession can reconnect with the same
                 // account.
                 set_CredentialVariable("exoCred", Credential);
