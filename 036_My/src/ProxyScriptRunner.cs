@@ -69,7 +69,7 @@ public class EllerixMSOProxyScriptRunner : ProxyScriptRunner // Script call hand
 					{
 						// The list is read twice, once for the check and once for the conversion,
 						// and the result is always an object[] whatever the element types.
-						functionReturn = Result.Value.ToComplexList().Select(__ => (object)__.ToCoreType().Value).ToArray();
+						functionReturn = Result.Value.ToComplexList().Select(__ => __.ToCoreType().Value).ToArray();
 					}
 					else
 					{
@@ -82,7 +82,7 @@ public class EllerixMSOProxyScriptRunner : ProxyScriptRunner // Script call hand
 				{
 					if (Result.Value.ToComplexEnumerable().All(__ => __.IsCoreType))
 					{
-						functionReturn = Result.Value.ToComplexEnumerable().Select(__ => (object)__.ToCoreType().Value).ToArray();
+						functionReturn = Result.Value.ToComplexEnumerable().Select(__ => __.ToCoreType().Value).ToArray();
 					}
 					else
 					{
@@ -145,7 +145,7 @@ public class EllerixEXOProxyScriptRunner : ProxyScriptRunner // Script call hand
 				{
 					if (Result.Value.ToComplexList().All(__ => __.IsCoreType))
 					{
-						functionReturn = Result.Value.ToComplexList().Select(__ => (object)__.ToCoreType().Value).ToArray();
+						functionReturn = Result.Value.ToComplexList().Select(__ => __.ToCoreType().Value).ToArray();
 					}
 					else
 					{
@@ -156,7 +156,7 @@ public class EllerixEXOProxyScriptRunner : ProxyScriptRunner // Script call hand
 				{
 					if (Result.Value.ToComplexEnumerable().All(__ => __.IsCoreType))
 					{
-						functionReturn = Result.Value.ToComplexEnumerable().Select(__ => (object)__.ToCoreType().Value).ToArray();
+						functionReturn = Result.Value.ToComplexEnumerable().Select(__ => __.ToCoreType().Value).ToArray();
 					}
 					else
 					{
