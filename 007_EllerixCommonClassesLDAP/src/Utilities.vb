@@ -1154,7 +1154,6 @@ Public Class Utilities
                     ' An account from a previous migration has this exact name; let it slide
                 End Try
 
-                Dim isNewSysMbx As Boolean = False
             End If
 
             ' Common attributes
@@ -1267,7 +1266,6 @@ Public Class Utilities
     Public Shared Function GetSystemMailboxAutoDisoverXml(systemMailboxEntry As DirectoryEntry, autoDiscoverHostOrURL As String, autoDiscoverCreds As NetworkCredential) As String
         ' return the autodiscover xml produced from an AutoDiscover request using the system mailbox SMTP address.  If and error occurs, the return value will begin with "ERROR:..."
         Dim myAutodiscoverXML As String = ""
-        Dim AutoDiscoverIP As String = ""
 
         Dim MDBdn As String = Common.GetStringProp(systemMailboxEntry, "homeMDB", vbCr)
         Dim MDBEntry As DirectoryEntry = Common.CloneDirEntry(systemMailboxEntry, MDBdn, "LDAP")
