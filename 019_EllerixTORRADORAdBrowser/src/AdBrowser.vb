@@ -312,7 +312,7 @@ Public Class AdBrowser
             End If
             If DirObj Is Nothing Then Return result
             Try
-                Dim PropGUID As Guid = CType(DirObj.Guid, Guid)
+                Dim PropGUID As Guid = DirObj.Guid
                 DirObj.Close()
 
                 result = True
@@ -353,7 +353,7 @@ Public Class AdBrowser
         adh = New ADHelper
         Try
 
-            If CType(node.Key, String).StartsWith("LDAP://") Then
+            If node.Key.StartsWith("LDAP://") Then
                 adh.GetChildEntries(node.Key, AllowedObject, AuthPackage, alexceptions, mode)
             Else
                 adh.GetChildEntries(CType(node.Tag, String), AllowedObject, AuthPackage, alexceptions, mode)
