@@ -271,7 +271,7 @@ L0:
 
         ' Bit 2 is the disabled flag: 514 (512 + 2) reads as disabled, 512 as enabled. DE must not
         ' be Nothing.
-        If (DE.Properties("userAccountControl").Value And &H2) = &H2 Then
+        If (DE.Properties("userAccountControl").Value And ADS_UF_ACCOUNTDISABLE) = ADS_UF_ACCOUNTDISABLE Then
             Return True
         Else
             Return False
