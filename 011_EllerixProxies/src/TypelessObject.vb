@@ -311,19 +311,19 @@ Public Class SimplifiedException
     ''' </summary>
     Public Shared Function CreateFromException(ex As Exception) As SimplifiedException
         If ex Is Nothing Then Return Nothing
-        Dim sex As New SimplifiedException(ex.Message, ex.InnerException)
+        Dim simplifiedEx As New SimplifiedException(ex.Message, ex.InnerException)
 
         ' Writes the private stack-trace field of Exception. The copy's StackTrace then shows
         ' the source exception's type and trace. This depends on that field name existing in
         ' the .NET Framework Exception class.
-        GetType(Exception).GetField("_stacktracestring", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.[Public] Or Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.[Instance]).SetValue(sex, $"Original Exception of type '{ex.GetType.FullName}': {ex.StackTrace}")
-        sex.Source = ex.Source
+        GetType(Exception).GetField("_stacktracestring", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.[Public] Or Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.[Instance]).SetValue(simplifiedEx, $"Original Exception of type '{ex.GetType.FullName}': {ex.StackTrace}")
+        simplifiedEx.Source = ex.Source
         ' Only the method's text is kept, not the MethodBase.
-        If Not ex.TargetSite Is Nothing Then sex.TargetSiteMethodName = ex.TargetSite.ToString
+        If Not ex.TargetSite Is Nothing Then simplifiedEx.TargetSiteMethodName = ex.TargetSite.ToString
         ' Only public instance fields whose type passes IsTypePrimativeType are copied.
         For Each fld As Reflection.FieldInfo In ex.GetType.GetFields(Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.[Public] Or Reflection.BindingFlags.[Instance])
             If TypelessObject.IsTypePrimativeType(fld.FieldType) Then
-                sex.AdditionalProperties.Item(fld.Name) = TypelessObject.CreateFromObject(fld.GetValue(ex))
+                simplifiedEx.AdditionalProperties.Item(fld.Name) = TypelessObject.CreateFromObject(fld.GetValue(ex))
             End If
         Next
         For Each prop In ex.GetType.GetProperties(Reflection.BindingFlags.FlattenHierarchy Or Reflection.BindingFlags.[Public] Or Reflection.BindingFlags.[Instance])
@@ -334,53 +334,53 @@ Public Class SimplifiedException
                 If TypelessObject.IsTypePrimativeType(prop.PropertyType) Then
                     ' A property overwrites any field entry of the same name, because the
                     ' Hashtable item setter replaces existing keys.
-                    sex.AdditionalProperties.Item(prop.Name) = prop.GetValue(ex)
+                    simplifiedEx.AdditionalProperties.Item(prop.Name) = prop.GetValue(ex)
                 End If
                 ' A PowerShell ErrorRecord is flattened into keys with a fixed "ErrorRecord."
                 ' prefix. If a type has several such properties, the later one overwrites the
                 ' earlier one's entries.
                 If prop.PropertyType Is GetType(ErrorRecord) Then
                     With CType(prop.GetValue(ex), ErrorRecord)
-                        sex.AdditionalProperties.Item(prop.Name) = .ToString
+                        simplifiedEx.AdditionalProperties.Item(prop.Name) = .ToString
 
                         If .CategoryInfo Is Nothing = False Then
-                            sex.AdditionalProperties.Item("ErrorRecord.CategoryInfo.Activity") = .CategoryInfo.Activity
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.CategoryInfo.Activity") = .CategoryInfo.Activity
                             ' Enum members are stored as text, so the table holds only strings
                             ' and simple values.
-                            sex.AdditionalProperties.Item("ErrorRecord.CategoryInfo.Category") = .CategoryInfo.Category.ToString
-                            sex.AdditionalProperties.Item("ErrorRecord.CategoryInfo.Reason") = .CategoryInfo.Reason
-                            sex.AdditionalProperties.Item("ErrorRecord.CategoryInfo.TargetName") = .CategoryInfo.TargetName
-                            sex.AdditionalProperties.Item("ErrorRecord.CategoryInfo.TargetType") = .CategoryInfo.TargetType
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.CategoryInfo.Category") = .CategoryInfo.Category.ToString
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.CategoryInfo.Reason") = .CategoryInfo.Reason
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.CategoryInfo.TargetName") = .CategoryInfo.TargetName
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.CategoryInfo.TargetType") = .CategoryInfo.TargetType
                         End If
 
                         If .ErrorDetails Is Nothing = False Then
-                            sex.AdditionalProperties.Item("ErrorRecord.ErrorDetails.Message") = .ErrorDetails.Message
-                            sex.AdditionalProperties.Item("ErrorRecord.ErrorDetails.RecommendedAction") = .ErrorDetails.RecommendedAction
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.ErrorDetails.Message") = .ErrorDetails.Message
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.ErrorDetails.RecommendedAction") = .ErrorDetails.RecommendedAction
                         End If
 
-                        If .Exception Is Nothing = False Then sex.AdditionalProperties.Item("ErrorRecord.Exception") = .Exception.ToString
+                        If .Exception Is Nothing = False Then simplifiedEx.AdditionalProperties.Item("ErrorRecord.Exception") = .Exception.ToString
 
-                        sex.AdditionalProperties.Item("ErrorRecord.FullyQualifiedErrorId") = .FullyQualifiedErrorId
+                        simplifiedEx.AdditionalProperties.Item("ErrorRecord.FullyQualifiedErrorId") = .FullyQualifiedErrorId
 
                         If .InvocationInfo Is Nothing = False Then
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo") = .InvocationInfo.ToString
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.CommandOrigin") = .InvocationInfo.CommandOrigin.ToString
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.ExpectingInput") = .InvocationInfo.ExpectingInput
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.HistoryId") = .InvocationInfo.HistoryId
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.InvocationName") = .InvocationInfo.InvocationName
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.Line") = .InvocationInfo.Line
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.OffsetInLine") = .InvocationInfo.OffsetInLine
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.PipelineLength") = .InvocationInfo.PipelineLength
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.PipelinePosition") = .InvocationInfo.PipelinePosition
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.PositionMessage") = .InvocationInfo.PositionMessage
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.ScriptLineNumber") = .InvocationInfo.ScriptLineNumber
-                            sex.AdditionalProperties.Item("ErrorRecord.InvocationInfo.ScriptName") = .InvocationInfo.ScriptName
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo") = .InvocationInfo.ToString
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.CommandOrigin") = .InvocationInfo.CommandOrigin.ToString
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.ExpectingInput") = .InvocationInfo.ExpectingInput
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.HistoryId") = .InvocationInfo.HistoryId
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.InvocationName") = .InvocationInfo.InvocationName
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.Line") = .InvocationInfo.Line
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.OffsetInLine") = .InvocationInfo.OffsetInLine
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.PipelineLength") = .InvocationInfo.PipelineLength
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.PipelinePosition") = .InvocationInfo.PipelinePosition
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.PositionMessage") = .InvocationInfo.PositionMessage
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.ScriptLineNumber") = .InvocationInfo.ScriptLineNumber
+                            simplifiedEx.AdditionalProperties.Item("ErrorRecord.InvocationInfo.ScriptName") = .InvocationInfo.ScriptName
                         End If
                     End With
                 End If
             End If
         Next
-        Return sex
+        Return simplifiedEx
     End Function
 
     ''' <summary>
