@@ -14,8 +14,8 @@ namespace Powershell.EXOv3
     {
         private AuthHook _authHook;
         private ExchangeOnlineEnvironment _environment;
-        private global::System.Reflection.EventInfo _hhpc;
-        private global::System.Delegate _hpc;
+        private global::System.Reflection.EventInfo _promptChoiceEvent;
+        private global::System.Delegate _promptChoiceHandler;
         private SessionOptions _sessionOptions;
         private bool _connected;
         private string[] _importedCommands;
@@ -65,8 +65,7 @@ namespace Powershell.EXOv3
                 var embeddedResourceAssemblyPath = Path.Combine(hiddenAssembliesFolder, __embeddedResource.Substring(rootNamespace.Length + 7));
                 if (File.Exists(embeddedResourceAssemblyPath))
                 {
-                    global::System.IO.Stream resourceStream = null;
-                    resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
+                    global::System.IO.Stream resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
                     // FileMode.Create truncates an existing file, so stale files from an older
                     // extraction are overwritten in place.
                     using (FileStream fs = new(embeddedResourceAssemblyPath, FileMode.Create))
@@ -74,18 +73,15 @@ namespace Powershell.EXOv3
                         resourceStream.CopyTo(fs);
                     }
                     resourceStream.Dispose();
-                    resourceStream = null;
                 }
                 else
                 {
-                    global::System.IO.Stream resourceStream = null;
-                    resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
+                    global::System.IO.Stream resourceStream = currentAssembly.GetManifestResourceStream(__embeddedResource);
                     using (FileStream fs = new(embeddedResourceAssemblyPath, FileMode.Create))
                     {
                         resourceStream.CopyTo(fs);
                     }
                     resourceStream.Dispose();
-                    resourceStream = null;
                 }
             }
             // Old markers are removed only after every resource has been written. If extraction
@@ -164,9 +160,9 @@ namespace Powershell.EXOv3
             if (Host.GetType().Name == "HeadlessPowershellHost")
             {
                 var t = Host.GetType();
-                _hhpc = t.GetEvent("PromptChoice");
-                _hpc = Delegate.CreateDelegate(_hhpc.EventHandlerType, this, "HostPromptChoice");
-                _hhpc.AddEventHandler(Host, _hpc);
+                _promptChoiceEvent = t.GetEvent("PromptChoice");
+                _promptChoiceHandler = Delegate.CreateDelegate(_promptChoiceEvent.EventHandlerType, this, "HostPromptChoice");
+                _promptChoiceEvent.AddEventHandler(Host, _promptChoiceHandler);
             }
         }
 
@@ -249,7 +245,7 @@ namespace Powershell.EXOv3
                 // Without a usable credential, a headless host falls back to its own stored
                 // credential.
                 if (Credential == null && Host is HeadlessPowershellHost)
-                    Credential = (NetworkCredential)((HeadlessPowershellHost)Host).Credential;
+                    Credential = ((HeadlessPowershellHost)Host).Credential;
                 // Stored in the session so that CreateDuplicateSession can reconnect with the same
                 // account.
                 set_CredentialVariable("exoCred", Credential);
@@ -365,7 +361,7 @@ namespace Powershell.EXOv3
                 {
                     // Unhooks the prompt handler before disconnecting. Errors are swallowed so
                     // that base disposal always runs.
-                    if (_hpc is not null) _hhpc.RemoveEventHandler(Host, _hpc);
+                    if (_promptChoiceHandler is not null) _promptChoiceEvent.RemoveEventHandler(Host, _promptChoiceHandler);
                     Disconnect();
                 }
                 catch (Exception)

@@ -277,9 +277,9 @@ Public Class Utilities
             Throw New MissingFieldException("External Host Name values on all CASs are null.  If clients are expected to connect from outside of the environment, the InternalHostname value must also be resolvable in the Public DNS.")
         End If
 
-        Dim AuthModeString As OutlookAnywhereSettings.IISAuthenticationMode
+        Dim CommonAuthMode As OutlookAnywhereSettings.IISAuthenticationMode
         ' Only Negotiate, Ntlm and Basic are tried, in that order. If none is set on every CAS,
-        ' AuthModeString keeps its default 0 (Unknown) and the check below throws.
+        ' CommonAuthMode keeps its default 0 (Unknown) and the check below throws.
         Dim OrderedAuthModes() As OutlookAnywhereSettings.IISAuthenticationMode = {OutlookAnywhereSettings.IISAuthenticationMode.Negotiate, OutlookAnywhereSettings.IISAuthenticationMode.Ntlm, OutlookAnywhereSettings.IISAuthenticationMode.Basic}
         For Each am As OutlookAnywhereSettings.IISAuthenticationMode In OrderedAuthModes
             Dim ExchAuth As Boolean = True
@@ -292,17 +292,17 @@ Public Class Utilities
                 End If
             Next
             If ExchAuth Then
-                AuthModeString = am
+                CommonAuthMode = am
                 Exit For
             End If
         Next
 
-        If AuthModeString = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
+        If CommonAuthMode = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
             Throw New InvalidOperationException("Unable to find a common Outlook Anywhere Authentication type across all CASs.")
         End If
 
         Dim ReturnSettings As New OutlookAnywhereSettings
-        ReturnSettings.AuthenticationType = AuthModeString.ToString
+        ReturnSettings.AuthenticationType = CommonAuthMode.ToString
         ' Exactly one distinct name remains at this point.
         ReturnSettings.ProxyServer = New List(Of String)(ExchangeHostNames.Keys).Item(0)
         ReturnSettings.PrincipalName = GetOutlookProviderMSSTD(OutlookProviders.EXPR, config)
@@ -365,7 +365,7 @@ Public Class Utilities
         Dim OrderedAuthModes() As OutlookAnywhereSettings.IISAuthenticationMode = CType([Enum].GetValues(GetType(OutlookAnywhereSettings.IISAuthenticationMode)), OutlookAnywhereSettings.IISAuthenticationMode())
         Array.Sort(OrderedAuthModes)
         Array.Reverse(OrderedAuthModes)
-        Dim AuthModeString As OutlookAnywhereSettings.IISAuthenticationMode
+        Dim CommonAuthMode As OutlookAnywhereSettings.IISAuthenticationMode
         For Each am As OutlookAnywhereSettings.IISAuthenticationMode In OrderedAuthModes
             Dim ExchAuth As Boolean = True
             For Each authitem As OutlookAnywhereSettings.IISAuthenticationMode In AuthModes
@@ -375,19 +375,19 @@ Public Class Utilities
                 End If
             Next
             If ExchAuth Then
-                AuthModeString = am
+                CommonAuthMode = am
                 Exit For
             End If
         Next
 
-        If AuthModeString = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
+        If CommonAuthMode = OutlookAnywhereSettings.IISAuthenticationMode.Unknown Then
             Throw New InvalidOperationException("Unable to find a common Outlook Anywhere Authentication type across all 2013 CASs.")
         End If
 
         Dim ReturnSettings As New OutlookAnywhereSettings
         ' CStr on an enum gives its number, so AuthenticationType holds text such as "2" here. The
         ' external variant stores the name via ToString, e.g. "Ntlm".
-        ReturnSettings.AuthenticationType = CStr(AuthModeString)
+        ReturnSettings.AuthenticationType = CStr(CommonAuthMode)
         ReturnSettings.ProxyServer = New List(Of String)(ExchangeHostNames.Keys).Item(0)
         ReturnSettings.PrincipalName = GetOutlookProviderMSSTD(OutlookProviders.EXCH, config)
         Return ReturnSettings
@@ -876,7 +876,7 @@ Public Class Utilities
         Catch ex As DirectoryServices.DirectoryServicesCOMException
             ' -2147016656 is ErrorCode.NoSuchObjectOnServer. Only together with extended error
             ' 8333 is it read as "not found"; any other directory error is rethrown.
-            If ex.ErrorCode = -2147016656 AndAlso ex.ExtendedError = 8333 Then
+            If ex.ErrorCode = ErrorCode.NoSuchObjectOnServer AndAlso ex.ExtendedError = 8333 Then
                 ' Object NOT Found
                 Return False
             Else
@@ -1024,7 +1024,7 @@ Public Class Utilities
             NewDirEntry = ContainerDE.Children.Add(CN, "user")
             NewDirEntry.Properties("SamAccountName").Value = SamAccountName
             NewDirEntry.CommitChanges()
-        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = -2147019886
+        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ObjectAlreadyExist
             If SamAccountName.StartsWith("DRU_") Then
                 ' Is dry run object
                 Throw New Exception(String.Format(UserAlreadyExistInTargetDryRun, SamAccountName))
@@ -1037,7 +1037,7 @@ Public Class Utilities
                     Throw New Exception(String.Format(UserAlreadyExistInTarget, SamAccountName))
                 End If
             End If
-        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = -2147016651
+        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ServerIsUnwillingToProcessRequest
             Throw New Exception(CStr(ServerUnwillingToProcessRequest))
         Catch ex As Exception
             Throw New Exception(ex.Message.ToString, ex)
@@ -1051,7 +1051,7 @@ Public Class Utilities
             ' 546 (544 + 2 disabled).
             NewDirEntry.Properties("userAccountControl").Value = ADAccountStatus
             NewDirEntry.CommitChanges()
-        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = -2147016651
+        Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ServerIsUnwillingToProcessRequest
             Throw New Exception(CStr(ServerUnwillingToProcessRequest))
         Catch ex As Exception
             Throw New Exception(ex.Message.ToString, ex)
@@ -1154,7 +1154,6 @@ Public Class Utilities
                     ' An account from a previous migration has this exact name; let it slide
                 End Try
 
-                Dim isNewSysMbx As Boolean = False
             End If
 
             ' Common attributes
@@ -1267,7 +1266,6 @@ Public Class Utilities
     Public Shared Function GetSystemMailboxAutoDisoverXml(systemMailboxEntry As DirectoryEntry, autoDiscoverHostOrURL As String, autoDiscoverCreds As NetworkCredential) As String
         ' return the autodiscover xml produced from an AutoDiscover request using the system mailbox SMTP address.  If and error occurs, the return value will begin with "ERROR:..."
         Dim myAutodiscoverXML As String = ""
-        Dim AutoDiscoverIP As String = ""
 
         Dim MDBdn As String = Common.GetStringProp(systemMailboxEntry, "homeMDB", vbCr)
         Dim MDBEntry As DirectoryEntry = Common.CloneDirEntry(systemMailboxEntry, MDBdn, "LDAP")
