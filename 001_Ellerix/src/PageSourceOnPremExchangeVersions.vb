@@ -7,6 +7,7 @@ Imports Ellerix.CommonClasses.LDAP.Common
 Public Class pageSourceOnPremExchangeVersions
     Private _sadb As ExchServersAndDatabases
     Dim selectedVersions As New HashSet(Of Integer)
+    Private _availableVersions As HashSet(Of Integer)
 
     Protected Overrides Sub OnPageActivated()
 
@@ -29,10 +30,14 @@ Public Class pageSourceOnPremExchangeVersions
             While thdPageSetup.Join(100) = False
                 Application.DoEvents()
             End While
+            PageData("SourceSetupForPublicFolders") = (chkSetupForPublicFolders.Checked AndAlso chkSetupForPublicFolders.Visible)
 
-            ' After any box is toggled, this key holds selectedVersions, so a later activation
-            ' shows only the versions checked then.
-            Dim vers As HashSet(Of Integer) = PageData("SourceExchangeVersions")
+            ' After any box is toggled, this key holds selectedVersions, so the versions offered
+            ' are kept separately and taken from the key only when it holds a new list.
+            If _availableVersions Is Nothing OrElse PageData("SourceExchangeVersions") IsNot selectedVersions Then
+                _availableVersions = PageData("SourceExchangeVersions")
+            End If
+            Dim vers As HashSet(Of Integer) = _availableVersions
             Dim selectedTag As Guid = Guid.NewGuid
 
             For Each ver In vers
@@ -150,6 +155,8 @@ Public Class pageSourceOnPremExchangeVersions
         If selectedVersions.Count = 0 Then
             e.Cancel = True
             ValidatorError.SetError(grpExchVers, "At least one version of Exchange must be selected.")
+        Else
+            ValidatorError.SetError(grpExchVers, "")
         End If
 
     End Sub
