@@ -7,9 +7,10 @@ Public Class pageCompleted
         MyBase.OnPageActivated()
 
         Dim rkCU = Registry.CurrentUser
-        Dim rk = rkCU.CreateSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\Control", RegistryKeyPermissionCheck.ReadWriteSubTree)
-        ' Stores local-time ticks as a QWord; each activation overwrites the previous value.
-        rk.SetValue("SetupRanToCompletion", DateTime.Now.Ticks, RegistryValueKind.QWord)
+        Using rk = rkCU.CreateSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\Control", RegistryKeyPermissionCheck.ReadWriteSubTree)
+            ' Stores local-time ticks as a QWord; each activation overwrites the previous value.
+            rk.SetValue("SetupRanToCompletion", DateTime.Now.Ticks, RegistryValueKind.QWord)
+        End Using
 
     End Sub
 

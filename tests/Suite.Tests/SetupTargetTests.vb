@@ -15,7 +15,8 @@ Public Class SetupTargetTests
     ' With an Office 365 target the on-premises target may be declined (NO is enabled only then), which ends the wizard.
     <Fact>
     Sub ATenantTargetMayDeclineTheOnPremisesTarget()
-        Dim control = Registry.CurrentUser.CreateSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\Control"), stamp = control.GetValue("SetupRanToCompletion")
+        Const ControlKey = "Software\Ellerix\Mailbox Migration Manager 6.7\Control"
+        Dim stamp = Registry.GetValue("HKEY_CURRENT_USER\" & ControlKey, "SetupRanToCompletion", Nothing)
         ctlPageTemplate.PageData("TargetToOffice365") = True
         Try
             Dim no = Field(Of KryptonRadioButton)(ctlPageTemplate.ShowPage(Of pageTargetOnPremEnvironmentType)(Panel), "_optNO")
@@ -25,7 +26,10 @@ Public Class SetupTargetTests
             Assert.IsType(Of pageCompleted)(ctlPageTemplate.CurrentPage)
         Finally
             ctlPageTemplate.PageData.Remove("TargetToOffice365")
-            If stamp Is Nothing Then control.DeleteValue("SetupRanToCompletion", False) Else control.SetValue("SetupRanToCompletion", stamp, RegistryValueKind.QWord)
+            ' The completion page closes its handle of the key, which under Mono spoils every other open handle of it: open it anew.
+            Using key = Registry.CurrentUser.CreateSubKey(ControlKey)
+                If stamp Is Nothing Then key.DeleteValue("SetupRanToCompletion", False) Else key.SetValue("SetupRanToCompletion", stamp, RegistryValueKind.QWord)
+            End Using
         End Try
     End Sub
 
