@@ -41,19 +41,22 @@ Public Class pageSourceOnPremThrotllingPolicy
     ''' label and stops. Later steps are left at the question mark.
     ''' </summary>
     Private Sub DoThrottlingPolicy()
+        Dim SourceLdapUserAccount As DirectoryEntry = Nothing
+        Dim SourceMapiUserAccount As DirectoryEntry = Nothing
+        Dim OrgDirEntry As DirectoryEntry = Nothing
+        Dim ConfigSearch As DirectoryEntry = Nothing
+        Dim policy2010 As DirectoryEntry = Nothing
+        Dim policy2013 As DirectoryEntry = Nothing
+        Dim policy2016 As DirectoryEntry = Nothing
+        Dim policy2019 As DirectoryEntry = Nothing
         Try
             ' Holds version years as integers. Only 2010, 2013, 2016 and 2019 are acted on, and
             ' any other value is ignored by every step. If none of those four is present, every
             ' step is skipped and the run still ends with PageValidated = True.
             Dim SourceExchangeVersions As HashSet(Of Integer) = PageData("SourceExchangeVersions")
-            Dim SourceLdapUserAccount As DirectoryEntry = CommonClasses.LDAP.Common.CloneDirEntry(PageData("SourceLdapUserAccount"), "", "")
-            Dim SourceMapiUserAccount As DirectoryEntry = CommonClasses.LDAP.Common.CloneDirEntry(PageData("SourceMapiUserAccount"), "", "")
-            Dim OrgDirEntry As DirectoryEntry = CommonClasses.LDAP.Common.CloneDirEntry(PageData("SourceExchangeOrgEntry"), "", "")
-            Dim ConfigSearch As DirectoryEntry
-            Dim policy2010 As DirectoryEntry
-            Dim policy2013 As DirectoryEntry
-            Dim policy2016 As DirectoryEntry
-            Dim policy2019 As DirectoryEntry
+            SourceLdapUserAccount = CommonClasses.LDAP.Common.CloneDirEntry(PageData("SourceLdapUserAccount"), "", "")
+            SourceMapiUserAccount = CommonClasses.LDAP.Common.CloneDirEntry(PageData("SourceMapiUserAccount"), "", "")
+            OrgDirEntry = CommonClasses.LDAP.Common.CloneDirEntry(PageData("SourceExchangeOrgEntry"), "", "")
 
             Try
                 ' The worker must not touch controls directly, so every UI change goes through
@@ -181,7 +184,8 @@ Public Class pageSourceOnPremThrotllingPolicy
                     Catch ex As Exception
                         Me.Invoke(Sub()
                                       ValidatorError.SetError(lblCreating, "An exception occurred when trying to create an Ex2010 'no-limits' policy: " & ex.Message)
-                                      lblGlobalSettings.Image = My.Resources.warning
+                                      lblCreating.Visible = True
+                                      lblCreating.Image = My.Resources.warning
                                   End Sub)
                         PageValidated = False
                         Exit Sub
@@ -202,7 +206,8 @@ Public Class pageSourceOnPremThrotllingPolicy
                     Catch ex As Exception
                         Me.Invoke(Sub()
                                       ValidatorError.SetError(lblCreating, "An exception occurred when trying to create an Ex2013 'no-limits' policy: " & ex.Message)
-                                      lblGlobalSettings.Image = My.Resources.warning
+                                      lblCreating.Visible = True
+                                      lblCreating.Image = My.Resources.warning
                                   End Sub)
                         PageValidated = False
                         Exit Sub
@@ -219,7 +224,8 @@ Public Class pageSourceOnPremThrotllingPolicy
                     Catch ex As Exception
                         Me.Invoke(Sub()
                                       ValidatorError.SetError(lblCreating, "An exception occurred when trying to create an Ex2016 'no-limits' policy: " & ex.Message)
-                                      lblGlobalSettings.Image = My.Resources.warning
+                                      lblCreating.Visible = True
+                                      lblCreating.Image = My.Resources.warning
                                   End Sub)
                         PageValidated = False
                         Exit Sub
@@ -236,7 +242,8 @@ Public Class pageSourceOnPremThrotllingPolicy
                     Catch ex As Exception
                         Me.Invoke(Sub()
                                       ValidatorError.SetError(lblCreating, "An exception occurred when trying to create an Ex2019 'no-limits' policy: " & ex.Message)
-                                      lblGlobalSettings.Image = My.Resources.warning
+                                      lblCreating.Visible = True
+                                      lblCreating.Image = My.Resources.warning
                                   End Sub)
                         PageValidated = False
                         Exit Sub
@@ -539,11 +546,18 @@ Public Class pageSourceOnPremThrotllingPolicy
                               btnCreateUpdateThrottlingPolicy.Enabled = True
                           End Sub)
             End If
+            DisposeEntries(SourceLdapUserAccount, SourceMapiUserAccount, OrgDirEntry, ConfigSearch, policy2010, policy2013, policy2016, policy2019)
             ' Runs after every Exit Sub above as well as after normal completion, so the busy
             ' state set in the click handler is always released.
             OnPageFree(Me)
         End Try
 
+    End Sub
+
+    Private Shared Sub DisposeEntries(ParamArray entries() As DirectoryEntry)
+        For Each entry As DirectoryEntry In entries
+            If entry IsNot Nothing Then entry.Dispose()
+        Next
     End Sub
 
     ''' <summary>
