@@ -50,7 +50,7 @@ Public Class pageTargetOffice365EnvironmentCredentials
             Dim via As Proxies.Powershell.Return
             ' If a session already exists for this account, it is reused only when the page was
             ' validated before. Otherwise it is closed: a successful close leaves the loop, and a
-            ' failed close checks again.
+            ' failed close cancels the validation.
             Do
                 '  ... check if already connected
                 via = _proxy.MSOLSessionExists(credsOffice365.Account)
@@ -65,6 +65,11 @@ Public Class pageTargetOffice365EnvironmentCredentials
                     Else
                         ' Connection exists but the page is not validated, close the connection and retry
                         via = _proxy.CloseMSOLPowershellSession(Me.credsOffice365.Account)
+                        If via.Code <> HttpStatusCode.OK Then
+                            Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, "The existing MSOnline session could not be closed.", "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                            e.Cancel = True
+                            Exit Sub
+                        End If
                     End If
                 Else
                     ' No connection exists or connection was closed, create a new one
