@@ -10,6 +10,8 @@ Public Class pageTargetOnPremExchangeVersions
 
     Private selectedVersions As HashSet(Of Int32) = New HashSet(Of Int32)
 
+    Private foundVersions As HashSet(Of Int32)
+
     ''' <summary>
     ''' One handler for all six boxes rebuilds the whole set from their current states, so the order
     ''' of events does not matter.
@@ -46,7 +48,7 @@ Public Class pageTargetOnPremExchangeVersions
             selectedVersions.Remove(2019)
         End If
         ' The ticked set replaces the list of found versions under this key, and OnPageActivated
-        ' reads the same key to decide which boxes to show.
+        ' keeps the found list aside before it is replaced, to decide which boxes to show.
         PageData("TargetExchangeVersions") = selectedVersions
     End Sub
 
@@ -68,7 +70,10 @@ Public Class pageTargetOnPremExchangeVersions
                 Application.DoEvents()
             End While
 
-            Dim exchVers As HashSet(Of Integer) = PageData("TargetExchangeVersions")
+            If PageData("TargetExchangeVersions") IsNot selectedVersions Then
+                foundVersions = PageData("TargetExchangeVersions")
+            End If
+            Dim exchVers As HashSet(Of Integer) = foundVersions
             ' A fresh ID for each activation marks the boxes shown this time, so boxes shown by an
             ' earlier activation can be told apart and hidden.
             Dim TargetPageId As Guid = Guid.NewGuid()
@@ -119,6 +124,7 @@ Public Class pageTargetOnPremExchangeVersions
                     lblNoPfs.Visible = True
                     lblHasPFs.Visible = False
                     chkSetupForPublicFolders.Visible = False
+                    PageData("TargetSetupForPublicFolders") = False
                 End Sub
             )
 
@@ -134,6 +140,7 @@ Public Class pageTargetOnPremExchangeVersions
                         lblNoPfs.Visible = False
                         lblHasPFs.Visible = True
                         chkSetupForPublicFolders.Visible = True
+                        PageData("TargetSetupForPublicFolders") = chkSetupForPublicFolders.Checked
 
                         ' A source set up for public folders forces this on and locks it.
                         If PageData.ContainsKey("SourceSetupForPublicFolders") AndAlso PageData("SourceSetupForPublicFolders") Then
@@ -153,6 +160,8 @@ Public Class pageTargetOnPremExchangeVersions
                     ValidatorError.SetError(grpExchVers, "Failed to retrieve the exchange servers and databases from Active Directory: " + vbNewLine + ex.ToString)
                 End Sub
             )
+        Finally
+            If cloneRoot IsNot Nothing Then cloneRoot.Dispose()
         End Try
     End Sub
 
