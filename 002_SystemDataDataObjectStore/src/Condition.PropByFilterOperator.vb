@@ -154,12 +154,12 @@ Partial Public Class Condition(Of ObjectType)
                         End Select
                     ElseIf valueType Is GetType(DateTime) OrElse valueType Is GetType(DateTime?) Then
                         Select Case [operator]
-                            Case FilterOperator.Equal, FilterOperator.NumericEqual : next1 = (New NumericOperator(Of Byte)(_cond))(CByte(propValue))
-                            Case FilterOperator.NotEqual, FilterOperator.NumericNotEqual : next1 = New NumericOperator(Of Byte)(_cond).IsNotEqualTo(CByte(propValue))
-                            Case FilterOperator.GreaterThan : next1 = New NumericOperator(Of Byte)(_cond).IsGreaterThan(CByte(propValue))
-                            Case FilterOperator.GreaterThanOrEqual : next1 = New NumericOperator(Of Byte)(_cond).IsGreaterThanOrEqualTo(CByte(propValue))
-                            Case FilterOperator.LessThan : next1 = New NumericOperator(Of Byte)(_cond).IsLessThan(CByte(propValue))
-                            Case FilterOperator.LessThanOrEqual : next1 = New NumericOperator(Of Byte)(_cond).IsLessThanOrEqualTo(CByte(propValue))
+                            Case FilterOperator.Equal, FilterOperator.NumericEqual : next1 = (New DateOperator(_cond))(CDate(propValue))
+                            Case FilterOperator.NotEqual, FilterOperator.NumericNotEqual : next1 = New DateOperator(_cond).IsNotEqualTo(CDate(propValue))
+                            Case FilterOperator.GreaterThan : next1 = New DateOperator(_cond).IsGreaterThan(CDate(propValue))
+                            Case FilterOperator.GreaterThanOrEqual : next1 = New DateOperator(_cond).IsGreaterThanOrEqualTo(CDate(propValue))
+                            Case FilterOperator.LessThan : next1 = New DateOperator(_cond).IsLessThan(CDate(propValue))
+                            Case FilterOperator.LessThanOrEqual : next1 = New DateOperator(_cond).IsLessThanOrEqualTo(CDate(propValue))
                         End Select
                     ElseIf valueType Is GetType(Guid) OrElse valueType Is GetType(Guid?) Then
                         Select Case [operator]
