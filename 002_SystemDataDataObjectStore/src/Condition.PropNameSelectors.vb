@@ -453,7 +453,7 @@ Partial Public Class Condition(Of ObjectType)
                 Get
                     ' Checked first, so a null rx throws before the selector is inspected or
                     ' anything is added.
-                    If rx Is Nothing Then Throw New ArgumentNullException("The rx parameter cannot be null.")
+                    If rx Is Nothing Then Throw New ArgumentNullException("rx", "The rx parameter cannot be null.")
                     If name.NodeType = Lambda Then
                         If name.Body.NodeType = MemberAccess Then
                             ' The pattern is read by reflection from a non-public instance field
@@ -483,7 +483,7 @@ Partial Public Class Condition(Of ObjectType)
                 Get
                     ' As in the typed form, a null rx throws before anything is added to
                     ' _cond.sql.
-                    If rx Is Nothing Then Throw New ArgumentNullException("The rx parameter cannot be null.")
+                    If rx Is Nothing Then Throw New ArgumentNullException("rx", "The rx parameter cannot be null.")
                     Dim s = rx.GetType.GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
                     ' Unlike the typed PropMatch, both the name and the pattern pass through
                     ' QuoteSqlText here.
