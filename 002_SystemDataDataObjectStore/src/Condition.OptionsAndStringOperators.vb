@@ -111,14 +111,8 @@ Partial Public Class Condition(Of ObjectType)
       End Property
       Default Public ReadOnly Property IsEqualTo(v As String, Optional EscapeChar As Char = "`"c, Optional IgnoreCase As Boolean = True) As ContinueOrEnd
         Get
-          ' A % that is not preceded by a backtick and is not the last character gets EscapeChar
-          ' in front of it. With the default, "50%off%" becomes "50`%off%", and the trailing % is
-          ' left alone.
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
-          v = v.Replace("'", "''")
-          ' The key is the value after escaping and quote doubling, so any lookup into params must
-          ' use that same transformed form.
+          ' An equality test has no wildcards, so % and _ are compared as they are.
+          ' The key is the value as given, so any lookup into params must use that same form.
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
@@ -129,9 +123,6 @@ Partial Public Class Condition(Of ObjectType)
       End Property
       Public ReadOnly Property IsNotEqualTo(v As String, Optional EscapeChar As Char = "`"c, Optional IgnoreCase As Boolean = True) As ContinueOrEnd
         Get
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
-          v = v.Replace("'", "''")
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
@@ -142,8 +133,7 @@ Partial Public Class Condition(Of ObjectType)
       Public ReadOnly Property StartsWith(v As String, Optional EscapeChar As Char = "`"c, Optional IgnoreCase As Boolean = True) As ContinueOrEnd
         Get
           v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
-          v = v.Replace("'", "''")
+          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}_", EscapeChar))
           ' "ab" becomes "ab%". Input that already ends in % is used as it is.
           If Not v.EndsWith("%") Then
             v += "%"
@@ -151,15 +141,17 @@ Partial Public Class Condition(Of ObjectType)
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
-          _cond.sql.Add(String.Format("{0} LIKE {1}{2}", _name, _cond.params.item(v), If(IgnoreCase, " COLLATE NOCASE", "")))
+          If Not _cond.params.ContainsKey(EscapeChar.ToString) Then
+            _cond.params(EscapeChar.ToString) = String.Format("@param_{0:000}", _cond.params.Count)
+          End If
+          _cond.sql.Add(String.Format("{0} LIKE {1}{2} ESCAPE {3}", _name, _cond.params.item(v), If(IgnoreCase, " COLLATE NOCASE", ""), _cond.params.item(EscapeChar.ToString)))
           Return New ContinueOrEnd(_cond)
         End Get
       End Property
       Public ReadOnly Property EndsWith(v As String, Optional EscapeChar As Char = "`"c, Optional IgnoreCase As Boolean = True) As ContinueOrEnd
         Get
           v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
-          v = v.Replace("'", "''")
+          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}_", EscapeChar))
           ' "ab" becomes "%ab". Input that already starts with % is used as it is.
           If Not v.StartsWith("%") Then
             v = "%" + v
@@ -167,15 +159,17 @@ Partial Public Class Condition(Of ObjectType)
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
-          _cond.sql.Add(String.Format("{0} LIKE {1}{2}", _name, _cond.params.item(v), If(IgnoreCase, " COLLATE NOCASE", "")))
+          If Not _cond.params.ContainsKey(EscapeChar.ToString) Then
+            _cond.params(EscapeChar.ToString) = String.Format("@param_{0:000}", _cond.params.Count)
+          End If
+          _cond.sql.Add(String.Format("{0} LIKE {1}{2} ESCAPE {3}", _name, _cond.params.item(v), If(IgnoreCase, " COLLATE NOCASE", ""), _cond.params.item(EscapeChar.ToString)))
           Return New ContinueOrEnd(_cond)
         End Get
       End Property
       Public ReadOnly Property Contains(v As String, Optional EscapeChar As Char = "`"c, Optional IgnoreCase As Boolean = True) As ContinueOrEnd
         Get
           v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
-          v = v.Replace("'", "''")
+          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}_", EscapeChar))
           ' Together with the next check, "ab" becomes "%ab%". A % already present at either end
           ' is not doubled.
           If Not v.EndsWith("%") Then
@@ -187,7 +181,10 @@ Partial Public Class Condition(Of ObjectType)
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
-          _cond.sql.Add(String.Format("{0} LIKE {1}{2}", _name, _cond.params.item(v), If(IgnoreCase, " COLLATE NOCASE", "")))
+          If Not _cond.params.ContainsKey(EscapeChar.ToString) Then
+            _cond.params(EscapeChar.ToString) = String.Format("@param_{0:000}", _cond.params.Count)
+          End If
+          _cond.sql.Add(String.Format("{0} LIKE {1}{2} ESCAPE {3}", _name, _cond.params.item(v), If(IgnoreCase, " COLLATE NOCASE", ""), _cond.params.item(EscapeChar.ToString)))
           Return New ContinueOrEnd(_cond)
         End Get
       End Property
@@ -225,35 +222,41 @@ Partial Public Class Condition(Of ObjectType)
       Public ReadOnly Property StartsWith(v As String, Optional EscapeChar As Char = "`"c) As ContinueOrEndGroup
         Get
           v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
+          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}_", EscapeChar))
           If Not v.EndsWith("%") Then
             v += "%"
           End If
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
-          _cond.sql.Add(String.Format(" LIKE {0}", _cond.params.item(v)))
+          If Not _cond.params.ContainsKey(EscapeChar.ToString) Then
+            _cond.params(EscapeChar.ToString) = String.Format("@param_{0:000}", _cond.params.Count)
+          End If
+          _cond.sql.Add(String.Format(" LIKE {0} ESCAPE {1}", _cond.params.item(v), _cond.params.item(EscapeChar.ToString)))
           Return New ContinueOrEndGroup(_cond)
         End Get
       End Property
       Public ReadOnly Property EndsWith(v As String, Optional EscapeChar As Char = "`"c) As ContinueOrEndGroup
         Get
           v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
+          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}_", EscapeChar))
           If Not v.StartsWith("%") Then
             v = "%" + v
           End If
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
-          _cond.sql.Add(String.Format(" LIKE {0}", _cond.params.item(v)))
+          If Not _cond.params.ContainsKey(EscapeChar.ToString) Then
+            _cond.params(EscapeChar.ToString) = String.Format("@param_{0:000}", _cond.params.Count)
+          End If
+          _cond.sql.Add(String.Format(" LIKE {0} ESCAPE {1}", _cond.params.item(v), _cond.params.item(EscapeChar.ToString)))
           Return New ContinueOrEndGroup(_cond)
         End Get
       End Property
       Public ReadOnly Property Contains(v As String, Optional EscapeChar As Char = "`"c) As ContinueOrEndGroup
         Get
           v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)%(?!$)", String.Format("{0}%", EscapeChar))
-          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}%", EscapeChar))
+          v = Text.RegularExpressions.Regex.Replace(v, "(?<!`)_(?!$)", String.Format("{0}_", EscapeChar))
           If Not v.EndsWith("%") Then
             v += "%"
           End If
@@ -263,7 +266,10 @@ Partial Public Class Condition(Of ObjectType)
           If Not _cond.params.ContainsKey(v) Then
             _cond.params(v) = String.Format("@param_{0:000}", _cond.params.Count)
           End If
-          _cond.sql.Add(String.Format(" LIKE {0}", _cond.params.item(v)))
+          If Not _cond.params.ContainsKey(EscapeChar.ToString) Then
+            _cond.params(EscapeChar.ToString) = String.Format("@param_{0:000}", _cond.params.Count)
+          End If
+          _cond.sql.Add(String.Format(" LIKE {0} ESCAPE {1}", _cond.params.item(v), _cond.params.item(EscapeChar.ToString)))
           Return New ContinueOrEndGroup(_cond)
         End Get
       End Property
