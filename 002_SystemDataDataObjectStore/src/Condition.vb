@@ -6,6 +6,7 @@ Partial Public Class Condition(Of ObjectType)
     Public Shared ReadOnly Property Options(Optional DateOption As __.DateOptions = __.DateOptions.DatesAsTicks) As __.Condition
         Get
             Dim newCond As New __.Condition
+            newCond.DateOption = DateOption
             Return newCond
         End Get
     End Property
@@ -55,8 +56,8 @@ Partial Public Class Condition(Of ObjectType)
             ''' </summary>
             Friend params As New Dictionary(Of Object, String)
             ''' <summary>
-            ''' Read by the date operators on every comparison. It is set only here, so every
-            ''' condition uses DatesAsTicks unless something else changes the field.
+            ''' Read by the date operators on every comparison. It defaults to DatesAsTicks, and
+            ''' Options sets it from its argument.
             ''' </summary>
             Friend DateOption As DateOptions = DateOptions.DatesAsTicks
 
@@ -79,6 +80,7 @@ Partial Public Class Condition(Of ObjectType)
             Public ReadOnly Property [Where] As PropName
                 Get
                     Dim newCond As New Condition
+                    newCond.DateOption = Me.DateOption
                     newCond.sql.Add("WHERE ")
                     Return New PropName(newCond)
                 End Get
@@ -87,6 +89,7 @@ Partial Public Class Condition(Of ObjectType)
             Public ReadOnly Property StartGroup As GroupStart
                 Get
                     Dim newCond As New Condition
+                    newCond.DateOption = Me.DateOption
                     newCond.sql.Add("WHERE ")
                     Return New GroupStart(newCond)
                 End Get
@@ -367,12 +370,12 @@ Partial Public Class Condition(Of ObjectType)
                         _cond.sql.Add($" {OpToString(operation)} {_cond.params(vv)}")
 
                     Case DateOptions.DatesAs_o_String
-                        Dim vv = v.ToString("s")
+                        Dim vv = v.ToString("o")
                         If Not _cond.params.ContainsKey(vv) Then _cond.params(vv) = $"@param_{_cond.params.Count:000}"
                         _cond.sql.Add($" {OpToString(operation)} {_cond.params(vv)}")
 
                     Case DateOptions.DatesAs_s_String
-                        Dim vv = v.ToString("o")
+                        Dim vv = v.ToString("s")
                         If Not _cond.params.ContainsKey(vv) Then _cond.params(vv) = $"@param_{_cond.params.Count:000}"
                         _cond.sql.Add($" {OpToString(operation)} {_cond.params(vv)}")
 
@@ -403,16 +406,16 @@ Partial Public Class Condition(Of ObjectType)
                             _cond.sql.Add($" BETWEEN {_cond.params(vv1)} AND {_cond.params(vv2)}")
 
                         Case DateOptions.DatesAs_o_String
-                            Dim vv1 = v1.ToString("s")
+                            Dim vv1 = v1.ToString("o")
                             If Not _cond.params.ContainsKey(vv1) Then _cond.params(vv1) = $"@param_{_cond.params.Count:000}"
-                            Dim vv2 = v2.ToString("s")
+                            Dim vv2 = v2.ToString("o")
                             If Not _cond.params.ContainsKey(vv2) Then _cond.params(vv2) = $"@param_{_cond.params.Count:000}"
                             _cond.sql.Add($" BETWEEN {_cond.params(vv1)} AND {_cond.params(vv2)}")
 
                         Case DateOptions.DatesAs_s_String
-                            Dim vv1 = v1.ToString("o")
+                            Dim vv1 = v1.ToString("s")
                             If Not _cond.params.ContainsKey(vv1) Then _cond.params(vv1) = $"@param_{_cond.params.Count:000}"
-                            Dim vv2 = v2.ToString("o")
+                            Dim vv2 = v2.ToString("s")
                             If Not _cond.params.ContainsKey(vv2) Then _cond.params(vv2) = $"@param_{_cond.params.Count:000}"
                             _cond.sql.Add($" BETWEEN {_cond.params(vv1)} AND {_cond.params(vv2)}")
 
@@ -559,12 +562,12 @@ Partial Public Class Condition(Of ObjectType)
                         _cond.sql.Add($" {OpToString(operation)} {_cond.params(vv)}")
 
                     Case DateOptions.DatesAs_o_String
-                        Dim vv = v.ToString("s")
+                        Dim vv = v.ToString("o")
                         If Not _cond.params.ContainsKey(vv) Then _cond.params(vv) = $"@param_{_cond.params.Count:000}"
                         _cond.sql.Add($" {OpToString(operation)} {_cond.params(vv)}")
 
                     Case DateOptions.DatesAs_s_String
-                        Dim vv = v.ToString("o")
+                        Dim vv = v.ToString("s")
                         If Not _cond.params.ContainsKey(vv) Then _cond.params(vv) = $"@param_{_cond.params.Count:000}"
                         _cond.sql.Add($" {OpToString(operation)} {_cond.params(vv)}")
 
@@ -588,16 +591,16 @@ Partial Public Class Condition(Of ObjectType)
                             _cond.sql.Add($" BETWEEN {_cond.params(vv1)} AND {_cond.params(vv2)}")
 
                         Case DateOptions.DatesAs_o_String
-                            Dim vv1 = v1.ToString("s")
+                            Dim vv1 = v1.ToString("o")
                             If Not _cond.params.ContainsKey(vv1) Then _cond.params(vv1) = $"@param_{_cond.params.Count:000}"
-                            Dim vv2 = v2.ToString("s")
+                            Dim vv2 = v2.ToString("o")
                             If Not _cond.params.ContainsKey(vv2) Then _cond.params(vv2) = $"@param_{_cond.params.Count:000}"
                             _cond.sql.Add($" BETWEEN {_cond.params(vv1)} AND {_cond.params(vv2)}")
 
                         Case DateOptions.DatesAs_s_String
-                            Dim vv1 = v1.ToString("o")
+                            Dim vv1 = v1.ToString("s")
                             If Not _cond.params.ContainsKey(vv1) Then _cond.params(vv1) = $"@param_{_cond.params.Count:000}"
-                            Dim vv2 = v2.ToString("o")
+                            Dim vv2 = v2.ToString("s")
                             If Not _cond.params.ContainsKey(vv2) Then _cond.params(vv2) = $"@param_{_cond.params.Count:000}"
                             _cond.sql.Add($" BETWEEN {_cond.params(vv1)} AND {_cond.params(vv2)}")
 
