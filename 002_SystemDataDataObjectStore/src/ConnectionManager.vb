@@ -15,7 +15,7 @@ Friend Class ConnectionManager
   Private Shared _connections As New Dictionary(Of String, List(Of SQLiteConnection))(StringComparer.OrdinalIgnoreCase)
 
   Private Shared _instances As New Dictionary(Of String, ConnectionManager)(StringComparer.OrdinalIgnoreCase)
-  Private Shared _commands As ConcurrentDictionary(Of Integer, Dictionary(Of String, SQLiteCommand)) = New ConcurrentDictionary(Of Integer, Dictionary(Of String, SQLiteCommand))
+  Private _commands As ConcurrentDictionary(Of Integer, Dictionary(Of String, SQLiteCommand)) = New ConcurrentDictionary(Of Integer, Dictionary(Of String, SQLiteCommand))
   Private _connBuilder As SQLiteConnectionStringBuilder
   ''' <summary>
   ''' A ThreadStatic field initializer runs once, for the thread that runs the shared constructor.
@@ -54,6 +54,7 @@ Friend Class ConnectionManager
         dataSource = connectionBuilder.FullUri
       End If
 
+      SyncLock _instances
       If Not _instances.ContainsKey(dataSource) Then
         Dim newItem = New ConnectionManager(connectionBuilder)
         _instances(dataSource) = newItem
@@ -66,6 +67,7 @@ Friend Class ConnectionManager
         End If
       End If
       Return _instances(dataSource)
+      End SyncLock
     End Get
   End Property
   Public Function GetConnection() As SQLiteConnection
@@ -237,7 +239,9 @@ Friend Class ConnectionManager
         Next
         ' The instance is removed before Shutdown, so the next Instance call builds a fresh
         ' manager.
-        _instances.Remove(dataSource)
+        SyncLock _instances
+          _instances.Remove(dataSource)
+        End SyncLock
         Shutdown()
       End If
 
