@@ -27,7 +27,7 @@ Public Class DataObject
     Private _isFixedSizeStream As Boolean
     Private Shared _defaultTypes As New HashSet(Of Type)
 
-    Private Shared _dictTypes As New HashSet(Of Type)
+    Private Shared _dictTypes As New Collections.Concurrent.ConcurrentDictionary(Of Type, Boolean)
     Private Shared _genericDictKeyTypes As New Dictionary(Of Type, Type)
 
     <ThreadStatic>
@@ -221,7 +221,10 @@ Public Class DataObject
         Dim TargetType As Type = GetType(ObjectType)
         Dim obj
 
-        Dim IsGenericDict As Boolean = _genericDictKeyTypes.ContainsKey(TargetType)
+        Dim IsGenericDict As Boolean
+        SyncLock _genericDictKeyTypes
+            IsGenericDict = _genericDictKeyTypes.ContainsKey(TargetType)
+        End SyncLock
         Dim isNonGenericDictType As Boolean
         Dim TargetDictType As Type
 
@@ -230,22 +233,26 @@ Public Class DataObject
         Dim isList As Boolean
 
         If IsGenericDict Then
-            TargetDictType = _genericDictKeyTypes(TargetType)
+            SyncLock _genericDictKeyTypes
+                TargetDictType = _genericDictKeyTypes(TargetType)
+            End SyncLock
             isFixedTypeDictionary = True
         Else
             If TargetType.InheritsOrImplements(GetType(IDictionary)) AndAlso
                 TargetType.GetInterfaces().Any(Function(__) __.Name = "IDictionary`2") Then
-                _genericDictKeyTypes.Add(TargetType, TargetType.GetInterface("IDictionary`2").GetGenericArguments(0))
-                TargetDictType = _genericDictKeyTypes(TargetType)
+                SyncLock _genericDictKeyTypes
+                    _genericDictKeyTypes(TargetType) = TargetType.GetInterface("IDictionary`2").GetGenericArguments(0)
+                    TargetDictType = _genericDictKeyTypes(TargetType)
+                End SyncLock
                 isFixedTypeDictionary = True
 
-            ElseIf _dictTypes.Contains(TargetType) Then
+            ElseIf _dictTypes.ContainsKey(TargetType) Then
                 TargetDictType = GetType(String)
                 isNonGenericDictType = True
             ElseIf TargetType.Implements(Of IDictionary)() Then
                 isNonGenericDictType = True
                 TargetDictType = GetType(String)
-                _dictTypes.Add(TargetType)
+                _dictTypes.TryAdd(TargetType, True)
             ElseIf _defaultTypes.Contains(TargetType) AndAlso TargetType.Inherits(Of Array)() Then
                 isArray = True
                 If _namePointers.ContainsKey("!!ListCount!!") Then
@@ -280,7 +287,7 @@ Public Class DataObject
                 End If
                 Continue For
             ElseIf kvp.Key(0) = "#"c AndAlso isList Then
-                DirectCast(obj, IList).Add(Me(kvp.Key))
+                'list items are added in index order after this loop
                 Continue For
             End If
 
@@ -299,7 +306,7 @@ Public Class DataObject
                             End Try
                         Else
                             Try
-                                member.Set(obj, Me(kvp.Key))
+                                member.Set(obj, MemberValue(kvp.Key, DirectCast(member, PropertyInfo).PropertyType))
                             Catch ex As Exception
                                 Throw New Exception(String.Format("Failed to set value of object with property name {0}", kvp.Key), ex)
                             End Try
@@ -316,7 +323,7 @@ Public Class DataObject
                             End Try
                         Else
                             Try
-                                member.Set(obj, Me(kvp.Key))
+                                member.Set(obj, MemberValue(kvp.Key, DirectCast(member, FieldInfo).FieldType))
                             Catch ex As Exception
                                 Throw New Exception(String.Format("Failed to set value of object with property name {0}", kvp.Key), ex)
                             End Try
@@ -328,25 +335,25 @@ Public Class DataObject
                 If DeserializationOptions IsNot Nothing AndAlso DeserializationOptions.Deserializers.ContainsKey(memberName) Then
                     Select Case TargetDictType
                         Case GetType(String)
-                            DirectCast(obj, IDictionary)(memberName) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(memberName) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(ULong)
-                            DirectCast(obj, IDictionary)(ULong.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(ULong.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(Long)
-                            DirectCast(obj, IDictionary)(Long.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(Long.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(UInteger)
-                            DirectCast(obj, IDictionary)(UInteger.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(UInteger.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(Integer)
-                            DirectCast(obj, IDictionary)(Integer.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(Integer.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(UShort)
-                            DirectCast(obj, IDictionary)(UShort.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(UShort.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(Short)
-                            DirectCast(obj, IDictionary)(Short.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(Short.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(Byte)
-                            DirectCast(obj, IDictionary)(Byte.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(Byte.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(SByte)
-                            DirectCast(obj, IDictionary)(SByte.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(SByte.Parse(memberName, Globalization.NumberStyles.HexNumber)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                         Case GetType(Guid)
-                            DirectCast(obj, IDictionary)(Guid.Parse(memberName)) = DeserializationOptions.Deserializers(kvp.Key).Invoke(Me(kvp.Key))
+                            DirectCast(obj, IDictionary)(Guid.Parse(memberName)) = DeserializationOptions.Deserializers(memberName).Invoke(Me(kvp.Key))
                     End Select
                 Else
                     Select Case TargetDictType
@@ -375,8 +382,21 @@ Public Class DataObject
             End If
         Next
 
+        If isList Then
+            For Each listKey As String In _namePointers.Keys.Where(Function(__) __(0) = "#"c).OrderBy(Function(__) Integer.Parse(__.Substring(1))).ToList
+                DirectCast(obj, IList).Add(Me(listKey))
+            Next
+        End If
+
         Return obj
 
+    End Function
+
+    'A list member is stored as a nested object, so it is rebuilt as the member's own type.
+    Private Function MemberValue(key As String, memberType As Type) As Object
+        Dim value = Me(key)
+        If TypeOf value Is DataObject Then Return GetType(DataObject).GetMethod("ToObject").MakeGenericMethod(memberType).Invoke(value, {Nothing})
+        Return value
     End Function
 
     Public Function ToBytes() As Byte()
@@ -919,6 +939,12 @@ Public Class DataObject
                         wr.Write(CChar(value))
 
                     Case Else
+                        If TypeOf value Is IList Then
+                            Dim listBytes As Byte() = FromObject(value).ToBytes
+                            wr.Write(CByte(ValueTypes.List))
+                            wr.Write(listBytes.Length)
+                            wr.Write(listBytes)
+                        End If
                 End Select
 
             End If
@@ -1016,13 +1042,28 @@ Public Class DataObject
         Return length
     End Function
 
+    Private Sub WriteHeaderPointer(name As String, pointer As Integer)
+        Dim savedPos As Long = _ms.Position
+        _ms.Position = 0
+        Dim cnt As Integer = _rdr.ReadByte
+        For i As Integer = 1 To cnt
+            Dim pointerName As String = _rdr.ReadString
+            If String.Equals(pointerName, name, StringComparison.OrdinalIgnoreCase) Then
+                _wr.Write(pointer)
+                Exit For
+            End If
+            _rdr.ReadInt32()
+        Next
+        _ms.Position = savedPos
+    End Sub
+
     Default Public Property Prop(name As String) As Object
         Get
             If name.IndexOf(".") >= 1 Then
                 Dim tmp() As String = name.Split(CChar("."))
                 Dim tmpDataObj As DataObject = Me(tmp(0))
                 For i As Integer = 1 To tmp.Length - 2
-                    tmpDataObj = Me(tmp(i))
+                    tmpDataObj = tmpDataObj(tmp(i))
                 Next
                 Return tmpDataObj(tmp.Last)
 
@@ -1042,9 +1083,9 @@ Public Class DataObject
 
                         Case ValueTypes.SerialString
                             Dim t As Type = Type.GetType(_rdr.ReadString)
-                            Dim converter As TypeConverter = t.GetCustomAttributes(False).OfType(Of TypeConverter)?.FirstOrDefault
+                            Dim converter As TypeConverter = If(t.IsDefined(GetType(TypeConverterAttribute), True), TypeDescriptor.GetConverter(t), Nothing)
                             If converter IsNot Nothing Then
-                                Return converter.ConvertTo(_rdr.ReadString, t)
+                                Return converter.ConvertFrom(_rdr.ReadString)
                             End If
 
                         Case ValueTypes.StringBuilder
@@ -1168,6 +1209,13 @@ Public Class DataObject
                                 Next
                                 Return tmp
 
+                            Case ValueTypes.Char
+                                Dim tmp(size - 1) As Char
+                                For i As Integer = 0 To size - 1
+                                    tmp(i) = _rdr.ReadChar
+                                Next
+                                Return tmp
+
                             Case ValueTypes.BLOB
                                 Dim tmp As New List(Of Byte())(size)
                                 For i As Integer = 0 To size - 1
@@ -1235,6 +1283,9 @@ Public Class DataObject
 
                             Case ValueTypes.Decimal
                                 Return _rdr.ReadDecimal
+
+                            Case ValueTypes.Char
+                                Return _rdr.ReadChar
                         End Select
 
                     End If
@@ -1253,6 +1304,7 @@ Public Class DataObject
 
             If _namePointers.ContainsKey(name) Then
                 _ms.Position = _namePointers(name)
+                Dim oldPointer As Integer = _namePointers(name)
 
                 If value Is Nothing Then
                     _wr.Write(CByte(ValueTypes.NULL))
@@ -1262,10 +1314,13 @@ Public Class DataObject
                 Dim TargetType As Type = value.GetType
                 Select Case TargetType.FullName
                     Case GetType(String).FullName
-                        If CStr(value).Length > _rdr.ReadString.Length Then
+                        _rdr.ReadByte()
+                        If Encoding.UTF8.GetByteCount(CStr(value)) > Encoding.UTF8.GetByteCount(_rdr.ReadString) Then
                             If Not _isFixedSizeStream Then
                                 _ms.Position = _ms.Length
                                 _namePointers(name) = CInt(_ms.Position)
+                            Else
+                                Throw New InvalidOperationException(String.Format("The new value of '{0}' is larger than the space available in the fixed-size buffer.", name))
                             End If
 
                         Else
@@ -1606,18 +1661,26 @@ Public Class DataObject
                     Case Else
                         'Support for serial objects
 
-                        Dim converter As TypeConverter = TargetType.GetCustomAttributes(False).OfType(Of TypeConverter)?.FirstOrDefault
+                        Dim converter As TypeConverter = If(TargetType.IsDefined(GetType(TypeConverterAttribute), True), TypeDescriptor.GetConverter(TargetType), Nothing)
                         If converter IsNot Nothing Then
                             If converter.CanConvertFrom(GetType(String)) AndAlso
                                 converter.CanConvertTo(GetType(String)) Then
-                                Dim fmt As String = CStr(converter.ConvertFrom(value))
-                                _wr.Write(TargetType.AssemblyQualifiedName)
+                                Dim fmt As String = CStr(converter.ConvertTo(value, GetType(String)))
+                                If _rdr.ReadByte <> ValueTypes.SerialString OrElse _rdr.ReadString <> TargetType.AssemblyQualifiedName OrElse Encoding.UTF8.GetByteCount(fmt) > Encoding.UTF8.GetByteCount(_rdr.ReadString) Then
+                                    If _isFixedSizeStream Then Throw New InvalidOperationException(String.Format("The new value of '{0}' is larger than the space available in the fixed-size buffer.", name))
+                                    _ms.Position = _ms.Length
+                                    _namePointers(name) = CInt(_ms.Position)
+                                Else
+                                    _ms.Position = _namePointers(name)
+                                End If
                                 _wr.Write(CByte(ValueTypes.SerialString))
+                                _wr.Write(TargetType.AssemblyQualifiedName)
                                 _wr.Write(fmt)
 
                             End If
                         End If
                 End Select
+                If _namePointers(name) <> oldPointer Then WriteHeaderPointer(name, _namePointers(name))
 
 
             Else
