@@ -527,7 +527,8 @@ Partial Public Class DataStore(Of ObjectType)
         While lastID = Now.Ticks
             Thread.CurrentThread.Join(0)
         End While
-        lastID = Now.Ticks
+        Dim ticks = Now.Ticks
+        lastID = If(ticks > lastID, ticks, lastID + 1)
         Return lastID
     End Function
 
@@ -590,6 +591,7 @@ Partial Public Class DataStore(Of ObjectType)
         ' if a later batch throws.
         Try
             While objCount < totalObjCount
+                Dim batchIDs As New List(Of Long)
                 Using t = StorageGroup.CN.BeginTransaction(IsolationLevel.ReadCommitted)
                     Try
                         Using cm As SQLiteCommand = StorageGroup.CN.CreateCommand
@@ -599,9 +601,10 @@ Partial Public Class DataStore(Of ObjectType)
                             cm.Parameters.Add(New SQLiteParameter("value", New Byte() {}))
                             cm.Parameters.Add(New SQLiteParameter("id", CLng(0)))
                             cm.Parameters.Add(New SQLiteParameter("state", CLng(0)))
-                            For Each obj In objs.Skip(skipObjCount).Take(bulkInsertBatchSize)
+                            For Each obj In objs.Skip(skipObjCount).Take(CInt(Math.Min(bulkInsertBatchSize, totalObjCount - objCount)))
                                 objCount += 1
                                 Dim id = GetID()
+                                batchIDs.Add(id)
 
                                 ' The cache entry is written before the row is inserted.
                                 _objectCache(id) = obj
@@ -633,6 +636,9 @@ Partial Public Class DataStore(Of ObjectType)
                         End Using
                     Catch ex As Exception
                         t.Rollback()
+                        For Each batchID In batchIDs
+                            _objectCache.Remove(batchID)
+                        Next
                         rollback = True
                         Throw
                     Finally
@@ -640,6 +646,7 @@ Partial Public Class DataStore(Of ObjectType)
                     End Try
                 End Using
 
+                If batchIDs.Count = 0 Then Exit While
                 skipObjCount += bulkInsertBatchSize
                 If cancelTransaction Then Exit While
             End While
@@ -944,7 +951,7 @@ Partial Public Class DataStore(Of ObjectType)
     End Function
 
     Public Function IDataStore_Update(items As IEnumerable(Of (Long, Object)), Optional ObjectState As Long = -1, Optional batchUpdateSize As Byte = 20, Optional ObjectStateOperator As StateOperators = StateOperators.SetValue) As Long Implements IDataStore.Update
-        Return Update(CType(items, IEnumerable(Of (Long, ObjectType))), ObjectState, batchUpdateSize, ObjectStateOperator)
+        Return Update(items.Select(Of (Long, ObjectType))(Function(__) (__.Item1, CType(__.Item2, ObjectType))), ObjectState, batchUpdateSize, ObjectStateOperator)
     End Function
 
     Private Iterator Function IDataStore_ItemRangeByIndex(ByVal zeroBasedStartIndex As Integer, ByVal returnCount As Integer) As IEnumerable(Of (Long, Object, Long)) Implements IDataStore.ItemRangeByIndex
