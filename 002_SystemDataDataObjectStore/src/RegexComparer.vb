@@ -45,6 +45,7 @@ Friend Class RegexComparer
         End With
     End Sub
     Public Overrides Function Invoke(args() As Object) As Object
+        Dim rx As Regex
         SyncLock _rxLocker
             ' The pattern text is the cache key, so each distinct pattern is compiled once. Reuse
             ' refreshes its timestamp and keeps it from expiring.
@@ -53,7 +54,8 @@ Friend Class RegexComparer
             Else
                 _rxCache(args(1)).TS = Now
             End If
+            rx = _rxCache(args(1)).RX
         End SyncLock
-        Return _rxCache(args(1)).RX.IsMatch(Convert.ToString(args(0)))
+        Return rx.IsMatch(Convert.ToString(args(0)))
     End Function
 End Class
