@@ -47,6 +47,7 @@ Friend Class RegexGet
         End With
     End Sub
     Public Overrides Function Invoke(args() As Object) As Object
+        Dim rx As Regex
         SyncLock _rxLocker
             ' Reuse refreshes the timestamp so patterns in active use stay cached.
             If Not _rxCache.ContainsKey(args(1)) Then
@@ -54,7 +55,8 @@ Friend Class RegexGet
             Else
                 _rxCache(args(1)).TS = Now
             End If
+            rx = _rxCache(args(1)).RX
         End SyncLock
-        Return _rxCache(args(1)).RX.Match(Convert.ToString(args(0))).Value
+        Return rx.Match(Convert.ToString(args(0))).Value
     End Function
 End Class
