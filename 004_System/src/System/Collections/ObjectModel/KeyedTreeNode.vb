@@ -118,15 +118,24 @@ Namespace System.Collections.ObjectModel
         ''' </summary>
         Public Function FindNodesByPropValue(propValue As Object) As KeyedTreeNode(Of TKey, TValue)()
             Dim rv As New List(Of KeyedTreeNode(Of TKey, TValue))
-            If PropertyCollection.Values.Any(Function(__) __ = propValue OrElse __ Is propValue) Then rv.Add(Me)
-            NodeProcessor(Sub(i, n, ByRef c) If n.PropertyCollection.Values.Any(Function(__) __ = propValue OrElse __ Is propValue) Then rv.Add(n))
+            If PropertyCollection.Values.Any(Function(__) PropValueMatches(__, propValue)) Then rv.Add(Me)
+            NodeProcessor(Sub(i, n, ByRef c) If n.PropertyCollection.Values.Any(Function(__) PropValueMatches(__, propValue)) Then rv.Add(n))
             Return rv.ToArray
+        End Function
+
+        Private Shared Function PropValueMatches(a As Object, b As Object) As Boolean
+            If a Is b Then Return True
+            Try
+                Return a = b
+            Catch ex As InvalidCastException
+                Return False
+            End Try
         End Function
 
         Public Function FindNodesByPropName(propName As String) As KeyedTreeNode(Of TKey, TValue)()
             Dim rv As New List(Of KeyedTreeNode(Of TKey, TValue))
-            If PropertyCollection.Keys.Any(Function(__) __ = propName) Then rv.Add(Me)
-            NodeProcessor(Sub(i, n, ByRef c) If n.PropertyCollection.Keys.Any(Function(__) __ = propName) Then rv.Add(n))
+            If PropertyCollection.Keys.Any(Function(__) String.Equals(__, propName, StringComparison.OrdinalIgnoreCase)) Then rv.Add(Me)
+            NodeProcessor(Sub(i, n, ByRef c) If n.PropertyCollection.Keys.Any(Function(__) String.Equals(__, propName, StringComparison.OrdinalIgnoreCase)) Then rv.Add(n))
             Return rv.ToArray
         End Function
 
@@ -138,11 +147,11 @@ Namespace System.Collections.ObjectModel
             Dim list As New List(Of KeyedTreeNode(Of TKey, TValue))
             If IncludeSubtree Then
                 For Each child In IterateNodes()
-                    If child.Value.Equals(nodeValue) Then list.Add(child)
+                    If Object.Equals(child.Value, nodeValue) Then list.Add(child)
                 Next
             Else
                 For Each child In _children.Values
-                    If child.Value.Equals(nodeValue) Then list.Add(child)
+                    If Object.Equals(child.Value, nodeValue) Then list.Add(child)
                 Next
             End If
 
@@ -224,6 +233,7 @@ Namespace System.Collections.ObjectModel
                 delg.Invoke(child.ID, child, Cancel)
                 If Cancel Then Return
                 NodeEnumerator(child, delg, Cancel)
+                If Cancel Then Return
             Next
         End Sub
 
@@ -261,13 +271,23 @@ Namespace System.Collections.ObjectModel
         End Property
 
         Public Sub AddNode(value As KeyedTreeNode(Of TKey, TValue))
+            DetachChild(value.ID)
             value._parent = Me
             _children(value.ID) = value
             _index.Add(value)
         End Sub
 
+        Private Sub DetachChild(key As TKey)
+            Dim old As KeyedTreeNode(Of TKey, TValue) = Nothing
+            If _children.TryGetValue(key, old) Then
+                _index.Remove(old)
+                old._parent = Nothing
+            End If
+        End Sub
+
         Public Function AddNode(key As TKey, value As TValue) As KeyedTreeNode(Of TKey, TValue)
             Dim node As New KeyedTreeNode(Of TKey, TValue)(key, value)
+            DetachChild(node.ID)
             node._parent = Me
             _children(node.ID) = node
             _index.Add(node)
@@ -386,6 +406,7 @@ Namespace System.Collections.ObjectModel
                 ' at itself.
                 node._parent = Nothing
                 _children.Remove(key)
+                Return node
             End If
         End Function
 
