@@ -67,7 +67,7 @@ Friend Class ProxyHostUI
             RaiseEvent PromptUserChoice(caption, message, choices, defaultChoice, result)
             Return result
         Else
-            ' Choices are numbered from 0, so the number typed matches the choice index, e.g. "0 =
+            ' Choices are numbered from 0, so the number listed matches the choice index, e.g. "0 =
             ' Yes", "1 = No".
             Dim curChoice = 0
             Dim optionString = ""
@@ -76,7 +76,8 @@ Friend Class ProxyHostUI
                 optionString = optionString & curChoice & " = " & choice.Label & vbTab & vbTab & choice.HelpMessage & vbNewLine
                 curChoice += 1
             Next
-            Return InputBox(message & vbNewLine & optionString, "Choose", Constants.vbDefault)
+            Trace.TraceError("A powershell command was issued that requires a choice from a user.  The current PSHost is set as non-interactive.  The prompt details are: " & vbNewLine & message & vbNewLine & optionString)
+            Throw New PSNotImplementedException("The 'PromptForChoice' method is not implemented in this PowershellHost")
         End If
 
     End Function
