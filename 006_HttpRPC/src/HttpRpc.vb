@@ -109,19 +109,19 @@ Public Class HttpRpc
 
     Private Sub CheckExpiredAuthTokens()
         While Not _quitRequested
-            For Each callerGroup In _connectionTokens.Values
-                Dim expired = callerGroup.Where(Function(__)
-                                                    Return DateTime.Now.Subtract(__.Value).TotalSeconds > _authTokenExpireAfterS
-                                                End Function)
-                If expired.Count = 0 Then Continue For
-
-                SyncLock _connectionTokens
-                    For Each expiredToken In expired.ToArray()
-                        callerGroup.Remove(expiredToken.Key)
-                    Next
-                End SyncLock
-            Next
             SyncLock _connectionTokens
+                For Each callerGroup In _connectionTokens.Values
+                    Dim expired = callerGroup.Where(Function(__)
+                                                        Return DateTime.Now.Subtract(__.Value).TotalSeconds > _authTokenExpireAfterS
+                                                    End Function)
+                    If expired.Count = 0 Then Continue For
+
+                    SyncLock _connectionTokens
+                        For Each expiredToken In expired.ToArray()
+                            callerGroup.Remove(expiredToken.Key)
+                        Next
+                    End SyncLock
+                Next
                 For Each emptyCallerGroup In _connectionTokens.
                     Where(Function(__) __.Value Is Nothing OrElse __.Value.Count = 0).ToArray()
                     _connectionTokens.Remove(emptyCallerGroup.Key)
@@ -138,7 +138,7 @@ Public Class HttpRpc
         Dim context As Net.HttpListenerContext
         Try
             context = _http.EndGetContext(asyncResult)
-        Catch ex As Exception When _quitRequested
+        Catch ex As Exception When _quitRequested OrElse Not _http.IsListening
             Exit Sub
         Catch
             Throw
@@ -186,6 +186,9 @@ Public Class HttpRpc
                 context.Response.ContentType = resp.ContentType
                 context.Response.OutputStream.Close()
             End If
+        Else
+            context.Response.StatusCode = Net.HttpStatusCode.Forbidden
+            context.Response.Close()
         End If
     End Sub
     Private Function ProcessRequest(caller As Net.IPAddress, request As Uri, query As Collections.Specialized.NameValueCollection, requestHeaders As Collections.Specialized.NameValueCollection, responseHeaders As Collections.Specialized.NameValueCollection, data As IO.MemoryStream, ByRef result As Net.HttpStatusCode) As ProcessRequestReturn
@@ -212,11 +215,16 @@ Public Class HttpRpc
                 result = Net.HttpStatusCode.Unauthorized
             Else
                 Dim accept As Boolean, ex As Exception = Nothing
-                OnConnectionRequest(Single.Parse(query("utcOffset")), caller, authID, accept, ex)
+                Dim utcOffset As Single
+                If Not Single.TryParse(query("utcOffset"), utcOffset) Then
+                    result = Net.HttpStatusCode.BadRequest
+                    Return New ProcessRequestReturn(resultingContentType, Nothing)
+                End If
+                OnConnectionRequest(utcOffset, caller, authID, accept, ex)
                 If accept Then
-                    If Not _connectionTokens.ContainsKey(caller) OrElse _connectionTokens(caller) Is Nothing Then _connectionTokens(caller) = New Dictionary(Of String, Date)(StringComparer.OrdinalIgnoreCase)
                     Dim authToken = Guid.NewGuid().ToString()
                     SyncLock _connectionTokens
+                        If Not _connectionTokens.ContainsKey(caller) OrElse _connectionTokens(caller) Is Nothing Then _connectionTokens(caller) = New Dictionary(Of String, Date)(StringComparer.OrdinalIgnoreCase)
                         _connectionTokens(caller)(authToken) = Date.Now
                     End SyncLock
                     responseHeaders.Add("X-AuthToken", authToken)
@@ -271,8 +279,9 @@ Public Class HttpRpc
                     ' Special case.
                     result = Net.HttpStatusCode.OK
                 Else
-                    Dim accept As Boolean, ex As Exception = Nothing
-                    OnDoActionRequest(Single.Parse(query("utcOffset")), objectName, arguments, accept, ex)
+                    Dim accept As Boolean, ex As Exception = Nothing, utcOffset As Single
+                    ' Without a readable utcOffset the request is not accepted: BadRequest.
+                    If Single.TryParse(query("utcOffset"), utcOffset) Then OnDoActionRequest(utcOffset, objectName, arguments, accept, ex)
                     If accept Then
                         result = Net.HttpStatusCode.OK
                     Else
@@ -291,8 +300,8 @@ Public Class HttpRpc
                     resultStream.Write(BitConverter.GetBytes(Date.Now.Ticks), 0, 8)
                     result = Net.HttpStatusCode.OK
                 Else
-                    Dim accept As Boolean, ex As Exception = Nothing, returnObject As Object = Nothing
-                    OnGetDataRequest(Single.Parse(query("utcOffset")), objectName, arguments, accept, ex, returnObject)
+                    Dim accept As Boolean, ex As Exception = Nothing, returnObject As Object = Nothing, utcOffset As Single
+                    If Single.TryParse(query("utcOffset"), utcOffset) Then OnGetDataRequest(utcOffset, objectName, arguments, accept, ex, returnObject)
                     If accept Then
                         result = Net.HttpStatusCode.OK
                         If returnObject IsNot Nothing Then
@@ -311,9 +320,9 @@ Public Class HttpRpc
                     End If
                 End If
             ElseIf request.AbsolutePath.Equals(_baseURL & "/set", StringComparison.OrdinalIgnoreCase) Then
-                Dim accept As Boolean, ex As Exception = Nothing, objectToSet As Object = Nothing
+                Dim accept As Boolean, ex As Exception = Nothing, objectToSet As Object = Nothing, utcOffset As Single
                 If passedObjects IsNot Nothing AndAlso passedObjects.Length > 1 Then objectToSet = passedObjects(1)
-                OnSetDataRequest(Single.Parse(query("utcOffset")), objectName, arguments, objectToSet, accept, ex)
+                If Single.TryParse(query("utcOffset"), utcOffset) Then OnSetDataRequest(utcOffset, objectName, arguments, objectToSet, accept, ex)
                 If accept Then
                     result = Net.HttpStatusCode.OK
                 Else
@@ -446,7 +455,7 @@ Public Class HttpRpc
 
     Public ReadOnly Property LastException As RpcException
         Get
-            Return _exceptions(0)
+            Return If(_exceptions.Count > 0, _exceptions(0), Nothing)
         End Get
     End Property
     Default Public ReadOnly Property LastExceptions(count As Byte) As RpcException()
@@ -464,6 +473,7 @@ Public Class HttpRpc
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                _quitRequested = True
                 Me.[Stop]()
                 SyncLock lockerCheckExpiredAuthTokensDelay
                     Threading.Monitor.Pulse(lockerCheckExpiredAuthTokensDelay)
@@ -474,7 +484,6 @@ Public Class HttpRpc
 
                 End Try
 
-                _quitRequested = True
             End If
         End If
         Me.disposedValue = True
