@@ -84,6 +84,7 @@ Public Class ActiveDirectory
 
         ' The bitwise-AND matching rule selects DSA objects whose options attribute has bit 1
         ' set, which marks a global catalog.
+        Try
         Using src As DirectorySearcher = Common.CreateDirectorySearcher(False, configcontainer, SearchScope.Subtree, "(&(objectCategory=nTDSDSA)(options:1.2.840.113556.1.4.803:=1))", New String() {})
             Using res As SearchResultCollection = src.FindAll()
 
@@ -136,6 +137,9 @@ Public Class ActiveDirectory
                 Next
             End Using
         End Using
+        Finally
+            rk.Close()
+        End Try
         ' With no matches the upper bound is -1, which yields an empty array, not Nothing.
         Dim results(gcHash.Count - 1) As DirectoryEntry
         gcHash.Values.CopyTo(results, 0)
@@ -179,6 +183,7 @@ Public Class ActiveDirectory
         ' is bound to that container on the same server with the same credentials.
         Dim configContainerDN As String = Common.GetStringProp(rootDSE, "ConfigurationNamingContext", vbCr)
         Try
+            rootDSE.Close()
             rootDSE = New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/" & configContainerDN, usr, cred.Password, authtype)
             Return GetGCsInDomain(SortSameSiteAtTopOfList, rootDSE)
         Finally
@@ -292,6 +297,7 @@ Public Class ActiveDirectory
         Dim rootDSE As New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/RootDSE", usr, cred.Password, authtype)
         Dim configContainerDN As String = Common.GetStringProp(rootDSE, "ConfigurationNamingContext", vbCr)
         Try
+            rootDSE.Dispose()
             rootDSE = New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/" & configContainerDN, usr, cred.Password, authtype)
             Return GetFirstGCInDomain(rootDSE, SortSameSiteGCsToTop, FailedGCs)
         Finally
@@ -395,6 +401,7 @@ Public Class ActiveDirectory
 
         Dim configcontainer As DirectoryEntry = Common.GetConfigContainer(Entry, "")
 
+        Try
         Using src As DirectorySearcher = Common.CreateDirectorySearcher(False, configcontainer, SearchScope.Subtree, "(&(objectCategory=nTDSDSA)(!objectClass=nTDSDSARO))", New String() {})
             Using res As SearchResultCollection = src.FindAll()
 
@@ -430,6 +437,9 @@ Public Class ActiveDirectory
                 Next
             End Using
         End Using
+        Finally
+            rk.Close()
+        End Try
         Dim results(dcHash.Count - 1) As DirectoryEntry
         dcHash.Values.CopyTo(results, 0)
         Return results
@@ -464,6 +474,7 @@ Public Class ActiveDirectory
         Dim rootDSE As New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/RootDSE", usr, cred.Password, authtype)
         Dim configContainerDN As String = Common.GetStringProp(rootDSE, "ConfigurationNamingContext", vbCr)
         Try
+            rootDSE.Close()
             rootDSE = New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/" & configContainerDN, usr, cred.Password, authtype)
             Return GetAllGCs(rootDSE)
         Finally
@@ -541,6 +552,7 @@ Public Class ActiveDirectory
         Dim rootDSE As New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/RootDSE", usr, cred.Password, authtype)
         Dim configContainerDN As String = Common.GetStringProp(rootDSE, "ConfigurationNamingContext", vbCr)
         Try
+            rootDSE.Dispose()
             rootDSE = New DirectoryEntry("LDAP://" & DomainControlerName & ":" & port & "/" & configContainerDN, usr, cred.Password, authtype)
             Return GetFirstGCInForest(rootDSE, FailedGCs)
         Finally
