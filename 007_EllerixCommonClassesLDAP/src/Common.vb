@@ -973,7 +973,7 @@ Public Class Common
 
         ' rootPath is appended as given, so it must already start with "/".
         Dim DE As New DirectoryEntry("LDAP://" & Server & rootPath)
-        If Not (CInt(GetStringProp(DE, "defaultnamingcontext").StartsWith("o=", StringComparison.OrdinalIgnoreCase)) < 0) Then
+        If GetStringProp(DE, "defaultnamingcontext").StartsWith("o=", StringComparison.OrdinalIgnoreCase) Then
         Else
             DE.AuthenticationType = DE.AuthenticationType Or AuthenticationTypes.Secure
         End If
@@ -1030,7 +1030,7 @@ Public Class Common
         Dim DE As New DirectoryEntry("LDAP://" & Server & "/RootDSE")
         Dim DefaultNCString As String = GetStringProp(DE, "defaultnamingcontext")
 
-        If Not (CInt(DefaultNCString.StartsWith("o=", StringComparison.OrdinalIgnoreCase)) < 0) Then
+        If DefaultNCString.StartsWith("o=", StringComparison.OrdinalIgnoreCase) Then
         Else
             DE.AuthenticationType = DE.AuthenticationType Or AuthenticationTypes.Secure
         End If
@@ -1072,8 +1072,9 @@ Public Class Common
 
     Public Shared Function GetConfigContainer(ByVal entry As DirectoryEntry, Optional ByVal subPath As String = "") As DirectoryEntry
         Dim RetContainer As DirectoryEntry = Nothing
+        Dim rootEntries = GetRootEntries(entry)
 
-        For Each de In GetRootEntries(entry)
+        For Each de In rootEntries
             If de.SchemaClassName.Equals("configuration", System.StringComparison.OrdinalIgnoreCase) Then
                 If Not String.IsNullOrEmpty(subPath) Then
                     ' For example, subPath "cn=Sites" under "CN=Configuration,DC=x,DC=y" gives
@@ -1088,6 +1089,10 @@ Public Class Common
             Else
                 de.Close()
             End If
+        Next
+
+        For Each de In rootEntries
+            If de IsNot RetContainer Then de.Close()
         Next
 
         ' Nothing is returned when no naming context has the configuration schema class.
@@ -1208,7 +1213,7 @@ Public Class Common
     Public Shared Function GetRootEntries(ByVal entry As DirectoryEntry) As DirectoryEntry()
         Dim DE As DirectoryEntry = CloneDirEntry(entry, "/RootDSE")
         Dim defaultNCStr As String = GetStringProp(DE, "defaultnamingcontext")
-        If Not (CInt(defaultNCStr.StartsWith("o=", StringComparison.OrdinalIgnoreCase)) < 0) Then
+        If defaultNCStr.StartsWith("o=", StringComparison.OrdinalIgnoreCase) Then
         Else
             DE.AuthenticationType = DE.AuthenticationType Or AuthenticationTypes.Secure
         End If
@@ -1362,7 +1367,7 @@ Public Class Common
                 ' This adds servers that host only public folder databases, under the same
                 ' ServerDN key.
                 If Not Me._servers.ContainsKey(pfDb.ServerDN) Then
-                    Me._servers(pfDb.ServerDN) = New ExchangeServer(CloneDirEntry(Me._exchContainer, pfDb.ServerDN), Me._mbxDatabases, Me._pfDatabases.ToArray())
+                    Me._servers(pfDb.ServerDN) = New ExchangeServer(CloneDirEntry(Me._exchContainer, pfDb.ServerDN), Me._mbxDatabases, Me._pfDatabases.Where(Function(db) db.ServerDN.Equals(pfDb.ServerDN, StringComparison.OrdinalIgnoreCase)).ToArray())
                 End If
             Next
         End Sub
@@ -1408,14 +1413,13 @@ Public Class Common
                                          "objectClass", "msExchOwningServer")
                     Using SRC = DS.FindAll()
                         For Each SR As SearchResult In SRC
-                            ' Here only the first value of objectClass is compared, and it must
-                            ' match exactly. The outer constructor instead tests the end of the
-                            ' joined values.
-                            If SR.Properties("objectClass")(0).ToString.Equals("msExchPrivateMDB", StringComparison.OrdinalIgnoreCase) Then
+                            ' As in the outer constructor, the end of the joined objectClass
+                            ' values is tested.
+                            If GetSRStringProp(SR, "objectClass").EndsWith("msExchPrivateMDB", StringComparison.OrdinalIgnoreCase) Then
                                 If GetSRStringProp(SR, "msExchOwningServer").Equals(serverDN, StringComparison.OrdinalIgnoreCase) Then
                                     mbxDBS.Add(New ExchangeMailboxDatabase(SR.GetDirectoryEntry()))
                                 End If
-                            ElseIf SR.Properties("objectClass")(0).ToString.Equals("msExchPublicMDB", StringComparison.OrdinalIgnoreCase) Then
+                            ElseIf GetSRStringProp(SR, "objectClass").EndsWith("msExchPublicMDB", StringComparison.OrdinalIgnoreCase) Then
                                 If GetSRStringProp(SR, "msExchOwningServer").Equals(serverDN, StringComparison.OrdinalIgnoreCase) Then
                                     pfDBs.Add(New ExchangePublicFolderDatabase(SR.GetDirectoryEntry()))
                                 End If
@@ -1574,7 +1578,7 @@ Public Class Common
                     ' The list is loaded once and then reused. When a database has no mailboxes
                     ' the list stays empty, so every access queries the directory again.
                     If Me._mailboxes.Count = 0 Then
-                        Dim mbxDNs() = GetStringArray(Me.Entry, "homeMentryBL;range=0-1000")
+                        Dim mbxDNs() = GetStringArray(Me.Entry, "homeMDBBL;range=0-999")
                         For Each mbxDN In mbxDNs
                             Me._mailboxes.Add(New ExchangeMailbox(Me.Entry, mbxDN))
                         Next
@@ -1582,7 +1586,7 @@ Public Class Common
                         ' Paging continues only while the last request returned exactly 1000
                         ' values.
                         While mbxDNs.Length = 1000
-                            mbxDNs = GetStringArray(Me.Entry, "homeMentryBL;range=" & mbxDNs.Length & "-" & (mbxDNs.Length + 1000))
+                            mbxDNs = GetStringArray(Me.Entry, "homeMDBBL;range=" & Me._mailboxes.Count & "-" & (Me._mailboxes.Count + 999))
                             For Each mbxDN In mbxDNs
                                 Me._mailboxes.Add(New ExchangeMailbox(Me.Entry, mbxDN))
                             Next
@@ -1834,8 +1838,9 @@ Public Class Common
             If server <> "" Then
                 ADSPrefix = ADSPrefix & server
                 If port <> "" Then
-                    ADSPrefix = ADSPrefix & ":" & port & "/"
+                    ADSPrefix = ADSPrefix & ":" & port
                 End If
+                ADSPrefix = ADSPrefix & "/"
             End If
         End If
 
@@ -2159,7 +2164,8 @@ Public Class Common
             ' The open-ended range reads from the current low value to the last value of the
             ' attribute.
             rangeValue = String.Format("{0};range={1}-*", propertyName, low)
-            Dim starCollection As PropertyValueCollection = entry.Properties(rangeValue)
+            entry.RefreshCache(New String() {rangeValue})
+            Dim starCollection As PropertyValueCollection = entry.Properties(propertyName)
             For Each addr In starCollection
                 Yield If(addr Is Nothing, Nothing, addr.ToString())
             Next
