@@ -127,6 +127,7 @@ Public Class ScriptEvent
                     MsgBox("Pasted")
                 Catch ex As Exception
                     Dim mex = ex
+                    MsgBox("Error pasting variables: " & ex.Message)
                 End Try
             End If
         End Set
@@ -182,12 +183,13 @@ Public Class ScriptEvent
                 End If
             Next
             If Syncs.Count Then
+                RunCompleted = False
                 Dim t As New Thread(New ThreadStart(Sub()
                                                         RunCompleted = False
                                                         _runStartEvent.WaitOne()
                                                         Executor.RunScript(Me)
-                                                        SyncEventEnd.Set()
                                                         RunCompleted = True
+                                                        SyncEventEnd.Set()
                                                     End Sub))
                 t.Name = "ScriptEvent.ScriptRunner"
                 t.IsBackground = True
@@ -202,8 +204,8 @@ Public Class ScriptEvent
                         If meth IsNot Nothing Then
                             Dim ret = meth.Invoke(ThreadCallRouter.Marshaller.MarshalledObject, ThreadCallRouter.Marshaller.MethodParams)
                             ThreadCallRouter.Marshaller.ReturnObject = ret
-                            CType(ThreadCallRouter.Marshaller.MarshalledObject, ThreadCallRouter).SyncEventIn.Set()
                         End If
+                        CType(ThreadCallRouter.Marshaller.MarshalledObject, ThreadCallRouter).SyncEventIn.Set()
                     End If
                 Loop
             Else
@@ -273,7 +275,7 @@ Public Class ScriptEvent
                                                     Dim vars = CType(AppDomain.CurrentDomain.GetData("Copy.Variables.ScriptEvent"), ScriptVariableCollection)
                                                     If vars IsNot Nothing Then
                                                         For Each v As ScriptVariable In vars
-                                                            Component.AppVariables.Add(v)
+                                                            Component.AppVariables.Add(CType(v.Clone, ScriptVariable))
                                                         Next
                                                     End If
                                                 End Sub)
@@ -287,6 +289,7 @@ Public Class ScriptEvent
             roth.AppVariables.Add(CType(var.Clone, ScriptVariable))
         Next
         roth.EventDescription = EventDescription
+        roth.EventEnabled = EventEnabled
         roth.EventName = EventName
         roth.EventScript = EventScript
         roth.EventTrigger = EventTrigger
@@ -301,9 +304,9 @@ Public Class ScriptEvent
     ''' </summary>
     Public Function ToBytes() As Byte()
         Using sw = New BinaryWriter(New MemoryStream)
-            sw.Write(EventID)
-            sw.Write(EventName)
-            sw.Write(EventDescription)
+            sw.Write(If(EventID, ""))
+            sw.Write(If(EventName, ""))
+            sw.Write(If(EventDescription, ""))
             If EventEnabled.HasValue Then
                 sw.Write(EventEnabled.Value.ToString)
             Else
@@ -315,8 +318,8 @@ Public Class ScriptEvent
             sw.Write(EventScript)
             sw.Write(AppVariables.Count)
             For Each avar As ScriptVariable In AppVariables
-                sw.Write(avar.Name)
-                sw.Write(avar.Description)
+                sw.Write(If(avar.Name, ""))
+                sw.Write(If(avar.Description, ""))
                 If avar.VariableType Is Nothing Then
                     sw.Write("Nothing")
                 Else
