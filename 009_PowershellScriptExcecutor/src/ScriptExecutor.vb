@@ -93,12 +93,12 @@ Public Class ScriptExecutor
                             Dim scre As ScriptEvent = ScriptEvent.FromBytes(decrypted.Bytes)
                             RET(scre.EventID) = scre
                         Catch ex As Exception
-
+                            Throw New InvalidDataException("Script entry " & i & " in " & sourcefile & " could not be loaded.", ex)
                         End Try
                     Next
                 End Using
             Catch ex As Exception
-
+                Throw
             End Try
         End If
 
