@@ -8,7 +8,7 @@ Public Class ScriptVariableCollection
         Get
             ' Returns Nothing when no name matches; if names differ only by case, the earliest
             ' item wins.
-            Return Me.FirstOrDefault(Function(__) __.Name.Equals(name, StringComparison.OrdinalIgnoreCase))
+            Return Me.FirstOrDefault(Function(__) String.Equals(__.Name, name, StringComparison.OrdinalIgnoreCase))
         End Get
     End Property
 
