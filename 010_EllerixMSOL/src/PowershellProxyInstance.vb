@@ -383,8 +383,8 @@ Partial Public Class PowershellProxyInstance
                 Throw New ProxyException($"Failed to call script: [{ret.Code:d}] {ret.Code.ToString}{vbNewLine}Script was: {script}")
             End If
         End If
-        ret = _proxy.RemoveVariable(_exchSessionID, collName)
 CleanUp:
+        ret = _proxy.RemoveVariable(_exchSessionID, collName)
     End Sub
     Public Sub CloseDownProxy() Implements ImsOnLineProxy.CloseDownProxy
         _proxy.DisconnectFromProxy()
@@ -430,10 +430,10 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
        $newLics = @()
        foreach($i in $lics){{
             if($i.SkuID -eq $lic.SkuID){{
-                $newLic = @{{SkuID = $i.SkuID; DisabledPlans = $i.servicePlans | where{{$_.ProvisioningStatus -eq 'Disabled' -and $_.ServicePlanName -notmatch '^exchange(?:.(?!archive|foundation|analytics))+$'}} }}
+                $newLic = @{{SkuID = $i.SkuID; DisabledPlans = $i.servicePlans | where{{$_.ProvisioningStatus -eq 'Disabled' -and $_.ServicePlanName -notmatch '^exchange(?:.(?!archive|foundation|analytics))+$'}} | select -ExpandProperty ServicePlanId }}
             }}
             else{{
-                $newlic = @{{SkuID = $i.SkuID; DisabledPlans = $i.servicePlans | where{{$_.ProvisioningStatus -eq 'Disabled' }}  }}
+                $newlic = @{{SkuID = $i.SkuID; DisabledPlans = $i.servicePlans | where{{$_.ProvisioningStatus -eq 'Disabled' }} | select -ExpandProperty ServicePlanId }}
             }}
             if(!$newLic.DisabledPlans){{ $newLic.Remove('DisabledPlans')}}
             $newLics += $newLic
@@ -461,7 +461,7 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
         End If
         ' The display name is matched by prefix. ConsistencyLevel eventual and a count variable
         ' are the Graph options for advanced directory queries.
-        Dim TestScript = $" get-mguser -filter 'startswith(displayname, ''{SearchString.EscapePSSingleQuotes()}'')' -ConsistencyLevel eventual -CountVariable $count -property {mgUserProps}"
+        Dim TestScript = $" get-mguser -filter 'startswith(displayname, ''{SearchString.Replace("'", "''").EscapePSSingleQuotes()}'')' -ConsistencyLevel eventual -CountVariable $count -property {mgUserProps}"
         Dim ret = _proxy.CallMSOLPowershellScript(_msolSessionID, TestScript, mgUserProps.Split(","c))
         CheckReturnForErrors(ret, TestScript)
         ' A single result may come back either as one complex object or as a one-item collection;
@@ -823,7 +823,7 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
             script.Append(" -PasswordPolicies 'DisablePasswordExpiration,DisableStrongPassword'")
         End If
         If Not AlternateEmailAddresses Is Nothing AndAlso AlternateEmailAddresses.Length <> 0 Then
-            script.Append($" -OtherMails '{String.Join("','", AlternateEmailAddresses).EscapePSSingleQuotes()}'")
+            script.Append($" -OtherMails '{String.Join("','", AlternateEmailAddresses.Select(Function(a) If(a, String.Empty).EscapePSSingleQuotes()))}'")
         End If
         script.Append(" -UserPrincipalName '" & UPN.EscapePSSingleQuotes() & "'")
         script.Append(" -DisplayName '" & DisplayName.EscapePSSingleQuotes() & "'")
