@@ -88,9 +88,8 @@ Public Class CoreType
     End Operator
 
     Public Shared Narrowing Operator CType(var As CoreType) As ULong
-        ' Passing through Long first means the value must fit in Long. A negative result then
-        ' fails the unsigned conversion.
-        Return CULng(CLng(var.Value))
+        ' The value must fit in ULong. A negative value fails the unsigned conversion.
+        Return CULng(var.Value)
     End Operator
 
     Public Shared Narrowing Operator CType(var As CoreType) As Short
@@ -339,7 +338,7 @@ Public Class SimplifiedException
                 ' A PowerShell ErrorRecord is flattened into keys with a fixed "ErrorRecord."
                 ' prefix. If a type has several such properties, the later one overwrites the
                 ' earlier one's entries.
-                If prop.PropertyType Is GetType(ErrorRecord) Then
+                If prop.PropertyType Is GetType(ErrorRecord) AndAlso prop.GetValue(ex) IsNot Nothing Then
                     With CType(prop.GetValue(ex), ErrorRecord)
                         simplifiedEx.AdditionalProperties.Item(prop.Name) = .ToString
 
