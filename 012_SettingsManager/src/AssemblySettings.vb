@@ -49,16 +49,18 @@ Public Class UserAssemblyProductSettings : Inherits Properties
         Do While stacktrace.GetFrame(i).GetMethod.DeclaringType.Assembly Is GetType(AppSettings).Assembly
             i += 1
         Loop
-        ' Takes frame i + 1, the frame below the first one outside this library. If the stack ends
-        ' there, GetFrame returns Nothing and the next line throws.
-        Dim frm = stacktrace.GetFrame(i + 1)
+        ' Takes frame i, the first one outside this library.
+        Dim frm = stacktrace.GetFrame(i)
         Dim assm = frm.GetMethod.DeclaringType.Assembly
         Return assm
     End Function
 
     Public Sub New(parentSettings As Properties)
-        ' Only the other constructors set assm, assmName and assmVersionInfo.
+        ' Sets assm, assmName and assmVersionInfo from the calling assembly.
         MyBase.New(parentSettings, GetAssmName)
+        assm = GetAssm()
+        assmName = GetAssmName(assm)
+        assmVersionInfo = FileVersionInfo.GetVersionInfo(assm.Location)
     End Sub
 
     Public Sub New(assembly As Assembly)
@@ -160,7 +162,7 @@ Public Class AssemblyProductSettings : Inherits Properties
     End Function
 
     ''' <summary>
-    ''' Skips frames in this library, then takes the frame after the first outside one.
+    ''' Skips frames in this library, then takes the first outside one.
     ''' </summary>
     Private Shared Function GetAssm() As Assembly
         Dim stacktrace As New StackTrace
@@ -168,14 +170,17 @@ Public Class AssemblyProductSettings : Inherits Properties
         Do While stacktrace.GetFrame(i).GetMethod.DeclaringType.Assembly Is GetType(AppSettings).Assembly
             i += 1
         Loop
-        Dim frm = stacktrace.GetFrame(i + 1)
+        Dim frm = stacktrace.GetFrame(i)
         Dim assm = frm.GetMethod.DeclaringType.Assembly
         Return assm
     End Function
 
     Public Sub New(parentSettings As Properties)
-        ' Only the other constructors set assm, assmName and assmVersionInfo.
+        ' Sets assm, assmName and assmVersionInfo from the calling assembly.
         MyBase.New(parentSettings, GetAssmName)
+        assm = GetAssm()
+        assmName = GetAssmName(assm)
+        assmVersionInfo = FileVersionInfo.GetVersionInfo(assm.Location)
     End Sub
 
     Public Sub New(assembly As Assembly)
@@ -278,7 +283,7 @@ Public Class UserAssemblySettings : Inherits Properties
     End Function
 
     ''' <summary>
-    ''' Skips frames in this library, then takes the frame after the first outside one.
+    ''' Skips frames in this library, then takes the first outside one.
     ''' </summary>
     Private Shared Function GetAssm() As Assembly
         Dim stacktrace As New StackTrace
@@ -286,14 +291,17 @@ Public Class UserAssemblySettings : Inherits Properties
         Do While stacktrace.GetFrame(i).GetMethod.DeclaringType.Assembly Is GetType(AppSettings).Assembly
             i += 1
         Loop
-        Dim frm = stacktrace.GetFrame(i + 1)
+        Dim frm = stacktrace.GetFrame(i)
         Dim assm = frm.GetMethod.DeclaringType.Assembly
         Return assm
     End Function
 
     Public Sub New(parentSettings As Properties)
-        ' Only the other constructors set assm, assmName and assmVersionInfo.
+        ' Sets assm, assmName and assmVersionInfo from the calling assembly.
         MyBase.New(parentSettings, GetAssmName)
+        assm = GetAssm()
+        assmName = GetAssmName(assm)
+        assmVersionInfo = FileVersionInfo.GetVersionInfo(assm.Location)
     End Sub
 
     Public Sub New(assembly As Assembly)
@@ -394,7 +402,7 @@ Public Class AssemblySettings : Inherits Properties
     End Function
 
     ''' <summary>
-    ''' Skips frames in this library, then takes the frame after the first outside one.
+    ''' Skips frames in this library, then takes the first outside one.
     ''' </summary>
     Private Shared Function GetAssm() As Assembly
         Dim stacktrace As New StackTrace
@@ -402,14 +410,17 @@ Public Class AssemblySettings : Inherits Properties
         Do While stacktrace.GetFrame(i).GetMethod.DeclaringType.Assembly Is GetType(AppSettings).Assembly
             i += 1
         Loop
-        Dim frm = stacktrace.GetFrame(i + 1)
+        Dim frm = stacktrace.GetFrame(i)
         Dim assm = frm.GetMethod.DeclaringType.Assembly
         Return assm
     End Function
 
     Public Sub New(parentSettings As Properties)
-        ' Only the other constructors set assm, assmName and assmVersionInfo.
+        ' Sets assm, assmName and assmVersionInfo from the calling assembly.
         MyBase.New(parentSettings, GetAssmName)
+        assm = GetAssm()
+        assmName = GetAssmName(assm)
+        assmVersionInfo = FileVersionInfo.GetVersionInfo(assm.Location)
     End Sub
 
     Public Sub New(assembly As Assembly)
