@@ -45,7 +45,7 @@ Public Class CustomSettings : Inherits Properties
         ' The copy comes before the delete, so if copying throws, the old container is still
         ' intact.
         Dim key = _rk.CopySubTree(Parent._rk, newName)
-        Parent.RemoveChild(ContainerName)
+        Parent.RemoveChild(_rk.Name.Substring(_rk.Name.LastIndexOf("\"c) + 1))
         _ContainerName = newName
         ' Repointed so that later reads and writes go to the renamed key.
         _rk = key
