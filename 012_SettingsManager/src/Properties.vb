@@ -117,7 +117,7 @@ Public MustInherit Class Properties
         Get
             If _parent Is Nothing Then
                 Dim path$ = RegPath
-                If Not path.EndsWith("\") Then path &= "\"
+                path = path.Substring(0, path.TrimEnd("\"c).LastIndexOf("\") + 1)
 
                 Dim rk As RegistryKey = Nothing
                 ' RegPath begins with the hive name, and only the current-user and local-machine
@@ -303,6 +303,7 @@ Public MustInherit Class Properties
         ElseIf IsIntrinsicType(value) Then
             'Any type recognized as an "intrinsic type" is just stored into the registry as-is
             SetUSN()
+            If regName.Contains(":") Then _rk.DeleteValue(regName, False)
 
             If value.GetType.IsEnum Then
                 Select Case value.GetType.GetEnumUnderlyingType
@@ -316,7 +317,7 @@ Public MustInherit Class Properties
                 End Select
             End If
 
-            _rk.SetValue(name, value)
+            If TypeOf value Is Long Then _rk.SetValue(name, value, RegistryValueKind.QWord) Else _rk.SetValue(name, value)
             Return
         End If
 
@@ -452,14 +453,17 @@ Public MustInherit Class Properties
                     Case RegistryValueKind.String
                         RK.SetValue(curName, rdr.ReadString)
                     Case RegistryValueKind.ExpandString
+                        RK.SetValue(curName, rdr.ReadString, RegistryValueKind.ExpandString)
                     Case CType(5, RegistryValueKind)
                     Case CType(6, RegistryValueKind)
                 End Select
 
-            ElseIf command = "KEY" AndAlso recurse Then
+            ElseIf command = "KEY" Then
+                If Not recurse Then Exit Sub
                 Dim newRKName As String = rdr.ReadString
                 If SettingsToIgnore IsNot Nothing AndAlso SettingsToIgnore.Any(Function(a) Regex.IsMatch(curDir & "\" & curName, a, RegexOptions.IgnoreCase)) Then
                     'Do not open this key
+                    SkipKeyValues(rdr)
                     Continue Do
                 End If
                 Dim newRK = root.CreateSubKey(newRKName)
@@ -468,6 +472,36 @@ Public MustInherit Class Properties
                 ' carries its path from the exported root, and the key is created under root
                 ' rather than under RK.
                 LoadKey(root, newRK, curDir & "\" & curName, rdr, recurse, SettingsToIgnore)
+            End If
+        Loop
+    End Sub
+
+    Private Sub SkipKeyValues(rdr As BinaryReader)
+        Do Until rdr.BaseStream.Position >= rdr.BaseStream.Length
+            Dim pos = rdr.BaseStream.Position
+            Dim command = rdr.ReadString
+            If command = "USN" Then
+                rdr.ReadInt64()
+            ElseIf command = "VALUE" Then
+                rdr.ReadString()
+                Select Case CType(rdr.ReadInt32, RegistryValueKind)
+                    Case RegistryValueKind.Binary
+                        rdr.ReadBytes(rdr.ReadInt32)
+                    Case RegistryValueKind.MultiString
+                        Dim len = rdr.ReadInt32
+                        For i = 1 To len
+                            rdr.ReadString()
+                        Next
+                    Case RegistryValueKind.DWord
+                        rdr.ReadInt32()
+                    Case RegistryValueKind.QWord
+                        rdr.ReadInt64()
+                    Case RegistryValueKind.String, RegistryValueKind.ExpandString
+                        rdr.ReadString()
+                End Select
+            Else
+                rdr.BaseStream.Position = pos
+                Exit Do
             End If
         Loop
     End Sub
@@ -591,7 +625,7 @@ Public MustInherit Class Properties
             ' changes the registry. Any exception means read-only.
             Try
                 Dim newKey As String = Guid.NewGuid().ToString()
-                _rk.CreateSubKey(newKey, RegistryKeyPermissionCheck.ReadWriteSubTree)
+                _rk.CreateSubKey(newKey, RegistryKeyPermissionCheck.ReadWriteSubTree).Close()
                 _rk.DeleteSubKey(newKey, False)
                 Return False
             Catch ex As Exception
@@ -610,6 +644,7 @@ Public MustInherit Class Properties
         ' removed. If the two names differ only in case, the Remove deletes the value just
         ' written. This always returns True.
         Dim value = ValueInternal(CurrentName)
+        If value Is Nothing Then Return True
         ValueInternal(NewName) = value
         Remove(CurrentName)
         Return True
@@ -687,7 +722,7 @@ Public MustInherit Class Properties
     Public ReadOnly Property Keys() As ICollection(Of String) Implements IDictionary(Of String, Object).Keys
         Get
             ' Drops #...# internal names and strips the ":Type" suffix.
-            Return _rk.GetValueNames.Where(Function(__$) Not __.StartsWith("#") AndAlso Not __.EndsWith("#")).Select(Function(__$) __.Split(":")(0)).ToArray
+            Return _rk.GetValueNames.Where(Function(__$) Not (__.StartsWith("#") AndAlso __.EndsWith("#"))).Select(Function(__$) __.Split(":")(0)).ToArray
         End Get
     End Property
 
