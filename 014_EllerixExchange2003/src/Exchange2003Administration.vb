@@ -317,6 +317,9 @@ L0:
                             Return True
                         End If
                     End If
+                    de.Properties("msExchUserAccountControl").Value = 2
+                    de.CommitChanges()
+                    Return True
                 Else
                     Dim tmpErr As String = ""
                     ' The master account SID is written before msExchUserAccountControl and before
@@ -447,11 +450,11 @@ L0:
             HelperClass.PersistAppSetting("DisableMapi2007", DisableMapi2007, False, "")
         End If
         If HelperClass.ObtainAppSetting("EnableMaPI2007", HelperClass.AppSettingType.Control, "Control", False, "") = String.Empty Then
-            HelperClass.PersistAppSetting("EnableMaPI2007", EnableMaPI, False, "")
+            HelperClass.PersistAppSetting("EnableMaPI2007", EnableMaPI2007, False, "")
         End If
 
         If HelperClass.ObtainAppSetting("DisableMaPI", HelperClass.AppSettingType.Control, "Control", False, "") = String.Empty Then
-            HelperClass.PersistAppSetting("DisableMaPI", DisableMapi2007, False, "")
+            HelperClass.PersistAppSetting("DisableMaPI", DisableMaPI, False, "")
         End If
         If HelperClass.ObtainAppSetting("EnableMaPI", HelperClass.AppSettingType.Control, "Control", False, "") = String.Empty Then
             HelperClass.PersistAppSetting("EnableMaPI", EnableMaPI, False, "")
@@ -479,7 +482,7 @@ L0:
             If Not EllerixADHelperClass.GetStringProp(De, "ProtocolSettings", vbCr) = String.Empty Then
                 Dim prot_settings As System.DirectoryServices.PropertyValueCollection = De.Properties("ProtocolSettings")
                 If prot_settings.Count <> 0 Then
-                    If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
+                    If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
                         ' When the value is already present this returns True without a commit.
                         If prot_settings.Contains(DisableMaPI) Then
                             Return True
@@ -507,7 +510,7 @@ L0:
                 End If
 
             Else    ' No Protocol Settings
-                If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
+                If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
                     De.Properties("ProtocolSettings").Add(DisableMaPI)
                 Else
                     De.Properties("ProtocolSettings").Add(DisableMapi2007)
@@ -527,7 +530,7 @@ L0:
             If Not EllerixADHelperClass.GetStringProp(De, "ProtocolSettings", vbCr) = String.Empty Then
                 Dim prot_settings As System.DirectoryServices.PropertyValueCollection = De.Properties("ProtocolSettings")
                 If prot_settings.Count <> 0 Then
-                    If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
+                    If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
                         If prot_settings.Contains(EnableMaPI) Then
                             Return True
                         ElseIf prot_settings.Contains(DisableMaPI) Then
@@ -553,7 +556,7 @@ L0:
                     End If
                 End If
             Else
-                If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove OrElse ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
+                If ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2007 AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010OrAbove AndAlso ExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
                     De.Properties("ProtocolSettings").Add(EnableMaPI)
                 Else
                     De.Properties("ProtocolSettings").Add(EnableMaPI2007)
@@ -845,8 +848,10 @@ L0:
 
 
         Try
-            ' Disabling runs first, so no master account SID or ACE is written when it throws.
-            DisableUserAccount(De, False)
+            ' Disabling runs first, so no master account SID or ACE is written when it fails.
+            If Not DisableUserAccount(De, False) Then
+                Throw New Exception("Could not disable the target windows account.")
+            End If
 
         Catch ex As Exception
             Throw New DisableAccountException("Could not disable the target windows account.  No attempt will be made to set the mailbox with an Associated External account.", ex)

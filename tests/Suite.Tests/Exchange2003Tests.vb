@@ -26,6 +26,14 @@ userAccountControl: 512
 objectSid:: AQUAAAAAAAUVAAAAVwQAAK4IAAAFDQAAoA8AAA==
 homeMDB: CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups,CN=SourceOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration,{Domain}
 
+dn: CN=Disabled Mbx,{Ou}
+objectClass: user
+cn: Disabled Mbx
+sAMAccountName: disabledmbx
+userAccountControl: 514
+msExchMasterAccountSid:: AQEAAAAAAAUKAAAA
+homeMDB: CN=DB01,CN=Databases,CN=Exchange Administrative Group (FYDIBOHF23SPDLT),CN=Administrative Groups,CN=SourceOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration,{Domain}
+
 dn: CN=Plain User,{Ou}
 objectClass: user
 cn: Plain User
@@ -72,6 +80,14 @@ userAccountControl: 512
         Dim plain = Entry("Plain User")
         Assert.Equal(514, Common.GetInt32Prop(plain, "userAccountControl"))
         Assert.Empty(Common.GetBinaryProp(plain, "msExchMasterAccountSID"))
+    End Sub
+
+    ' An account already disabled with SELF as master account but no msExchUserAccountControl gets 2 as well.
+    <Fact>
+    Sub AnAlreadyDisabledMailboxAccountGetsItsExchangeFlagSet()
+        Dim err As String = Nothing
+        Assert.True(Helper.Disable_MBE_WindowsAccount(Entry("Disabled Mbx"), err), err)
+        Assert.Equal(2, Common.GetInt32Prop(Entry("Disabled Mbx"), "msExchUserAccountControl"))
     End Sub
 
     ' Stopping OWA access on the source mailbox (SetDisableOWA): the enabled HTTP setting is swapped for the disabled one,
