@@ -48,8 +48,8 @@ Public Class MailboxAccessControlEntry
     End Property
     Public ReadOnly Property AccessDenied As Boolean
         Get
-            ' Only the lowest bit is tested, so any odd AceType counts as a deny entry.
-            Return ((AceType And 1) = 1)
+            ' Plain deny (1) and object-specific deny (6) entries count as deny entries.
+            Return (AceType = 1 OrElse AceType = 6)
         End Get
     End Property
     Public ReadOnly Property InheritanceTypeForEx2007 As System.DirectoryServices.ActiveDirectorySecurityInheritance
@@ -114,10 +114,14 @@ Public Class RightsMigration
                              password As String)
 
         Dim objectX As Object = Nothing
-        ' The explicit credentials are used only when the first lookup returns Nothing; a throw
-        ' from it ends resolution at once.
+        ' The explicit credentials are used when the first lookup returns Nothing or throws; a
+        ' throw from the credentialed lookup ends resolution at once.
         Try
-            objectX = GetObject("WinNT://" + Trustee.Trustee.Replace("\", "/"))
+            Try
+                objectX = GetObject("WinNT://" + Trustee.Trustee.Replace("\", "/"))
+            Catch firstExc As System.Exception
+                objectX = Nothing
+            End Try
             If objectX Is Nothing Then
                 objectX = GetObject("WinNT:").OpenDSObject("WinNT://" + Trustee.Trustee.Replace("\", "/"), Domain + "\" + username, password, 0)
             End If
