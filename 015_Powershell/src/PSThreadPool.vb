@@ -25,11 +25,11 @@ Public Class PSThreadPool
                 ' Background workers do not keep the process alive if the pool is never shut down.
                 .IsBackground = True
                 .SetApartmentState(ApartmentState.MTA)
-                .Start()
             End With
             SyncLock _threadsLocker
                 _threads.Add(t)
             End SyncLock
+            t.Start()
         Next
     End Sub
 
@@ -95,12 +95,12 @@ Public Class PSThreadPool
                         Else
 
                             SyncLock Me._workLocker
-                                ' Monitor.Wait returns False on its 5 s timeout and True when
-                                ' pulsed. The loop keeps an idle worker asleep, checking _exiting
-                                ' every 5 s, until a QueueWork or ShutdownPool pulse sends it back
-                                ' to try the queue again.
-                                Do Until Monitor.Wait(Me._workLocker, 5000)
-                                    If Me._exiting Then Exit Do
+                                ' Monitor.Wait returns on its 5 s timeout or when pulsed. The loop
+                                ' keeps an idle worker asleep, checking _exiting and the queue
+                                ' under the lock before each wait, until work is queued or
+                                ' ShutdownPool sets _exiting.
+                                Do Until Me._exiting OrElse Not Me._workQueue.IsEmpty
+                                    Monitor.Wait(Me._workLocker, 5000)
                                 Loop
                             End SyncLock
 
@@ -169,11 +169,11 @@ WaitAgain:
             Return Me._maxQueueSizeBeforeBlocking
         End Get
         Set(value As UInteger)
-            ' Setting 0 turns off blocking and resets the gate. QueueWork skips the wait when the
+            ' Setting 0 turns off blocking and opens the gate. QueueWork skips the wait when the
             ' limit is 0. A nonzero limit above the current Count opens the gate for waiting
             ' callers.
             Me._maxQueueSizeBeforeBlocking = value
-            If Me.MaxQueueSizeBeforeBlocking <> 0 AndAlso
+            If Me.MaxQueueSizeBeforeBlocking = 0 OrElse
                 Me._workQueue.Count < Me.MaxQueueSizeBeforeBlocking Then
                 Me._blocker.Set()
             Else
@@ -232,7 +232,7 @@ WaitAgain:
         ' events forced open.
         If Not Me._workQueue.IsEmpty Then Return False
         SyncLock Me._threadsLocker
-            If Me._threads.Any(Function(__) __.ThreadState = ThreadState.Running) Then
+            If Me._threads.Any(Function(__) (__.ThreadState And Not ThreadState.Background) = ThreadState.Running) Then
                 Return False
             End If
         End SyncLock
