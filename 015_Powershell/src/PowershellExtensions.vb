@@ -31,6 +31,8 @@ Public Module PowerShellExtensions
             Return False
         ElseIf TypeOf obj.Value Is String Then
             Return Not String.IsNullOrEmpty(obj.Value)
+        ElseIf TypeOf obj.Value Is Collection(Of PSObject) Then
+            Return CType(obj.Value, Collection(Of PSObject)).Any(Function(__) Not True = __.IsNullOrEmpty)
         ElseIf TypeOf obj.Value Is IEnumerable Then
             ' The first element found is enough. An empty sequence gives False.
             For Each val As Object In obj.Value
@@ -361,7 +363,7 @@ Public Module PowerShellExtensions
             ' Among adapted properties, one whose value is Nothing counts as absent.
             Return pso.Properties.Item(name)?.Value IsNot Nothing
         ElseIf Not pso.IsNull AndAlso pso.BaseObject IsNot Nothing Then
-            Dim members = pso.BaseObject.GetType.GetMember(name, BindingFlags.IgnoreCase)
+            Dim members = pso.BaseObject.GetType.GetMember(name, BindingFlags.IgnoreCase Or BindingFlags.Public Or BindingFlags.Instance)
             If Not (members Is Nothing OrElse members.Length = 0) Then
                 Dim member = members.First
                 Select Case member.MemberType
@@ -406,7 +408,7 @@ Public Module PowerShellExtensions
             If pso.Properties.Any AndAlso pso.Properties.Item(name) IsNot Nothing Then Return pso.Properties.Item(name).Value
             If IsNull(pso) OrElse pso.BaseObject Is Nothing Then Return False
 
-            Dim members = pso.BaseObject.GetType.GetMember(name, BindingFlags.IgnoreCase)
+            Dim members = pso.BaseObject.GetType.GetMember(name, BindingFlags.IgnoreCase Or BindingFlags.Public Or BindingFlags.Instance)
             If Not (members Is Nothing OrElse members.Length = 0) Then
                 Dim member = members.First
                 Select Case member.MemberType
