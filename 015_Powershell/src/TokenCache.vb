@@ -31,6 +31,7 @@ Public Class TokenCache
                             m.ReleaseMutex()
                         Catch
                         End Try
+                        m.Dispose()
                     End If
                 End If
             End If
@@ -44,7 +45,9 @@ Public Class TokenCache
     End Class
     Sub New()
         Dim cdata As Byte() = Nothing
-        If IO.File.Exists(_cacheLocation) Then cdata = IO.File.ReadAllBytes(_cacheLocation)
+        Using mutex As New MutexThis("Ellerix.ModernAuth.TokenCache")
+            If IO.File.Exists(_cacheLocation) Then cdata = IO.File.ReadAllBytes(_cacheLocation)
+        End Using
         If cdata IsNot Nothing Then
             Using m As New IO.MemoryStream(Compression.SevenZipHelper.Decompress(cdata))
                 Dim sr As New IO.BinaryReader(m)
@@ -133,7 +136,9 @@ Public Class TokenCache
     End Sub
     Public Function ReLoad() As TokenCache
         Dim cdata As Byte() = Nothing
-        If IO.File.Exists(_cacheLocation) Then cdata = IO.File.ReadAllBytes(_cacheLocation)
+        Using mutex As New MutexThis("Ellerix.ModernAuth.TokenCache")
+            If IO.File.Exists(_cacheLocation) Then cdata = IO.File.ReadAllBytes(_cacheLocation)
+        End Using
         If cdata IsNot Nothing Then
             Using m As New IO.MemoryStream(Compression.SevenZipHelper.Decompress(cdata))
                 Dim sr As New IO.BinaryReader(m)
@@ -160,6 +165,7 @@ Public Class TokenCache
                 End If
             End Using
         End If
+        Return Me
     End Function
 End Class
 
