@@ -147,16 +147,18 @@ Public Class htmlLogger
                     Console.WriteLine(data.ToString)
                     _detailInsertPos += 100
                     ' If the marker is never found the constructor returns here, leaving the
-                    ' position at or beyond the file length and the tail at its field default.
-                    If _detailInsertPos >= sr.BaseStream.Length Then Exit Sub
+                    ' position at zero, so rows and the tail at its field default go at the end.
+                    If _detailInsertPos >= sr.BaseStream.Length Then
+                        _detailInsertPos = 0
+                        Exit Sub
+                    End If
                     sr.BaseStream.Position = sr.BaseStream.Length - _detailInsertPos
                     data.Length = 0
                     data.Append(sr.ReadToEnd)
                 Loop
-                ' Turns the read window size into the marker's distance from the end. For example,
-                ' if the marker begins 250 bytes before the end, the window grows 1, 101, 201,
-                ' 301, the marker is found at index 51 of the last 301 bytes, and 301 - 51 = 250.
-                _detailInsertPos -= data.ToString.IndexOf("<!--\\\\-->")
+                ' The marker's distance from the end is the UTF-8 byte count of the text from the
+                ' marker onward, which is the same text kept as the tail below.
+                _detailInsertPos = Text.Encoding.UTF8.GetByteCount(data.ToString.Substring(data.ToString.IndexOf("<!--\\\\-->")))
                 ' The tail is taken from the file itself, so later writes restore exactly what
                 ' followed the marker, including any script added through the constructor
                 ' arguments.
@@ -178,7 +180,7 @@ Public Class htmlLogger
         Me.LogEntry(CStr(message), LogEntryType.Error, False)
     End Sub
     Public Sub LogError(ByVal message As String, ByVal ex As Exception)
-        Me.LogEntry(message + vbCrLf + vbTab + "EXCEPTION INFO:" + vbCrLf + ex.ToString.Replace(vbCrLf, vbTab + vbTab + vbCrLf), LogEntryType.Error, False)
+        Me.LogEntry(message + vbCrLf + vbTab + "EXCEPTION INFO:" + vbCrLf + ex.ToString.Replace(vbCrLf, vbCrLf + vbTab + vbTab), LogEntryType.Error, False)
     End Sub
     Public Sub LogDebug(ByVal message As Object, Optional ByVal SectionStart As Boolean = False)
         Me.LogEntry(CStr(message), LogEntryType.Debug, SectionStart)
@@ -282,6 +284,7 @@ Public Class htmlLogger
                             sw.Write(newRow)
                             sw.Write(_detailInsertTail)
                         End Using
+                        _detailInsertPos = Text.Encoding.UTF8.GetByteCount(_detailInsertTail)
                     End Using
                 End Using
             Catch ex As IOException

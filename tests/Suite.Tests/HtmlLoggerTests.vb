@@ -18,4 +18,14 @@ Public Class HtmlLoggerTests
         Assert.StartsWith("error:Error:failed" & vbLf & vbTab & "EXCEPTION INFO:" & vbLf & "System.InvalidOperationException: boom", got(2))
         Assert.Equal(":Information:again", got(3))
     End Sub
+
+    ' The worker reopens its log on each run; a last row with accented letters (two UTF-8 bytes each) must stay whole.
+    <Fact>
+    Sub ARowWithAccentedLettersStaysWholeWhenTheLogIsReopened()
+        Dim file = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".html")
+        Call New htmlLogger("HEADER", "Title", file).LogInfo("Copied mailbox of Hélène Lefèvre, Département Sécurité")
+        Call New htmlLogger("HEADER", "Title", file).LogInfo("next")
+        Dim got = XDocument.Load(file).Descendants("tr").Where(Function(r) r.Attribute("style") Is Nothing).Select(Function(r) r.Elements("td")(2).Value)
+        Assert.Equal({"Copied mailbox of Hélène Lefèvre, Département Sécurité", "next"}, got)
+    End Sub
 End Class
