@@ -90,7 +90,7 @@ Public Class WizardPageProvider
             ' when its direct base is named ctlPageTemplate, and the match is by name only, so
             ' deeper subclasses are left out. If the root class name does not resolve, GetType
             ' returns Nothing and .Assembly throws.
-            For Each t As Type In System.Type.GetType(CStr(provider.GetService(GetType(IDesignerHost)).RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
+            For Each t As Type In CType(provider.GetService(GetType(IDesignerHost)), IDesignerHost).GetType(CStr(provider.GetService(GetType(IDesignerHost)).RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
                 listBox.Items.Add(t)
 
             Next
@@ -107,6 +107,7 @@ Public Class WizardPageProvider
             editorService.DropDownControl(listBox)
             ' When the service closes the drop down, retrieve the selected value.
             value = listBox.SelectedItem
+            listBox.Dispose()
             If value IsNot Nothing Then
                 ' Choosing the NoPage placeholder clears the page. Name is resolved late-bound
                 ' because value is an Object.
