@@ -23,7 +23,7 @@ Public Class ctlPageTemplate
                                                          editorService.CloseDropDown()
                                                      End Sub
             listBox.Items.Add(GetType(NoPage))
-            For Each pageType As System.Type In System.Type.GetType(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)).RootComponentClassName).Assembly.GetTypes().Where(Function(__) __.BaseType.Name.Equals("ctlPageTemplate"))
+            For Each pageType As System.Type In System.Type.GetType(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)).RootComponentClassName).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
                 listBox.Items.Add(pageType)
             Next
             listBox.Width = 350
@@ -638,6 +638,9 @@ Public Class ctlPageTemplate
         End Sub
 
         Public Sub Clear() Implements ICollection(Of ProgressLabel).Clear
+            For Each label In _innerList
+                label.Parent = Nothing
+            Next
             _innerList.Clear()
             RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Count"))
         End Sub
@@ -666,6 +669,7 @@ Public Class ctlPageTemplate
 
         Public Function Remove(item As ProgressLabel) As Boolean Implements ICollection(Of ProgressLabel).Remove
             Dim res = _innerList.Remove(item)
+            If res Then item.Parent = Nothing
             RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Count"))
             Return res
         End Function
@@ -684,6 +688,7 @@ Public Class ctlPageTemplate
 
         Public Sub Insert(index As Integer, item As ProgressLabel) Implements IList(Of ProgressLabel).Insert
             _innerList.Insert(index, item)
+            item.Parent = _parent
             RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Count"))
         End Sub
 
@@ -732,6 +737,7 @@ Public Class ctlPageTemplate
         End Property
 
         Public Sub RemoveAt(index As Integer) Implements IList(Of ProgressLabel).RemoveAt
+            _innerList(index).Parent = Nothing
             _innerList.RemoveAt(index)
             RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Count"))
         End Sub
@@ -750,7 +756,7 @@ Public Class ctlPageTemplate
 
         Public ReadOnly Property IsSynchronized As Boolean Implements ICollection.IsSynchronized
             Get
-                Return True
+                Return False
             End Get
         End Property
 
@@ -900,9 +906,9 @@ Public Class ctlPageTemplate
                 Else
                     _iconLabel.Visible = value
                 End If
-                ' Read back from the control. A WinForms control reports Visible False while its
-                ' parent is hidden, so this can stay False after setting True.
-                _visible = _iconLabel.Visible
+                ' Stores the requested value. A WinForms control reports Visible False while its
+                ' parent is hidden, so the control is not read back here.
+                _visible = value
                 RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Visible"))
             End Set
         End Property
