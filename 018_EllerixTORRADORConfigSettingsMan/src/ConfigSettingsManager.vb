@@ -666,7 +666,7 @@ Public Class ConfigSettingsManager
             For Each pI As PropertyInfo In Ctrl.GetType.GetProperties
                 If String.Compare(pI.Name, BeforePlus, True) = 0 Then
                     For Each item In CType(pI.GetValue(Ctrl, Nothing), IEnumerable)
-                        htblItems.Add(item, GetValue(item, AfterPlus))
+                        htblItems(item) = GetValue(item, AfterPlus)
                     Next item
                     Return htblItems
                 End If
@@ -692,14 +692,14 @@ Public Class ConfigSettingsManager
 
     End Function
 
-    Private Function SetValue(ByVal Ctrl As Object, ByVal PropertyName As String, ByVal Value As Object) As Boolean
+    Private Function SetValue(ByRef Ctrl As Object, ByVal PropertyName As String, ByVal Value As Object) As Boolean
         If PropertyName.IndexOf("+") >= 0 Then
             'This is a special case and this property name was setup manually
             'Loading of value must be handled by the control (See ListBox Control as an example)
             Try
                 RaiseEvent LoadingCustomValue(Ctrl, PropertyName, Value)
             Catch ex As Exception
-
+                Throw
             End Try
         ElseIf PropertyName.IndexOf(".") >= 0 Then
             'Loading of value MAY be able to be handled with recursive call to itself
@@ -708,13 +708,17 @@ Public Class ConfigSettingsManager
             For Each pI As PropertyInfo In Ctrl.GetType.GetProperties
                 If String.Compare(pI.Name, BeforeSplit, True) = 0 Then
                     Dim objPI As Object = pI.GetValue(Ctrl, Nothing)
-                    Return SetValue(objPI, AfterSplit, Value)
+                    Dim blnSet As Boolean = SetValue(objPI, AfterSplit, Value)
+                    If pI.PropertyType.IsValueType AndAlso pI.CanWrite Then pI.SetValue(Ctrl, objPI, Nothing)
+                    Return blnSet
                 End If
             Next pI
         Else
             For Each pI As PropertyInfo In Ctrl.GetType.GetProperties
                 If String.Compare(pI.Name, PropertyName, True) = 0 Then
-                    pI.SetValue(Ctrl, Value, Nothing)
+                    ' A structure (passed ByRef above) is set in its own box; passing it As Object would set a copy.
+                    Dim boxed As ValueType = TryCast(Ctrl, ValueType)
+                    If boxed IsNot Nothing Then pI.SetValue(boxed, Value, Nothing) Else pI.SetValue(Ctrl, Value, Nothing)
                     Return True
                 End If
             Next pI
@@ -748,7 +752,7 @@ Public Class ConfigSettingsManager
                 Dim Properties() As String = _controls.Item(C).PropertyNames
                 For Each propName As String In Properties
                     For Each Setting As SettingValue In O
-                        If String.Compare(Setting.ControlName, C.name, True) = 0 Then
+                        If String.Compare(Setting.ControlName, C.name, True) = 0 AndAlso String.Compare(Setting.PropertyName, propName, True) = 0 Then
                             Dim blnCancel As Boolean = False
                             If _controls.Item(C).NotifyBeforeRestore Then
                                 RaiseEvent BeforeRestoreProperty(blnCancel, C, Setting.PropertyName, GetValue(C, Setting.PropertyName), Setting.ControlValue, _controls.Item(C).RestoredProperties)
@@ -778,26 +782,25 @@ Public Class ConfigSettingsManager
 
     Private Function DeserializeIt() As ConfigFile
         Dim binaryFormat As New BinaryFormatter
-        Dim SerialStream As New FileStream(_configFile, FileMode.Open)
-        SerialStream.Position = 0
-        Try
-            Dim Decompressed As Stream = SevenZipHelper.Decompress(SerialStream)
-            Decompressed.Position = 0
+        Using SerialStream As New FileStream(_configFile, FileMode.Open)
+            SerialStream.Position = 0
             Try
-                DeserializeIt = CType(binaryFormat.Deserialize(Decompressed), ConfigFile)
+                Dim Decompressed As Stream = SevenZipHelper.Decompress(SerialStream)
+                Decompressed.Position = 0
+                Try
+                    DeserializeIt = CType(binaryFormat.Deserialize(Decompressed), ConfigFile)
+                Catch ex As Exception
+                    Throw New Exception("Could not deserialize the configuration file.", ex)
+                End Try
             Catch ex As Exception
-                Throw New Exception("Could not deserialize the configuration file.", ex)
+                Try
+                    SerialStream.Position = 0
+                    DeserializeIt = CType(binaryFormat.Deserialize(SerialStream), ConfigFile)
+                Catch ex2 As Exception
+                    Throw New Exception("Could not deserialize the configuration file.", ex2)
+                End Try
             End Try
-        Catch ex As Exception
-            Try
-                SerialStream.Position = 0
-                DeserializeIt = CType(binaryFormat.Deserialize(SerialStream), ConfigFile)
-            Catch ex2 As Exception
-                Throw New Exception("Could not deserialize the configuration file.", ex2)
-            End Try
-        End Try
-
-        SerialStream.Close()
+        End Using
     End Function
 
     Private Function DeserializeIt(ByVal ConfigStream As MemoryStream) As ConfigFile
