@@ -96,6 +96,7 @@ Public Class AdBrowser
 
 
             _DomainName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(rootDSE, "defaultNamingContext", vbCr)
+            rootDSE.Close()
 
         Catch e As Exception
 
@@ -158,7 +159,7 @@ Public Class AdBrowser
 
         ' The server name is passed with the LDAP prefix, so GetDomainName only appends the port
         ' and RootDse.
-        Dim _domainnameString As Object = GetDomainName("LDAP://" & Authpackage.ServerName, Authpackage)
+        Dim _domainnameString As Object = If(Authpackage Is Nothing, String.Empty, GetDomainName("LDAP://" & Authpackage.ServerName, Authpackage))
 
         If _domainnameString <> "" Then RootAttrs.Text = CStr(_domainnameString)
         treeview2.Nodes.Add(RootAttrs)
@@ -359,6 +360,8 @@ Public Class AdBrowser
                 adh.GetChildEntries(CType(node.Tag, String), AllowedObject, AuthPackage, alexceptions, mode)
             End If
         Catch ex As Exception
+            Me.treeview2.EndUpdate()
+            Cursor.Current = Cursors.Default
             Throw New Exception("Error connecting: " & If(ex.InnerException, ex).ToString)
         End Try
 
@@ -393,7 +396,7 @@ Public Class AdBrowser
                         newNode.LeftImages.Add(Images("GROUP"))
                     Case Is = "computer"
                         newNode.LeftImages.Add(Images("COMPUTER"))
-                    Case Is = "publicfolder"
+                    Case Is = "publicFolder"
                         newNode.LeftImages.Add(Images("CONT"))
                     Case Is = "foreignSecurityPrincipal"
                         newNode.LeftImages.Add(Images("FOREIGNSECURITY"))
@@ -460,12 +463,12 @@ Public Class AdBrowser
 
             ' If neither file exists, the animation stays hidden but the work still runs.
             If File.Exists(Application.StartupPath & "\TORRADORBusy.avi") Then
-                srcani.FileName = Application.StartupPath & "\mmmbusy.avi"
+                srcani.FileName = Application.StartupPath & "\TORRADORBusy.avi"
                 srcani.Visible = True
                 srcani.Play()
             ElseIf File.Exists(System.Environment.GetEnvironmentVariable("TS_INST") & "\TORRADORBusy.avi") Then
 
-                srcani.FileName = System.Environment.GetEnvironmentVariable("TS_INST") & "\mmmbusy.avi"
+                srcani.FileName = System.Environment.GetEnvironmentVariable("TS_INST") & "\TORRADORBusy.avi"
                 srcani.Visible = True
                 srcani.Play()
 
@@ -499,13 +502,16 @@ Public Class AdBrowser
 
         End If
 
-        Try
-            ' Rebuilt from whatever _SelectedObject holds after filling. Any failure is ignored
-            ' and the field keeps the entry closed above.
-            _selectedDirectoryObject = New DirectoryEntry(_SelectedObject.ObjectPath, _Authpackage.Domain + "\" + _Authpackage.UserName, _Authpackage.Password, _Authpackage.authenticationType)
-        Catch ex As Exception
+        ' A background fill rebuilds the entry in RunWorkerCompleted instead.
+        If oSelectedNodesCollection.Count <= 50 Then
+            Try
+                ' Rebuilt from whatever _SelectedObject holds after filling. Any failure is ignored
+                ' and the field keeps the entry closed above.
+                _selectedDirectoryObject = New DirectoryEntry(_SelectedObject.ObjectPath, _Authpackage.Domain + "\" + _Authpackage.UserName, _Authpackage.Password, _Authpackage.authenticationType)
+            Catch ex As Exception
 
-        End Try
+            End Try
+        End If
 
     End Sub
 
@@ -707,6 +713,15 @@ Public Class AdBrowser
         ' Matches the BeginUpdate made when the background fill started.
         treeview2.EndUpdate()
         PB.Visible = False
+        If Not e.Error Is Nothing Then
+            RaiseEvent StatusMessage(e.Error.Message)
+            Exit Sub
+        End If
+        Try
+            _selectedDirectoryObject = New DirectoryEntry(_SelectedObject.ObjectPath, _Authpackage.Domain + "\" + _Authpackage.UserName, _Authpackage.Password, _Authpackage.authenticationType)
+        Catch ex As Exception
+
+        End Try
         RaiseEvent SelectionMade()
     End Sub
     Private Sub treeview2_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles treeview2.DoubleClick
