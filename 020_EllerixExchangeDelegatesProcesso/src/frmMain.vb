@@ -21,10 +21,10 @@ Public Class frmMain
             If txtPassword.TextLength = 0 Then txtPassword.Focus() : txtPassword.Appearance.BorderColor = Color.Red : Exit Sub
             txtPassword.Appearance.BorderColor = Nothing
 
-            If FrmDelegate.infopkg Is Nothing Then
-                FrmDelegate.infopkg = New DelegateResolverInstructionPackage("LDAP://" & txtDomainController.Text, _
-                                                                             txtDomainName.Text, txtUsername.Text, txtPassword.Text)
-            End If
+            ' The MAPI account of a loaded on-premises package has no field here, so it is carried over.
+            Dim loaded = If(FrmDelegate.infopkg IsNot Nothing AndAlso Not FrmDelegate.infopkg.IsOffice365, FrmDelegate.infopkg, Nothing)
+            FrmDelegate.infopkg = New DelegateResolverInstructionPackage("LDAP://" & txtDomainController.Text & If(txtRootDN.TextLength > 0, "/" & txtRootDN.Text, ""), _
+                                                                         txtDomainName.Text, txtUsername.Text, txtPassword.Text, loaded?.MAPIAccount, loaded?.MAPIPassword)
         ElseIf optO365WithDirSync.Checked Then
             'Check necessary values for On-Prem Migration in Office365 DirSync Scenario 
             If txtO365SyncGlobalAdmin.TextLength = 0 Then txtO365SyncGlobalAdmin.Focus() : txtO365SyncGlobalAdmin.Appearance.BorderColor = Color.Red : Exit Sub
@@ -45,12 +45,10 @@ Public Class frmMain
             If txtO365SyncOnPremPass.TextLength = 0 Then txtO365SyncOnPremPass.Focus() : txtO365SyncOnPremPass.Appearance.BorderColor = Color.Red : Exit Sub
             txtO365SyncOnPremPass.Appearance.BorderColor = Nothing
 
-            If FrmDelegate.infopkg Is Nothing Then
-                ' Domain and user are joined as "CORP" and "admin" -> "CORP\admin"; the loader
-                ' splits them back on the backslash.
-                FrmDelegate.infopkg = New DelegateResolverInstructionPackage(txtO365SyncGlobalAdmin.Text, txtO365SyncGlobalAdminPass.Text, _
-                                                                             txtO365SyncOnPremDC.Text, txtO365SyncOnPremDomain.Text & "\" & txtO365SyncOnPremUser.Text, txtO365SyncOnPremPass.Text)
-            End If
+            ' Domain and user are joined as "CORP" and "admin" -> "CORP\admin"; the loader
+            ' splits them back on the backslash.
+            FrmDelegate.infopkg = New DelegateResolverInstructionPackage(txtO365SyncGlobalAdmin.Text, txtO365SyncGlobalAdminPass.Text, _
+                                                                         txtO365SyncOnPremDC.Text, txtO365SyncOnPremDomain.Text & "\" & txtO365SyncOnPremUser.Text, txtO365SyncOnPremPass.Text)
         Else
             'Do a check to see that everything is filled in.
             If txtOffice365User.TextLength = 0 Then txtOffice365User.Focus() : txtOffice365User.Appearance.BorderColor = Color.Red : Exit Sub
@@ -59,9 +57,7 @@ Public Class frmMain
             If txtOffice365Password.TextLength = 0 Then txtOffice365Password.Focus() : txtOffice365Password.Appearance.BorderColor = Color.Red : Exit Sub
             txtOffice365Password.Appearance.BorderColor = Nothing
 
-            If FrmDelegate.infopkg Is Nothing Then
-                FrmDelegate.infopkg = New DelegateResolverInstructionPackage(txtOffice365User.Text, txtOffice365Password.Text)
-            End If
+            FrmDelegate.infopkg = New DelegateResolverInstructionPackage(txtOffice365User.Text, txtOffice365Password.Text)
         End If
 
         If sender Is btnSaveInfo Then
@@ -88,7 +84,7 @@ Public Class frmMain
 
             'Instantiate the InfoPackage.
             Try
-                If FrmDelegate.infopkg Is Nothing Then FrmDelegate.infopkg = DelegateResolverInstructionPackage.GetInstructionPackage(FileIO.FileSystem.ReadAllText(.FileName))
+                FrmDelegate.infopkg = DelegateResolverInstructionPackage.GetInstructionPackage(FileIO.FileSystem.ReadAllText(.FileName))
                 With FrmDelegate.infopkg
                     ' This flag is tested before IsOffice365, so a package with both flags loads
                     ' as the DirSync case.
