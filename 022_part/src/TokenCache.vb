@@ -30,6 +30,9 @@ Imports Mapi.NET.Utils
     ''' </summary>
     Private Const CacheV1 As String = "C4A0B41A-C4FE-45BD-8AD1-3D5CC6F0832F"
 
+    ''' <summary>UPNs removed from this list since the last save; they are not merged back from disk.</summary>
+    Private ReadOnly _removedUPNs As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+
     ''' <summary>
     ''' Loads the shared file into this list. Decompression and read errors are not caught and reach
     ''' the caller.
@@ -80,6 +83,10 @@ Imports Mapi.NET.Utils
     Public Shadows Sub Clear()
         ' Save then writes a file holding only the version string and a count of zero, which later
         ' loads as an empty cache.
+        ReLoad()
+        For Each t As Token In Me
+            _removedUPNs.Add(t.UPN)
+        Next
         MyBase.Clear()
         Save()
     End Sub
@@ -181,6 +188,7 @@ Imports Mapi.NET.Utils
         If currentToken IsNot Nothing Then
             ' Finally makes the save run even if Remove throws. A UPN that is not found saves
             ' nothing.
+            _removedUPNs.Add(currentToken.UPN)
             Try
                 Return Remove(currentToken)
             Finally
@@ -197,6 +205,8 @@ Imports Mapi.NET.Utils
     Public Sub Save()
         'Single thread this to avoid random save collisions
         Using New MutexThis("Ellerix.ModernAuth.TokenCache")
+
+            MergeFromDisk()
 
             'load memory stream
             Using ms As New MemoryStream
@@ -222,10 +232,34 @@ Imports Mapi.NET.Utils
                     bw.Write(token.ExpireDateUTC.Ticks)
                 Next
 
-                ' The file is replaced with this instance's list, so tokens another process saved
-                ' after the last load are lost unless ReLoad ran first.
+                ' The file is replaced with this instance's list, into which tokens on disk for
+                ' users not in the list and not removed here were merged first.
                 File.WriteAllBytes(_cacheLocation, SevenZipHelper.Compress(ms.ToArray))
+                _removedUPNs.Clear()
             End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Adds tokens found on disk whose UPN is neither in this list nor removed since the last save.
+    ''' </summary>
+    Private Sub MergeFromDisk()
+        If Not File.Exists(_cacheLocation) Then Return
+        Using ms As New MemoryStream(SevenZipHelper.Decompress(File.ReadAllBytes(_cacheLocation)))
+            Dim br As New BinaryReader(ms)
+            If New Guid(br.ReadString) <> New Guid(CacheV1) Then Return
+            Dim TokenCount As Integer = br.ReadInt32
+            For i = 1 To TokenCount
+                Dim UPN As String = br.ReadString
+                Dim OID As String = br.ReadString
+                Dim TID As String = br.ReadString
+                Dim AuthToken As String = br.ReadString
+                Dim RefreshToken As String = br.ReadString
+                Dim ExpireDateUTC As New DateTime(br.ReadInt64)
+                If Not _removedUPNs.Contains(UPN) AndAlso Not Me.Any(Function(t) t.UPN.Equals(UPN, StringComparison.OrdinalIgnoreCase)) Then
+                    Me.Add(New Token(UPN, OID, TID, AuthToken, RefreshToken, ExpireDateUTC))
+                End If
+            Next
         End Using
     End Sub
 
@@ -313,6 +347,7 @@ Imports Mapi.NET.Utils
                             m.ReleaseMutex()
                         Catch
                         End Try
+                        m.Dispose()
                     End If
 
                 End If
