@@ -100,6 +100,7 @@ Public Class AcctLockout
             PDC = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(DirEntry, "DefaultNamingContext", vbCr)
             DirEntry.Close()
         Catch ex As Exception
+            If DirEntry IsNot Nothing Then DirEntry.Close()
         End Try
         Try
             ' Falls back to the first address DNS returns for the domain name.
@@ -110,7 +111,7 @@ Public Class AcctLockout
             ' The logon server is only a valid answer when the caller's own domain is the one
             ' requested.
             If (Environ("userdomain").Equals(Domain, StringComparison.OrdinalIgnoreCase)) Then
-                Return Environ("logonserver")
+                Return Environ("logonserver").TrimStart("\"c)
             Else
                 Return String.Empty
             End If
@@ -126,13 +127,16 @@ Public Class AcctLockout
                 DirEntry.Close()
                 DirEntry = New DirectoryEntry("LDAP://" & FSMO, Domain & "\" & Username, Password)
                 Dim FullPath2 = DirEntry.NativeGuid ' DO NOT REMOVE THIS LINE
-                PDC_NAME = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(DirEntry.Parent, "dNSHostName", vbCr)
+                Using ParentEntry As DirectoryEntry = DirEntry.Parent
+                    PDC_NAME = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(ParentEntry, "dNSHostName", vbCr)
+                End Using
                 Try
                     DirEntry.Close()
                 Catch sx As Exception
                 End Try
                 Return PDC_NAME
             Catch ex As Exception
+                If DirEntry IsNot Nothing Then DirEntry.Close()
                 Return String.Empty
             End Try
         End If
