@@ -23,9 +23,10 @@ Partial Public Class FrmNewConsole
 
 
         ' The timer stays off for the whole tick so a slow tick cannot overlap the next one. It is
-        ' turned back on only at the end, so code between here and there must not let an exception
-        ' escape.
+        ' turned back on in the Finally block at the end, so it is restored even when an exception
+        ' escapes.
         BabySitter.Enabled = False
+        Try
 
         If ToolTip1.Active Then
             ToolTip1.RemoveAll()
@@ -167,7 +168,9 @@ Partial Public Class FrmNewConsole
             End If
         End If
 
+        Finally
         BabySitter.Enabled = True
+        End Try
     End Sub
 
 
@@ -280,6 +283,7 @@ Partial Public Class FrmNewConsole
                                     End Try
                                 End Try
 
+                                nextmp.Dispose()
                                 ' Set even when both start attempts failed.
                                 _DelegateProcessKickedOffOnce = True
                             Next
@@ -308,7 +312,7 @@ Partial Public Class FrmNewConsole
 
 
     Private Sub BGWDispatcher_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGWDispatcher.DoWork
-        Thread.CurrentThread.Name = "Dispatch Thread"
+        If Thread.CurrentThread.Name Is Nothing Then Thread.CurrentThread.Name = "Dispatch Thread"
         'always execute the following code if we end up calling this again or not
         'so that we re-evaluate all items that need to be back fresh when they complete, 
         SyncLock DispathcedObjectLocker
@@ -480,6 +484,7 @@ Partial Public Class FrmNewConsole
         If UltraGrid1.Selected.Rows.Count = 0 Then
             ViewLogToolStripMenuItem.Enabled = False
             RestartToolStripMenuItem.Enabled = False
+            ToolStripMenuItemBeginsecondstagepass.Enabled = False
             UserProps.Visible = False
 
         Else
@@ -492,6 +497,7 @@ Partial Public Class FrmNewConsole
                 End If
             Next
             If UltraGrid1.Selected.Rows.Count = FailedSelections.Count Then
+                ToolStripMenuItemBeginsecondstagepass.Enabled = False
 
                 If FailedSelections.Count = 1 Then
                     ViewLogToolStripMenuItem.Enabled = True
