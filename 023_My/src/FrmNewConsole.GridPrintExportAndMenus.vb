@@ -216,10 +216,11 @@ Partial Public Class FrmNewConsole
 
     Private Sub ShowUIDetail()
         Dim fgPath As String
-        If _ShowUIItem <> String.Empty Then
+        Dim item As String = _ShowUIItem
+        If Not String.IsNullOrEmpty(item) Then
             ' The detail file has the same folder and base name as the Tag path, with a .dat
             ' extension; for example, C:\jobs\box1.xml gives C:\jobs\box1.dat.
-            fgPath = Path.GetDirectoryName(_ShowUIItem) & "\" & Path.GetFileNameWithoutExtension(_ShowUIItem) & ".dat"
+            fgPath = Path.GetDirectoryName(item) & "\" & Path.GetFileNameWithoutExtension(item) & ".dat"
             If System.IO.File.Exists(fgPath) Then
                 Using dat As FileProps = New FileProps(fgPath, True)
                     dat.GetDatafromFile(False)
@@ -363,7 +364,8 @@ Partial Public Class FrmNewConsole
 
     Private Sub DoGridLayout(ByVal View As String, Optional ByVal DataHasChanged As Boolean = True)
         If Me.UltraGrid1.InvokeRequired Then
-            BeginInvoke(New System.Action(Of String)(AddressOf DoGridLayout), View)
+            BeginInvoke(New System.Action(Of String, Boolean)(AddressOf DoGridLayout), View, DataHasChanged)
+            Return
         End If
         ' A layout already in progress is not started again.
         If _doingGridLayout Then
