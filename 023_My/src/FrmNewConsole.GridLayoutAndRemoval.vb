@@ -391,7 +391,7 @@ Partial Public Class FrmNewConsole
     ''' </summary>
     Private Sub BGWStats_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGWStats.DoWork
         Try
-            Thread.CurrentThread.Name = "CountsAndStats Thread"
+            If Thread.CurrentThread.Name Is Nothing Then Thread.CurrentThread.Name = "CountsAndStats Thread"
             DoCountsAndStats(True, sender)
         Catch ex As Exception
             ' Exceptions are logged and not rethrown, so RunWorkerCompleted sees no Error. A
