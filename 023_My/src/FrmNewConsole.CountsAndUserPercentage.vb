@@ -154,7 +154,8 @@ Partial Public Class FrmNewConsole
                         DoMemgauge(psValues.Value, psValues.Desc)
                     End If
 
-                    If PerfCounters.ContainsKey(EnumAndConstant.PerfCounterKBitsPerSec) Then
+                    If BGW Is Nothing Then
+                    ElseIf PerfCounters.ContainsKey(EnumAndConstant.PerfCounterKBitsPerSec) Then
                         ' The rate comes from two samples taken one second apart. Calculate is
                         ' shared, so only those two samples decide the result; the third
                         ' NextSample call does not.
