@@ -275,8 +275,9 @@ Partial Public Class FrmNewConsole
         Try
             ' Writing under HKLM needs administrative rights. Failures are swallowed, so the
             ' status text simply isn't mirrored to the registry.
-            Dim RegPath As RegistryKey = Registry.LocalMachine.CreateSubKey(ConsoleRegPath, True)
-            RegPath.SetValue("ConsoleText", lblStatus.Text)
+            Using RegPath As RegistryKey = Registry.LocalMachine.CreateSubKey(ConsoleRegPath, True)
+                RegPath.SetValue("ConsoleText", lblStatus.Text)
+            End Using
         Catch ex As Exception
 
         End Try
@@ -464,8 +465,9 @@ Partial Public Class FrmNewConsole
         PauseMigrationToolStripMenuItem.Text = "&Pause Migration"
         UltraToolbarsManager1.Tools.Item("Pause").SharedProps.Caption = "&Pause"
         Try
-            Dim RegPath As RegistryKey = Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True)
-            RegPath.SetValue("ConsolePaused", False)
+            Using RegPath As RegistryKey = Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True)
+                RegPath.SetValue("ConsolePaused", False)
+            End Using
 
         Catch ex As Exception
 
@@ -479,9 +481,8 @@ Partial Public Class FrmNewConsole
         _MigPaused = False
         _MigPaused_Remotely = False
         Me.lblStatus.Text = "Idle - Waiting for next dispatch session"
-        ' Failures are reported only when more than one row was selected. A single failed restart
-        ' shows no message.
-        If Me.UltraGrid1.Selected.Rows.Count > 1 AndAlso RestartExceptions.Count Then
+        ' Failures are reported whenever at least one selected row could not be restarted.
+        If RestartExceptions.Count > 0 Then
 
             If ObtainAppSetting("ShowDetailedIssues", HelperClass.AppSettingType.Boolean, "Control", False, "") = False Then
                 MsgBox(RestartExceptions.Count.ToString & " completed object(s) could not be restarted. Please try the operation again.", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Exclamation, "Some objects did not restart")
