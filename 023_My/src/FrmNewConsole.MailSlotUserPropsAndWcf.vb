@@ -44,7 +44,11 @@ Partial Public Class FrmNewConsole
                             ' Messages for a UserId with no grid row are ignored.
                             If DataRows.ContainsKey(UserId) Then
                                 DataRow = DataRows(UserId)
-                                DataRow.SetCellValue("Total Active Size", PctValue, True)
+                                If UltraGrid1.InvokeRequired Then
+                                    UltraGrid1.BeginInvoke(New InvokeActiveSizeChange(AddressOf DoInvokeActiveSizeChange), New Object() {DataRow, PctValue})
+                                Else
+                                    DataRow.SetCellValue("Total Active Size", PctValue, True)
+                                End If
                                 ' 256 * 1024 = 262144. Only values above this queue performance
                                 ' counters for the user; at or below it the row is reset instead,
                                 ' with Percent Complete 1 and both active totals 0.
@@ -173,6 +177,14 @@ Partial Public Class FrmNewConsole
         End Try
     End Sub
 
+    Private Delegate Sub InvokeActiveSizeChange(ByVal Row As Infragistics.Win.UltraWinDataSource.UltraDataRow, ByVal PctValue As Long)
+
+    Private Sub DoInvokeActiveSizeChange(ByVal Row As Infragistics.Win.UltraWinDataSource.UltraDataRow, ByVal PctValue As Long)
+        If Row IsNot Nothing Then
+            Row.SetCellValue("Total Active Size", PctValue, True)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Target of the marshalled reset; runs on the grid's thread.
     ''' </summary>
@@ -232,7 +244,7 @@ Partial Public Class FrmNewConsole
                         ' An estimate is made only when the average is non-zero and both active
                         ' totals are present and non-zero; otherwise the cell shows
                         ' "Calculating...".
-                        If ((Result <> 0) And (Not DBNull.Value.Equals(CounterUpdateObject.DataRow.GetCellValue("Total Active Items"))) And (Not DBNull.Value.Equals(CounterUpdateObject.DataRow.GetCellValue("Total Active Processed")))) And CounterUpdateObject.DataRow.GetCellValue("Total Active Items") <> 0 And CounterUpdateObject.DataRow.GetCellValue("Total Active Processed") <> 0 Then
+                        If ((Result <> 0) AndAlso (Not DBNull.Value.Equals(CounterUpdateObject.DataRow.GetCellValue("Total Active Items"))) AndAlso (Not DBNull.Value.Equals(CounterUpdateObject.DataRow.GetCellValue("Total Active Processed")))) AndAlso CounterUpdateObject.DataRow.GetCellValue("Total Active Items") <> 0 AndAlso CounterUpdateObject.DataRow.GetCellValue("Total Active Processed") <> 0 Then
                             Dim TotalActiveItems As ULong = CounterUpdateObject.DataRow.GetCellValue("Total Active Items")
                             Dim TotalActiveProcessed As ULong = CounterUpdateObject.DataRow.GetCellValue("Total Active Processed")
 
@@ -521,14 +533,17 @@ Partial Public Class FrmNewConsole
     Private Sub TSRemoteManagement_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSRemoteManagement.Click
 
         If serviceHost IsNot Nothing Then
-            ' Only Opened and Closed are acted on; a host in any other state, such as Faulted, is
-            ' left as it is by the click.
+            ' Only Opened, Closed and Faulted are acted on; a faulted host is aborted and replaced,
+            ' and a host in any other state is left as it is by the click.
             Select Case serviceHost.State
                 Case CommunicationState.Opened
                     If (MsgBox("Are you sure you want to disable remote management? If disabled, no remote management tasks will be available and anyone already connected will be dropped.", MsgBoxStyle.YesNo, "Confirm") = MsgBoxResult.Yes) Then
                         serviceHost.Close()
                     End If
                 Case CommunicationState.Closed
+                    DoSetupWCF()
+                Case CommunicationState.Faulted
+                    serviceHost.Abort()
                     DoSetupWCF()
             End Select
         Else
