@@ -154,9 +154,9 @@ Partial Public Class FrmNewConsole
             End If
             ' On a name clash the user gets the suffix "xo" (e.g. "jdoe" becomes "jdoexo"), and
             ' both the .dat and .mp files use the new name so they stay paired.
-            If File.Exists(Workingpath & "\" & usr.FileNameWoExt & ".dat") Then
+            While File.Exists(Workingpath & "\" & usr.FileNameWoExt & ".dat")
                 usr.FileNameWoExt = usr.FileNameWoExt & "xo"
-            End If
+            End While
             Try
                 File.WriteAllBytes(Workingpath & "\" & usr.FileNameWoExt & ".dat", usr.ConfigFile)
                 File.WriteAllBytes(Workingpath & "\" & usr.FileNameWoExt & ".mp", usr.MigPackage)
@@ -247,12 +247,6 @@ Partial Public Class FrmNewConsole
             Application.Exit()
             Exit Sub
         End If
-        Try
-            ' Registry cleanup errors are ignored so they cannot block the close.
-            DoRegistryDePopulation()
-        Catch ex As Exception
-
-        End Try
         Dim Wasenabled As Boolean = DispatchTimer.Enabled
         Dim Pend = GetPendingCount()
         If Pend <> 0 Then

@@ -100,6 +100,22 @@ Public Class ConsoleTests
         End Using
     End Sub
 
+    ' Two mailboxes another console moves in (through ConsoleManager.ProcessUsersForBatchMove) under a key this batch already holds (JDOE) each get files of their own,
+    ' JDOEXO and JDOEXOXO: the second does not overwrite the first.
+    <Fact>
+    Sub MailboxesMovedInUnderATakenKeyKeepTheirOwnFiles()
+        ConsoleBatch.Run(Sub()
+            Using other As New ConsoleBatch(False, "ANN.mp", "BEN.mp"), b As New ConsoleBatch(True, "JDOE.mp")
+                b.Open()
+                Dim moved = {"ANN", "BEN"}.Select(Function(k) New ConsoleManager.MoveUser With {.FileNameWoExt = "JDOE", .ConfigFile = File.ReadAllBytes(Path.Combine(other.Folder, k & ".dat")), .MigPackage = File.ReadAllBytes(Path.Combine(other.Folder, k & ".mp"))}).ToList
+                Assert.Empty(b.Console.DoProcessUsersForBatchMove(moved))
+                Assert.Equal(File.ReadAllBytes(Path.Combine(other.Folder, "ANN.mp")), File.ReadAllBytes(Path.Combine(b.Folder, "JDOEXO.mp")))
+                Assert.Equal(File.ReadAllBytes(Path.Combine(other.Folder, "BEN.mp")), File.ReadAllBytes(Path.Combine(b.Folder, "JDOEXOXO.mp")))
+                Assert.Equal({"ann", "ben", "jdoe"}, b.States.Keys.OrderBy(Function(k) k))
+            End Using
+                         End Sub)
+    End Sub
+
     <Fact>
     Sub PausesAndResumesDispatching()
         ConsoleBatch.Run(Sub()
