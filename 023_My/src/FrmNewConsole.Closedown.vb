@@ -34,26 +34,36 @@ Partial Public Class FrmNewConsole
         Try
             ' Each delete has its own Try because DeleteValue throws when the value is absent.
             ' CreateSubKey makes the key exist before the delete.
-            Registry.LocalMachine.CreateSubKey(EnumAndConstant.ConsoleRegPath).DeleteValue("ActiveBatch")
+            Using regKey As RegistryKey = Registry.LocalMachine.CreateSubKey(EnumAndConstant.ConsoleRegPath)
+                regKey.DeleteValue("ActiveBatch")
+            End Using
         Catch ex As Exception
         End Try
         Try
-            Registry.LocalMachine.CreateSubKey(EnumAndConstant.ConsoleRegPath).DeleteValue("ActiveBatchPID")
+            Using regKey As RegistryKey = Registry.LocalMachine.CreateSubKey(EnumAndConstant.ConsoleRegPath)
+                regKey.DeleteValue("ActiveBatchPID")
+            End Using
         Catch ex As Exception
         End Try
         Try
-            Registry.LocalMachine.CreateSubKey(EnumAndConstant.ConsoleRegPath).DeleteValue("ActiveBatchStartTime")
+            Using regKey As RegistryKey = Registry.LocalMachine.CreateSubKey(EnumAndConstant.ConsoleRegPath)
+                regKey.DeleteValue("ActiveBatchStartTime")
+            End Using
         Catch ex As Exception
         End Try
 
         Try
             ' OpenSubKey returns Nothing for a missing key. The resulting exception is swallowed.
-            Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", False)
+            Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
+                regKey.SetValue("ConsolePaused", False)
+            End Using
         Catch ex As Exception
         End Try
 
         Try
-            Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsoleText", String.Empty)
+            Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
+                regKey.SetValue("ConsoleText", String.Empty)
+            End Using
         Catch ex As Exception
         End Try
 
@@ -116,9 +126,9 @@ Partial Public Class FrmNewConsole
 
             If Not _NoPromptClose Then
 
-                ' And evaluates every operand, so _MigrationPackage must be set here even when an
-                ' earlier flag is already True.
-                If Not _DelegateProcessKickedOffOnce And Not _DryRunModeEnabled And Not _MigrationPackage.MigrationType.IntraOrgMigration Then
+                ' AndAlso stops at the first False operand, so _MigrationPackage is read only when
+                ' it is set.
+                If Not _DelegateProcessKickedOffOnce AndAlso Not _DryRunModeEnabled AndAlso Not _MigrationPackage Is Nothing AndAlso Not _MigrationPackage.MigrationType.IntraOrgMigration Then
                     Dim result = MsgBox("You are closing the application and have not run the Delegate Processor. Would you like to run the delegate processor prior to closing the application to restore any delegates for migrated mailboxes?", MsgBoxStyle.YesNo, "Delegate Processor")
                     If result = MsgBoxResult.Yes Then
                         KickoffDelegateProcessor(True)
@@ -167,7 +177,7 @@ Partial Public Class FrmNewConsole
 
         ' This call sits outside any Try, so an exception from the unregister propagates to the
         ' caller.
-        If HelperClass.ObtainAppSetting("DontUpdateComputerObject", HelperClass.AppSettingType.Boolean, "Control", False, "") = False Then
+        If Not _MigrationPackage Is Nothing AndAlso HelperClass.ObtainAppSetting("DontUpdateComputerObject", HelperClass.AppSettingType.Boolean, "Control", False, "") = False Then
             'Dont unregister if dont update is enabled
             DoUnRegisterBatchInAD(_MigrationPackage.WizardHostDNPath, _MigrationPackage.TargetEnvironment.DomainController)
         End If
@@ -189,10 +199,10 @@ Partial Public Class FrmNewConsole
                         EllerixADHelperClass.SetProp(ADLDSConsole, "PS-IsActive", False, False)
                         ADLDSConsole.Properties("PS-ActiveBatch").Clear()
                         ADLDSConsole.CommitChanges()
-                    End If
 
-                    ADLDSConsole.Close()
-                    ADLDSConsole.Dispose()
+                        ADLDSConsole.Close()
+                        ADLDSConsole.Dispose()
+                    End If
 
                     ADLDSBatch.Close()
                     ADLDSBatch.Dispose()
