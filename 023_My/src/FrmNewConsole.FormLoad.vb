@@ -693,7 +693,9 @@ Partial Public Class FrmNewConsole
                                 DoRefeshFromGridTimer = True
                                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                                 UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
-                                Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", True)
+                                Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
+                                    pausedKey.SetValue("ConsolePaused", True)
+                                End Using
                                 _MigPaused = True
 
                                 KryptonMessageBox.Show(Me, "The batch start has been canceled by an event script.", "Batch start canceled.", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -836,7 +838,9 @@ Partial Public Class FrmNewConsole
                     DoRefeshFromGridTimer = True
                     PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                     UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
-                    Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", True)
+                    Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
+                        pausedKey.SetValue("ConsolePaused", True)
+                    End Using
                     _MigPaused = True
                 Else
                     ' A batch that has been started before reopens paused instead of resuming on
@@ -852,7 +856,9 @@ Partial Public Class FrmNewConsole
                         DoRefeshFromGridTimer = True
                         PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                         UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
-                        Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", True)
+                        Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
+                            pausedKey.SetValue("ConsolePaused", True)
+                        End Using
                         _MigPaused = True
 
                     End If
@@ -863,7 +869,9 @@ Partial Public Class FrmNewConsole
                 DoRefeshFromGridTimer = True
                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                 UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
-                Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True).SetValue("ConsolePaused", True)
+                Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
+                    pausedKey.SetValue("ConsolePaused", True)
+                End Using
                 _MigPaused = True
 
             End If
@@ -951,9 +959,11 @@ Partial Public Class FrmNewConsole
             End If
 
 
-            For Each val As String In _MigrationPackage.ExchangeServersForLatencyTests
-                AddLatencyHost(val, False, Nothing)
-            Next
+            If _MigrationPackage.ExchangeServersForLatencyTests IsNot Nothing Then
+                For Each val As String In _MigrationPackage.ExchangeServersForLatencyTests
+                    AddLatencyHost(val, False, Nothing)
+                Next
+            End If
 
         End If
 
