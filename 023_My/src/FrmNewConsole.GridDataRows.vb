@@ -30,7 +30,11 @@ Partial Public Class FrmNewConsole
 #Region "Data grid management"
 
     Private Sub DoCheckForQueueMovement(ByVal FileNameWOExt As String, ByVal FullPAth As String)
-        If Me.UltraGrid1.InvokeRequired = True Then Me.UltraGrid1.BeginInvoke(New Delagate_DoCheckForQueueMovement(AddressOf DoCheckForQueueMovement), New Object() {FileNameWOExt, FullPAth})
+        If Me.UltraGrid1.InvokeRequired = True Then
+            ' Invoke waits for the UI thread, so the caller's next DataRows lookup sees the re-keyed row.
+            Me.UltraGrid1.Invoke(New Delagate_DoCheckForQueueMovement(AddressOf DoCheckForQueueMovement), New Object() {FileNameWOExt, FullPAth})
+            Return
+        End If
 
         ' Only a prefixed name that has no row yet, but whose unprefixed name does, counts as a
         ' move to the bottom of the queue. A second call with the same prefixed name is a no-op.
@@ -238,7 +242,7 @@ Partial Public Class FrmNewConsole
             End If
 
             If DebugLogging = True Then
-                FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleDebug.txt", "Process info for user " & Datarow.GetCellValue("Display Name").ToString & " DiskIORequired:" & IsDiskRriteRequired.ToString & " Current State: " & OldState.ToLower.Trim & " New State:" & State.ToString.Trim & vbCrLf & vbCrLf, True)
+                FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleDebug.txt", "Process info for user " & Convert.ToString(Datarow.GetCellValue("Display Name")) & " DiskIORequired:" & IsDiskRriteRequired.ToString & " Current State: " & OldState.ToLower.Trim & " New State:" & State.ToString.Trim & vbCrLf & vbCrLf, True)
             End If
 
 
