@@ -261,7 +261,6 @@ Partial Class FrmNewConsole
         Me.BabySitter = New System.Windows.Forms.Timer()
         Me.KryptonManager1 = New ComponentFactory.Krypton.Toolkit.KryptonManager()
         Me.KryptonPalette = New ComponentFactory.Krypton.Toolkit.KryptonPalette(Me.components)
-        Me.KryptonPalette = New ComponentFactory.Krypton.Toolkit.KryptonPalette()
         Me.Splitter1 = New System.Windows.Forms.Splitter()
         Me.BGWDispatcher = New System.ComponentModel.BackgroundWorker()
         Me.PageSetupDialog = New System.Windows.Forms.PageSetupDialog()
@@ -1532,7 +1531,7 @@ Partial Class FrmNewConsole
         ScriptVariable13.Description = resources.GetString("ScriptVariable13.Description")
         ScriptVariable13.Name = "o365mso"
         ScriptVariable13.Value = Nothing
-        ScriptVariable13.VariableType = Nothing
+        ScriptVariable13.VariableType = "EllerixMSOProxyScriptRunner"
         ScriptVariable14.AccessLevel = PowershellScriptExcecutor.ScriptingLevels.All
         ScriptVariable14.Description = "This variable will contain a string that identifies the state of the mailbox." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "The possible values are:" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "- Cutover" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "- Backf" & _
     "ill"
@@ -2231,7 +2230,7 @@ Partial Class FrmNewConsole
         '
         'FSD
         '
-        Me.FSD.DefaultExt = "*.xls"
+        Me.FSD.DefaultExt = "xls"
         Me.FSD.Filter = "XLS Files|*.xls"
         Me.FSD.Title = "Specify file name and location to export view"
         '
