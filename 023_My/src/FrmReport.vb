@@ -94,6 +94,7 @@ Public Class FrmReport
     Private Sub DoReport()
         ' Clearing first keeps a repeated load from duplicating detail rows.
         Me.DsMigData.DsDetail.Clear()
+        Me.DsMigData.Top10.Clear()
 
         For Each rw As UltraDataRow In _DataSource.Rows
             ' Rows with an empty state, or a state not listed below, never reach the report.
