@@ -74,7 +74,7 @@ Namespace My
             Try
 
                 ' Appends to the log. Any failure to write is ignored.
-                FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", Now.ToString("s") & " - " & e.Exception.Message & vbCrLf & e.Exception.StackTrace & vbCrLf & IIf(e.Exception.InnerException IsNot Nothing, e.Exception.InnerException.ToString, "") & vbCrLf, True)
+                FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", Now.ToString("s") & " - " & e.Exception.Message & vbCrLf & e.Exception.StackTrace & vbCrLf & If(e.Exception.InnerException IsNot Nothing, e.Exception.InnerException.ToString, "") & vbCrLf, True)
             Catch : End Try
             ' The exception is logged and the application keeps running.
             e.ExitApplication = False
