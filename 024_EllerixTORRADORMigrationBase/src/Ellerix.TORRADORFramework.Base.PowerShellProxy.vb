@@ -105,8 +105,10 @@ Partial Public Class Migration : Implements IDisposable
                         StatusEvent(Selection, "Attempting to locate existing LinkedMasterAccount DACL in rights for linked mailbox assignment.", True, 200, Nothing)
                         ' strTrusteLinkedMaster stays empty if no matching trustee is found in the
                         ' rights, which the check below turns into an error.
-                        Me.DoLocateAssocExternalFromSource(oAsocMigrationRights, strTrusteLinkedMaster, False)
-                        oAsocMigrationRights.Dispose()
+                        If Not oAsocMigrationRights Is Nothing Then
+                            Me.DoLocateAssocExternalFromSource(oAsocMigrationRights, strTrusteLinkedMaster, False)
+                            oAsocMigrationRights.Dispose()
+                        End If
 
                         If strTrusteLinkedMaster = String.Empty Then
                             Throw New Exception("Could not locate existing source LinkedMasterAccount")
@@ -172,29 +174,32 @@ Partial Public Class Migration : Implements IDisposable
                     ' Only these two merge states create a mailbox. An existing unlinked mailbox
                     ' is reprovisioned on TargetReprovisionMailStore, and a user without one gets
                     ' TargetMailStore.
-                    If Selection.MailboxMergeState = MailboxState.HasExchangeMailboxButNotLinked Then
-                        If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
-                            If _MigrationPackage.UISettings.UIMigrationOptions.UseExistingAssociatedExternalAccount = True AndAlso blnUseMasterSid = True Then
-                                _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetReprovisionMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.UISettings.UIMigrationOptions.AssociatedExternalAccountDomainInfo)
-                            Else
-                                _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetReprovisionMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.SourceEnvironment)
+                    Try
+                        If Selection.MailboxMergeState = MailboxState.HasExchangeMailboxButNotLinked Then
+                            If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
+                                If _MigrationPackage.UISettings.UIMigrationOptions.UseExistingAssociatedExternalAccount = True AndAlso blnUseMasterSid = True Then
+                                    _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetReprovisionMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.UISettings.UIMigrationOptions.AssociatedExternalAccountDomainInfo)
+                                Else
+                                    _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetReprovisionMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.SourceEnvironment)
+                                End If
+                            End If
+                        ElseIf Selection.MailboxMergeState = MailboxState.HasNoExchangeMailbox Then
+
+                            If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
+                                If _MigrationPackage.UISettings.UIMigrationOptions.UseExistingAssociatedExternalAccount = True AndAlso blnUseMasterSid = True Then
+                                    _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.UISettings.UIMigrationOptions.AssociatedExternalAccountDomainInfo)
+                                Else
+                                    _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.SourceEnvironment)
+                                End If
                             End If
                         End If
-                    ElseIf Selection.MailboxMergeState = MailboxState.HasNoExchangeMailbox Then
 
-                        If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
-                            If _MigrationPackage.UISettings.UIMigrationOptions.UseExistingAssociatedExternalAccount = True AndAlso blnUseMasterSid = True Then
-                                _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.UISettings.UIMigrationOptions.AssociatedExternalAccountDomainInfo)
-                            Else
-                                _Exchange10Helper.MailboxEnableExistingADUser(MailboxCreateType.Legacy, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetMailStore, StrAlias, errMsg, True, strLinkedMasterAccount, _MigrationPackage.SourceEnvironment)
-                            End If
-                        End If
-                    End If
-
-                    ' The country value is restored here, before errMsg is checked, so a failure
-                    ' that the helper reports through errMsg still leaves "c" back on the target.
-                    ' An exception thrown by the helper itself skips this restore.
-                    SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "c", savedC, True)
+                    Finally
+                        ' The country value is restored here, before errMsg is checked, so a failure
+                        ' that the helper reports through errMsg still leaves "c" back on the target.
+                        ' An exception thrown by the helper itself also reaches this restore.
+                        SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "c", savedC, True)
+                    End Try
 
                     If errMsg <> String.Empty OrElse errMsg.Length <> 0 Then Throw New Exception(errMsg)
                 Else
@@ -224,26 +229,28 @@ Partial Public Class Migration : Implements IDisposable
                 End If
                 Dim errMsg As String = String.Empty
 
-                If Selection.MailboxMergeState = MailboxState.HasExchangeMailboxButNotLinked Then
-                    If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
-                        _Exchange10Helper.MailboxEnableExistingADUser(_MigrationPackage.UISettings.UIMigrationOptions.CreateMailboxAsType, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetReprovisionMailStore, StrAlias, errMsg)
+                Try
+                    If Selection.MailboxMergeState = MailboxState.HasExchangeMailboxButNotLinked Then
+                        If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
+                            _Exchange10Helper.MailboxEnableExistingADUser(_MigrationPackage.UISettings.UIMigrationOptions.CreateMailboxAsType, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetReprovisionMailStore, StrAlias, errMsg)
+                        End If
+                    ElseIf Selection.MailboxMergeState = MailboxState.HasNoExchangeMailbox Then
+                        If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
+                            _Exchange10Helper.MailboxEnableExistingADUser(_MigrationPackage.UISettings.UIMigrationOptions.CreateMailboxAsType, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetMailStore, StrAlias, errMsg)
+                        End If
                     End If
-                ElseIf Selection.MailboxMergeState = MailboxState.HasNoExchangeMailbox Then
-                    If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
-                        _Exchange10Helper.MailboxEnableExistingADUser(_MigrationPackage.UISettings.UIMigrationOptions.CreateMailboxAsType, Selection.TargetRecipient.TargetDN, Selection.TargetRecipient.TargetMailStore, StrAlias, errMsg)
+                Finally
+                    ' The country value is restored only when one was saved. A failure here becomes a
+                    ' warning so that the mailbox already created is not reported as failed.
+                    If Not savedC Is Nothing AndAlso savedC <> String.Empty Then
+                        Try
+                            SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "c", savedC, True)
+                        Catch ex As Exception
+
+                            WarningEvent("There was a problem setting the CountryOrRegion value on the target object.  The value that was trying to be set was: " & savedC & vbCrLf & ex.ToString, 8743)
+                        End Try
                     End If
-                End If
-
-                ' The country value is restored only when one was saved. A failure here becomes a
-                ' warning so that the mailbox already created is not reported as failed.
-                If Not savedC Is Nothing AndAlso savedC <> String.Empty Then
-                    Try
-                        SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "c", savedC, True)
-                    Catch ex As Exception
-
-                        WarningEvent("There was a problem setting the CountryOrRegion value on the target object.  The value that was trying to be set was: " & savedC & vbCrLf & ex.ToString, 8743)
-                    End Try
-                End If
+                End Try
 
                 If errMsg <> String.Empty OrElse errMsg.Length <> 0 Then Throw New Exception(errMsg)
 
