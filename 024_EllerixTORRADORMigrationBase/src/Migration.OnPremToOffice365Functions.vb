@@ -129,9 +129,11 @@ Partial Public Class Migration
                             For Each mappingLine As String In File.ReadAllLines(_MigrationPackage.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.Exch2013LanguageMappingFile)
                                 ' Mapping lines take the form "language;attribute:pattern" or
                                 ' "language;MailboxID=pattern", for example
-                                ' "fr-FR;department:sales*". A line with no ';' makes Substring
-                                ' throw, which ends the whole scan through the read-error handler
-                                ' with the batch default kept.
+                                ' "fr-FR;department:sales*". A line with no ';' is skipped like
+                                ' other malformed lines.
+                                If mappingLine.IndexOf(";"c) < 0 Then
+                                    Continue For
+                                End If
                                 Dim language As String = mappingLine.Substring(0, mappingLine.IndexOf(";"c))
                                 Dim attributeName As String = mappingLine.Substring(mappingLine.IndexOf(";") + 1)
                                 Dim criteria As String = ""
@@ -185,7 +187,7 @@ Partial Public Class Migration
                                             If matched Then
                                                 Exit For
                                             End If
-                                        ElseIf Not TypeOf attributeValue Is Array AndAlso attributeValue.ToString().ToLower() Like criteria Then
+                                        ElseIf attributeValue IsNot Nothing AndAlso Not TypeOf attributeValue Is Array AndAlso attributeValue.ToString().ToLower() Like criteria Then
                                             StatusEvent(Selection, "Source object matched (" & attributeValue.ToString().ToLower() & ") in language mapping file to the following line: " & mappingLine, True, 200, Nothing)
                                             userCulture = language
                                             Exit For
@@ -241,9 +243,9 @@ Partial Public Class Migration
                         ProxyAddresses = CStr(props.GetProp("TargetProxyAddresses"))
 
                         ' The saved value is joined with vbCr by DoPreserveTargetProxyAdresses. A
-                        ' stored value with no vbCr, such as a single address, is treated here as
-                        ' nothing captured.
-                        If ProxyAddresses.Contains(vbCr) Then
+                        ' stored value with no vbCr is a single address; an empty value is treated
+                        ' here as nothing captured.
+                        If Not String.IsNullOrEmpty(ProxyAddresses) Then
                             StatusEvent(Selection, "Existing target proxy addresses captured prior to mailbox creation will be merged with other addresses, the addresses captured were: " & ProxyAddresses.Replace(vbCr, " -- "), True, 7235, Nothing)
                             For Each ProxyAddress As String In ProxyAddresses.Split(vbCr)
                                 If Not ProxyAddress = String.Empty Then

@@ -160,6 +160,26 @@ Public Class EngineTests
         Assert.StartsWith("Failed to connect to the source Windows account. Please make sure it exists", CStr(Dat("LastErrorMessage")))
     End Sub
 
+    ' The batch takes its language from a mapping file (the wizard's language mapping option): a line on an attribute alice lacks
+    ' (department) and a blank line come before the line on her address, which still gives the new target mailbox its culture.
+    <Fact>
+    Sub ALanguageMappingFileSetsTheTargetCulture()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Dim map = Path.Combine(Work, "languages.txt"), package = Path.Combine(Batch, "ALICE.mp")
+        File.WriteAllLines(map, {"de-DE;department:sales*", "", "fr-FR;MailboxID=alice@*"})
+        Dim mp = DomainObjects.MigrationPackage.LoadFromFile(package)
+        With mp.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings
+            .ExchApplyLanguageToBatch = True
+            .ExchSelectedBatchLanguage = "en-US"
+            .Exch2013UseLanguageMappingFile = True
+            .Exch2013LanguageMappingFile = map
+        End With
+        mp.SaveToFile(package)
+
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Assert.Equal("fr-FR", Common.GetStringProp(Entry(TgtDN), "msExchUserCulture"))
+    End Sub
+
     ' Provisions alice, adds `count` bulk messages to her source inbox, and drops a .Cancel file beside the package once ten
     ' messages reached the target (past the engine's one-message write test); gives the target's message count once the worker stopped.
     Private Function CopyAndCancel(count As Integer) As Integer
