@@ -19,7 +19,7 @@ Partial Public Class Migration
 
     ''' <summary>
     ''' The GlobalLinkAttribute parameter hides the field of the same name. Any failure outside a
-    ''' single attribute ends the loop without a report.
+    ''' single attribute ends the loop and is reported as an error.
     ''' </summary>
     Private Sub DoRestoreExistingExtensionAttributes(Selection As MigrationSelection, GlobalLinkAttribute As String)
 
@@ -79,7 +79,7 @@ Partial Public Class Migration
                 Next
 
             Catch ex As Exception
-
+                ErrorEvent(Selection, "Failed to restore target's Extension Attributes. ", ex, False)
             End Try
 
             StatusEvent(Selection, "Target's Extension Attributes after updates are as follows:" & GetExtAttsAsString(Selection.TargetRecipient.CurrentDirectoryObject), False, 3893, Nothing)
@@ -407,7 +407,8 @@ Partial Public Class Migration
             End If
 
 
-        Catch
+        Catch ex As Exception
+            validationError = ex.Message
             Return String.Empty
         End Try
 
