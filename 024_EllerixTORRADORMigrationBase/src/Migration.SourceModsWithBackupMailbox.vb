@@ -40,8 +40,12 @@ Partial Public Class Migration
                     ' The filter is reassigned on each pass. A target object whose proxyAddresses
                     ' holds X500 of this DN counts as already migrated, so no cache entry is
                     ' written for it.
-                    Searcher.Filter = String.Format("(proxyAddresses=X500:{0})", SourceDnLegacy)
-                    If Searcher.FindAll.Count > 0 Then
+                    Searcher.Filter = String.Format("(proxyAddresses=X500:{0})", EscapeLdapFilterValue(SourceDnLegacy))
+                    Dim AlreadyMigrated As Boolean = False
+                    Using Results = Searcher.FindAll
+                        AlreadyMigrated = Results.Count > 0
+                    End Using
+                    If AlreadyMigrated Then
                         TargetBlSob = String.Format("Mailbox with legacyexchangeDn, {0}, is already migrated", SourceDnLegacy)
                         StatusEvent(Selection, TargetBlSob, True, 3066, Nothing)
                         Continue For
@@ -437,7 +441,7 @@ Partial Public Class Migration
                 Try
                     Dim errMessage As String = ""
                     ' The otherMailbox marker is written only when disabling the account succeeds.
-                    ' An existing "EOR:" entry is overwritten; if the attribute is empty,
+                    ' An existing "EOR:" entry is overwritten; if there is none,
                     ' "EOR:TRUE" is added.
                     If Me._Ex2003Helper.Disable_MBE_WindowsAccount(selection.SourceRecipient.CurrentDirectoryObject, errMessage) Then
                         'when you disable vistor address ..the mail is deleted 
@@ -445,14 +449,18 @@ Partial Public Class Migration
                         If EllerixADHelperClass.GetStringProp(selection.SourceRecipient.CurrentDirectoryObject, "otherMailbox", vbCr) <> "" Then
                             Dim otherMailboxProp As PropertyValueCollection = selection.SourceRecipient.CurrentDirectoryObject.Properties("otherMailbox")
                             Dim index As Integer = -1
+                            Dim position As Integer = -1
                             For Each val As String In otherMailboxProp
-                                index += 1
+                                position += 1
                                 If val.StartsWith("EOR:") Then
+                                    index = position
                                     Exit For
                                 End If
                             Next
                             If index >= 0 Then
                                 otherMailboxProp(index) = "EOR:TRUE"
+                            Else
+                                otherMailboxProp.Add("EOR:TRUE")
                             End If
                             selection.SourceRecipient.CurrentDirectoryObject.CommitChanges()
                         Else
