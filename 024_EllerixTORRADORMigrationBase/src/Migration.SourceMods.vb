@@ -181,7 +181,7 @@ Partial Public Class Migration
                     Dim RollBackProp As New RollBackProp
                     RollBackProp.Owner = FocusObject.Source
                     RollBackProp.PropName = "showInAddressBook"
-                    RollBackProp.Value = sourceADEntry.Properties("showInAddressBook")
+                    RollBackProp.Value = EllerixADHelperClass.GetProp(sourceADEntry, "showInAddressBook", False)
                     _RollBackProps.Push(RollBackProp)
                     Try
                         Ellerix.CommonClasses.LDAP.Common.AddToProp(sourceADEntry, "otherMailbox", "RBSIAB:" & mailTip, True)
