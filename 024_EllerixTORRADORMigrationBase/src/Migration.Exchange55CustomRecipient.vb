@@ -275,7 +275,7 @@ Partial Public Class Migration
                 SetProp(TargetEntry, "mail", NewContactTargetSmtp)
 
                 'Until a Custom Recipient source primary smtp is added as a secondary address.
-                TargetEntry.Properties("otherMailbox").Add("smtp:" & Selection.SourceRecipient.PrimarySmtp)
+                TargetEntry.Properties("otherMailbox").Add("smtp:" & Selection.SourceRecipient.PrimarySmtp.Replace("SMTP:", String.Empty))
                 TargetEntry.CommitChanges()
             End If
 
