@@ -81,11 +81,17 @@ Partial Public Class Migration
                     Throw New Exception(error_msg)
                 End If
                 Dim oldCn As String = EllerixADHelperClass.GetStringProp(Selection.SourceRecipient.CurrentDirectoryObject, "cn", vbCr)
-                Dim newContactName As String = EscapeCN("BKU_" & oldCn)
-                ' The cn limit is 64 characters. A longer escaped name is cut to its first 62
-                ' characters and escaped again.
+                Dim rawContactName As String = "BKU_" & oldCn
+                Dim newContactName As String = EscapeCN(rawContactName)
+                ' The cn limit is 64 characters. For a longer escaped name, the unescaped name is
+                ' cut to at most 62 characters and shortened further until its escaped form fits.
                 If newContactName.Length > 64 Then
-                    newContactName = EscapeCN(newContactName.Substring(0, 64 - 2))
+                    Dim rawLength As Integer = Math.Min(rawContactName.Length, 64 - 2)
+                    newContactName = EscapeCN(rawContactName.Substring(0, rawLength))
+                    Do While newContactName.Length > 64
+                        rawLength -= 1
+                        newContactName = EscapeCN(rawContactName.Substring(0, rawLength))
+                    Loop
                 End If
                 ' The account is created disabled and mail-enabled at the same time, because the
                 ' two flags are combined with Or.
@@ -308,7 +314,7 @@ Partial Public Class Migration
             If IsOffice365SourceBackupUser = True Then
                 newsmtp = NewSMTPAddressForSourceBackupUserRouting
             Else
-                If Selection.SourceRecipient.PrimarySmtp(False) <> String.Empty OrElse Selection.SourceRecipient.PrimarySmtp(False) IsNot Nothing Then
+                If Not String.IsNullOrEmpty(Selection.SourceRecipient.PrimarySmtp(False)) Then
                     If HelperClass.ObtainAppSetting("UseAltSMTPConventionOnSourceMod", HelperClass.AppSettingType.Boolean, "Control", False, "") = True AndAlso _
                        Selection.SourceRecipient.PrimarySmtp(False).Contains("@") Then
                         ' This form keeps the source domain and is used only when the primary
@@ -327,7 +333,7 @@ Partial Public Class Migration
                 Else
 
                     ' Uses the sAMAccountName plus 8 GUID characters so that names do not collide.
-                    newsmtp = Selection.SourceRecipient.SamAccountName & System.Guid.NewGuid.ToString.Substring(0, 8) & ".HasBeenMigratedTo." & [Enum].GetName(GetType(Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString & "@" & Selection.SourceRecipient.AdditionalProperties("SourceExProxy")
+                    newsmtp = Selection.SourceRecipient.SamAccountName & System.Guid.NewGuid.ToString.Substring(0, 8) & ".HasBeenMigratedTo." & [Enum].GetName(GetType(Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString & "@" & If(Selection.SourceRecipient.AdditionalProperties.ContainsKey("SourceExProxy"), Selection.SourceRecipient.AdditionalProperties("SourceExProxy"), Selection.SourceRecipient.ParsedSMTP(1))
                 End If
             End If
 
@@ -390,8 +396,9 @@ Partial Public Class Migration
                 Dim allMailboxesAbDn As String = ""
                 Dim allRecipientsAbDn As String = ""
 
-                Dim ConfigContainer = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, "")
-                Using abSearchResults As SearchResultCollection = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"}).FindAll()
+                Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, "")
+                Using abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"})
+                Using abSearchResults As SearchResultCollection = abSearcher.FindAll()
                     For Each abSearchResult As SearchResult In abSearchResults
                         Dim GuidStr As String = LDAPCommon.GetSRStringProp(abSearchResult, "cn", vbCr, False)
 
@@ -401,6 +408,8 @@ Partial Public Class Migration
                             allRecipientsAbDn = (LDAPCommon.GetSRStringProp(abSearchResult, "distinguishedName", vbCr, False))
                         End If
                     Next
+                End Using
+                End Using
                 End Using
                 Try
                     ' A container that was not found leaves an empty DN in the array. A failed
@@ -414,8 +423,9 @@ Partial Public Class Migration
                 Dim allUsersAbDn As String = ""
                 Dim globalAddressListAbDn As String = ""
 
-                Dim ConfigContainer = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, "")
-                Using abSearchResults As SearchResultCollection = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"}).FindAll()
+                Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, "")
+                Using abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"})
+                Using abSearchResults As SearchResultCollection = abSearcher.FindAll()
                     For Each abSearchResult As SearchResult In abSearchResults
                         Dim abCommonName As String = LDAPCommon.GetSRStringProp(abSearchResult, "cn", vbCr, False)
 
@@ -425,6 +435,8 @@ Partial Public Class Migration
                             globalAddressListAbDn = (LDAPCommon.GetSRStringProp(abSearchResult, "distinguishedName", vbCr, False))
                         End If
                     Next
+                End Using
+                End Using
                 End Using
                 Try
                     LDAPCommon.SetProp(NewContact, "showInAddressBook", New String() {allUsersAbDn, globalAddressListAbDn}, True)
@@ -474,6 +486,7 @@ Partial Public Class Migration
                 Try
                     NewContactParent.Children.Remove(NewContact)
                     NewContactParent.CommitChanges()
+                    NewContact = Nothing
                 Catch ex4 As Exception
 
                     Throw
@@ -504,13 +517,17 @@ Partial Public Class Migration
                     SetProp(Selection.SourceRecipient.CurrentDirectoryObject, "LegacyExchangeDN", innerSourceLegacyDN, True)
                 End If
 
-            Catch
+            Catch ex5 As Exception
+                _Exceptions.Add(ex5)
+                ErrorEvent(Selection, "Could not restore the source LegacyExchangeDN to " & innerSourceLegacyDN & ".", ex5, True)
             End Try
             Try
                 ' If removal fails, the removal error is recorded and thrown in place of the
                 ' original one.
-                NewContactParent.Children.Remove(NewContact)
-                NewContactParent.CommitChanges()
+                If NewContactParent IsNot Nothing AndAlso NewContact IsNot Nothing Then
+                    NewContactParent.Children.Remove(NewContact)
+                    NewContactParent.CommitChanges()
+                End If
             Catch ex4 As Exception
 
                 _Exceptions.Add(ex4)
