@@ -132,6 +132,7 @@ Partial Public Class Migration
                     customRecipient = Nothing
                 End Try
                 If customRecipient Is Nothing Then
+                    parentContainer.Dispose()
                     Throw New Exception(STR_CouldNotAddNewContactObjectToTargetContainerPlas)
                 End If
 
@@ -233,6 +234,7 @@ Partial Public Class Migration
                     SetProp(TargetDirectoryEntry, "targetAddress", "smtp:" & SmtpNamespace, True)
                 Catch ex As Exception
                     _Exceptions.Add(ex)
+                    parentContainer.Dispose()
                     Throw New Exception(ex.ToString)
                 End Try
 
@@ -324,6 +326,9 @@ Partial Public Class Migration
                             WarningEvent(Selection, "Failed to set Default Address Policy on the contact.  ERROR:  " & ex.Message, 200)
                         End Try
                     End If
+
+                    ds.Dispose()
+                    configDe.Dispose()
 
                     Try
                         LDAPCommon.SetProp(TargetDirectoryEntry, "msExchRecipientDisplayType", 6, True)
@@ -519,8 +524,8 @@ Partial Public Class Migration
                         Catch ex As Exception
                             WarningEvent(Selection, STR_TheContactCouldNotBeAddedTotTheFollowGroup & groupToAddUserDe.Name & STR_PleaseMakeSureYouHaveTheRequiredPermissionsError & Enums.EvtLogSpace & ex.ToString, 669)
                         End Try
-                        groupToAddUserDe.Close()
                     End If
+                    groupToAddUserDe.Close()
                 Else
                     WarningEvent("Could not add the new contact object to the following group " & memberList(i) & ". This could be caused by the group being in an untrusted domain, not having the required directory permissions, or the group was created in a remote site that has not replicated the group locally.", 988)
                     ' Each failure is written as one line: the group DN, a tab, the contact DN,
