@@ -409,11 +409,12 @@ Partial Public Class Migration : Implements IDisposable
                 If Not InstanceName = "_Total" Then
                     pc = Nothing
                     If String.IsNullOrEmpty(Hostname) Then
-                        pc = New PerformanceCounter(PerfCategory_Performance(IsOem), CounterName, "_Total", False)
+                        pc = New PerformanceCounter(PerfCategory_Performance(IsOem), CounterName, "_Total", IsReadOnly)
                     Else
                         pc = New PerformanceCounter(PerfCategory_Performance(IsOem), CounterName, "_Total", Hostname)
                     End If
                     If pc IsNot Nothing Then
+                        pc.ReadOnly = IsReadOnly
                         ReturnCounters.Add(CounterName & "_Total", pc)
                     End If
                 End If
