@@ -419,15 +419,17 @@ Partial Public Class Migration
                 Try
                     De.CommitChanges()
                 Catch ex As Exception
+                    _Exceptions.Add(ex)
                     Try
                         ' After a failed commit, refreshing the whole cache drops the pending
-                        ' clears so the entry matches the directory again. If the refresh also
-                        ' fails, the method returns False.
+                        ' clears so the entry matches the directory again. The method then
+                        ' returns False whether or not the refresh succeeds.
                         De.RefreshCache()
                     Catch ex1 As Exception
                         _Exceptions.Add(ex1)
                         Return False
                     End Try
+                    Return False
                 End Try
 
                 Return True
