@@ -128,7 +128,7 @@ Partial Public Class Migration
                         Selection.TargetRecipient.TargetDN = newdn
                         ' This rebuilt path always uses DomainControllerName, even when an
                         ' FQDN is configured.
-                        ADSPath = STR_LDAP & _MigrationPackage.TargetEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.TargetEnvironment.DomainController.LdapPort & STR_LDAPPathSeperator & newdn
+                        ADSPath = STR_LDAP & _MigrationPackage.TargetEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.TargetEnvironment.DomainController.LdapPort & STR_LDAPPathSeperator & Regex.Replace(newdn, "(?<!\\)/", "\/")
                         RecipientAccount = EllerixADHelper.GetAdObject(ADSPath, _MigrationPackage.TargetEnvironment.DomainController.Domain, _MigrationPackage.TargetEnvironment.DomainController.UserName, _MigrationPackage.TargetEnvironment.DomainController.Password)
                     End If
                 End If
@@ -206,7 +206,7 @@ Partial Public Class Migration
                 Dim FoundObject As SearchResult = obj.FindOne
                 If Not FoundObject Is Nothing Then
                     ' The DN is returned exactly as stored, with no escaping of "/". The
-                    ' caller joins it straight into an LDAP path.
+                    ' caller escapes it where it joins the DN into an LDAP path.
                     Return GetSRStringProp(FoundObject, "distinguishedName", vbCr)
                 Else
                     Return String.Empty
