@@ -166,6 +166,7 @@ Partial Class Migration
 
         Catch ex As Exception
             _Exceptions.Add(ex)
+            If DirEntry IsNot Nothing Then DirEntry.Dispose()
             Return Nothing
         End Try
 
@@ -239,6 +240,7 @@ Partial Class Migration
                                     'Throw an error 
                                     _Exceptions.Add(New System.Exception("Could not locate Exchange home server for " &
                                                                          DomainController.Exchange2010OrHigher_JumpMailbox.TargetRecipient.TargetMailboxAlias))
+                                    DirEntry.Dispose()
                                     Return Nothing
                                 End If
 
@@ -247,6 +249,7 @@ Partial Class Migration
                             'Throw an error 
                             _Exceptions.Add(New System.Exception("Could not locate Exchange home server for " &
                                                                  DomainController.Exchange2010OrHigher_JumpMailbox.TargetRecipient.TargetMailboxAlias))
+                            DirEntry.Dispose()
                             Return Nothing
                         End If
 
@@ -297,9 +300,11 @@ Partial Class Migration
             End Try
 
         Catch ex As Exception
-            ' A failure while reading store attributes returns Nothing without adding to
-            ' _Exceptions. This includes a missing legacyExchangeDN on the owning server,
+            ' A failure while reading store attributes is added to _Exceptions and returns
+            ' Nothing. This includes a missing legacyExchangeDN on the owning server,
             ' where indexing (0) throws.
+            _Exceptions.Add(ex)
+            If DirEntry IsNot Nothing Then DirEntry.Dispose()
             Return Nothing
         End Try
 
