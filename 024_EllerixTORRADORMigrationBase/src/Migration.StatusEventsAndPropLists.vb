@@ -392,8 +392,8 @@ Partial Public Class Migration
             End Try
             If HelperClass.ObtainAppSetting("UseContactDisplayPropsFromRegistry", HelperClass.AppSettingType.IntegerSetting, "Control", False, "") = 1 Then
                 ADProps = CStr(ObtainAppSetting("DefaultContactDisplayProps", HelperClass.AppSettingType.StringSetting, "Control", False, ""))
-                ' In this reader the built-in list replaces an empty stored value.
-                If ADProps = String.Empty Then
+                ' In this reader the built-in list also replaces an empty stored value.
+                If ADProps = String.Empty OrElse ADProps = "XXX" Then
                     ADProps = CStr(EnumAndConstant.Props_ContactDefaultDisplay)
                 End If
             Else
