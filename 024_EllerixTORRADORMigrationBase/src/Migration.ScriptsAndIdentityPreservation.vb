@@ -163,6 +163,8 @@ Partial Public Class Migration
                     Catch ex As Exception
                         Me._Exceptions.Add(ex)
                     End Try
+                ElseIf Not p Is Nothing Then
+                    p.Close()
                 End If
             Catch ex As Exception
                 Me._Exceptions.Add(ex)
@@ -232,7 +234,7 @@ Partial Public Class Migration
                                                 If param.PropertyIndex = "-1" Then
                                                     retParamVal = Join(CType(selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter), PropertyValueCollection).Value, EnumAndConstant.JoinDelimiter)
                                                     retval = Replace(retval, param.FormattedId, retParamVal, 1, -1, CompareMethod.Text)
-                                                ElseIf CInt(param.PropertyIndex) > selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count Then
+                                                ElseIf CInt(param.PropertyIndex) >= selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count Then
                                                     retval = Replace(retval, param.FormattedId, String.Empty, 1, -1, CompareMethod.Text)
                                                 Else
                                                     retParamVal = selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Item(CInt(param.PropertyIndex))
@@ -269,7 +271,7 @@ Partial Public Class Migration
                                             If param.PropertyIndex = "-1" Then
                                                 trgtParamVal = Join(CType(selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter), PropertyValueCollection).Value, EnumAndConstant.JoinDelimiter)
                                                 retval = Replace(retval, param.FormattedId, trgtParamVal, 1, -1, CompareMethod.Text)
-                                            ElseIf CInt(param.PropertyIndex) > selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count Then
+                                            ElseIf CInt(param.PropertyIndex) >= selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count Then
                                                 retval = Replace(retval, param.FormattedId, String.Empty, 1, -1, CompareMethod.Text)
                                             Else
                                                 trgtParamVal = selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Item(CInt(param.PropertyIndex))
@@ -470,9 +472,9 @@ Partial Public Class Migration
                     ' A proxy list saved by an earlier successful update takes precedence over the
                     ' originally fetched mailbox addresses.
                     If selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserMailboxProxys") Then
-                        EmailList = CType(selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys"), List(Of String))
+                        EmailList = New List(Of String)(CType(selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys"), List(Of String)))
                     Else
-                        EmailList = to365Acct.EmailAddresses
+                        EmailList = New List(Of String)(to365Acct.EmailAddresses)
                     End If
                     'Creating new proxy address entry
                     EmailList.Add("NTSID:" & ntSidData)
@@ -498,7 +500,8 @@ Partial Public Class Migration
 
                 End If
 
-            Catch
+            Catch ex As Exception
+                ErrorEvent(selection, "Failed to preserve source NTSID/NTUSER values used for Delegate resolution. ", ex, False)
             End Try
 
         End If
