@@ -39,8 +39,8 @@ Partial Public Class Migration
 					Else
 						ipm.SetProp("O365DisplayAttributesDone", True)
 					End If
-					' The flag is saved before the update below runs, so a later call skips
-					' even if that update ended in the Catch.
+					' The flag is saved before the update below runs; the Catch clears it
+					' again if that update fails.
 					ipm.WriteDataToFIle()
 				End Using
 
@@ -72,6 +72,11 @@ Partial Public Class Migration
 
 				Catch ex As Exception
 					ErrorEvent(Selection, "One or more Active Directory display attributes failed to migrate", ex, True)
+					Using ipm = New Ellerix.TORRADORCommon.FileProps(Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
+						ipm.GetDatafromFile(False)
+						ipm.SetProp("O365DisplayAttributesDone", False)
+						ipm.WriteDataToFIle()
+					End Using
 				End Try
 
 			End If
