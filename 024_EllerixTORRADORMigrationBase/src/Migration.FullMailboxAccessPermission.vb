@@ -20,9 +20,8 @@ RetrySetPermission:
             ' to finish before each attempt.
             StatusEvent(Selection, "Waiting " & _WaitTimeInSecondsForEachPermissionAttempt.ToString & " seconds for DC/GC replication after creating source backup user object.", True, 200, Nothing)
             System.Threading.Thread.Sleep(_WaitTimeInSecondsForEachPermissionAttempt * 1000)
-            _total_attempts += 1
-            ' The counter rises before this check, so a limit of 3 allows two grant attempts and
-            ' then stops on the third pass. A limit of 0 or 1 stops before any attempt is made.
+            ' The counter rises after this check, so a limit of 3 allows three grant attempts and
+            ' then stops on the fourth pass. A limit of 0 stops before any attempt is made.
             ' Either way, at least one wait still happens.
             If _total_attempts >= _totalPermissionAttempts Then
                 ErrorEvent(Selection, "Attempted to set Full Access permissions " & _total_attempts.ToString & " times and the process has been unsuccessful. This is often a delay in AD DC/GC replication. Please review the logs for further details.", Nothing, False)
@@ -38,6 +37,7 @@ RetrySetPermission:
                 End If
 
             End If
+            _total_attempts += 1
             Dim Target As String = ""
             Dim tr As String = _Ex2003Helper.GetTrusteFromDirectoryEntry(Selection.SourceRecipient.CurrentDirectoryObject, False)
             ' An empty trustee is thrown to the outer Catch, which fails at once without retrying
@@ -74,7 +74,7 @@ RetrySetPermission:
                     _Exceptions.Add(ex)
 
                 End Try
-                If UseSecondaryObject = False Then
+                If _Exchange10SourceHelper.SetMailboxRight_FullAccess(GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "distinguishedname", vbCr), tr, MigrationPackage.SourceEnvironment.DomainController.DomainControllerFQDN) = False Then
                     Try
                         If theBackUPCity IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", theBackUPCity, True)
 
@@ -82,7 +82,7 @@ RetrySetPermission:
                         _Exceptions.Add(ex)
 
                     End Try
-                    If _total_attempts + 1 >= _totalPermissionAttempts Then
+                    If _total_attempts >= _totalPermissionAttempts Then
                         WarningEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & Target, 354354)
                     End If
 
@@ -125,9 +125,9 @@ RetrySetPermission:
 
                     End Try
 
-                    ' This fires only when the next pass will reach the limit, so the warning
+                    ' This fires only after the last allowed attempt, so the warning
                     ' appears once, just before the final stop.
-                    If _total_attempts + 1 >= _totalPermissionAttempts Then
+                    If _total_attempts >= _totalPermissionAttempts Then
                         WarningEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & Target, 1354)
                     End If
 
