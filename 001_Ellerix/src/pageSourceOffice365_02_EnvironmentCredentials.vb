@@ -51,7 +51,7 @@ Public Class pageSourceOffice365_02_EnvironmentCredentials
             Dim result As Proxies.Powershell.[Return]
             ' If an MSOL session already exists for this account and the page was validated
             ' before, the proxy is reused as is; otherwise the old session is closed and the check
-            ' repeats while the close call returns a non-Boolean value.
+            ' repeats while the close call returns a non-Boolean value. A failed close cancels the validation.
             Do
                 result = _proxy.MSOLSessionExists(credsOffice365.Account)
                 If result.Code = Net.HttpStatusCode.OK AndAlso CType(result.Value, Proxies.CoreType).Value = True Then
@@ -60,6 +60,11 @@ Public Class pageSourceOffice365_02_EnvironmentCredentials
                         Exit Sub
                     Else
                         result = _proxy.CloseMSOLPowershellSession(credsOffice365.Account)
+                        If result.Code <> Net.HttpStatusCode.OK Then
+                            Me.Invoke(Sub() KryptonMessageBox.Show(Me, "The existing MSOnline session could not be closed.", "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                            e.Cancel = True
+                            Exit Sub
+                        End If
                     End If
                 Else
                     Exit Do
