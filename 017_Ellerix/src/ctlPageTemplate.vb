@@ -23,7 +23,7 @@ Public Class ctlPageTemplate
                                                          editorService.CloseDropDown()
                                                      End Sub
             listBox.Items.Add(GetType(NoPage))
-            For Each pageType As System.Type In System.Type.GetType(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)).RootComponentClassName).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
+            For Each pageType As System.Type In CType(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)), System.ComponentModel.Design.IDesignerHost).GetType(CStr(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)).RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
                 listBox.Items.Add(pageType)
             Next
             listBox.Width = 350
@@ -34,6 +34,7 @@ Public Class ctlPageTemplate
             End If
             editorService.DropDownControl(listBox)
             value = listBox.SelectedItem
+            listBox.Dispose()
             ' NoPage is the marker for "no next page" and is stored as Nothing.
             If (value Is Nothing) = False AndAlso value.Name = "NoPage" Then
                 Return Nothing
