@@ -120,6 +120,32 @@ proxyAddresses: X500:{Src}shared
         End Try
     End Sub
 
+    ' The start dialog saves the package its fields hold now, also when they were edited after an earlier save,
+    ' with the root DN in the directory path.
+    <Fact>
+    Sub TheStartDialogSavesThePackageOfItsCurrentFields()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "drpkg-" & Guid.NewGuid().ToString("N"))).FullName
+        Using frm As New frmMain, save As New DialogAnswerer("Save"), ok As New DialogAnswerer("OK")
+            frm.Show()
+            Dim sfd = Field(Of SaveFileDialog)(frm, "_SFD")
+            sfd.InitialDirectory = dir
+            Dim saved = Function(dc As String, rootDN As String, domain As String)
+                            Field(Of TextBox)(frm, "_txtDomainController").Text = dc
+                            Field(Of TextBox)(frm, "_txtRootDN").Text = rootDN
+                            Field(Of TextBox)(frm, "_txtDomainName").Text = domain
+                            Field(Of Button)(frm, "_btnSaveInfo").PerformClick()
+                            Dim pkg = DelegateResolverInstructionPackage.GetInstructionPackage(File.ReadAllText(sfd.FileName))
+                            File.Delete(sfd.FileName)
+                            Return pkg.RootDirectoryEntryPath & "|" & pkg.AuthDomainName
+                        End Function
+            Field(Of TextBox)(frm, "_txtUsername").Text = "Administrator"
+            Field(Of TextBox)(frm, "_txtPassword").Text = "P@ssw0rd"
+            Assert.Equal("LDAP://127.0.0.2|SOURCE", saved("127.0.0.2", "", "SOURCE"))
+            Assert.Equal("LDAP://127.0.0.3/" & Ou & "|TARGET", saved("127.0.0.3", Ou, "TARGET"))
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
     ' The processor's start-up takes a package from the command line and ends with exit code 1 when it does not
     ' parse; that path opens a message box first, so the reader it calls is checked here: text that is not Base64
     ' throws, and a serialized object of another type reads back as Nothing.
