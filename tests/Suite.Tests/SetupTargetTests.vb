@@ -50,6 +50,29 @@ Public Class SetupTargetTests
             ctlPageTemplate.PageData.Remove("SourceSetupForPublicFolders")
         End Try
     End Sub
+
+    ' Unticking the only version and going back with Prev leaves the versions page passable when Next reaches it again.
+    <Fact>
+    Sub TheVersionsPageOffersTheFoundVersionsAgainAfterPrev()
+        Const Org = "CN=TargetOrg,CN=Microsoft Exchange,CN=Services,CN=Configuration,DC=target,DC=local"
+        Dim sel = Field(Of ADCredentialSelector)(ctlPageTemplate.ShowPage(Of pageTargetOnPremEnvironmentCredentials)(Panel), "_credsOnPrem")
+        sel.Server = "127.0.0.3" : sel.Account = "TARGET\Administrator" : sel.Password = "P@ssw0rd"
+        NextButton.PerformClick()
+        Dim existed = CommonClasses.LDAP.Common.GetAdObject("LDAP://127.0.0.3/CN=Ellerix," & Org, "TARGET", "Administrator", "P@ssw0rd") IsNot Nothing
+        Try
+            ctlPageTemplate.ShowPage(Of pageTargetOnPremCreateEllerixContainer)(Panel)
+            NextButton.PerformClick()
+            Dim page = Assert.IsType(Of pageTargetOnPremExchangeVersions)(ctlPageTemplate.CurrentPage), box = Field(Of KryptonCheckBox)(page, "_chkExchange2016")
+            box.Checked = True
+            box.Checked = False
+            Field(Of ButtonSpecHeaderGroup)(Wiz, "_btnPrev").PerformClick()
+            NextButton.PerformClick()
+            Assert.Same(page, ctlPageTemplate.CurrentPage)
+            Assert.True(box.Visible)
+        Finally
+            If Not existed Then Ldif.DeleteTree("127.0.0.3", "DC=target,DC=local", "CN=Ellerix," & Org)
+        End Try
+    End Sub
 End Class
 
 ' 001 setup wizard: the Office 365 target pages against the tenant stand-in through the PowerShell proxy (one for the class, with no tenant session yet).
