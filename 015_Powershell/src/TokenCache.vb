@@ -8,6 +8,7 @@ Public Class TokenCache
     Private Shared _cacheLocation As String = CType(PSBridge.Settings, SettingsManager.Properties).GetValue(Of String)("TokenCacheLocation", IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "psgraph.token.cache"))
 
     Private Const CacheV1 As String = "C4A0B41A-C4FE-45BD-8AD1-3D5CC6F0832F"
+    Private ReadOnly _removedUPNs As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     Private Class MutexThis
         Implements IDisposable
         Private disposedValue As Boolean = False        ' To detect redundant calls
@@ -68,6 +69,7 @@ Public Class TokenCache
         End If
     End Sub
     Public Overloads Sub Clear()
+        _removedUPNs.UnionWith(ReLoad().Select(Function(t) t.UPN))
         MyBase.Clear()
         Save()
     End Sub
@@ -103,6 +105,7 @@ Public Class TokenCache
     Public Function RemoveToken(UPN As String) As Boolean
         Dim tk = Me.FirstOrDefault(Function(t) t.UPN.Equals(UPN, StringComparison.OrdinalIgnoreCase))
         If tk IsNot Nothing Then
+            _removedUPNs.Add(tk.UPN)
             Try
                 Return Me.Remove(tk)
             Finally
@@ -117,6 +120,17 @@ Public Class TokenCache
             sb.AppendLine(t.UPN & vbTab & t.AccessToken & vbTab & t.RefreshToken & vbTab & t.DateCreated.ToFileTime.ToString("X"))
         Next
         Using mutex As New MutexThis("Ellerix.ModernAuth.TokenCache")
+            If IO.File.Exists(_cacheLocation) Then
+                Using m As New IO.MemoryStream(Compression.SevenZipHelper.Decompress(IO.File.ReadAllBytes(_cacheLocation)))
+                    Dim sr As New IO.BinaryReader(m)
+                    If New Guid(sr.ReadString()) = New Guid(CacheV1) Then
+                        For i As Integer = 1 To sr.ReadInt32
+                            Dim nToken As New Token(sr.ReadString, sr.ReadString, sr.ReadString, sr.ReadString, sr.ReadString, New Date(sr.ReadInt64))
+                            If Not _removedUPNs.Contains(nToken.UPN) AndAlso Not Me.Any(Function(t) t.UPN.Equals(nToken.UPN, StringComparison.OrdinalIgnoreCase)) Then Me.Add(nToken)
+                        Next
+                    End If
+                End Using
+            End If
             Using sw As New IO.MemoryStream
                 Dim bw As New IO.BinaryWriter(sw)
                 bw.Write(CacheV1)
@@ -131,6 +145,7 @@ Public Class TokenCache
                     bw.Write(t.ExpireDateUTC.Ticks)
                 Next
                 IO.File.WriteAllBytes(_cacheLocation, Compression.SevenZipHelper.Compress(sw.ToArray()))
+                _removedUPNs.Clear()
             End Using
         End Using
     End Sub
