@@ -41,9 +41,11 @@ Imports Mapi.NET.Utils
         'load token cache file here
         Dim fileBytes As Byte() = Nothing
         ' With no file yet, the cache starts empty.
-        If File.Exists(_cacheLocation) Then
-            fileBytes = File.ReadAllBytes(_cacheLocation)
-        End If
+        Using New MutexThis("Ellerix.ModernAuth.TokenCache")
+            If File.Exists(_cacheLocation) Then
+                fileBytes = File.ReadAllBytes(_cacheLocation)
+            End If
+        End Using
 
         'If Cache is not empty unpack it
         If fileBytes IsNot Nothing Then
@@ -275,9 +277,11 @@ Imports Mapi.NET.Utils
         Dim fileBytes As Byte() = Nothing
         ' This merges rather than replaces: entries that exist only in memory are kept, and
         ' matching UPNs take their values from disk.
-        If IO.File.Exists(_cacheLocation) Then
-            fileBytes = IO.File.ReadAllBytes(_cacheLocation)
-        End If
+        Using New MutexThis("Ellerix.ModernAuth.TokenCache")
+            If IO.File.Exists(_cacheLocation) Then
+                fileBytes = IO.File.ReadAllBytes(_cacheLocation)
+            End If
+        End Using
 
         'If Cache is not empty unpack it
         If fileBytes IsNot Nothing Then
@@ -320,6 +324,7 @@ Imports Mapi.NET.Utils
             End Using
         End If
 
+        Return Me
     End Function
 
     ''' <summary>
