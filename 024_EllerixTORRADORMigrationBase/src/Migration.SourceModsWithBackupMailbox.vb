@@ -355,9 +355,7 @@ Partial Public Class Migration
 
                 Dim AllAddressBookLists As New List(Of String)
                 'search all address lists to get proper distinguished names for the target container
-                Dim configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, "")
-
-                Using newColletcion = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}).FindAll()
+                Using configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, ""), newSearcher = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}), newColletcion = newSearcher.FindAll()
                     For Each resultSearch As SearchResult In newColletcion
                         Dim resultEntry As String = LDAP.Common.GetSRStringProp(resultSearch, "cn", vbCr, False)
                         If resultEntry.Equals("All Mail Users(VLV)", StringComparison.OrdinalIgnoreCase) Then
@@ -397,8 +395,7 @@ Partial Public Class Migration
                 Dim dnAllMailUsers As String = ""
                 Dim dnDefaulGAL As String = ""
                 'search all address lists to get proper distinguished names for the target container
-                Dim configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, "")
-                Using newColletcion = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}).FindAll()
+                Using configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, ""), newSearcher = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}), newColletcion = newSearcher.FindAll()
                     For Each resultSearch As SearchResult In newColletcion
                         Dim resultEntry As String = LDAP.Common.GetSRStringProp(resultSearch, "cn", vbCr, False)
                         If resultEntry.Equals("All users", StringComparison.OrdinalIgnoreCase) Then
