@@ -380,9 +380,9 @@ Partial Public Class Migration
                     ' A cached list from an earlier call is preferred over the mailbox data, so
                     ' addresses added earlier in the run are kept.
                     If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserMailboxProxys") Then
-                        proxyAddresses = Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys")
+                        proxyAddresses = New List(Of String)(CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys"), List(Of String)))
                     Else
-                        proxyAddresses = targetMailboxData.EmailAddresses
+                        proxyAddresses = New List(Of String)(targetMailboxData.EmailAddresses)
                     End If
 
                     ' The smtp address is added without a duplicate check. The x500 address below
