@@ -49,4 +49,20 @@ Public Class DataObjectStoreTests
         Assert.Equal(4, table.Count)
         store.Dispose()
     End Sub
+
+    <Fact>
+    Sub TextWithQuotesUnderscoresAndPercentSignsIsFoundByCondition()
+        Dim dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(dir)
+        Dim table As DataStore(Of DupeRow) = Nothing
+        Dim store = Open(dir, table)
+        For Each s In {"Re: it's done", "a_b", "axb", "50% off", "500 off"}
+            table.Upsert("SourceEntryID", New DupeRow With {.Subject = s, .SourceEntryID = "SRC" & s})
+        Next
+        Dim find = Function(c As Condition(Of DupeRow).__.EndCondition) table.IterateObjects(c).Select(Function(x) x.Subject).ToArray
+        Assert.Equal({"Re: it's done"}, find(table.Where(Function(x) x.Subject)("Re: it's done").EndCondition))
+        Assert.Equal({"a_b"}, find(table.Where(Function(x) x.Subject)("a_b").EndCondition))
+        Assert.Equal({"50% off"}, find(table.Where(Function(x) x.Subject).Contains("0% o").EndCondition))
+        store.Dispose()
+    End Sub
 End Class
