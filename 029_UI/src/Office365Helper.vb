@@ -478,7 +478,7 @@ ToReturnNull:
         ' Renders as $true or $false, which PowerShell reads as booleans inside the hashtable.
         SB.Append($"; ForceChangePasswordNextSignIn=${ForceChangePassword.ToString.ToLower()}}}")
         If PasswordNeverExpires Then SB.Append($" -PasswordPolicies 'DisablePasswordExpiration,DisableStrongPassword'")
-        If AlternateEmailAddresses IsNot Nothing AndAlso AlternateEmailAddresses.Length <> 0 Then SB.Append($" -OtherMails '{String.Join("','", AlternateEmailAddresses).EscapePSSingleQuotes()}'")
+        If AlternateEmailAddresses IsNot Nothing AndAlso AlternateEmailAddresses.Length <> 0 Then SB.Append($" -OtherMails '{String.Join("','", AlternateEmailAddresses.Select(Function(a) a.EscapePSSingleQuotes()))}'")
         SB.Append($" -UserPrincipalName '{UPN.EscapePSSingleQuotes()}'")
         SB.Append($" -DisplayName '{DisplayName.EscapePSSingleQuotes()}'")
         ' The mail nickname is the UPN's local part. A UPN without '@' is used whole.
