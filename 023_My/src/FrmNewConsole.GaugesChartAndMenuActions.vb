@@ -288,7 +288,7 @@ Partial Public Class FrmNewConsole
 
     Private Sub MsgPerSec_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles MsgPerSec.DoWork
         ' A thread's Name can be assigned only once.
-        Thread.CurrentThread.Name = "MSGperSec Thread"
+        If Thread.CurrentThread.Name Is Nothing Then Thread.CurrentThread.Name = "MSGperSec Thread"
         Me.DoMsgStats(CType(sender, System.ComponentModel.BackgroundWorker))
     End Sub
 
@@ -515,7 +515,7 @@ Partial Public Class FrmNewConsole
 #Region "UserProgress Thread Background Workers"
 
     Private Sub BGWUserProgress_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BGWUserProgress.DoWork
-        Thread.CurrentThread.Name = "UserProgress Thread"
+        If Thread.CurrentThread.Name Is Nothing Then Thread.CurrentThread.Name = "UserProgress Thread"
         Me.DoUserPercentageUpdate(CType(sender, System.ComponentModel.BackgroundWorker))
     End Sub
 
