@@ -488,7 +488,7 @@ Partial Public Class FormMigrationLight
     Private Sub BgwOffice365UserCollection_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BgwOffice365UserCollection.DoWork
         ' Captured before collection begins so the elapsed time covers the whole tenant read.
         Office365DataStartTime = Now   ''Capture the start time of retrieving Office365 Data
-        System.Threading.Thread.CurrentThread.Name = "Office365_DataCollection"
+        If System.Threading.Thread.CurrentThread.Name Is Nothing Then System.Threading.Thread.CurrentThread.Name = "Office365_DataCollection"
         DoTargetOffice365TenantCollection(DirectCast(sender, System.ComponentModel.BackgroundWorker), credsTargetOffice365.Account, credsTargetOffice365.Password)
     End Sub
 
