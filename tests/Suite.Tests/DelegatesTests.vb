@@ -124,11 +124,11 @@ proxyAddresses: X500:{Src}shared
     ' with the root DN in the directory path.
     <Fact>
     Sub TheStartDialogSavesThePackageOfItsCurrentFields()
-        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "drpkg-" & Guid.NewGuid().ToString("N"))).FullName
         Using frm As New frmMain, save As New DialogAnswerer("Save"), ok As New DialogAnswerer("OK")
             frm.Show()
             Dim sfd = Field(Of SaveFileDialog)(frm, "_SFD")
-            sfd.InitialDirectory = dir
+            ' A folder that stays: Mono's file dialogs reopen the last one, and fall back to a missing Desktop when it is gone.
+            sfd.InitialDirectory = Path.GetTempPath()
             Dim saved = Function(dc As String, rootDN As String, domain As String)
                             Field(Of TextBox)(frm, "_txtDomainController").Text = dc
                             Field(Of TextBox)(frm, "_txtRootDN").Text = rootDN
@@ -143,7 +143,6 @@ proxyAddresses: X500:{Src}shared
             Assert.Equal("LDAP://127.0.0.2|SOURCE", saved("127.0.0.2", "", "SOURCE"))
             Assert.Equal("LDAP://127.0.0.3/" & Ou & "|TARGET", saved("127.0.0.3", Ou, "TARGET"))
         End Using
-        Directory.Delete(dir, True)
     End Sub
 
     ' The processor's start-up takes a package from the command line and ends with exit code 1 when it does not
