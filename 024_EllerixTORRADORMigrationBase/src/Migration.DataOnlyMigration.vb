@@ -290,16 +290,17 @@ Partial Public Class Migration
                                     i.Value = LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, "", "")
                                 End If
                             Case "srco365exo"
-                                ' These four connection variables are filled only when
+                                ' The two source connection variables are filled only for an
+                                ' Office 365 source, and the two target ones only when
                                 ' TargetExchangeVersion is Exchange2016. Each one opens a session
                                 ' with the listed account before its runner is handed to the
                                 ' script.
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.IsOffice365BasedSource Then
                                     Ellerix365Proxy.ConnectO365Powershell(MigrationPackage.SourceOffice365Info.Office365UserName, MigrationPackage.SourceOffice365Info.Office365Password)
                                     i.Value = New EllerixEXOProxyScriptRunner(Ellerix365Proxy.ExchSessionID, Ellerix365Proxy.ProxyClient)
                                 End If
                             Case "srco365mso"
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.IsOffice365BasedSource Then
                                     Ellerix365Proxy.ConnectMSOLPowershell(MigrationPackage.SourceOffice365Info.Office365UserName, MigrationPackage.SourceOffice365Info.Office365Password)
                                     i.Value = New EllerixMSOProxyScriptRunner(Ellerix365Proxy.MsolSessionID, Ellerix365Proxy.ProxyClient)
                                 End If
@@ -594,12 +595,12 @@ Partial Public Class Migration
                                     i.Value = LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, "", "")
                                 End If
                             Case "srco365exo"
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.IsOffice365BasedSource Then
                                     Ellerix365Proxy.ConnectO365Powershell(MigrationPackage.SourceOffice365Info.Office365UserName, MigrationPackage.SourceOffice365Info.Office365Password)
                                     i.Value = New EllerixEXOProxyScriptRunner(Ellerix365Proxy.ExchSessionID, Ellerix365Proxy.ProxyClient)
                                 End If
                             Case "srco365mso"
-                                If MigrationPackage.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Exchange2016 Then
+                                If MigrationPackage.IsOffice365BasedSource Then
                                     Ellerix365Proxy.ConnectMSOLPowershell(MigrationPackage.SourceOffice365Info.Office365UserName, MigrationPackage.SourceOffice365Info.Office365Password)
                                     i.Value = New EllerixMSOProxyScriptRunner(Ellerix365Proxy.MsolSessionID, Ellerix365Proxy.ProxyClient)
                                 End If
