@@ -42,7 +42,7 @@ Partial Public Class Migration : Implements IDisposable
     End Sub
 
     ''' <summary>
-    ''' Returns Nothing when a required directory object is missing. Returns an empty list when the
+    ''' Returns Nothing when a required directory object is missing or processing fails. Returns an empty list when the
     ''' addresses were written, and the attempted addresses when a commit to the source or target
     ''' object failed.
     ''' </summary>
@@ -330,6 +330,7 @@ Partial Public Class Migration : Implements IDisposable
 
         Catch ex As Exception
             WarningEvent("An exception occurred while processing email addresses:" & vbCrLf & ex.ToString, 1600)
+            Return Nothing
         End Try
 
         Return ReturnValue
@@ -417,6 +418,7 @@ Partial Public Class Migration : Implements IDisposable
             Dim ClassCount As Int32 = SourceProxyAddresses.Length
             For i As Int32 = 0 To ClassCount
                 Dim SplitAddress() As String = SourceProxyAddresses(i).Split(":".ToCharArray, 2)
+                If SplitAddress.Length < 2 Then Continue For
                 If Char.IsUpper(SourceProxyAddresses(i).Chars(0)) AndAlso SourceProxyAddresses(i).Contains(":") Then
                     Try
                         ' If one type has a second primary, the Add fails and is ignored, so the
@@ -429,7 +431,9 @@ Partial Public Class Migration : Implements IDisposable
                 If Not SourceAndTarget.ContainsKey(SplitAddress(0).ToLower) Then
                     SourceAndTarget.Add(SplitAddress(0).ToLower, New Dictionary(Of Int32, String))
                 End If
-                SourceAndTarget.Item(SplitAddress(0).ToLower).Add(SplitAddress(1).ToLower.GetHashCode, SplitAddress(1))
+                If Not SourceAndTarget.Item(SplitAddress(0).ToLower).ContainsKey(SplitAddress(1).ToLower.GetHashCode) Then
+                    SourceAndTarget.Item(SplitAddress(0).ToLower).Add(SplitAddress(1).ToLower.GetHashCode, SplitAddress(1))
+                End If
             Next
         Catch ex As Exception
 
@@ -439,9 +443,12 @@ Partial Public Class Migration : Implements IDisposable
             Dim ClassCount As Int32 = TargetProxyAddresses.Length
             For i As Int32 = 0 To ClassCount
                 Dim SplitAddress() As String = TargetProxyAddresses(i).Split(":".ToCharArray, 2)
+                If SplitAddress.Length < 2 Then Continue For
 
                 If Char.IsUpper(TargetProxyAddresses(i).Chars(0)) AndAlso TargetProxyAddresses(i).Contains(":") Then
-                    TargetPrimaryAddresses.Add(SplitAddress(0).ToLower, SplitAddress(1))
+                    If Not TargetPrimaryAddresses.ContainsKey(SplitAddress(0).ToLower) Then
+                        TargetPrimaryAddresses.Add(SplitAddress(0).ToLower, SplitAddress(1))
+                    End If
                     TargetProxyAddresses(i) = String.Format("{0}:{1}", SplitAddress(0).ToLower, SplitAddress(1))
                 End If
 
