@@ -50,7 +50,7 @@ Partial Public Class Migration : Implements IDisposable
         Else
             ' Strip an existing X500 prefix so it is not written twice when the prefix is
             ' added back below.
-            sX500DN = IIf(X500Address.ToUpper().StartsWith(EnumAndConstant.Str_Ucase_X500), X500Address.Replace(EnumAndConstant.Str_Ucase_X500, String.Empty), X500Address)
+            sX500DN = IIf(X500Address.ToUpper().StartsWith(EnumAndConstant.Str_Ucase_X500), Regex.Replace(X500Address, "^" & Regex.Escape(EnumAndConstant.Str_Ucase_X500), String.Empty, RegexOptions.IgnoreCase), X500Address)
             StatusEvent(Selection, EnumAndConstant.STR_AddingX500Address & sX500DN)
             If Not Source Then
                 Selection.TargetRecipient.CurrentDirectoryObject.Properties(EnumAndConstant.Prop_ProxyAddresses).Add(EnumAndConstant.Str_Ucase_X500 & sX500DN)
@@ -93,15 +93,15 @@ Partial Public Class Migration : Implements IDisposable
                 End If
             ElseIf .HideFromExchangeAddressList = UIOptionsSet.Yes Then
                 If Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "2007$|201[0369]$|365$") Then
-                    DoHideTargetMailboxFromAddressBook(Selection, False)
+                    DoHideTargetMailboxFromAddressBook(Selection, True)
                 Else
-                    SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "msExchHideFromAddressLists", False, True)
+                    SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "msExchHideFromAddressLists", True, True)
                 End If
             ElseIf .HideFromExchangeAddressList = UIOptionsSet.No Then
                 If Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "2007$|365$|201[0369]$") Then
-                    DoHideTargetMailboxFromAddressBook(Selection, True)
+                    DoHideTargetMailboxFromAddressBook(Selection, False)
                 Else
-                    SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "msExchHideFromAddressLists", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "msExchHideFromAddressLists", True), True)
+                    SetProp(Selection.TargetRecipient.CurrentDirectoryObject, "msExchHideFromAddressLists", False, True)
                 End If
                 'Apply to GAL
                 If _MigrationPackage.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.E2007 Then
