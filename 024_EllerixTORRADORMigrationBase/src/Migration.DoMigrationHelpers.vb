@@ -108,7 +108,7 @@ Partial Public Class Migration
           End Using
         Catch ex1 As Exception
           If _MigrationPackage.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Ex2007 Then
-            If ex1.Message.IndexOf("is of type MailUser", StringComparison.OrdinalIgnoreCase) <> 0 Then
+            If ex1.Message.IndexOf("is of type MailUser", StringComparison.OrdinalIgnoreCase) >= 0 Then
               Dim Ex2007RestartThreshold As Integer =
                     CInt(ObtainAppSetting("Ex2007RestartThreshold", AppSettingType.Integer, "Control", False,
                       ""))
@@ -564,7 +564,7 @@ Partial Public Class Migration
     Try
       If Selection.TargetRecipient.CurrentCoexistanceObject IsNot Nothing Then
         StatusEvent(Selection, "Source Backup User Account properties are as follows..." & vbNewLine & vbNewLine &
-          EllerixADHelperClass.DirPropsToEventString(Selection.TargetRecipient.CurrentDirectoryObject) & vbNewLine &
+          EllerixADHelperClass.DirPropsToEventString(Selection.TargetRecipient.CurrentCoexistanceObject) & vbNewLine &
           vbNewLine, True, InformationalEventID.BeforeTargetAccountState)
       End If
     Catch ex As Exception
