@@ -1161,6 +1161,8 @@ Partial Public Class Migration
                                                        )
 
                             If Not res.Success Then
+                                If Not SourceCASEntry Is Nothing Then SourceCASEntry.UseCount -= 1
+                                If Not TargetCASEntry Is Nothing Then TargetCASEntry.UseCount -= 1
                                 ' This MAPI error code ends the run as TargetMailboxNotReady
                                 ' without raising an error event, unlike the other failures.
                                 If TypeOf res.OperationException Is MapiException AndAlso CType(res.OperationException, MapiException).Error = &H80040125UI Then
@@ -1532,7 +1534,7 @@ Partial Public Class Migration
                                             ' In the O365Migration scenario, the tag and a
                                             ' 365LEGDN:<legacyExchangeDN> entry are written to the
                                             ' coexistence object. If that object already carries
-                                            ' the tag, the method ends here.
+                                            ' the tag, nothing more is written to it.
                                             If (MigrationPackage.CurrentMigrationScenario = MigrationScenario.O365Migration) Then
                                                 If Not Selection.TargetRecipient.CurrentCoexistanceObject Is Nothing Then
                                                     Try
@@ -1540,7 +1542,7 @@ Partial Public Class Migration
                                                         If Not pAddresses Is Nothing Then
                                                             For Each a As String In pAddresses
                                                                 If a.Contains("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid) Then
-                                                                    Return Nothing
+                                                                    Exit Try
                                                                 End If
                                                             Next
                                                         End If
