@@ -143,7 +143,11 @@ Partial Public Class Migration
                 End If
                 ' The prefix is added only when the value does not already start with "x500:" in
                 ' any case. "X500:/o=Org" is kept as it is, and "/o=Org" becomes "x500:/o=Org".
-                AdditionalAddresses.Add(IIf(Selection.SourceRecipient.LegacyExchangeDN.ToLower.StartsWith("x500:"), "", "x500:") & Selection.SourceRecipient.LegacyExchangeDN)
+                If Selection.SourceRecipient.LegacyExchangeDN <> String.Empty Then
+                    AdditionalAddresses.Add(IIf(Selection.SourceRecipient.LegacyExchangeDN.ToLower.StartsWith("x500:"), "", "x500:") & Selection.SourceRecipient.LegacyExchangeDN)
+                Else
+                    ErrorEvent(Selection, STR_TheSourceLegacyExchangeDNCouldNotBeSetAsAnX500Ad, New Exception(STR_LegacyExchangeDNNotFoundOnSourceMailbox), False)
+                End If
 
             ElseIf Selection.SourceRecipient.LegacyExchangeDN <> String.Empty Then
                 AdditionalAddresses.Add(IIf(Selection.SourceRecipient.LegacyExchangeDN.ToLower.StartsWith("x500:"), "", "x500:") & Selection.SourceRecipient.LegacyExchangeDN)
