@@ -393,7 +393,7 @@ Partial Public Class Migration
         Next
 
         '-- Set Send-As cache --'
-        If SendAsCacheStream.BaseStream.Length Then
+        If LocalCount Then
             SendAsCacheStream.Seek(0, SeekOrigin.Begin)
             ' Overwrites the reserved slot in place. Only the first 4 bytes change; the SID
             ' strings after it are untouched.
@@ -469,6 +469,7 @@ Partial Public Class Migration
                         selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, tgtUserData.ID, UpdatePoperty)
                         selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys") = tgtMailBoxEmailAddresses
                     Catch ex As Exception
+                        tgtMailBoxEmailAddresses.Remove("HASDELEG:TRUE@" & selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
                         ErrorEvent(selection, "Failed to update target object for Delegate resolution. ", ex, False)
                     End Try
                 End If
@@ -486,17 +487,21 @@ Partial Public Class Migration
 
         LDAPServerConnectionObj = New DirectoryEntry(("LDAP://" & _MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort.ToString), (_MigrationPackage.SourceEnvironment.DomainController.Domain & "\" & _MigrationPackage.SourceEnvironment.DomainController.UserName), _MigrationPackage.SourceEnvironment.DomainController.Password, (AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind))
 
-        If Not LDAPServerConnectionObj Is Nothing Then
-            Using searcher As DirectorySearcher = Ellerix.CommonClasses.LDAP.Common.CreateDirectorySearcher(False, LDAPServerConnectionObj, System.DirectoryServices.SearchScope.Subtree, "", New String() {})
-                searcher.PropertiesToLoad.Add("distinguishedName")
-                ' objectGuid is binary, so the filter must use the escaped bytes; the dashed
-                ' text form of the GUID would never match.
-                searcher.Filter = String.Format("(&(ObjectCategory=user)(objectGuid={0}))", ConvertGuidToOctectString(BackupObjectGuid))
-                If Not (searcher.FindOne Is Nothing) Then Return True Else Return False
-            End Using
-        Else
-            Return False
-        End If
+        Try
+            If Not LDAPServerConnectionObj Is Nothing Then
+                Using searcher As DirectorySearcher = Ellerix.CommonClasses.LDAP.Common.CreateDirectorySearcher(False, LDAPServerConnectionObj, System.DirectoryServices.SearchScope.Subtree, "", New String() {})
+                    searcher.PropertiesToLoad.Add("distinguishedName")
+                    ' objectGuid is binary, so the filter must use the escaped bytes; the dashed
+                    ' text form of the GUID would never match.
+                    searcher.Filter = String.Format("(&(ObjectCategory=user)(objectGuid={0}))", ConvertGuidToOctectString(BackupObjectGuid))
+                    If Not (searcher.FindOne Is Nothing) Then Return True Else Return False
+                End Using
+            Else
+                Return False
+            End If
+        Finally
+            If Not LDAPServerConnectionObj Is Nothing Then LDAPServerConnectionObj.Dispose()
+        End Try
     End Function
 
     ''' <summary>
