@@ -502,12 +502,12 @@ Partial Public Class Migration
                     ' A culture already listed for this folder set is not added again. The
                     ' check looks for the name wrapped in commas.
                     If d(lv).IndexOf(String.Format(",{0},", s), StringComparison.OrdinalIgnoreCase) = -1 Then
-                        d(lv) &= "," & s
+                        d(lv) &= s & ","
                     End If
                 Else
                     ' A folder set that is not in the built-in table gets a new entry holding
                     ' only this culture name.
-                    d(lv) = s
+                    d(lv) = "," & s & ","
                 End If
             Next
         Next
