@@ -107,7 +107,7 @@ Partial Public Class Migration
                             sb.Append("<property type, " & TypeName(objProperty(0)) & ", not representable as string>")
                         End If
                     ElseIf CType(objProperty, Array).Length = 0 Then
-                        sb.Append("<not set>")
+                        sb.AppendLine().AppendLine().Append(ps & ": <not set>")
                     Else
                         ' Multivalued attributes show "NAME:..." followed by one indented line per
                         ' value.
@@ -169,7 +169,7 @@ Partial Public Class Migration
                         End Try
                     ElseIf TypeOf objProperty Is System.ValueType Then
                         Try
-                            sb.Append(": " & objProperty.ToString())
+                            sb.Append(objProperty.ToString())
                         Catch ex As Exception
                             sb.Append("<property type, " & TypeName(objProperty) & ", not representable as string")
                         End Try
