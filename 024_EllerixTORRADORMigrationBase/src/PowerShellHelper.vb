@@ -285,6 +285,7 @@ Public Class PowerShellHelper
 
         If Not (String.IsNullOrEmpty(MailboxAlias)) Then
             Me.ps.Variable("__mailboxalias__") = MailboxAlias
+            PSHashTable("Alias") = MailboxAlias
         End If
 
         If ((LinkedMailbox) AndAlso
@@ -312,6 +313,7 @@ Public Class PowerShellHelper
                 name:="LinkedCredentials",
                 defaultValue:=Nothing),
                 Byte())
+            regAppSetting?.Close()
             If (binSpecialLinkedCredential IsNot Nothing) Then
                 Dim binSpecialLinkedCredentialsSerialised As New Encryption.Symmetric(Encryption.Symmetric.Provider.DES, True)
                 Dim specialLinkedCredentialsEncrypted As New Encryption.Data(binSpecialLinkedCredential)
@@ -343,6 +345,7 @@ Public Class PowerShellHelper
             If (Regex.IsMatch(Me.ps.LastInvocationErrors(Index:=0).Message,
                               "is of type [a-z]+. Please make sure that this recipient matches the required recipient type for this task.",
                               RegexOptions.IgnoreCase)) Then
+                Dim enableError As Exception = Me.ps.LastInvocationErrors(Index:=0)
                 Me.ps.Variable("__userDN__") = UserDN
                 Dim MailboxVerification As System.Collections.ObjectModel.Collection(Of PSObject)
                 MailboxVerification = Me.ps.RunScript("Get-Mailbox -Identity $__userDN__")
@@ -354,8 +357,10 @@ Public Class PowerShellHelper
                         (MailboxVerification.Count <> 0) AndAlso
                         (CType(MailboxVerification.Item(Index:=0).Members("IsMailboxEnabled").Value,
                               Boolean) = True) AndAlso
-                        (MailboxVerification.Item(Index:=0).Members("Database").Value.ToString.StartsWith(DataBase, StringComparison.OrdinalIgnoreCase) = True)) Then
+                        (MailboxVerification.Item(Index:=0).Members("Database").Value.ToString.StartsWith(CStr(PSHashTable("Database")), StringComparison.OrdinalIgnoreCase) = True)) Then
                         Return MailboxVerification.Item(Index:=0)
+                    Else
+                        Throw enableError
                     End If
                 End If
             Else
@@ -424,6 +429,7 @@ Public Class PowerShellHelper
         Me.ps.RunScript("Add-MailboxPermission",
                         New ValueTuple(Of String, Object)("Identity", userDn),
                         New ValueTuple(Of String, Object)("User", trusteeSID),
+                        New ValueTuple(Of String, Object)("AccessRights", "FullAccess"),
                         New ValueTuple(Of String, Object)("Deny", False))
 
         If (Me.ps.LastInvocationErrors.Count <> 0) Then
