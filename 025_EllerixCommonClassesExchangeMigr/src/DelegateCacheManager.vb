@@ -148,7 +148,9 @@ Public Class DelegateCacheManager
                 For Each Msg As Wrappers.MessageRow In Subtree.IterateAssociatedContents(Tags.PR_SUBJECT_W, Tags.PR_MESSAGE_CLASS_W)
                     If Msg.MessageClass = CacheFolderClass Then
                         Try
-                            CacheMessage = _store.ItemFromID(Msg.EntryID, Flags.StoreOpenEntryFlags.IpmEntry Or Flags.StoreOpenEntryFlags.LoadHintedObjects Or Flags.StoreOpenEntryFlags.Modify)
+                            Dim opened As Message = _store.ItemFromID(Msg.EntryID, Flags.StoreOpenEntryFlags.IpmEntry Or Flags.StoreOpenEntryFlags.LoadHintedObjects Or Flags.StoreOpenEntryFlags.Modify)
+                            If CacheMessage IsNot Nothing Then CacheMessage.Dispose()
+                            CacheMessage = opened
                         Catch ex As Exception
                             error1 = ex
                         End Try
@@ -252,7 +254,9 @@ Public Class DelegateCacheManager
                 For Each Msg As Wrappers.MessageRow In Subtree.IterateAssociatedContents(Tags.PR_SUBJECT_W, Tags.PR_MESSAGE_CLASS_W)
                     If Msg.MessageClass = CacheFolderClass Then
                         Try
-                            CacheMessage = _store.ItemFromID(Msg.EntryID, Flags.StoreOpenEntryFlags.IpmEntry Or Flags.StoreOpenEntryFlags.LoadHintedObjects Or Flags.StoreOpenEntryFlags.Modify)
+                            Dim opened As Message = _store.ItemFromID(Msg.EntryID, Flags.StoreOpenEntryFlags.IpmEntry Or Flags.StoreOpenEntryFlags.LoadHintedObjects Or Flags.StoreOpenEntryFlags.Modify)
+                            If CacheMessage IsNot Nothing Then CacheMessage.Dispose()
+                            CacheMessage = opened
                         Catch ex1 As Exception
                             ex = ex1
                         End Try
@@ -264,7 +268,7 @@ Public Class DelegateCacheManager
                     If ex IsNot Nothing Then Throw ex
                     CacheMessage = Subtree.NewItem(Flags.CreateMessageFlags.Associated, Flags.PR_MESSAGE_FLAGS.MSGFLAG_UNMODIFIED, "IPM.Note")
                     CacheMessage.MessageClass = CacheFolderClass
-                    CacheMessage.SaveChanges(KeepOpen:=False)
+                    CacheMessage.SaveChanges(KeepOpen:=True)
                     _isNew = True
                 End If
             End Using
