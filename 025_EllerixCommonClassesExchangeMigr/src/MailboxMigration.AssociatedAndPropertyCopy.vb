@@ -87,6 +87,7 @@ Retry:
             End Using
 
         Next
+        Return New OperationResult(True, "CopyAssociatedMessages", "The associated messages were successfully copied for the folder.", Nothing)
     End Function
     Private Function CopyFolderProperties(ByVal SourceFolder As Folder, ByVal TargetFolder As Folder, ByVal ParamArray PropertiesToCopy() As Tags) As Boolean
         Dim specialCopy() As String = (HelperClass.ObtainAppSetting("FolderProperties", HelperClass.AppSettingType.AppSetting, "MAPI", False, "") & "").split("||")
@@ -155,6 +156,7 @@ Retry:
                 Catch
                 End Try
             Next
+            Return True
         Catch ex As Exception
             Throw
         End Try
