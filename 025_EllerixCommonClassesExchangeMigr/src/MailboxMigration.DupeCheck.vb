@@ -81,7 +81,8 @@ Partial Public Class MailboxMigration
                     ' Reaching here means the target opened, so the item is skipped.
                     blnReturnValue = False
                 Catch exMapi As Mapi.NET.MapiException When exMapi.Error = -2147221233
-                    blnReturnValue = False
+                    blnReturnValue = True
+                    msgCopySuccessCounter -= 1
                 Catch Ex As Exception
                     File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0} - Current Method: MailboxMigration.DupeCheckAllowCopy{1}", String.Format("{0:s}:: {1}", Now, Process.GetCurrentProcess.ProcessName), String.Format("{0}{1}An error occurred when trying to check for the existence of a target message:  {2}{3}{4}{5}", vbCrLf, vbTab, Ex.Message, vbCrLf, vbCrLf, vbCrLf)))
                     blnReturnValue = False
@@ -143,10 +144,10 @@ Partial Public Class MailboxMigration
 
             If msgClassArray IsNot Nothing AndAlso msgClassArray.Length <> 0 Then
                 Dim strItemClass As String = msg.MessageClass
-                ' Both sides end in "|" and the search ignores case. Example:
-                ' {"IPM.Note","IPM.Contact"} becomes "IPM.Note|IPM.Contact|", and class
-                ' "ipm.contact" is found as "ipm.contact|".
-                If (String.Format("{0}|", String.Join("|", msgClassArray)).IndexOf(String.Format("{0}|", strItemClass), StringComparison.OrdinalIgnoreCase) >= 0) Then
+                ' Both sides start and end with "|" and the search ignores case. Example:
+                ' {"IPM.Note","IPM.Contact"} becomes "|IPM.Note|IPM.Contact|", and class
+                ' "ipm.contact" is found as "|ipm.contact|".
+                If (String.Format("|{0}|", String.Join("|", msgClassArray)).IndexOf(String.Format("|{0}|", strItemClass), StringComparison.OrdinalIgnoreCase) >= 0) Then
                     If dupeTable.ContainsKey(msg.EntryID.ToString) Then
                         Try
                             ' Open the target item
