@@ -110,7 +110,7 @@ Partial Public Class MailboxMigration
 		MessageProcessors = New SortedList(Of Integer, global.Migration.IMessageProcessor)
 
 		If Directory.Exists((String.Format("{0}\Processors", My.Application.Info.DirectoryPath))) Then
-			AppDomain.CurrentDomain.SetupInformation.PrivateBinPath &= ";Processors"
+			AppDomain.CurrentDomain.AppendPrivatePath("Processors")
 			For Each assy In Directory.GetFiles(String.Format("{0}\Processors", My.Application.Info.DirectoryPath), "*.dll")
 				Try
 					Dim o = Assembly.LoadFile(assy)
@@ -130,6 +130,7 @@ Partial Public Class MailboxMigration
 					Next
 					o = Nothing
 				Catch ex As Exception
+					File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.LoadProcessors{2}{3}Failed to load message processors from: {4}; ERROR: {5}{6}{7}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, assy, ex.Message, vbCrLf, vbCrLf))
 				End Try
 			Next
 		End If
@@ -204,6 +205,7 @@ Partial Public Class MailboxMigration
 			' Records are keyed by folder path, so a later call for the same path replaces the
 			' earlier record.
 			_delegateDetail(k) = New DelegateDetailRecord(k, FolderWithDelegates.EntryID.ToString, allDelegates)
+			Return True
 		Catch ex As Exception
 			File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.PersistDelegatesOnFolder{2}{3}{4}{5}{6}{7}",
 																																Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, ex.Message, vbCrLf, vbCrLf, vbCrLf))
@@ -430,7 +432,7 @@ Partial Public Class MailboxMigration
 				Dim email As String = ADInfo.EmailAddress
 				If String.IsNullOrEmpty(email) Then
 					If SmtpAddress.StartsWith("/o=", StringComparison.OrdinalIgnoreCase) Then
-						email = Regex.Match(SmtpAddress, "/cn=[^/]+$", RegexOptions.IgnoreCase).Value.Substring(3)
+						email = Regex.Match(SmtpAddress, "/cn=[^/]+$", RegexOptions.IgnoreCase).Value.Substring(4)
 					Else
 						email = SmtpAddress
 					End If
@@ -462,7 +464,7 @@ Partial Public Class MailboxMigration
 				Dim email As String = AutoDiscoverUtils.EmailAddressFromADXml(ADXml)
 				If String.IsNullOrEmpty(email) Then
 					If SmtpAddress.StartsWith("/o=", StringComparison.OrdinalIgnoreCase) Then
-						email = Regex.Match(SmtpAddress, "/cn=[^/]+$", RegexOptions.IgnoreCase).Value.Substring(3)
+						email = Regex.Match(SmtpAddress, "/cn=[^/]+$", RegexOptions.IgnoreCase).Value.Substring(4)
 					Else
 						email = SmtpAddress
 					End If
