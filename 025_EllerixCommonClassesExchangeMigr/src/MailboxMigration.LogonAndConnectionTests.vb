@@ -17,8 +17,8 @@ Partial Public Class MailboxMigration
     ''' <summary>
     ''' Runs four steps in order: create the source session, create the target session, log on to
     ''' the source, then log on to the target. Each step holds a EllerixMutex named after its
-    ''' profile, so sourceProfile and targetProfile must be set first. A cancel during either create
-    ''' step returns a failed result naming that step. Any exception is appended to
+    ''' profile, so sourceProfile and targetProfile must be set first. A cancel before any of the
+    ''' steps returns a failed result naming that step. Any exception is appended to
     ''' UnhandledExceptions.txt and rethrown.
     ''' </summary>
     Public Function Logon(Optional ByVal sourceCreds As NetworkCredential = Nothing, Optional ByVal targetCreds As NetworkCredential = Nothing) As OperationResult
@@ -78,6 +78,9 @@ Partial Public Class MailboxMigration
                     globalResult = SessionLogon(sourceSession, False, sourceCreds)
                     RaiseErrorEvent(globalResult)
 
+                Else
+                    Return New OperationResult(False, "Logon@LogonSourceProfile", "Migration was canceled.", Nothing)
+
                 End If
                 globalResult.Tag = "SourceLogon"
                 If globalResult Then
@@ -100,6 +103,8 @@ Partial Public Class MailboxMigration
                     If Not CancelOperations Then
                         globalResult = SessionLogon(targetSession, False, targetCreds)
                         RaiseErrorEvent(globalResult)
+                    Else
+                        Return New OperationResult(False, "Logon@LogonTargetProfile", "Migration was canceled.", Nothing)
                     End If
                     globalResult.Tag = "TargetLogon"
                     If globalResult Then
@@ -298,7 +303,7 @@ Partial Public Class MailboxMigration
                                 ' Errors here are swallowed, including a NullReferenceException
                                 ' when prof is Nothing, so the outer Finally still runs.
                                 Try
-                                    DeleteProfile(prof.Name)
+                                    If Not File.Exists(String.Format("{0}KeepTestProfile.log", AppDomain.CurrentDomain.BaseDirectory)) Then DeleteProfile(prof.Name)
                                 Catch ex1 As Exception
 
                                 End Try
@@ -308,7 +313,7 @@ Partial Public Class MailboxMigration
                             ' This deletion is skipped while KeepTestProfile.log exists in the
                             ' base directory. Uninitialize runs on every exit, including the
                             ' NotSupportedException throws.
-                            If Not File.Exists(String.Format("{0}KeepTestProfile.log", AppDomain.CurrentDomain.BaseDirectory)) Then DeleteProfile(profName)
+                            If Not File.Exists(String.Format("{0}KeepTestProfile.log", AppDomain.CurrentDomain.BaseDirectory)) AndAlso ProfileNames.Contains(profName, StringComparer.OrdinalIgnoreCase) Then DeleteProfile(profName)
                             Mapi.NET.Utils.Utils.Uninitialize(False)
 
                         End Try
@@ -371,7 +376,7 @@ Partial Public Class MailboxMigration
                 Loop
 
                 If Not String.IsNullOrEmpty(sysMbx) Then
-                    Dim tmpsysmbxde = Common.CloneDirEntry(homeMdb, sysMbx, "")
+                    Using tmpsysmbxde = Common.CloneDirEntry(homeMdb, sysMbx, "")
                     Dim legDn As String = Common.GetStringProp(tmpsysmbxde, "legacyExchangeDN", vbCr)
                     Dim mail As String = Common.GetStringProp(tmpsysmbxde, "mail", vbCr)
                     Dim pid As Integer = Process.GetCurrentProcess.Id
@@ -451,6 +456,8 @@ Partial Public Class MailboxMigration
 
                     End Try
 
+                    End Using
+
                 End If
 
             End Using
@@ -510,6 +517,7 @@ Partial Public Class MailboxMigration
             Dim prof As Profiles.Profile = Profiles.Profiles.CreateProfile(profName)
 
             If prof IsNot Nothing Then
+                Try
                 Dim mbxADXInfo As AutoDiscoverInfo = GetAutoDiscoverInfo(MailboxLegDN, _
                                                                          "https://outlook.office365.com/autodiscover/autodiscover.xml", _
                                                                          InlineCreds, _
@@ -527,7 +535,6 @@ Partial Public Class MailboxMigration
                                                    Nothing, _
                                                    InlineCreds)
 
-                Try
                     Using adminSession = prof.CreateSession
                         adminSession.LogonCredentials = InlineCreds
 
