@@ -80,7 +80,7 @@ Partial Public Class MailboxMigration : Implements IDisposable
 				printDebugInfo(String.Format("sysMbxDN = {0}", sysMbxDN))
 				'If our current account has access to lookup this DiscoveryMailbox, so will the target.
 				If Not String.IsNullOrEmpty(sysMbxDN) Then
-					Dim sysMbx As DirectoryEntry = LDAP.Common.CloneDirEntry(homeMdb, sysMbxDN, "")
+					Using sysMbx As DirectoryEntry = LDAP.Common.CloneDirEntry(homeMdb, sysMbxDN, "")
 					printDebugInfo(String.Format("sysMbx = {0}", sysMbx.Name))
 
 					Dim sysMbxLegDN = LDAP.Common.GetStringProp(sysMbx, "legacyExchangeDN")
@@ -305,6 +305,7 @@ Partial Public Class MailboxMigration : Implements IDisposable
 						' Pairs with Initialize and runs even on the early returns inside the Try.
 						Utils.Utils.Uninitialize()
 					End Try
+					End Using
 
 				End If
 			End Using
