@@ -58,9 +58,8 @@ Partial Public Class MailboxMigration
                     Dim scriptInfo As Ellerix.CommonClasses.Scripting.OneOffEventScript = Me.ScriptEngine.Script("OpenSourceMailboxStore")
                     If Not (scriptInfo Is Nothing) AndAlso scriptInfo.EventEnabled Then
                         Dim srcStoreInfo As New ScriptRunnerMapiUtils.EllerixScripting.MapiStoreUtils(sourceStore)
-                        ' Only variables the script has already given a non-Nothing value are
-                        ' filled in.
-                        For Each vItem In scriptInfo.AppVariables.Where(Function(appvar) Not appvar.Value Is Nothing)
+                        ' Each variable the script declares under one of these names is filled in.
+                        For Each vItem In scriptInfo.AppVariables
                             Select Case vItem.Name.ToLower
                                 Case "mbxinfo"
                                     'Create a hashtable to hold all the items in the mailbox info
@@ -90,6 +89,7 @@ Partial Public Class MailboxMigration
 
                                         End Select
                                     Next
+                                    vItem.Value = propInfo
 
                                 Case "mbxutils"
                                     vItem.Value = srcStoreInfo
@@ -209,7 +209,7 @@ Partial Public Class MailboxMigration
                 If Not (ScriptEngine Is Nothing) Then
                     Dim scriptInfo As Ellerix.CommonClasses.Scripting.OneOffEventScript = Me.ScriptEngine.Script("OpenTargetMailboxStore")
                     If Not (scriptInfo Is Nothing) AndAlso scriptInfo.EventEnabled Then
-                        For Each vItem In scriptInfo.AppVariables.Where(Function(appvar) Not appvar.Value Is Nothing)
+                        For Each vItem In scriptInfo.AppVariables
 
                             Select Case vItem.Name.ToLower
                                 Case "mbxinfo"
@@ -240,6 +240,7 @@ Partial Public Class MailboxMigration
 
                                         End Select
                                     Next
+                                    vItem.Value = propInfo
 
                                 Case "mbxutils"
                                     Dim trgStoreInfo As New ScriptRunnerMapiUtils.EllerixScripting.MapiStoreUtils(targetStore)
@@ -342,6 +343,9 @@ Partial Public Class MailboxMigration
 
             'Get the immediate standard folder names in source mailbox
             Dim immediateSubfolderNames() As String = New String() {"", "", "", "", "", "", "", "", "", ""}
+            If Not OperationResult.Success Then
+                GoTo label_exit
+            End If
             For Each fld As KeyValuePair(Of String, Mapi.NET.EntryID) In sourceIPMSubTree.ChildFolderList
                 Dim eid = fld.Value
                 ' The ElseIf chain means a child is recorded under the first well-known folder
@@ -414,8 +418,8 @@ Partial Public Class MailboxMigration
 
                                 If OperationResult.Success Then
 
-                                    ' If one processor throws, the exception is swallowed and
-                                    ' the loop ends. Processors after it are not initialized.
+                                    ' If one processor throws, the loop ends and the error
+                                    ' becomes a failed result, so the later steps are skipped.
                                     Try
                                         'Initialize all source and target-based migration items handled by handlers
                                         For Each item In MessageProcessors.Values
@@ -431,6 +435,7 @@ Partial Public Class MailboxMigration
                                             End If
                                         Next
                                     Catch ex As Exception
+                                        OperationResult = New OperationResult(False, "InitializeMessageProcessors", "Failed to initialize the message processors", ex)
                                     End Try
 
                                     'migrate user preferences between store props
