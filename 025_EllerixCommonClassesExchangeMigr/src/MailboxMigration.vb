@@ -159,6 +159,7 @@ Partial Public Class MailboxMigration
                     stream.SetLength(stream.Position)
                 End Using
                 dupeMessage.SaveChanges(False)
+                Return True
             End Using
         End If
         Return False
