@@ -69,7 +69,7 @@ Public Class MigrationMetrics
             ' {0} becomes one tab per nesting level plus one, so the first numeric header sits
             ' above the first numeric column.
             Dim Headers As String = "Folder Name{0}Source Count Before Copy\tSource Count After Copy\tItems Copied\tItems Filtered\tItems Previously Copied\tItems Not Found\tItems Failed\tTarget Count Before Copy\tTarget Count After Copy".Replace("\t", vbTab) & vbCrLf
-            If IncludeSizeMetrics Then Headers = Headers & "\t\tSource KB Before Copy\tSource KB After Copy\tKB Copied\tTarget KB Before Copy\tTarget KB After Copy".Replace("\t", vbTab) & vbCrLf
+            If IncludeSizeMetrics Then Headers = Headers.Insert(Headers.Length - vbCrLf.Length, "\tSource KB Before Copy\tSource KB After Copy\tKB Copied\tTarget KB Before Copy\tTarget KB After Copy".Replace("\t", vbTab))
             ' The 14-column format follows Totals indexes 0 to 13. The 9-column one drops the
             ' five size columns.
             Dim RowFormat As String = If(IncludeSizeMetrics, "{0}\t{1}\t{2}\t{3}\t{4}\t{5}\t{6}\t{7}\t{8}\t{9}\t{10}\t{11}\t{12}\t{13}".Replace("\t", vbTab), "{0}\t{1}\t{2}\t{3}\t{4}\t{5}\t{6}\t{7}\t{8}".Replace("\t", vbTab))
@@ -107,13 +107,13 @@ Public Class MigrationMetrics
 
                     If Not Buffer.ContainsKey(BufferKey.ToString) Then
                         Buffer.Add(BufferKey.ToString, New STlist() With {.Name = F.Name, .Indent = Depth})
+                    End If
                         ' Each STlist holds one slot per pass, at index pass number minus one.
                         ' A folder first seen in pass 3 gets two Nothing slots, so its data
                         ' lands at index 2.
-                        For i As Integer = 0 To PassCount - 1
+                        For i As Integer = Buffer(BufferKey.ToString).Count To PassCount - 1
                             Buffer(BufferKey.ToString).Add(Nothing)
                         Next
-                    End If
 
                     Dim STdata As New ST
                     ' Source and target are paired by position. The n-th source ID registered
