@@ -127,7 +127,7 @@ Public Class MigrationMetrics2
         sbHTML.Replace("{6}", IO.Path.GetFileNameWithoutExtension(Filename))
 
         ' The extension check is case-sensitive, so "Report.HTM" becomes "Report.HTM.html".
-        If (Not Filename.EndsWith(".htm")) AndAlso (Not Filename.EndsWith(".html")) Then Filename &= ".html"
+        If (Not String.IsNullOrEmpty(Filename)) AndAlso (Not Filename.EndsWith(".htm")) AndAlso (Not Filename.EndsWith(".html")) Then Filename &= ".html"
 
         If Not String.IsNullOrEmpty(Filename) Then
             IO.File.WriteAllText(Filename, sbHTML.ToString())
