@@ -60,7 +60,7 @@ Imports Mapi.NET
     End Property
 
     Public Shared Operator IsFalse(ByVal this As OperationResult) As Boolean
-        Return this.Success
+        Return Not this.Success
     End Operator
 
     Public Shared Operator IsTrue(ByVal this As OperationResult) As Boolean
