@@ -196,10 +196,14 @@ Public Module RulesMigration
             _statusEvent.Invoke(MailboxMigration.EventTypes.RuleMigration, "Rule migration completed.", False, Nothing)
         Finally
             ' Only the inboxes and address books opened in this method are released here.
-            _srcInbox.Dispose()
-            _dstInbox.Dispose()
-            _srcAB.Dispose()
-            _dstAB.Dispose()
+            _srcInbox?.Dispose()
+            _dstInbox?.Dispose()
+            _srcAB?.Dispose()
+            _dstAB?.Dispose()
+            _srcInbox = Nothing
+            _dstInbox = Nothing
+            _srcAB = Nothing
+            _dstAB = Nothing
         End Try
     End Sub
 
@@ -401,12 +405,14 @@ Public Module RulesMigration
         Dim OutOfOffice As OOFReplyAction = internal.RuleActions.FirstOrDefault(Function(__) (__.ActionType = ActionType.OofReply))
         If OutOfOffice IsNot Nothing Then
             Using in_msg As Message = _srcMailboxStore.ItemFromID(OutOfOffice.ReplyID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
+                If in_msg IsNot Nothing Then
                 Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
                     ' The template ID on the copy is set to the action's ReplyTemplateID so the
                     ' copied template carries the ID the rule's action names.
                     out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice.ReplyTemplateID.ToByteArray
                     out_msg.SaveChanges(False)
                 End Using
+                End If
             End Using
         End If
         If external IsNot Nothing Then
@@ -424,10 +430,12 @@ Public Module RulesMigration
             Dim OutOfOffice2 As OOFReplyAction = external.RuleActions.FirstOrDefault(Function(__) (__.ActionType = ActionType.OofReply))
             If OutOfOffice2 IsNot Nothing Then
                 Using in_msg As Message = _srcMailboxStore.ItemFromID(OutOfOffice2.ReplyID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
+                    If in_msg IsNot Nothing Then
                     Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
                         out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice2.ReplyTemplateID.ToByteArray
                         out_msg.SaveChanges(False)
                     End Using
+                    End If
                 End Using
             End If
         Else
@@ -517,9 +525,10 @@ Public Module RulesMigration
                 If nonIpmEID2 IsNot Nothing Then
                     nonIpmEID2.Body = strEID2
                     nonIpmEID2.SaveChanges(False)
+                    dstEID = nonIpmEID2.EntryID
                     Dim nonipmMessages As New List(Of EntryID)
                     ' Other settings messages in the non-IPM subtree are hard-deleted, leaving the
-                    ' one the store points to.
+                    ' one just saved.
                     nonIpm.ProcessContents(
                         Sub(ByVal row As Wrappers.TableRow, ByVal tag As Object, ByRef cancel As Boolean)
                             If row.EntryID <> dstEID AndAlso row.TextProp(TagTypes.Strings.PR_MESSAGE_CLASS).Equals("IPM.Microsoft.OOF.UserOofSettings", StringComparison.OrdinalIgnoreCase) Then
@@ -556,7 +565,7 @@ Public Module RulesMigration
                         OofTemplatesToDelete.Add(row.EntryID)
                     End If
                 End Sub, 1,
-                    New Tags() {Tags.PR_NULL, Tags.PR_MESSAGE_CLASS})
+                    New Tags() {Tags.PR_NULL, Tags.PR_MESSAGE_CLASS, Tags.PR_ENTRYID})
 
             Dim in_msg As Message = _srcMailboxStore.ItemFromID(OutOfOffice.ReplyID, StoreOpenEntryFlags.BestAccess Or StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.EmsABOneOffMap)
             If in_msg Is Nothing Then
@@ -656,6 +665,7 @@ Public Module RulesMigration
                             If nonIpmEID2 IsNot Nothing Then
                                 nonIpmEID2.Body = strEID2
                                 nonIpmEID2.SaveChanges(False)
+                                srcEID = nonIpmEID2.EntryID
                                 Dim nonipmMessages As New List(Of EntryID)
                                 nonIpm.ProcessContents(
                                     Sub(ByVal row As Wrappers.TableRow, ByVal tag As Object, ByRef cancel As Boolean)
