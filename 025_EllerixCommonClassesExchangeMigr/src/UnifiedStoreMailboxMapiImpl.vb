@@ -210,9 +210,9 @@ Public Class Mailbox
         ' A new Guid per instance, so two Mailbox objects for the same DN still have different
         ' IDs.
         _ID = Guid.NewGuid()
-        ' Takes everything after "cn=servers/cn=" in the suffixed DN. With no match,
-        ' MailboxServerName stays Nothing.
-        Dim M As Match = Regex.Match(MailboxServerDN, "(?<=cn=servers/cn=).+$", RegexOptions.IgnoreCase)
+        ' Takes everything after "cn=servers/cn=" in the suffixed DN, up to the private store
+        ' suffix. With no match, MailboxServerName stays Nothing.
+        Dim M As Match = Regex.Match(MailboxServerDN, "(?<=cn=servers/cn=).+(?=/cn=Microsoft Private MDB$)", RegexOptions.IgnoreCase)
         If M.Success Then MailboxServerName = M.Value
     End Sub
 
