@@ -151,7 +151,7 @@ Partial Public Class FrmUI
         Dim oName As Integer = (Me.logFileName.Length) + 5 + My.Computer.FileSystem.SpecialDirectories.MyDocuments.Length
         If oName > 260 Then
             oName = (Me.logFileName.Length) + 5 + My.Computer.FileSystem.SpecialDirectories.MyDocuments.Length - 260
-            Dim dblName As Double = sel.SourceRecipient.DisplayName
+            Dim dblName As Double = Val(sel.SourceRecipient.DisplayName)
         End If
 
         Dim combineOU As String = String.Empty
@@ -230,6 +230,7 @@ Partial Public Class FrmUI
                 Selection.MigratedState.MigrationLogs.Count <> 0 Then
 
                 Dim LogFile As New StreamWriter(FileNameOnly, True)
+                Try
                 For Each LogItem As Object In Selection.MigratedState.MigrationLogs
                     If TypeOf LogItem Is String Then
                         LogFile.WriteLine(LogItem)
@@ -237,7 +238,9 @@ Partial Public Class FrmUI
                         LogFile.WriteLine(DirectCast(LogItem, System.Exception).ToString)
                     End If
                 Next
-                LogFile.Close()
+                Finally
+                    LogFile.Close()
+                End Try
                 LogFile = Nothing
             Else
                 Return False
