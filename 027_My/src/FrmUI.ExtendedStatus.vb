@@ -120,13 +120,13 @@ Partial Public Class FrmUI
                                             If targetMB.ProhibitSendAndReceiveLimitKB <> 0 Then
                                                 'do we have a value set for the prohibit send an receive limit
                                                 Dim minHold As Long = HelperClass.ObtainAppSetting("MinProhibitSendAndReceiveHoldbackPercentage", HelperClass.AppSettingType.LargeInteger, "Control", False, "")
-                                                ' minHoldByte is the limit in KB multiplied by the
-                                                ' holdback setting. It is then subtracted from the
+                                                ' minHoldByte is the holdback setting, as a percentage,
+                                                ' of the limit in bytes. It is then subtracted from the
                                                 ' limit in bytes. With a limit of 2,097,152 KB and a
-                                                ' setting of 10, minHoldByte is 20,971,520, and the
-                                                ' mailbox fails above 2,147,483,648 - 20,971,520 =
-                                                ' 2,126,512,128 bytes.
-                                                Dim minHoldByte As Long = targetMB.ProhibitSendAndReceiveLimitKB * minHold
+                                                ' setting of 10, minHoldByte is 214,748,364, and the
+                                                ' mailbox fails above 2,147,483,648 - 214,748,364 =
+                                                ' 1,932,735,284 bytes.
+                                                Dim minHoldByte As Long = CLng(targetMB.ProhibitSendAndReceiveLimitKB) * 1024 * minHold \ 100
                                                 'if the mb size at source is greater than the thresshold minHold
                                                 If ht("mailboxsize") >
                          (targetMB.ProhibitSendAndReceiveLimitKB * 1024 - minHoldByte) Then
