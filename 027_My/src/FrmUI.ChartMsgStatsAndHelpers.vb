@@ -116,7 +116,8 @@ Partial Public Class FrmUI
             Catch ex As Exception
                 'Bad thing happened.  So what do we do?
                 Try
-                    'try to just delete the source file
+                    'no backup could be made, so save first and only then delete the source file
+                    _Migpackage.SaveToFile(FileName)
                     fi.Delete()
                 Catch ex1 As Exception
                     Try
@@ -328,6 +329,7 @@ Partial Public Class FrmUI
                             m.ReleaseMutex()
                         Catch
                         End Try
+                        m.Close()
                     End If
                 End If
             End If
