@@ -137,10 +137,10 @@ Public Class ContactsOptionCtl
         End If
 
         ' Each of the four octets must be 0 to 255 and be followed by a dot or the end of input.
-        Dim _ipaddressPattern As String = "^@((?:[0-1]?[0-9]?[0-9](?:\.|$))|(?:2[0-4][0-9](?:\.|$))|(?:25[0-5](?:\.|$))){4}"
-        ' Labels may hold letters, digits, underscore and hyphen. The pattern is anchored only at
-        ' the start.
-        Dim _domainPattern As String = "^@(?:(?:[a-z0-9_-])+(?:\.|$))+"
+        Dim _ipaddressPattern As String = "^@((?:[0-1]?[0-9]?[0-9](?:\.|$))|(?:2[0-4][0-9](?:\.|$))|(?:25[0-5](?:\.|$))){4}$"
+        ' Labels may hold letters, digits, underscore and hyphen. The pattern is anchored at both
+        ' the start and the end.
+        Dim _domainPattern As String = "^@(?:(?:[a-z0-9_-])+(?:\.|$))+$"
 
         If Regex.IsMatch(inputEmail, _ipaddressPattern, RegexOptions.Compiled) Then
             Return True
