@@ -93,6 +93,8 @@ Public Class EllerixADStorageGroupBrowser
 
 
             If domainController Is Nothing Then
+                Me.TvSGMS.EndUpdate()
+                Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
@@ -185,6 +187,46 @@ Public Class EllerixADStorageGroupBrowser
                                     Case "2007"
 
                                         If exSrvInfo.ServerIs2007() Then
+                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                        Else
+                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                            exSrvInfoNode.Enabled = False
+                                            exSrvInfoNode.Visible = False
+                                        End If
+
+                                    Case "2010"
+
+                                        If exSrvInfo.ServerIs2010() Then
+                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                        Else
+                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                            exSrvInfoNode.Enabled = False
+                                            exSrvInfoNode.Visible = False
+                                        End If
+
+                                    Case "2013", " 365"
+
+                                        If exSrvInfo.ServerIs2013() Then
+                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                        Else
+                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                            exSrvInfoNode.Enabled = False
+                                            exSrvInfoNode.Visible = False
+                                        End If
+
+                                    Case "2016"
+
+                                        If exSrvInfo.ServerIs2016() Then
+                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                        Else
+                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                            exSrvInfoNode.Enabled = False
+                                            exSrvInfoNode.Visible = False
+                                        End If
+
+                                    Case "2019"
+
+                                        If exSrvInfo.ServerIs2019() Then
                                             exSrvInfoNode.Nodes.Add(DummyNode.Clone())
                                         Else
                                             exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
@@ -374,17 +416,17 @@ Public Class EllerixADStorageGroupBrowser
                     SelectedServer = e.TreeNode.Text
                     ' Load Storage Groups
 
-                    If TypeName(e.TreeNode.Nodes(0).Tag) = "String" Then
+                    If e.TreeNode.Nodes.Count <> 0 AndAlso TypeName(e.TreeNode.Nodes(0).Tag) = "String" Then
                         ' A first child tagged with DummyNodeKey means this node was never
                         ' expanded. Clearing it and loading real children makes later expansions
                         ' skip the directory query.
                         If e.TreeNode.Nodes(0).Tag = DummyNodeKey Then
-                            ' Remove the "dummy".
-                            e.TreeNode.Nodes.Clear()
-
                             ' The last argument is True for servers that report 2010, 2013, 2016
                             ' or 2019.
                             Dim oSGs As ArrayList = GetExchangeStorageGroups(e.TreeNode.Tag, pDomainController, pLdapPort, pDomain, pUsername, pPassword, (e.TreeNode.Tag.ServerIs2010 OrElse e.TreeNode.Tag.ServerIs2013 OrElse e.TreeNode.Tag.ServerIs2016 OrElse e.TreeNode.Tag.ServerIs2019))
+
+                            ' Remove the "dummy".
+                            e.TreeNode.Nodes.Clear()
                             If Not IsNothing(oSGs) Then
                                 Dim oSG As EXStorageGroup
                                 For Each oSG In oSGs
@@ -409,12 +451,12 @@ Public Class EllerixADStorageGroupBrowser
 
                         If TypeName(e.TreeNode.Nodes(0).Tag) = "String" Then
                             If e.TreeNode.Nodes(0).Tag = DummyNodeKey Then
-                                ' Remove the "dummy".
-                                e.TreeNode.Nodes.Clear()
-
                                 ' Or does not short-circuit, so all four version checks run. The
                                 ' parent of a storage group node is always a server node here.
                                 Dim oMBDBs As ArrayList = GetExchangeStores(e.TreeNode.Tag, pDomainController, pLdapPort, pDomain, pUsername, pPassword, e.TreeNode.Parent.Tag.ServerIs2010 Or e.TreeNode.Parent.Tag.ServerIs2013 Or e.TreeNode.Parent.Tag.ServerIs2016() Or e.TreeNode.Parent.Tag.ServerIs2019)
+
+                                ' Remove the "dummy".
+                                e.TreeNode.Nodes.Clear()
                                 If Not (IsNothing(oMBDBs)) Then
 
                                     Dim oMBDB As EXStore
