@@ -280,6 +280,8 @@ Partial Public Class FormMigration
             rptSourceObjects.CreateDocument()
 
             ppFrm.ShowDialog()
+            ppFrm.Dispose()
+            rptSourceObjects.Dispose()
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -305,6 +307,8 @@ Partial Public Class FormMigration
             rptMatchedSources.CreateDocument()
 
             ppFrm.ShowDialog()
+            ppFrm.Dispose()
+            rptMatchedSources.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -329,6 +333,8 @@ Partial Public Class FormMigration
 
             rptMailStoreAssignedUsers.CreateDocument()
             ppFrm.ShowDialog()
+            ppFrm.Dispose()
+            rptMailStoreAssignedUsers.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -371,9 +377,9 @@ Partial Public Class FormMigration
     End Sub
 
     Private Sub FrmMig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Any exception not caught further down ends the load silently through the Return below,
-        ' so every later step, including the default settings snapshot, is skipped with no
-        ' message.
+        ' Any exception not caught further down ends the load through the Return below after
+        ' an error message, so every later step, including the default settings snapshot, is
+        ' skipped.
         Try
             'We are force saving the default value to prevent the setvalue error from the native API
             Using regKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Ellerix\AutoDiscover")
@@ -503,13 +509,14 @@ Partial Public Class FormMigration
                 End If
 
                 Dim coreCount As Integer = Environment.ProcessorCount
-                ' Application.Exit returns to this method, so the rest of the load still runs
-                ' before the application closes. Setting SkipCPUMinCheck to True skips the core
+                ' Application.Exit returns to this method, so Exit Sub ends the load there.
+                ' Setting SkipCPUMinCheck to True skips the core
                 ' check entirely.
                 If HelperClass.ObtainAppSetting("SkipCPUMinCheck", HelperClass.AppSettingType.ControlOnly, "Control", False, "") = False AndAlso coreCount <= 1 Then
                     MsgBox("The current host has a single CPU and this application requires a minimum CPU, vCPU, or core count of two in order to execute. Please select another host or if this host is virtual add at least one more CPU.", vbExclamation + vbOKOnly, "System requirements not met")
                     Me.Hide()
                     System.Windows.Forms.Application.Exit()
+                    Exit Sub
                 End If
 
                 ' Selected items stay highlighted when a list loses focus, because the buttons act
@@ -564,6 +571,7 @@ Partial Public Class FormMigration
             End With
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End Try
     End Sub
