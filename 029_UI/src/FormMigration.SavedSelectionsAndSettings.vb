@@ -99,6 +99,7 @@ Partial Public Class FormMigration
                         MessageBox.Show(ex.Message, "Access denied", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Catch ex As Exception
                         MessageBox.Show(CStr(InvalidPmsmFile), "Invalid PMSM file", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        selectionsStream.Close()
                         Exit Sub
                     End Try
                     selectionsStream.Close()
@@ -248,8 +249,8 @@ Partial Public Class FormMigration
         End If
 
         Dim xmlStr As String = "<filepath>" & System.Security.SecurityElement.Escape(migrationPackageFilePath) & "</filepath>"
-        xmlStr += "<executiondate>" & Me.cboMigStartDate.Value.Date.ToString.Substring(0, Me.cboMigStartDate.Value.Date.ToString.LastIndexOf(" ")) & "</executiondate>" & _
-                "<executiontime>" & Me.cboMigStarttime.Value.ToString.Substring(Me.cboMigStarttime.Value.ToString.LastIndexOf(" ") + 1) & "</executiontime>"
+        xmlStr += "<executiondate>" & Me.cboMigStartDate.Value.Date.ToShortDateString() & "</executiondate>" & _
+                "<executiontime>" & CDate(Me.cboMigStarttime.Value).ToLongTimeString() & "</executiontime>"
         xmlStr += "<executed>False</executed>"
         Dim elem As XmlElement = xmlDoc.CreateElement("MigrationPackage")
         elem.InnerXml = xmlStr
