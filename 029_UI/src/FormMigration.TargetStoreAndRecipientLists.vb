@@ -15,8 +15,13 @@ Partial Public Class FormMigration
             storebrowse.TargetVersion = migrationPack.TargetEnvironment.ExchangeOrgInfo.ExchangeVersionString
         Else
             ' Takes the last four characters of the version combo text, so "Exchange 2016" gives
-            ' "2016". A text shorter than four characters throws here, before the try block.
-            storebrowse.TargetVersion = Me.cbotargetExchangeVersion.Text.Substring(Me.cbotargetExchangeVersion.Text.Length - 4)
+            ' "2016". A text shorter than four characters throws here; the browse form is disposed first.
+            Try
+                storebrowse.TargetVersion = Me.cbotargetExchangeVersion.Text.Substring(Me.cbotargetExchangeVersion.Text.Length - 4)
+            Catch
+                storebrowse.Dispose()
+                Throw
+            End Try
         End If
 
         Dim objMigMap As MigrationSelection
@@ -168,9 +173,9 @@ Partial Public Class FormMigration
 
                 frmPro.DontPromptClose = True
                 frmPro.Close()
-                frmPro.Dispose()
                 Me.Refresh()
             End If
+            frmPro.Dispose()
 
             Me.Cursor = Cursors.WaitCursor
             PopulateMatchUnmatchedGrid()
@@ -321,7 +326,7 @@ Partial Public Class FormMigration
                         ElseIf strSubItem = "Display Name" Then
                             useGroup = Me.lstvSourceSelectionsLV.Groups.Add(it.Text)
                         ElseIf strSubItem = "Manager" Then
-                            useGroup = Me.lstvSourceSelectionsLV.Groups.Add(strKHeader)
+                            useGroup = Me.lstvSourceSelectionsLV.Groups.Add(it.SubItems("Manager").Value)
                         ElseIf strSubItem = "Office" Then
                             useGroup = Me.lstvSourceSelectionsLV.Groups.Add(it.SubItems("Office").Value)
                         ElseIf strSubItem = "Home Server" Then
