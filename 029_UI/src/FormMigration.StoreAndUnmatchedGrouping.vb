@@ -350,7 +350,7 @@ Partial Public Class FormMigration
                         End With
                     End If
                 End If
-                If grpColl.Count <> 0 Then
+                If ms.Matched = False AndAlso grpColl.Count <> 0 Then
                     item.Group = itemgroup
                 End If
                 found = False
