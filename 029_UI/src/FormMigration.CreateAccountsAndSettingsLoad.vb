@@ -45,8 +45,8 @@ Partial Public Class FormMigration
                         ' in place.
                         frmProgress.DontPromptClose = True
                         frmProgress.Close()
-                        frmProgress.Dispose()
                     End If
+                    frmProgress.Dispose()
                 Catch ex As Exception
                     Me.Cursor = Cursors.Default
                     MessageBox.Show(ex.Message, "Create Accounts For Selected Unmatched Recipients", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -123,8 +123,8 @@ Partial Public Class FormMigration
                         PopulateMatchUnmatchedGrid(False)
 
                         frmProgress.Close()
-                        frmProgress.Dispose()
                     End If
+                    frmProgress.Dispose()
                     ' The user count label is refreshed whether or not the progress dialog
                     ' returned OK, because a cancelled or failed run may still have created some
                     ' users.
@@ -168,8 +168,8 @@ Partial Public Class FormMigration
                                 PopulateMatchUnmatchedGrid(False)
 
                                 frmProgress.Close()
-                                frmProgress.Dispose()
                             End If
+                            frmProgress.Dispose()
                             lblO365Status.Values.ExtraText = "(MSOL Users: " & _Office365Helper.MSOLUserCount.ToString & ")"
                         End If
                     End Using 'frm User Options
