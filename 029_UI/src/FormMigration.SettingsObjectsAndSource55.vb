@@ -19,7 +19,7 @@ Partial Public Class FormMigration
 
     Private Sub LoadFromMigrationOptionsObject()
         cboMigStartDate.Value = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Date
-        cboMigStarttime.Value = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Date
+        cboMigStarttime.Value = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime
         chkDisableSourceWindowsAccount.Checked = migrationPack.UISettings.UIMigrationOptions.DisableSourceWindowsAccountPostMigration
         chkPreserveLegacyDN.Checked = migrationPack.UISettings.UIMigrationOptions.PreserveExchangeDNonTargetObject
         chkProvisionandpause.Checked = migrationPack.ProvisionandPause
@@ -99,7 +99,7 @@ Partial Public Class FormMigration
 
         ' The text must match a combo item exactly. Unmatched text leaves SourceExchangeVersion
         ' unchanged.
-        Select Case cboSourceExchangeVersion.SelectedItem.ToString
+        Select Case Convert.ToString(cboSourceExchangeVersion.SelectedItem)
             Case Is = "Microsoft Exchange 2010"
                 migrationPack.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Exchange2010
             Case Is = "Microsoft Exchange 2013"
@@ -123,7 +123,7 @@ Partial Public Class FormMigration
 
 
         '--- Target ---
-        Select Case cbotargetExchangeVersion.SelectedItem.ToString
+        Select Case Convert.ToString(cbotargetExchangeVersion.SelectedItem)
             Case Is = "Microsoft Exchange 2000"
                 migrationPack.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Exchange2000
             Case Is = "Microsoft Exchange 2003"
@@ -371,6 +371,7 @@ Partial Public Class FormMigration
                 Dim showdet As Boolean = CBool(HelperClass.ObtainAppSetting("ShowExceptionDetail", HelperClass.AppSettingType.ExeConfig, "Control", False, ""))
                 MsgBox(EnumAndConstant.ValidationChecked55 & IIf(showdet, vbCr & ex.ToString, ""), MsgBoxStyle.Information, "Domain and Username")
 
+                Me.lblSourceValidate.Visible = False
                 moveNext = False
 
                 Return False
