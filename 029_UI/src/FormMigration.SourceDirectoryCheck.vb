@@ -73,6 +73,7 @@ Partial Public Class FormMigration
             Dim showExcepDetails As Boolean = CType(HelperClass.ObtainAppSetting(AppSettingName:="ShowExceptionDetail", AppSetType:=HelperClass.AppSettingType.Control, DefaultValue:=False), Boolean)
             MsgBox(EnumAndConstant.ValidationChecked & IIf(showExcepDetails, vbCr & ex.ToString, ""),
                    MsgBoxStyle.Information, EnumAndConstant.VerifyUserNameandDomainCaption)
+            lblSourceValidate.Visible = False
             moveNext = False
             Return False
         End Try
@@ -90,6 +91,10 @@ Partial Public Class FormMigration
 
         ' These values are stored only after both the connection and the org lookup have
         ' succeeded.
+        Dim oldSettingName As String = String.Empty
+        If migrationPack.SourceEnvironment.DomainController IsNot Nothing AndAlso Not migrationPack.SourceEnvironment.DomainController.DomainControllerName Is Nothing Then
+            oldSettingName = migrationPack.SourceEnvironment.DomainController.DomainControllerName
+        End If
         migrationPack.SourceEnvironment.ExchangeOrgInfo = exOrgInfo
         migrationPack.SourceEnvironment.DomainController = m
 
@@ -102,16 +107,12 @@ Partial Public Class FormMigration
             End Using
         Catch ex As Exception
             MsgBox("Could not read/write to the global settings container. Make sure the target user credentials has full access to the Exchange organization container and try again. The error was: " & ex.Message.ToString, MsgBoxStyle.Critical, "Error")
+            lblSourceValidate.Visible = False
             moveNext = False
             Return False
         End Try
 
         DoHostUpdateToAD(credsSourceAD.Server, credsSourceAD.Port, credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password)
-
-        Dim oldSettingName As String = String.Empty
-        If Not migrationPack.SourceEnvironment.DomainController.DomainControllerName Is Nothing Then
-            oldSettingName = migrationPack.SourceEnvironment.DomainController.DomainControllerName
-        End If
 
         lblSourceValidate.Visible = False
 
@@ -120,9 +121,9 @@ Partial Public Class FormMigration
         End If
 
 
-        If Not migrationPack.SourceEnvironment.DomainController.DomainControllerName.Equals(oldSettingName) Then
+        If oldSettingName <> String.Empty AndAlso Not migrationPack.SourceEnvironment.DomainController.DomainControllerName.Equals(oldSettingName) Then
             migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.ContactLocationInSource = String.Empty
-            migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.SmtpNamespaceOption = Nothing
+            migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.SmtpNamespaceOption = New SmtpNamespaceOptions
             contactsCreationSettings = Nothing
             rdoCoexistoptions.CheckedIndex = 0
             txtContactCreateoption.Text = String.Empty
@@ -265,7 +266,6 @@ Partial Public Class FormMigration
     ''' </summary>
     Private Function DoGetExchange2010DataBases(Err As String, ByRef shouldReturn As Boolean) As Boolean
         shouldReturn = False
-        Err = String.Empty
         ' Cleared before the query, so if GetDatabases throws, the field does not keep the
         ' previous list.
         _Exchange2010Databases = Nothing
