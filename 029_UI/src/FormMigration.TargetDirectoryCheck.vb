@@ -190,6 +190,7 @@ Partial Public Class FormMigration
                         While Not cancelEvent.WaitOne(100, False)
                             Application.DoEvents()
                         End While
+                        cancelEvent.Close()
                     Finally
                         ' This runs in Finally, so the cursor and controls come back even when
                         ' the wait throws.
@@ -382,6 +383,7 @@ Partial Public Class FormMigration
                             'SET THE FIRST ONMICROSOFT DOMAIN NAME WITH SMTP
                             Me.butAdvancedOptions_CRs.Enabled = False
 
+                            txtSMTPNamespace.Text = String.Empty
                             For Each onMSOFTDom As Ellerix.MSOL.MSOLDomain In _office365Domains
                                 ' This picks the first domain that ends in onmicrosoft.com, is
                                 ' Verified, and has the Email capability flag set. For
@@ -496,7 +498,7 @@ Partial Public Class FormMigration
 
         If IsNothing(targetOrgInfo) Then
             MsgBox(EnumAndConstant.CouldNotGetExchangeOrgInfo, MsgBoxStyle.Critical, "Org Info failed")
-            lblSourceValidate.Visible = False
+            lbltargetChecks.Visible = False
             moveNext = False
             Return False
         End If
@@ -599,6 +601,7 @@ Partial Public Class FormMigration
 
                     'THIS IS WHERE IT CREATES THE EXCHANGE CONFIG CONTAINER UNDER THIS TARGET WORKSTATIONS OBJECT
                     Dim createdWorkstationTreeDirectoryEntry As DirectoryEntry = EllerixADHelperClass.CreateContainer(dirEntryTarget, EnumAndConstant.ApplicationName(My.Application.IsOem), CType(1644167168, EllerixADHelperClass.CreateObject_ConfigFlags), targetMigrationHostNameHt, Nothing, "msExchStorageGroup")
+                    If dirEntryTarget IsNot Nothing Then dirEntryTarget.Dispose()
 
                     If Not createdWorkstationTreeDirectoryEntry Is Nothing Then
                         ' -- this path is used in XML
@@ -685,7 +688,7 @@ Partial Public Class FormMigration
         Me.Refresh()
 
         If migrationPack.IsOffice365BasedTarget = False Then
-            _TargetExchServers = EllerixADHelper.GetExchangeServers(migrationPack.TargetEnvironment.ExchangeOrgInfo, migrationPack.TargetEnvironment.DomainController.DomainControllerName, 389, migrationPack.TargetEnvironment.DomainController.Domain, migrationPack.TargetEnvironment.DomainController.UserName, migrationPack.TargetEnvironment.DomainController.Password)
+            _TargetExchServers = EllerixADHelper.GetExchangeServers(migrationPack.TargetEnvironment.ExchangeOrgInfo, migrationPack.TargetEnvironment.DomainController.DomainControllerName, credsTargetAD.Port, migrationPack.TargetEnvironment.DomainController.Domain, migrationPack.TargetEnvironment.DomainController.UserName, migrationPack.TargetEnvironment.DomainController.Password)
 
             ' Each version needs the server list to be confirmed. Cancel ends validation.
             ' TargetExchangeVersion is set only on confirmation and is left unchanged when the
