@@ -130,6 +130,7 @@ Partial Public Class FormMigration
 
             'Determine Powershell remote host, quickly ...
             Dim regKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\ExchangeServers")
+            If regKey IsNot Nothing Then regKey.Close()
             ' Refresh repaints the label before the directory and shell calls below block the UI
             ' thread.
             lblpowershell2010.Visible = True
@@ -215,12 +216,10 @@ Partial Public Class FormMigration
                                     serversIPAddress = srv.ServerName
                                 End If
 
-                                ' Ex10CheckOK is only ever set to True here, never reset, so the
-                                ' caller must pass it in as False. It is set before Connect, so if
-                                ' Connect throws, the flag and the remote host assigned below stay
-                                ' from that failed attempt while the loop moves on to the next
-                                ' matching server.
-                                Ex10CheckOK = True
+                                ' Ex10CheckOK is only ever set to True, after Connect succeeds, and
+                                ' never reset, so the caller must pass it in as False. If Connect
+                                ' throws, the remote host and shell helper assigned below are
+                                ' cleared while the loop moves on to the next matching server.
                                 If Not IsSourceEvironment Then
                                     migrationPack.TargetEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = srv
                                     ' The connection uses the credentials of the side being
@@ -235,6 +234,7 @@ Partial Public Class FormMigration
 
                                 ' The first server that connects ends the search, so later
                                 ' matching servers in the list are never tried.
+                                Ex10CheckOK = True
                                 Exit Sub
 
                             Catch ex As Exception
@@ -248,6 +248,14 @@ Partial Public Class FormMigration
                                                    & "FormMigration.FrmMig_Load" & vbNewLine &
                                                    vbTab & ex.Message & vbNewLine & Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text) _
                                                    & vbNewLine & vbNewLine)
+
+                                If Not IsSourceEvironment Then
+                                    migrationPack.TargetEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = Nothing
+                                    _Exchange2010OrHigherPowerShellInstance = Nothing
+                                Else
+                                    migrationPack.SourceEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = Nothing
+                                    _SourceExchange2010OrHigherPowerShellInstance = Nothing
+                                End If
 
 
                             End Try
@@ -405,12 +413,14 @@ Partial Public Class FormMigration
         migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.AssignMailboxExtensions = chkAssignUMMailboxExtension.Checked
 
 
-        ' Index 0 or 1 sets only its own flag to True and never clears the other. Any other index
+        ' Index 0 or 1 sets its own flag to True and clears the other. Any other index
         ' leaves both as they were.
         If rdoUMPhoneValue.CheckedIndex = 0 Then
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromSourceBusinessField = True
+            migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromTargetBusinessField = False
         ElseIf rdoUMPhoneValue.CheckedIndex = 1 Then
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromTargetBusinessField = True
+            migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromSourceBusinessField = False
         End If
 
         migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.GenerateMailboxExtensions = chkGenerateUMExtension.Checked
