@@ -451,6 +451,7 @@ Partial Public Class FormMigration
         Catch ex As Exception
 
         End Try
+        umPolicy.Dispose()
 
     End Sub
 
@@ -475,6 +476,7 @@ Partial Public Class FormMigration
         Catch ex As Exception
 
         End Try
+        aSPolicy.Dispose()
     End Sub
 
     Private Sub butMRMMailboxPolicy_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles butMRMMailboxPolicy.Click
@@ -498,6 +500,7 @@ Partial Public Class FormMigration
         Catch ex As Exception
 
         End Try
+        mrmPolicy.Dispose()
     End Sub
 
     ''' <summary>
