@@ -111,6 +111,7 @@ Partial Public Class FormMigration
                         needToCancel = True
 
                         Me.Invoke(Sub()
+                                      Me.btnStartMigration.Hide()
                                       Me.lblFailedServers.Show()
                                       Me.lblFailedServersWarning.Hide()
                                   End Sub)
@@ -298,6 +299,7 @@ Partial Public Class FormMigration
                         needToCancel = True
 
                         Me.Invoke(Sub()
+                                      Me.btnStartMigration.Hide()
                                       Me.lblFailedServers.Show()
                                       Me.lblFailedServersWarning.Hide()
                                   End Sub)
