@@ -64,7 +64,7 @@ Partial Public Class FormMigration
                 Try
                     'if it's not windows 2012 
                     If Environment.OSVersion.Version.Major <> 6 OrElse Environment.OSVersion.Version.Minor <> 2 Then  ' This catches Windows 2012 Server
-                        Dim sc As New ServiceController("SysMain")
+                        Using sc As New ServiceController("SysMain")
                         If sc.Status = ServiceControllerStatus.Stopped Then
                             Dim result As MsgBoxResult = MsgBox("The Windows Superfetch service is stopped on this host. It's recommended that you enable this service as it can improve system performance during the migration. Would you like us to attempt to start it now?", MsgBoxStyle.YesNo, "Superfetch not running..")
                             If result = MsgBoxResult.Yes Then
@@ -77,6 +77,7 @@ Partial Public Class FormMigration
                                 End Try
                             End If
                         End If
+                        End Using
                     End If
                     'look for more so that I can wrap it in try / catch for safety.
                 Catch ex As Exception
@@ -689,8 +690,8 @@ Partial Public Class FormMigration
 
                         If frmb.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             frmb.Close()
-                            frmb.Dispose()
                         End If
+                        frmb.Dispose()
 
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, "Purge dry run users", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1114,6 +1115,7 @@ Partial Public Class FormMigration
                             End If
 
                         End If
+                        If orgGuid = Guid.Empty Then Throw New InvalidOperationException("The organization GUID could not be read from Office 365.")
                         'Guids are 16 bytes long, we're only using 8.....
 
                         Dim defaultAccount As String = PowershellProxyInstance.Office365CalculatedPassword(orgGuid)
@@ -1175,10 +1177,10 @@ Partial Public Class FormMigration
 
                                 Exit Do
                             Catch ex As Exception
-                                ' Only this exact, case-sensitive message text is retried. Any
+                                ' Only this message text, in any letter case, is retried. Any
                                 ' other exception leaves the loop at once and reaches the outer
                                 ' Catch, which keeps the wizard on this page.
-                                If ex.Message.Contains("the underlying connection was closed") Then
+                                If ex.Message.IndexOf("the underlying connection was closed", StringComparison.OrdinalIgnoreCase) >= 0 Then
                                     ' tryCount comes from a setting as a late-bound Object, so any
                                     ' non-zero number counts as true. A value of 3 allows three
                                     ' retries one second apart, four attempts in all; Nothing or 0
