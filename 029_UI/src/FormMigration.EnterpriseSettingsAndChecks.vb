@@ -324,18 +324,12 @@ Partial Public Class FormMigration
             Dim profilemanagerVersionParts() As String = profilemanagerVersion.Split("."c)
             Dim currentversionParts() As String = currentversion.Split("."c)
             If (profilemanagerVersionParts.Length = 4) AndAlso (currentversionParts.Length = 4) Then
-                If Int(profilemanagerVersionParts(0)) < Int(currentversionParts(0)) Then
-                    bIsDeployedVersionOlder = True
-                End If
-                If Int(profilemanagerVersionParts(1)) < Int(currentversionParts(1)) Then
-                    bIsDeployedVersionOlder = True
-                End If
-                If Int(profilemanagerVersionParts(2)) < Int(currentversionParts(2)) Then
-                    bIsDeployedVersionOlder = True
-                End If
-                If Int(profilemanagerVersionParts(3)) < Int(currentversionParts(3)) Then
-                    bIsDeployedVersionOlder = True
-                End If
+                For i As Integer = 0 To 3
+                    If Int(profilemanagerVersionParts(i)) <> Int(currentversionParts(i)) Then
+                        bIsDeployedVersionOlder = Int(profilemanagerVersionParts(i)) < Int(currentversionParts(i))
+                        Exit For
+                    End If
+                Next
             End If
         End If
 
