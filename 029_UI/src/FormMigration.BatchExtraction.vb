@@ -172,15 +172,17 @@ Partial Public Class FormMigration
 
 
         Dim MasterFilename As String = String.Empty
-        ' Master.dat is written only for a new folder. Each loop pass reloads the package from
-        ' MasterFilename.
+        ' Master.dat is written only for a new folder; an existing folder keeps its own, so the
+        ' package goes to a temporary copy. Each loop pass reloads the package from MasterFilename.
         If MakeDir Then
             If IO.File.Exists(BatchPath & "\Master.dat") Then
                 IO.File.Delete(BatchPath & "\Master.dat")
             End If
             MasterFilename = BatchPath & "\Master.dat"
-            MP.SaveToFile(MasterFilename)
+        Else
+            MasterFilename = IO.Path.GetTempFileName
         End If
+        MP.SaveToFile(MasterFilename)
 
         ' A new GUID name is used on every run, so instruction files from earlier runs stay in the
         ' folder.
@@ -418,7 +420,7 @@ Partial Public Class FormMigration
 
             ' All collected user DNs are set as members of the batch object in one update, after
             ' the loop.
-            If Not migrationPack.IsDryRunMode AndAlso MP.ADLDSSettings.ADLDSConnectionInfo.Enabled AndAlso MP.ADLDSSettings.ADLDS_BatchDN <> String.Empty Then
+            If Not migrationPack.IsDryRunMode AndAlso MP IsNot Nothing AndAlso MP.ADLDSSettings.ADLDSConnectionInfo.Enabled AndAlso MP.ADLDSSettings.ADLDS_BatchDN <> String.Empty Then
                 Try
                     Dim _dn As String = MP.ADLDSSettings.ADLDS_BatchDN(True)
                     Dim _DomainName As String = MP.ADLDSSettings.ADLDSConnectionInfo.Domain
@@ -470,6 +472,7 @@ Partial Public Class FormMigration
         Catch ex As Exception
             BatchPath = String.Empty
         End Try
+        If Not MakeDir Then IO.File.Delete(MasterFilename)
         Return BatchPath
     End Function
 #End Region
