@@ -248,6 +248,7 @@ Partial Public Class FormMigration
 
         For Each selitem As Infragistics.Win.UltraWinListView.UltraListViewItem In Items
             If selitem.SubItems.Item("mbsize").Value >= 0 Then
+                If allMBSize < 0 Then allMBSize = 0
                 allMBSize += selitem.SubItems.Item("mbsize").Value
                 iCount += 1
             End If
