@@ -57,9 +57,9 @@ Partial Public Class FormMigration
                     unAssignedEx = 1
                 End If
             Next
-            ' This clears the selection in the matched recipients list, not in the store
-            ' assignment list that is filled below.
-            lstvMatchedRecipientsLV.SelectedItems.Clear()
+            ' This clears the earlier selection in the store assignment list that is filled
+            ' below.
+            lstvMailStoreAssigments.SelectedItems.Clear()
 
 
             ' Each Ex flag is 0 or 1, so the sum counts how many distinct states are present. The
@@ -212,7 +212,7 @@ Partial Public Class FormMigration
     Private Sub btnConfigureBackgroundMigrator_Click(sender As Object, e As EventArgs) Handles btnConfigureBackgroundMigrator.Click
         Dim prc As New Process
         ' Start comes before disabling the form, so if the executable cannot be started the form
-        ' never gets disabled and the exception is swallowed.
+        ' never gets disabled and the error is shown to the user.
         prc.StartInfo = New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "MBMM.exe"), "/configure")
         Try
             prc.Start()
@@ -229,7 +229,8 @@ Partial Public Class FormMigration
             TopMost = True
             TopMost = False
         Catch ex As Exception
-
+            Me.Enabled = True
+            MessageBox.Show(ex.Message, "Configuration Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -248,7 +249,7 @@ Partial Public Class FormMigration
                 ' An existing file is deleted first, so the export always replaces it and never
                 ' appends.
                 If IO.File.Exists(.FileName) Then IO.File.Delete(.FileName)
-                Dim sw As StreamWriter = IO.File.CreateText(.FileName)
+                Using sw As StreamWriter = IO.File.CreateText(.FileName)
                 sw.WriteLine("DISPLAYNAME" & vbTab & "DISTINGUISHEDNAME")
                 Me.Cursor = Cursors.WaitCursor
                 For Each unmatched As UltraListViewItem In lstvUnmatchedRecipients.Items
@@ -259,6 +260,7 @@ Partial Public Class FormMigration
                 sw.Flush()
                 sw.Close()
                 sw.Dispose()
+                End Using
 
             End With
         Catch ex As Exception
@@ -359,7 +361,7 @@ Partial Public Class FormMigration
 
         ' Only a String Tag can show as configured; Nothing or any other type always shows "not
         ' configured".
-        If TypeOf (btnConfigureROHSource.Tag) Is String AndAlso btnConfigureROHSource.ToString.Length > 5 Then
+        If TypeOf (btnConfigureROHSource.Tag) Is String AndAlso btnConfigureROHSource.Tag.ToString.Length > 5 Then
             btnConfigureROHSource.Values.ExtraText = "settings are configured"
             btnConfigureROHSource.StateCommon.Content.LongText.Color1 = Color.Green
         Else
@@ -384,7 +386,7 @@ Partial Public Class FormMigration
 
     Private Sub btnConfigureROHTarget_Paint(sender As Object, e As EventArgs) Handles btnConfigureROHTarget.Paint, btnConfigureROHTarget.MouseMove
 
-        If TypeOf (btnConfigureROHTarget.Tag) Is String AndAlso btnConfigureROHTarget.ToString.Length > 5 Then
+        If TypeOf (btnConfigureROHTarget.Tag) Is String AndAlso btnConfigureROHTarget.Tag.ToString.Length > 5 Then
             btnConfigureROHTarget.Values.ExtraText = "settings are configured"
             btnConfigureROHTarget.StateCommon.Content.LongText.Color1 = Color.Green
         Else
