@@ -67,7 +67,7 @@ Partial Public Class FormMigration
     ''' </summary>
     Private Sub CheckForUpdates(ByVal Bgw As BackgroundWorker)
         Try
-            Dim UpdateData As Hashtable = HelperClass.CheckForUpdates("http://downloads.example/products/updates/CurrentPMSEVersion.txt", lblFileVersion.Text)
+            Dim UpdateData As Hashtable = HelperClass.CheckForUpdates("http://downloads.example/products/updates/CurrentPMSEVersion.txt", CStr(Me.Invoke(New Func(Of String)(Function() lblFileVersion.Text))))
             If UpdateData IsNot Nothing AndAlso UpdateData.ContainsKey("Version") Then
                 Bgw.ReportProgress(12, UpdateData)
             End If
@@ -245,8 +245,9 @@ Partial Public Class FormMigration
     End Sub
 
     Private Sub btnCustomMessageTypeExclusions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCustomMessageTypeExclusions.Click
-        Dim myForm As New frmMessageClassExclusions
-        myForm.ShowDialog(Me)
+        Using myForm As New frmMessageClassExclusions
+            myForm.ShowDialog(Me)
+        End Using
 
         ' The setting is read again after the dialog closes, so the label reflects what was saved
         ' whatever button was pressed. A Nothing or empty array hides it.
