@@ -191,7 +191,7 @@ Partial Public Class FormMigration
         Dim FolderName As String = String.Empty
         FolderName = GetFileNameFromOpenFileDialog()
         If FolderName IsNot Nothing AndAlso FolderName <> String.Empty Then
-            Dim ext As String = FolderName.Substring(FolderName.LastIndexOf("."))
+            Dim ext As String = If(FolderName.LastIndexOf(".") >= 0, FolderName.Substring(FolderName.LastIndexOf(".")), String.Empty)
             ' The check compares upper-cased extensions, so ".pdf" and ".Pdf" are both rejected.
             ' Any extension not in this list is accepted.
             If ext.ToUpper().Equals(".DOC") Or
@@ -264,7 +264,7 @@ Partial Public Class FormMigration
             _Office365Helper.DoTenantCollection()
             ' The flag is set as soon as tenant data is in. Any later failure in this method
             ' clears it again in the Catch block.
-            _office365UsersCollected = True
+            bgw.ReportProgress(44)
             bgw.ReportProgress(2, "Scanning for Dry Run Users..")
             Me.FindOffice365DryRunUsers()
             bgw.ReportProgress(2, "Checking Office 365 Security")
@@ -373,8 +373,8 @@ Partial Public Class FormMigration
         Dim opt As New Dictionary(Of String, Object)
         ' The new group is hidden from address lists straight after the one-second pause.
         opt.Add("HiddenFromAddressListsEnabled", True)
-        Ellerix365Proxy.SetDistributionGroup(UserName, Password, newGroup.LegacyExchangeDN, opt)
         If newGroup IsNot Nothing Then
+            Ellerix365Proxy.SetDistributionGroup(UserName, Password, newGroup.LegacyExchangeDN, opt)
             bgw.ReportProgress(41, newGroup)
         Else
             Throw New Exception("Error creating required Security Group needed to support Office 365 based migration. No specific error is available. Please try again.")
