@@ -336,8 +336,12 @@ Partial Public Class FormMigration
         If objOpenFileDialog.ShowDialog(Me) = DialogResult.OK Then
             ' The copy overwrites the picker's persisted storage file. LoadScripts then reads the
             ' chosen package from that location.
-            File.Copy(objOpenFileDialog.FileName, ScriptPickerControl.PersistedStorageFileLocation, True)
-            ScriptPickerControl.LoadScripts(Nothing)
+            Try
+                File.Copy(objOpenFileDialog.FileName, ScriptPickerControl.PersistedStorageFileLocation, True)
+                ScriptPickerControl.LoadScripts(Nothing)
+            Catch ex As Exception
+                KryptonMessageBox.Show(Me, ex.Message, "Failed to load the file.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
 
         objOpenFileDialog.Dispose()
