@@ -72,6 +72,7 @@ Partial Public Class FormMigration
                             m.ReleaseMutex()
                         Catch
                         End Try
+                        m.Close()
                     End If
                 End If
             End If
