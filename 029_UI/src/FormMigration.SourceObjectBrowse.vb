@@ -285,7 +285,7 @@ Partial Public Class FormMigration
                     If lstvSourceSelectionsLV.SelectedItems.Count Then
                         Me.butCreateADAccountForSelected.Enabled = True
                     Else
-                        Me.butCreateADAccountForSelected.Enabled = True
+                        Me.butCreateADAccountForSelected.Enabled = False
                     End If
                     Dim lstvCount As Integer = lstvSourceSelectionsLV.Items.Count
                     Me.lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, lstvCount)
@@ -305,18 +305,19 @@ Partial Public Class FormMigration
                 End Try
             Finally
                 ' This block runs on every exit path. It ends the list update, hides the progress
-                ' controls, re-enables every button and resets the cursor.
+                ' controls, re-enables the buttons (Next and Report only when the list has items)
+                ' and resets the cursor.
                 lstvSourceSelectionsLV.EndUpdate() 'resume repaints
                 Me.lblSourceSelections.Hide()
                 Me.pbarSourceSelections.Hide()
                 Me.butLoadSourceObjectsFromSavedSelections.Enabled = True
-                Me.butReportSourceObjects.Enabled = True
+                Me.butReportSourceObjects.Enabled = lstvSourceSelectionsLV.Items.Count > 0
                 Me.butImportSourceObjectsFromCVS.Enabled = True
                 Me.butBrowseForSourceObjects.Enabled = True
                 Me.cmdrecipselectnone.Enabled = True
                 Me.CmdRecipSelectall.Enabled = True
                 Me.butBack.Enabled = True
-                Me.btnNext.Enabled = True
+                Me.btnNext.Enabled = lstvSourceSelectionsLV.Items.Count > 0
                 Me.Cursor = Cursors.Default
             End Try
 
