@@ -176,6 +176,7 @@ TryAgain:
                         prcfg.txtConfigFilePath.TextBox.ReadOnly = True
                         prcfg.lblConfigFile.Visible = False
                         prcfg.ShowDialog(Me)
+                        prcfg.Dispose()
                     Catch ex As Exception
                         MsgBox("Could not build the Profile Manager configuration file. The error was: " & ex.Message.ToLower, MsgBoxStyle.Critical, "Error creating file")
                         ' File or editor errors return False. The caller should treat the
@@ -188,6 +189,7 @@ TryAgain:
                     Dim prcfg As New Ellerix.Applications.Exchange.frmProfConfig
                     prcfg.txtConfigFilePath.TextBox.ReadOnly = True
                     prcfg.ShowDialog(Me)
+                    prcfg.Dispose()
                 End If
             Else
                 Dim DoTryAgain As Boolean = True
@@ -232,6 +234,7 @@ TryAgain:
                     prcfg.txtConfigFilePath.TextBox.ReadOnly = True
                     prcfg.lblConfigFile.Visible = False
                     prcfg.ShowDialog(Me)
+                    prcfg.Dispose()
                     ' Cleared so the next pass only reopens the editor if the file fails
                     ' validation again.
                     ShowIfConfigFileExists = False
@@ -396,6 +399,8 @@ TryAgain:
         Catch ex As Exception
             ' Any error clears the chosen path rather than keeping a possibly bad one.
             Me.txtSettingsFileLocation.Text = String.Empty
+        Finally
+            OFD.Dispose()
         End Try
     End Sub
 End Class
