@@ -103,11 +103,13 @@ Partial Public Class FormMigration
                                 ' Keeps everything before the last "/". For example,
                                 ' "/o=Org/cn=SRV1/cn=DB" gives "/o=Org/cn=SRV1", so the line below
                                 ' stores "/o=Org/cn=SRV1/cn=Microsoft System Attendant". A value
-                                ' with no "/" makes LastIndexOf return -1, and Substring then
-                                ' throws.
-                                strX500 = strX500.Substring(0, strX500.LastIndexOf("/"))
-                                sourceEntry.SourceRecipient.AdditionalProperties.Item("SourceSysMbxDN") = strX500 + "/cn=Microsoft System Attendant"
-                                sourceEntry.SourceRecipient.AdditionalProperties.Item("SourceSysMbxServerDN") = strX500
+                                ' with no "/" leaves these two properties unset.
+                                Dim slashPos As Integer = strX500.LastIndexOf("/")
+                                If slashPos >= 0 Then
+                                    strX500 = strX500.Substring(0, slashPos)
+                                    sourceEntry.SourceRecipient.AdditionalProperties.Item("SourceSysMbxDN") = strX500 + "/cn=Microsoft System Attendant"
+                                    sourceEntry.SourceRecipient.AdditionalProperties.Item("SourceSysMbxServerDN") = strX500
+                                End If
 
                             End Using
                         Else
@@ -136,7 +138,11 @@ Partial Public Class FormMigration
                     lstvSourceSelectionsLV.EndUpdate()
                     UpdateSelectedMBLabel(itmx)
                 Catch updateEx As Exception
+                    If itmx IsNot Nothing AndAlso lstvSourceSelectionsLV.Items.Count = 0 Then
+                        lstvSourceSelectionsLV.Items.AddRange(itmx)
+                    End If
                     lstvSourceSelectionsLV.EndUpdate()
+                    MessageBox.Show(updateEx.Message, "TAB File", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         Catch uae As UnauthorizedAccessException
@@ -145,6 +151,8 @@ Partial Public Class FormMigration
             MessageBox.Show(tabEx.Message, "TAB File", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "TAB File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            formImportObjs.Dispose()
         End Try
 
         ' Button state follows the list count after any outcome, including a cancelled dialog or a
