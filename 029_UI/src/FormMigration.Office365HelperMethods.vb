@@ -91,10 +91,10 @@ Partial Public Class FormMigration
                         lblCreatingSAs2.Visible = True
                         lblCreatingSAs2.Text = "Please wait...."
                         Me.Refresh()
-                        ' The callback sets the label for each iteration. AddRange runs only if
-                        ' creation returns normally, so if it throws partway, the accounts already
-                        ' created in Office 365 are not added to ServiceAccounts.
-                        migrationPack.TargetOffice365Info.ServiceAccounts.AddRange(CreateOffice365MEUServiceAccounts(createCount, Sub(Iter As Integer) lblCreatingSAs2.Text = $"Creating Service Account {Iter.ToString()} of {createCount.ToString()}"))
+                        ' The callback sets the label for each iteration. Each account is added to
+                        ' ServiceAccounts as soon as it is created, so if creation throws partway,
+                        ' the accounts already created in Office 365 are still recorded.
+                        CreateOffice365MEUServiceAccounts(createCount, Sub(Iter As Integer) lblCreatingSAs2.Text = $"Creating Service Account {Iter.ToString()} of {createCount.ToString()}")
                     Catch ex As Exception
                         MsgBox("An Error occurred attempting to create the new Office 365 service accounts. The error was: " & ex.ToString, MsgBoxStyle.Critical, "Error during SA create operation")
                     Finally
@@ -255,6 +255,7 @@ Partial Public Class FormMigration
                                                                             exid.Value,
                                                                             PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID)))
                 rVal.Add(newOffice13MEUSA)
+                migrationPack.TargetOffice365Info.ServiceAccounts.Add(newOffice13MEUSA)
 
             ElseIf lastRet.ValueType Is GetType(Exception) Then
                 Dim cV As Proxies.CoreType = lastRet.Value
@@ -458,7 +459,7 @@ Partial Public Class FormMigration
                         DoUnmatchSelected()
                     End If
                     Try
-                        Dim purgeDryRunForm2 As New FormProgressBar
+                        Using purgeDryRunForm2 As New FormProgressBar
                         With purgeDryRunForm2
                             .TargetEnvironment = migrationPack.TargetEnvironment
                             .DryRunUsers = DryRunUsers
@@ -474,6 +475,7 @@ Partial Public Class FormMigration
                             End If
 
                         End With
+                        End Using
                         'Now we are done, clean up the collection
                         DryRunUsers.Clear()
                         DryRunUsers = Nothing
