@@ -162,7 +162,8 @@ Partial Public Class FormMigrationLight
 
                     ElseIf SelectedGroup = "Manager" Then
 
-                        lstVGroupObj = lstvSourceSelectionsLV.Groups.Add(GroupManager)
+                        lstVGroupObj = lstvSourceSelectionsLV.Groups.Add(
+                            objSelectedListItem.SubItems("Manager").Value)
 
                     ElseIf SelectedGroup = "Office" Then
 
