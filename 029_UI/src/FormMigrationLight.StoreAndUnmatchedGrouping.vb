@@ -367,7 +367,7 @@ Partial Public Class FormMigrationLight
                         End With
                     End If
                 End If
-                If myGroups.Count <> 0 Then
+                If myGroups.Count <> 0 AndAlso Not CurrentSelection.Matched Then
                     LI.Group = CurrentGroup
                 End If
                 found = False
