@@ -78,8 +78,8 @@ Partial Class FormMigrationLight
                         PopulateMatchUnmatchedGrid(False)
                         newdialog.DontPromptClose = True
                         newdialog.Close()
-                        newdialog.Dispose()
                     End If
+                    newdialog.Dispose()
                 Catch ex As Exception
                     ' After an error the cursor is reset here, and the closing updates still run.
                     Cursor = Cursors.Default
@@ -155,8 +155,8 @@ Partial Class FormMigrationLight
                         Cursor = Windows.Forms.Cursors.WaitCursor
                         PopulateMatchUnmatchedGrid(False)
                         newdialog.Close()
-                        newdialog.Dispose()
                     End If
+                    newdialog.Dispose()
                     ' The MSOL user count is refreshed whether or not the progress dialog returned
                     ' OK.
                     lblO365Status.Values.ExtraText = "(MSOL Users: " & _Office365Helper_Target.MSOLUserCount.ToString & ")"
@@ -196,8 +196,8 @@ Partial Class FormMigrationLight
                                     Cursor = Windows.Forms.Cursors.WaitCursor
                                     PopulateMatchUnmatchedGrid(False)
                                     newdialog.Close()
-                                    newdialog.Dispose()
                                 End If
+                                newdialog.Dispose()
                                 ' Refreshed whether or not the progress dialog returned OK, as in
                                 ' the dry-run path.
                                 lblO365Status.Values.ExtraText = "(MSOL Users: " & _Office365Helper_Target.MSOLUserCount.ToString & ")"
@@ -447,7 +447,7 @@ Partial Class FormMigrationLight
 
     Private Sub LoadFromMigrationOptionsObject()
         cboMigStartDate.Value = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Date
-        cboMigStarttime.Value = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Date
+        cboMigStarttime.Value = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime
         chkInstallPerformanceCounters.Checked = migrationPack.UISettings.UIMigrationOptions.InstallPerformanceCounter
         chkPreserveExistingPrimaryAddresses.Checked = migrationPack.UISettings.UIMigrationOptions.PreserveTargetPrimaryEmailAddress
 
