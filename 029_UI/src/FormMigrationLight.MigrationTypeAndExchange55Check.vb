@@ -213,6 +213,7 @@ Partial Public Class FormMigrationLight
                     Catch ex As Exception
                         Dim showdetail As Boolean = CBool(HelperClass.ObtainAppSetting("ShowExceptionDetail", HelperClass.AppSettingType.ConfigFile, "Control", False, ""))
                         MsgBox(EnumAndConstant.ValidationChecked55 & IIf(showdetail, vbCr & ex.ToString, ""), MsgBoxStyle.Information, "Domain and Username")
+                        lblSourceValidate.Visible = False
                         moveNext = False
                         Return False
                     End Try
