@@ -230,7 +230,7 @@ Partial Public Class FormMigrationLight
                                 ' The service mailbox password is derived from the organisation
                                 ' GUID, so ExchangeOrgInfo must already be stored above. An
                                 ' OrgGUID that is not a valid GUID makes New Guid throw, and the
-                                ' empty Catch below then leaves the jump mailbox unset.
+                                ' Catch below then stops validation.
                                 Ellerix365Proxy.SetMsolUserPassword(Me.credsSourceOffice365.Account, Me.credsSourceOffice365.Password, usr.ID, MSOL.PowershellProxyInstance.Office365CalculatedPassword(New Guid(Me.migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID)), False)
 
                                 Dim moreProps As New Dictionary(Of String, Object)
@@ -248,11 +248,21 @@ Partial Public Class FormMigrationLight
                     migrationPack.SourceOffice365Info.JumpMailbox.JumpMailbox = foundUser
 
                 Catch ex As Exception
+                    MsgBox("Error getting / updating the Office 365 jump mailbox. The error was: " & ex.Message, MsgBoxStyle.Critical, "Error")
+                    lblSourceValidate.Visible = False
+                    moveNext = False
+                    Return False
                 End Try
 
             End If
 
             If Not migrationPack.IsOffice365BasedSource Then
+                Dim PreviousDC As String = String.Empty
+
+                If Me.migrationPack.SourceEnvironment.DomainController IsNot Nothing AndAlso Me.migrationPack.SourceEnvironment.DomainController.DomainControllerName IsNot Nothing Then
+                    PreviousDC = Me.migrationPack.SourceEnvironment.DomainController.DomainControllerName
+                End If
+
                 ' caching the Domain Controller
                 Me.migrationPack.SourceEnvironment.DomainController = CDC
 
@@ -275,17 +285,11 @@ Partial Public Class FormMigrationLight
                 Me.DoHostUpdateToAD(credsSourceAD.Server, credsSourceAD.Port, credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password)
 
 
-                Dim PreviousDC As String = String.Empty
-
-                If Me.migrationPack.SourceEnvironment.DomainController.DomainControllerName IsNot Nothing Then
-                    PreviousDC = Me.migrationPack.SourceEnvironment.DomainController.DomainControllerName
-                End If
-
                 Me.lblSourceValidate.Visible = False
 
-                If Not Me.migrationPack.SourceEnvironment.DomainController.DomainControllerName.Equals(PreviousDC) Then
+                If PreviousDC <> String.Empty AndAlso Not Me.migrationPack.SourceEnvironment.DomainController.DomainControllerName.Equals(PreviousDC) Then
                     migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.ContactLocationInSource = String.Empty
-                    migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.SmtpNamespaceOption = Nothing
+                    migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.SmtpNamespaceOption = New SmtpNamespaceOptions
                     FormMigrationLight.contactsCreationSettings = Nothing
                 End If
             End If
