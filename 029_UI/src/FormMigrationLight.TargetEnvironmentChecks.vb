@@ -247,7 +247,7 @@ Partial Public Class FormMigrationLight
         ' The forest lookup can return Nothing when no Exchange organisation info is found.
         If IsNothing(TargetOrg) Then
             MsgBox(Ellerix.TORRADORCommon.EnumAndConstant.CouldNotGetExchangeOrgInfo, MsgBoxStyle.Critical, "Org Info failed")
-            lblSourceValidate.Visible = False
+            lbltargetChecks.Visible = False
             moveNext = False
             Return False
         End If
@@ -343,6 +343,7 @@ Partial Public Class FormMigrationLight
                 End If
             Catch ex As Exception
                 MsgBox("Could not get a reference to the GC " & myCompObjSearch.SearchRoot.Path & " in the target domain to update console settings. Please make sure this GC is configured and that the host server is available.", vbExclamation, "Cant search GC")
+                myCompObjSearch.Dispose()
                 Return False
             End Try
 
@@ -354,7 +355,10 @@ Partial Public Class FormMigrationLight
 
                 ' Write access to this workstation's computer object is checked before a child
                 ' container is created under it.
-                If EllerixADHelperClass.VerifyWriteContainer(EllerixADHelper.GetAdObject(compObjPath, newdc.Domain, newdc.UserName, newdc.Password, False, True, adError), False) Then
+                Dim writeCheckEntry As DirectoryEntry = EllerixADHelper.GetAdObject(compObjPath, newdc.Domain, newdc.UserName, newdc.Password, False, True, adError)
+                Dim canWrite As Boolean = EllerixADHelperClass.VerifyWriteContainer(writeCheckEntry, False)
+                If writeCheckEntry IsNot Nothing Then writeCheckEntry.Dispose()
+                If canWrite Then
 
                     Dim htAppSettings As New Hashtable
 
@@ -381,6 +385,7 @@ Partial Public Class FormMigrationLight
                     ' msExchStorageGroup, under the computer object. A Nothing result means the
                     ' write failed.
                     Dim DirEntry As DirectoryEntry = EllerixADHelperClass.CreateContainer(cont, contname, mask, htAppSettings, Nothing, "msExchStorageGroup")
+                    If cont IsNot Nothing Then cont.Dispose()
 
                     If DirEntry Is Nothing Then
                         MsgBox("Could not update the directory with application information. Please make sure you have the required permissions in the domain and that this computer is a member of the target domain you are migrating to.", MsgBoxStyle.Critical, "Cant update application information")
@@ -451,17 +456,18 @@ Partial Public Class FormMigrationLight
         lblpowershell2010.Visible = False
         Me.Refresh()
 
-        ' The server list below is read over port 389, not the port entered by the user.
+        ' The server list below is read over the port entered by the user.
         If migrationPack.IsOffice365BasedTarget = False Then
 
             'Populate the exchange servers in the domain
-            _TargetExchServers = EllerixADHelper.GetExchangeServers(migrationPack.TargetEnvironment.ExchangeOrgInfo, migrationPack.TargetEnvironment.DomainController.DomainControllerName, 389, migrationPack.TargetEnvironment.DomainController.Domain, migrationPack.TargetEnvironment.DomainController.UserName, migrationPack.TargetEnvironment.DomainController.Password)
+            _TargetExchServers = EllerixADHelper.GetExchangeServers(migrationPack.TargetEnvironment.ExchangeOrgInfo, migrationPack.TargetEnvironment.DomainController.DomainControllerName, migrationPack.TargetEnvironment.DomainController.LdapPort, migrationPack.TargetEnvironment.DomainController.Domain, migrationPack.TargetEnvironment.DomainController.UserName, migrationPack.TargetEnvironment.DomainController.Password)
 
             ' The text must match exactly. Anything else shows no dialog and leaves
             ' TargetExchangeVersion unchanged. Cancel returns before the version is set.
             If cbotargetExchangeVersion.Text = "Microsoft Exchange 2000" Then
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2000)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
@@ -469,6 +475,7 @@ Partial Public Class FormMigrationLight
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2003" Then
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2003)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
@@ -476,6 +483,7 @@ Partial Public Class FormMigrationLight
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2007" Then
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2007)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
@@ -486,6 +494,7 @@ Partial Public Class FormMigrationLight
                 'Populate the exchange servers in the domain
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2010)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
@@ -496,6 +505,7 @@ Partial Public Class FormMigrationLight
                 'Populate the exchange servers in the domain
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2013)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
@@ -506,6 +516,7 @@ Partial Public Class FormMigrationLight
                 'Populate the exchange servers in the domain
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2016)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
@@ -517,6 +528,7 @@ Partial Public Class FormMigrationLight
                 'Populate the exchange servers in the domain
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2019)
                 Dim ex2kres = exCollect.ShowDialog(Me)
+                exCollect.Dispose()
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
