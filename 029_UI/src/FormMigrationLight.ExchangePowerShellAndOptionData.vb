@@ -102,6 +102,7 @@ Partial Public Class FormMigrationLight
                 Dim Exservers As ArrayList = EllerixADHelper.GetExchangeServers(Exinfo, TempDc.DomainControllerName, CInt(TempDc.LDAPPath), TempDc.Domain, TempDc.UserName, TempDc.Password)
                 Dim dummy As Microsoft.Win32.RegistryKey
                 dummy = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Ellerix\Mailbox Migration Manager 6.7\ExchangeServers")
+                If dummy IsNot Nothing Then dummy.Close()
                 lblpowershell2010.Visible = True
                 ' Repaints now so the label shows before the blocking connection attempts below.
                 Me.Refresh()
@@ -138,25 +139,23 @@ Partial Public Class FormMigrationLight
                                     ' Falls back to the directory server name when no TCP address
                                     ' is listed.
                                     If String.IsNullOrEmpty(SvrFqdn) Then SvrFqdn = item.ServerName
-                                    ' Set to True as soon as a server of the selected version is
-                                    ' reached, before Connect runs, and it stays True even if
-                                    ' Connect throws. This is the only assignment, so otherwise
-                                    ' the caller's value is left as passed in.
-                                    Ex10CheckOK = True
                                     If IsSourceEvironment = False Then
-                                        migrationPack.TargetEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = item
                                         _Exchange2010OrHigherPowerShellInstance = New PowerShellHelper(SvrFqdn, migrationPack.TargetEnvironment.DomainController.Credentials)
                                         _Exchange2010OrHigherPowerShellInstance.Connect()
+                                        migrationPack.TargetEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = item
                                     Else
-                                        migrationPack.SourceEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = item
                                         _SourceExchange2010OrHigherPowerShellInstance = New PowerShellHelper(SvrFqdn, migrationPack.SourceEnvironment.DomainController.Credentials)
                                         _SourceExchange2010OrHigherPowerShellInstance.Connect()
+                                        migrationPack.SourceEnvironment.DomainController.Exchange2010OrHigher_PowerShellRemoteHost = item
                                     End If
+                                    ' Set to True only after Connect succeeds. This is the only
+                                    ' assignment, so otherwise the caller's value is left as
+                                    ' passed in.
+                                    Ex10CheckOK = True
                                     ' The first server that connects ends the search. A failure
                                     ' drops into the Catch, and the loop goes on to the next
-                                    ' matching server. The remote host field is assigned before
-                                    ' Connect, so after a failure it holds the failed server until
-                                    ' a later one succeeds.
+                                    ' matching server. The remote host field is assigned only
+                                    ' after Connect succeeds.
                                     Exit For
                                 Catch ex As Exception
                                     ' The failure is appended to UnhandledExceptions.txt in the
@@ -325,14 +324,15 @@ Partial Public Class FormMigrationLight
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.EnableMigratedUsersForUM = chkEnableUMUsers.Checked
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.AssignMailboxExtensions = chkAssignUMMailboxExtension.Checked
 
-            ' Only the flag for the chosen button is set to True, and neither flag is ever cleared
-            ' here, so a True left from an earlier save stays. An index other than 0 or 1, such as
-            ' no button checked, sets nothing.
+            ' The flag for the chosen button is set to True and the other flag is cleared. An
+            ' index other than 0 or 1, such as no button checked, sets nothing.
             If rdoUMPhoneValue.CheckedIndex = 0 Then
                 migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromSourceBusinessField = True
+                migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromTargetBusinessField = False
             ElseIf rdoUMPhoneValue.CheckedIndex = 1 Then
                 'This is when the other radio button is choosen
                 migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromTargetBusinessField = True
+                migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.UsePhoneValueFromSourceBusinessField = False
             End If
 
             migrationPack.UISettings.UITargetProperties.ExchangeSettings.Exchange2007RelatedProperties.ExchangeUMOptions.GenerateMailboxExtensions = chkGenerateUMExtension.Checked
