@@ -362,7 +362,9 @@ Partial Public Class FormMigrationLight
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            frmADobjectSelecter.Dispose()
         End Try
     End Sub
 
@@ -388,7 +390,9 @@ Partial Public Class FormMigrationLight
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            FrmPolicyBrowser.Dispose()
         End Try
     End Sub
 
@@ -414,7 +418,9 @@ Partial Public Class FormMigrationLight
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            FrmPolicyBrowser.Dispose()
         End Try
     End Sub
 
