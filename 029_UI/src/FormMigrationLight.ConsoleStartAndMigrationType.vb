@@ -289,6 +289,8 @@ Partial Public Class FormMigrationLight
         If (chkUseROHforTarget.Visible AndAlso chkUseROHforTarget.Checked) Then
             If (String.IsNullOrEmpty(CType(btnConfigureROHTarget.Tag, String))) Then
                 MsgBox("Option to use RPC-over-HTTPS is enabled but no settings are configured; cannot continue.", MsgBoxStyle.Information, "Target Platform Validation Failed")
+                shouldReturn = True
+                Exit Sub
             End If
         End If
     End Sub
