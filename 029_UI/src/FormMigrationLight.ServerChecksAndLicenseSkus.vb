@@ -178,7 +178,7 @@ Partial Public Class FormMigrationLight
             If File.Exists(FileName) Then
 
                 'Get the file version
-                Return FileVersionInfo.GetVersionInfo(FileName).FileVersion.Replace(",", ".").Replace(" ", "")
+                Return If(FileVersionInfo.GetVersionInfo(FileName).FileVersion, String.Empty).Replace(",", ".").Replace(" ", "")
 
             Else
                 Throw New FileNotFoundException("The file " + FileName + " could not be found.")
