@@ -170,9 +170,14 @@ Partial Public Class FormMigrationLight
             If File.Exists(directoryForBatch & "\Master.dat") Then
                 File.Delete(directoryForBatch & "\Master.dat")
             End If
-            ' masterCopyofMP is set only when MakeDir is True. The per-user loop reloads the
-            ' package from this path.
+            ' masterCopyofMP points into the batch folder only when MakeDir is True. The per-user
+            ' loop reloads the package from this path.
             masterCopyofMP = directoryForBatch & "\Master.dat"
+            MP.SaveToFile(masterCopyofMP)
+        Else
+            ' An existing folder keeps its Master.dat, so the package is saved to a temporary copy,
+            ' deleted when the per-user step ends.
+            masterCopyofMP = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
             MP.SaveToFile(masterCopyofMP)
         End If
 
@@ -380,9 +385,12 @@ Partial Public Class FormMigrationLight
 
                     If Not batchObject Is Nothing Then
                         ' All collected user DNs are written to the batch in one call.
-                        Call EllerixADHelperClass.SetProp(batchObject, "member", UserADLDSObjects.ToArray(), True)
-                        batchObject.Close()
-                        batchObject.Dispose()
+                        Try
+                            Call EllerixADHelperClass.SetProp(batchObject, "member", UserADLDSObjects.ToArray(), True)
+                        Finally
+                            batchObject.Close()
+                            batchObject.Dispose()
+                        End Try
                     End If
                 Catch ex As Exception
                     Try
@@ -408,6 +416,8 @@ Partial Public Class FormMigrationLight
             ' An InvalidOperationException still returns the folder path. Any other exception
             ' returns an empty string, which ExecuteMigrationConsole rejects.
             Return String.Empty
+        Finally
+            If Not MakeDir Then File.Delete(masterCopyofMP)
         End Try
 
         Return directoryForBatch
