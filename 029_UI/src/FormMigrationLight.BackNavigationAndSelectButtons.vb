@@ -181,10 +181,10 @@ Partial Public Class FormMigrationLight
 
     Private Sub UpdateSelectedMBLabel(Items() As UltraListViewItem)
 
-        ' The total starts at -1, so an empty list, or one whose items all have negative sizes,
-        ' stays below zero and shows the no-data text. Any item with a size of zero or more adds
-        ' to that -1. For example, 5,242,880 and 3,145,728 give 8,388,607, which shows as "8".
-        Dim TotalMBsize As Long = -1
+        ' The total starts at 0 and only items with a size of zero or more are counted, so an
+        ' empty list, or one whose items all have negative sizes, shows the no-data text.
+        ' For example, 5,242,880 and 3,145,728 give 8,388,608, which shows as "8".
+        Dim TotalMBsize As Long = 0
         Dim SelectedCount As Integer
         For Each lvi As UltraListViewItem In Items
             If lvi.SubItems("mbsize").Value >= 0 Then
@@ -193,7 +193,7 @@ Partial Public Class FormMigrationLight
             End If
         Next
 
-        If TotalMBsize >= 0 Then
+        If SelectedCount > 0 Then
 
             ' The label's Tag holds the format string, and {0} receives the total divided by 1024
             ' twice, rounded to a whole number.
@@ -335,6 +335,7 @@ Partial Public Class FormMigrationLight
                     Exit Sub
                 Finally
                     System.Windows.Forms.Cursor.Current() = cur
+                    If regkey IsNot Nothing Then regkey.Close()
                 End Try
 
                 ' The target combo is enabled for Office 365 only after both checks pass.
@@ -553,6 +554,7 @@ Partial Public Class FormMigrationLight
                     itemsToSelect.AddRange(unAssignedMailboxList.ToArray)
                 End If
 
+                frm.Dispose()
                 frm = Nothing
             Else
                 itemsToSelect.AddRange(assignedMailboxList.ToArray)
