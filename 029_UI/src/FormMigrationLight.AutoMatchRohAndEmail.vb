@@ -133,6 +133,8 @@ Partial Public Class FormMigrationLight
       Me.TopMost = True
       Me.TopMost = False
     Catch excp As Exception
+      Me.Enabled = True
+      MessageBox.Show("The background migrator configuration could not be started. The error was: " & excp.Message, "Configuration Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
   End Sub
 #End Region
@@ -256,7 +258,7 @@ Partial Public Class FormMigrationLight
     rsf = Nothing
   End Sub
   Private Sub btnConfigureROHSource_Paint(sender As Object, e As EventArgs) Handles btnConfigureROHSource.Paint, btnConfigureROHSource.MouseMove
-    If TypeOf (btnConfigureROHSource.Tag) Is String AndAlso btnConfigureROHSource.ToString.Length > 5 Then
+    If TypeOf (btnConfigureROHSource.Tag) Is String AndAlso btnConfigureROHSource.Tag.ToString.Length > 5 Then
       btnConfigureROHSource.Values.ExtraText = "settings are configured"
       btnConfigureROHSource.StateCommon.Content.LongText.Color1 = Color.Green
     Else
@@ -275,7 +277,7 @@ Partial Public Class FormMigrationLight
     rsf = Nothing
   End Sub
   Private Sub btnConfigureROHTarget_Paint(sender As Object, e As EventArgs) Handles btnConfigureROHTarget.Paint, btnConfigureROHTarget.MouseMove
-    If TypeOf (btnConfigureROHTarget.Tag) Is String AndAlso btnConfigureROHTarget.ToString.Length > 5 Then
+    If TypeOf (btnConfigureROHTarget.Tag) Is String AndAlso btnConfigureROHTarget.Tag.ToString.Length > 5 Then
       btnConfigureROHTarget.Values.ExtraText = "settings are configured"
       btnConfigureROHTarget.StateCommon.Content.LongText.Color1 = Color.Green
     Else
@@ -304,14 +306,27 @@ Partial Public Class FormMigrationLight
         chkUseROHforSource.Checked = False
         chkUseROHforSource.Enabled = False
       Else
-        ' Writes lmCompatibilityLevel under the HKLM LSA key. This is a machine-wide setting, so
-        ' the write needs access to HKLM.
-        Using regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\LSA", True)
-          regkey.SetValue("lmCompatibilityLevel", 2)
-        End Using
+        ' Raises lmCompatibilityLevel under the HKLM LSA key to 2 only when it is lower; a higher
+        ' level is kept. This is a machine-wide setting, so the write needs access to HKLM.
+        EnsureLmCompatibilityLevel()
       End If
     End If
     chkUseROHforSource.Tag = "OK"
+  End Sub
+
+  Friend Shared Sub EnsureLmCompatibilityLevel()
+    Try
+      Using regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\LSA", False)
+        If regkey Is Nothing Then Exit Sub
+        Dim current As Object = regkey.GetValue("lmCompatibilityLevel")
+        If current IsNot Nothing AndAlso CInt(current) >= 2 Then Exit Sub
+      End Using
+      Using regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\LSA", True)
+        If regkey IsNot Nothing Then regkey.SetValue("lmCompatibilityLevel", 2)
+      End Using
+    Catch ex As Exception
+      MsgBox("The LAN Manager authentication level could not be updated. The error was: " & ex.Message, MsgBoxStyle.Information, "Registry")
+    End Try
   End Sub
   ''' <summary>
   ''' Same once-only check and registry write as the source checkbox, tracked by this checkbox's own
@@ -325,9 +340,7 @@ Partial Public Class FormMigrationLight
         chkUseROHforTarget.Checked = False
         chkUseROHforTarget.Enabled = False
       Else
-        Using regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\LSA", True)
-          regkey.SetValue("lmCompatibilityLevel", 2)
-        End Using
+        EnsureLmCompatibilityLevel()
       End If
     End If
     chkUseROHforTarget.Tag = "OK"
