@@ -440,7 +440,7 @@ Partial Public Class FormMigrationLight
 
         If FileName IsNot Nothing AndAlso FileName <> String.Empty Then
             ' The extension is everything from the last dot onward.
-            Dim FileNameExtension As String = FileName.Substring(FileName.LastIndexOf("."))
+            Dim FileNameExtension As String = If(FileName.LastIndexOf(".") >= 0, FileName.Substring(FileName.LastIndexOf(".")), String.Empty)
             'This check is needed only in the case of Non Executable/Script Applications
             If FileNameExtension.ToUpper.Equals(".DOC") _
             Or FileNameExtension.ToUpper.Equals(".XLS") _
