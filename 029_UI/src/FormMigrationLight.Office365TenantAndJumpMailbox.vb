@@ -52,9 +52,8 @@ Partial Public Class FormMigrationLight
             If x Is Nothing Then
                 x = New List(Of MsolUser)
             End If
-            ' The mailbox is only created when the search returned no candidates at all. If
-            ' candidates exist but none matches exactly, JumpMbx stays Nothing and is still
-            ' reported with code 40.
+            ' The mailbox is created when the search returned no candidates, or when candidates
+            ' exist but none matches exactly.
             If x.Count = 0 Then
                 bgw.ReportProgress(2, "Creating Ellerix 'jump' mailbox.")
                 JumpMbx = CreateOffice365ServiceAccount_JumpMailbox()
@@ -74,9 +73,12 @@ Partial Public Class FormMigrationLight
 
                 Next
 
+                If JumpMbx Is Nothing Then
+                    bgw.ReportProgress(2, "Creating Ellerix 'jump' mailbox.")
+                    JumpMbx = CreateOffice365ServiceAccount_JumpMailbox()
+                End If
+
             End If
-            ' This is sent even when JumpMbx is Nothing, and it overwrites the jump mailbox
-            ' already held in the migration package.
             bgw.ReportProgress(40, JumpMbx)
 
         Catch ex As Exception
@@ -141,9 +143,9 @@ Partial Public Class FormMigrationLight
         Dim rr As New Dictionary(Of String, Object)
         ' Hides the service group from address lists.
         rr.Add("HiddenFromAddressListsEnabled", True)
-        Ellerix365Proxy.SetDistributionGroup(UserName, Password, m.LegacyExchangeDN, rr)
 
         If m IsNot Nothing Then
+            Ellerix365Proxy.SetDistributionGroup(UserName, Password, m.LegacyExchangeDN, rr)
             bgw.ReportProgress(41, m)
         Else
             Throw New Exception("Error creating required Security Group needed to support Office 365 based migration. No specific error is available. Please try again.")
@@ -178,9 +180,9 @@ Partial Public Class FormMigrationLight
         Threading.Thread.Sleep(1000)
         Dim rr As New Dictionary(Of String, Object)
         rr.Add("HiddenFromAddressListsEnabled", True)
-        Ellerix365Proxy.SetDistributionGroup(UserName, Password, m.LegacyExchangeDN, rr)
 
         If m IsNot Nothing Then
+            Ellerix365Proxy.SetDistributionGroup(UserName, Password, m.LegacyExchangeDN, rr)
             migrationPack.SourceOffice365Info.Office365SecurityGroup.Group = m
         Else
             Throw New Exception("Error creating required Source Security Group needed to support Office 365 based migration. No specific error is available. Please try again or run the Ellerix setup utility.")
@@ -259,20 +261,21 @@ Partial Public Class FormMigrationLight
 
                     End If
                     Try
-                        Dim ProgressBarToShow As New FormProgressBar
-                        ProgressBarToShow.TargetEnvironment = migrationPack.TargetEnvironment
-                        ProgressBarToShow.DryRunUsers = DryRunUsers
-                        ProgressBarToShow.ActionToPerform = FormProgressBar.RequiredOperation.PurgeDryRunUser
-                        ProgressBarToShow.SetDryRunState = migrationPack.IsDryRunMode
-                        ProgressBarToShow.IsOffice365 = migrationPack.IsOffice365BasedTarget
-                        ProgressBarToShow.Office365Helper = _Office365Helper_Target
-                        ProgressBarToShow.Office365Password = credsTargetOffice365.Password
-                        ProgressBarToShow.Office365UserName = credsTargetOffice365.Account
+                        Using ProgressBarToShow As New FormProgressBar
+                            ProgressBarToShow.TargetEnvironment = migrationPack.TargetEnvironment
+                            ProgressBarToShow.DryRunUsers = DryRunUsers
+                            ProgressBarToShow.ActionToPerform = FormProgressBar.RequiredOperation.PurgeDryRunUser
+                            ProgressBarToShow.SetDryRunState = migrationPack.IsDryRunMode
+                            ProgressBarToShow.IsOffice365 = migrationPack.IsOffice365BasedTarget
+                            ProgressBarToShow.Office365Helper = _Office365Helper_Target
+                            ProgressBarToShow.Office365Password = credsTargetOffice365.Password
+                            ProgressBarToShow.Office365UserName = credsTargetOffice365.Account
 
-                        If ProgressBarToShow.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                            ProgressBarToShow.Close()
-                            ProgressBarToShow.Dispose()
-                        End If
+                            If ProgressBarToShow.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                                ProgressBarToShow.Close()
+                                ProgressBarToShow.Dispose()
+                            End If
+                        End Using
                         ' The list is dropped whatever the progress form returned, so the prompt
                         ' is not offered again until the next collection.
                         DryRunUsers.Clear()
