@@ -281,22 +281,31 @@ Partial Public Class FormMigrationLight
                     ElseIf lCredential.UserName.Contains("@") Then
                         lUsername = lCredential.UserName.Split("@"c)(0)
                         lDomainName = lCredential.UserName.Split("@"c)(1)
+                    Else
+                        lUsername = lCredential.UserName
+                        lDomainName = credsTargetAD.Domain
                     End If
                     Dim lSettings As New Ellerix.CommonClasses.SolutionSettingsManager.SolutionSettings(credsTargetAD.Server, credsTargetAD.Port, lUsername, lDomainName, lCredential.Password)
-                    Dim lScriptAccessLevel As String = ""
-                    Dim lContainer = lSettings.EllerixContainer
-                    lScriptAccessLevel = lContainer.Settings.Value("SAL")
-                    If String.IsNullOrEmpty(lScriptAccessLevel) Then lScriptAccessLevel = "Low"
-                    ' The value read is written back, with Low filling an empty one. This runs
-                    ' before the page is locked, so an exception here leaves the page as it was.
-                    lContainer.Settings.Value("SAL") = lScriptAccessLevel
-                    lblScriptingAccessLevelTarget.Text = "Access: " & lScriptAccessLevel
-                    cboScriptingTargetLevel.SelectedItem = lScriptAccessLevel
-                    'lock all the things
-                    LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
-                    ' The settings object stays alive on the button's Tag instead of being
-                    ' disposed here, so later steps can reuse this connection and credential.
-                    btnScriptingTargetAccessLevel.Tag = lSettings
+                    Try
+                        Dim lScriptAccessLevel As String = ""
+                        Using lContainer = lSettings.EllerixContainer
+                            lScriptAccessLevel = lContainer.Settings.Value("SAL")
+                            If String.IsNullOrEmpty(lScriptAccessLevel) Then lScriptAccessLevel = "Low"
+                            ' The value read is written back, with Low filling an empty one. This runs
+                            ' before the page is locked, so an exception here leaves the page as it was.
+                            lContainer.Settings.Value("SAL") = lScriptAccessLevel
+                        End Using
+                        lblScriptingAccessLevelTarget.Text = "Access: " & lScriptAccessLevel
+                        cboScriptingTargetLevel.SelectedItem = lScriptAccessLevel
+                        'lock all the things
+                        LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
+                        ' The settings object stays alive on the button's Tag instead of being
+                        ' disposed here, so later steps can reuse this connection and credential.
+                        btnScriptingTargetAccessLevel.Tag = lSettings
+                    Catch
+                        lSettings.Dispose()
+                        Throw
+                    End Try
                 End If
             Catch ex As System.DirectoryServices.DirectoryServicesCOMException
                 ' This code is reported as an access problem with a hint to try another account.
@@ -375,7 +384,7 @@ Partial Public Class FormMigrationLight
                     LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
                 End If
             Catch ex As Exception
-
+                KryptonMessageBox.Show(Me, "Error when querying/setting Script Access Level: " & vbCrLf & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub
