@@ -171,8 +171,8 @@ Partial Public Class FormMigrationLight
 
                 End Try
             Finally
-                ' Finally runs after the count check above. It leaves Next and the report
-                ' button enabled whatever the count, and it also runs when the browse added
+                ' Finally runs after the count check above. It enables Next and the report
+                ' button only when the list has items, and it also runs when the browse added
                 ' nothing.
                 lstvSourceSelectionsLV.EndUpdate()
                 lblSourceSelections.Hide()
@@ -180,13 +180,13 @@ Partial Public Class FormMigrationLight
                 '###############################################################
 
                 butLoadSourceObjectsFromSavedSelections.Enabled = True
-                butReportSourceObjects.Enabled = True
+                butReportSourceObjects.Enabled = lstvSourceSelectionsLV.Items.Count > 0
                 butImportSourceObjectsFromCVS.Enabled = True
                 butBrowseForSourceObjects.Enabled = True
                 cmdrecipselectnone.Enabled = True
                 CmdRecipSelectall.Enabled = True
                 butBack.Enabled = True
-                btnNext.Enabled = True
+                btnNext.Enabled = lstvSourceSelectionsLV.Items.Count > 0
                 Cursor = Cursors.Default
                 '###############################################################
             End Try
@@ -250,7 +250,7 @@ Partial Public Class FormMigrationLight
                     If ObtainAppSetting("UseLegacySourceBrowseMode", AppSettingType.Control, "Control", False, "") = False Then
                         mySelectedObjects = sourceBrowser._PublicItems.SelectedRows
                     Else
-                        mySelectedObjects = sourceBrowser._PublicItems.SelectedRows(New String() {"distinguishedName", "cn", "givenname", "sn", "department", "physicaldeliveryofficename", "postaladdress", "l", "st", "postalcode", "co", "extension-data", "home-mdb", "othermailbox", "rdn", "mail", "public-delegates", "displayname", "manager", "useraccountcontrol", "proxyaddresses", "msexchhomeservername", "samaccountname", "adspath", "legacyexchangedn", "publicdelegates", "description", "wwwhomepage", "postofficebox", "homemdb", "url"})
+                        mySelectedObjects = sourceBrowser._PublicItems.SelectedRows(New String() {"distinguishedName", "cn", "givenname", "sn", "department", "physicaldeliveryofficename", "postaladdress", "l", "st", "postalcode", "co", "extension-data", "home-mdb", "othermailbox", "rdn", "mail", "public-delegates", "displayname", "manager", "useraccountcontrol", "proxyaddresses", "msexchhomeservername", "samaccountname", "adspath", "legacyexchangedn", "publicdelegates", "description", "wwwhomepage", "postofficebox", "homemdb", "url", "objectGUID"})
                     End If
 
 
@@ -427,15 +427,14 @@ Partial Public Class FormMigrationLight
                                         .DN = NZ(row("distinguishedname"), GetType(String))
                                         .HomeServer = NZ(row("msexchhomeservername"), GetType(String))
                                         If ObtainAppSetting("SkipSourceUserGuidCollection", AppSettingType.Control, "Control", False, "") = False Then
-                                            ' The GUID column name depends on the same legacy
-                                            ' setting that chose the attribute set: "Object ID"
-                                            ' in legacy mode and "ObjectGUID" otherwise. A value
+                                            ' The GUID is read from the "objectGUID" column, which
+                                            ' the legacy attribute set also requests. A value
                                             ' that is not a 16-byte array makes the Guid
                                             ' constructor throw, and the row fails. When
                                             ' SkipSourceUserGuidCollection is set, no GUID
                                             ' property is written at all.
                                             If ObtainAppSetting("UseLegacySourceBrowseMode", AppSettingType.Control, "Control", False, "") = True Then
-                                                Dim tmpguid As New Guid(CType(row("Object ID"), Byte()))
+                                                Dim tmpguid As New Guid(CType(row("objectGUID"), Byte()))
                                                 .AdditionalProperties.Item("GUID") = CType(tmpguid.ToString, Object)
                                             Else
                                                 Dim tmpguid As New Guid(CType(row("ObjectGUID"), Byte()))
@@ -611,13 +610,13 @@ Partial Public Class FormMigrationLight
                     '###############################################################
 
                     butLoadSourceObjectsFromSavedSelections.Enabled = True
-                    butReportSourceObjects.Enabled = True
+                    butReportSourceObjects.Enabled = lstvSourceSelectionsLV.Items.Count > 0
                     butImportSourceObjectsFromCVS.Enabled = True
                     butBrowseForSourceObjects.Enabled = True
                     cmdrecipselectnone.Enabled = True
                     CmdRecipSelectall.Enabled = True
                     butBack.Enabled = True
-                    btnNext.Enabled = True
+                    btnNext.Enabled = lstvSourceSelectionsLV.Items.Count > 0
                     Cursor = Cursors.Default
                     '###############################################################
                 End Try
