@@ -134,6 +134,8 @@ Partial Public Class FormMigrationLight
             lstvSourceSelectionsLV.EndUpdate()
             Cursor = Cursors.Default
             MessageBox.Show(ex.Message, "Source Directory", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            frm.Dispose()
         End Try
     End Sub
 
@@ -211,6 +213,7 @@ Partial Public Class FormMigrationLight
                 Return
             Finally
                 Cursor.Current = oldCursor
+                If regVersion IsNot Nothing Then regVersion.Close()
             End Try
         ElseIf Not cbotargetExchangeVersion.Text.EndsWith("2003") Then
             chkUseROHforTarget.Hide()
@@ -445,9 +448,9 @@ Partial Public Class FormMigrationLight
                         Using sysenv As System.DirectoryServices.DirectoryEntry = Ellerix.CommonClasses.LDAP.Common.CloneDirEntry(sourceBrowser._PublicItems.RootEntry, msel.SourceRecipient.SourceMailStoreDN, "")
                             Dim resobj As Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetails = Ellerix.CommonClasses.LDAP.Utilities.SystemMailboxDetailsFromDatabase(sysenv, migrationPack.IsOffice365BasedSource)
 
-                            ' One failed lookup throws out of the whole loop. The inner Catch only
-                            ' ends the update, so the list keeps whatever it held at that point,
-                            ' and the button state below follows from it.
+                            ' One failed lookup throws out of the whole loop. The inner Catch
+                            ' ends the update, rebuilds the list from the package and shows the
+                            ' error, and the button state below follows from it.
                             If resobj.HadError Then
                                 Throw resobj.Lasterror
                             End If
@@ -468,6 +471,9 @@ Partial Public Class FormMigrationLight
                     UpdateSelectedMBLabel(mb)
                 Catch ex As Exception
                     lstvSourceSelectionsLV.EndUpdate()
+                    lstvSourceSelectionsLV.Items.Clear()
+                    lstvSourceSelectionsLV.Items.AddRange(migrationPack.MigrationSelections.GetListViewItems_SourceSelections)
+                    MessageBox.Show(ex.Message, "TAB File", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         Catch ex As UnauthorizedAccessException
