@@ -158,9 +158,10 @@ Partial Public Class FormMigrationLight
                                             migrationPack.MigrationSelections
 
                                             ' Lower-casing both sides makes the duplicate check
-                                            ' case-insensitive. It runs against every selection in
-                                            ' the package, not only the matched ones.
-                                            If ms.TargetRecipient.TargetUpn.ToLower = _
+                                            ' case-insensitive. It runs only against matched
+                                            ' selections in the package that have a UPN set.
+                                            If ms.Matched AndAlso ms.TargetRecipient.TargetUpn IsNot Nothing AndAlso _
+                                               ms.TargetRecipient.TargetUpn.ToLower = _
                                                o365Searchform.SelectedItem.UserPrincipalName.ToLower Then
                                                 MessageBox.Show(
                                                     String.Format(Ellerix.TORRADORCommon.EnumAndConstant.AlreadyMatchedUserError,
