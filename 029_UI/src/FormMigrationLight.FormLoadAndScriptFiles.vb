@@ -160,6 +160,8 @@ Partial Public Class FormMigrationLight
             objSource.SourceRecipients = migrationPack.MigrationSelections
             objSource.CreateDocument()
             objPrintPreviewFormEx.ShowDialog()
+            objPrintPreviewFormEx.Dispose()
+            objSource.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -180,6 +182,7 @@ Partial Public Class FormMigrationLight
             ObjMatchedRepiCollectionRpt.MatchedRecipient = migrationPack.MigrationSelections
             ObjMatchedRepiCollectionRpt.CreateDocument()
             objPrintPreviewFormEx.ShowDialog()
+            objPrintPreviewFormEx.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -197,6 +200,7 @@ Partial Public Class FormMigrationLight
             ObjMatchedRepiCollectionRpt.MailStoreAssignedRecipient = migrationPack.MigrationSelections
             ObjMatchedRepiCollectionRpt.CreateDocument()
             objPrintPreviewFormEx.ShowDialog()
+            objPrintPreviewFormEx.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Report", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
