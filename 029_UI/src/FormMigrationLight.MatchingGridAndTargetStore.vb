@@ -318,6 +318,7 @@ Partial Public Class FormMigrationLight
                 frmProgress.Dispose()
                 Me.Refresh()
             End If
+            frmProgress.Dispose()
             Me.Cursor = Cursors.WaitCursor
             ' The grids are rebuilt whatever the dialog result, so partial scan results still
             ' show.
