@@ -499,6 +499,7 @@ Public Class FrmBrowseForMatch_o365
                     '#Muted async error
                 End Try
             Case 44 'Failed to create user join
+                _TotalNotFound += 1
                 ' UserState is an Exception when the directory user is missing and a String when a
                 ' lookup threw, so ToString is used instead of a cast.
                 MsgBox("An error occurred making a selection. The error was: " & e.UserState.ToString, MsgBoxStyle.Critical, "Error")
