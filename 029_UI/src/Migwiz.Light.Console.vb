@@ -29,6 +29,7 @@ Partial Public Class FormMigrationLight
         ' Nothing in this method resets hasErrors to False, so one failure anywhere keeps the
         ' migration from starting automatically.
         Dim hasErrors As Boolean = False
+        Dim sourceDatabaseFailed As Boolean = False
 
         If Not migrationPack.IsOffice365BasedSource Then
             Try
@@ -154,6 +155,7 @@ Partial Public Class FormMigrationLight
                         Where sr.Success = False).Any Then
 
                     hasErrors = True
+                    sourceDatabaseFailed = True
 
                     Me.Invoke(New EmtpyDelegate(Sub()
                                                     'One Database failed and therefore all values whould be disabled to go to the next step.
@@ -399,6 +401,7 @@ Partial Public Class FormMigrationLight
                         Where sr.Success = False).Any Then
 
                     hasErrors = True
+                    sourceDatabaseFailed = True
 
                     Me.Invoke(New EmtpyDelegate(Sub()
                                                     'One Database failed and therefore all values whould be disabled to go to the next step.
@@ -494,6 +497,10 @@ Partial Public Class FormMigrationLight
                     hasErrors = True
 
                 End Try
+            End If
+
+            If cancelMapiTests Then
+                GoTo leave
             End If
 
             'Set password for Target Office 365 service account.
@@ -628,7 +635,9 @@ Partial Public Class FormMigrationLight
                             Me.Invoke(New EmtpyDelegate(Sub()
                                                             'One or more servers of a site have failed.
 
-                                                            btnStartMigration.Show()
+                                                            If Not sourceDatabaseFailed Then
+                                                                btnStartMigration.Show()
+                                                            End If
                                                             lblFailedServersWarning.Show()
                                                             lblFailedServers.Hide()
 
