@@ -58,10 +58,11 @@ Namespace My
             Dim _strValue As String = migrationCommon.HelperClass.ObtainAppSetting("WorkstationGuid", migrationCommon.HelperClass.AppSettingType.String, "Control", True, "")
             If String.IsNullOrEmpty(_strValue) Then
                 Try
-                    Dim oreg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Ellerix\Mailbox Migration Manager 6.7\Control", False)
-                    If Not oreg Is Nothing Then
-                        _strValue = oreg.GetValue("WorkstationGuid", String.Empty)
-                    End If
+                    Using oreg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Ellerix\Mailbox Migration Manager 6.7\Control", False)
+                        If Not oreg Is Nothing Then
+                            _strValue = oreg.GetValue("WorkstationGuid", String.Empty)
+                        End If
+                    End Using
                     ' This copies the registry value into the app setting even when it is empty.
                     ' The empty check below then treats that case as a new installation.
                     migrationCommon.HelperClass.PersistAppSetting("WorkstationGuid", _strValue, True, "")
