@@ -27,7 +27,7 @@ Public NotInheritable Class SplashScreen1
         If Ellerix.TORRADORCommon.EnumAndConstant.GetOEMStatus = True Then
             Me.BackgroundImage = My.Resources.OEM_Splash
             ' The OEM image sets the form size.
-            Me.Size = My.Resources.OEM_Splash.Size
+            Me.Size = Me.BackgroundImage.Size
             Me.picEllerix.Hide()
             Me.picTagline.Hide()
             lblTitle.Appearance.ForeColor = System.Drawing.Color.FromArgb(5, 11, 88)
