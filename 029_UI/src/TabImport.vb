@@ -133,7 +133,7 @@ Public Class TabImport
                     Try
                         Line = sR.ReadLine()
                     Catch ex As Exception
-
+                        Throw
                     End Try
                 Loop
             Else
