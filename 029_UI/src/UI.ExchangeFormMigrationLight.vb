@@ -45,7 +45,7 @@ Partial Public Class FormMigrationLight
                     ' Version 6.2 skips the check entirely. Any other version reports the SysMain
                     ' (Superfetch) service state.
                     If Environment.OSVersion.Version.Major <> 6 OrElse Environment.OSVersion.Version.Minor <> 2 Then ' then it is not 2012
-                        Dim scSuperFetch As New ServiceController("SysMain")
+                        Using scSuperFetch As New ServiceController("SysMain")
                         ' Reading Status throws when the service does not exist; the outer empty
                         ' Catch swallows that, so this check never blocks the wizard.
                         If scSuperFetch.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -67,6 +67,7 @@ Partial Public Class FormMigrationLight
                             End If
 
                         End If
+                        End Using
                     End If
 
                 Catch ex As Exception
@@ -199,10 +200,10 @@ Partial Public Class FormMigrationLight
                         chkPreserveExistingPrimaryAddresses.Visible = True
                         chkDonotAllowOutOfOfficeMessage.Visible = True
                         lblO365Status.Visible = False
-                        lblPerformance.Text = EnumAndConstant.ConcurrentMessage
+                        lblPerformance.Text = If(migrationPack.IsOffice365BasedSource, EnumAndConstant.Office365ConcurrentMessage, EnumAndConstant.ConcurrentMessage)
                         lblO365TotalServiceAccounts.Visible = False
-                        lblO365TotalServiceAccounts_Source.Visible = False
-                        cmdAddSourceO365SAs.Visible = False
+                        lblO365TotalServiceAccounts_Source.Visible = migrationPack.IsOffice365BasedSource
+                        cmdAddSourceO365SAs.Visible = migrationPack.IsOffice365BasedSource
                         cmdAddTargetO365SAs.Visible = False
                         lblO365Usage.Visible = False
                         cboUserLocation.Visible = False
@@ -835,7 +836,7 @@ Partial Public Class FormMigrationLight
                             End If
                             Dim RetryCount = HelperClass.ObtainAppSetting("AutoDiscoverRetryCountBeforeFail", HelperClass.AppSettingType.[Integer], "Control", False, "")
                             ' Only a failure whose message contains "the underlying connection was
-                            ' closed" is retried. The match is case-sensitive, and every other
+                            ' closed" is retried. The match ignores case, and every other
                             ' error is rethrown at once. Each retry waits one second. With a
                             ' setting of 3 there are up to 4 attempts and about 3 seconds of
                             ' waiting; with 0 the first such failure is rethrown.
@@ -844,7 +845,7 @@ Partial Public Class FormMigrationLight
                                     ad.ResolveUser(Office365MailBoxName, True)
                                     Exit While
                                 Catch exep As Exception
-                                    If exep.Message.Contains("the underlying connection was closed") Then
+                                    If exep.Message.IndexOf("the underlying connection was closed", StringComparison.OrdinalIgnoreCase) >= 0 Then
                                         ' A nonzero count reads as True here, so retries continue
                                         ' until the count reaches zero.
                                         If RetryCount Then
@@ -935,7 +936,7 @@ Partial Public Class FormMigrationLight
                                     ad.ResolveUser(Office365MailBoxName, True)
                                     Exit While
                                 Catch exep As Exception
-                                    If exep.Message.Contains("the underlying connection was closed") Then
+                                    If exep.Message.IndexOf("the underlying connection was closed", StringComparison.OrdinalIgnoreCase) >= 0 Then
                                         If RetryCount Then
                                             Thread.Sleep(1000)
                                             RetryCount -= 1
