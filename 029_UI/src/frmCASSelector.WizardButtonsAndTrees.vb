@@ -11,7 +11,7 @@ Partial Public Class frmCASSelector
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The wizard starts on pnl2010. Next from there goes straight to the excluded hosts panel.
+    ''' The wizard starts on pnlStart. Next from there goes to the version panel.
     ''' </summary>
     Sub New()
 
@@ -19,7 +19,7 @@ Partial Public Class frmCASSelector
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        _currentPnl = pnl2010
+        _currentPnl = pnlStart
 
     End Sub
 
@@ -128,7 +128,7 @@ Partial Public Class frmCASSelector
     Private Sub btnChooseHost_Click(sender As Object, e As EventArgs) Handles btnChooseHost.Click
         If _exVersion = Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010 Then
             For Each node In GetAllSelectableNodes(tv2010.Nodes)
-                If lvExcluded.Items.Cast(Of ListViewItem).Any(Function(x) DirectCast(x.Tag, Exclusion).Host.Equals(node.Name)) Then
+                If lvExcluded.Items.Cast(Of ListViewItem).Any(Function(x) DirectCast(x.Tag, Exclusion).Host.Equals(node.Name, StringComparison.OrdinalIgnoreCase)) Then
                     node.CheckedState = CheckState.Checked
                 Else
                     node.CheckedState = CheckState.Unchecked
@@ -141,7 +141,7 @@ Partial Public Class frmCASSelector
                 _exVersion = Ellerix.TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2019 Then
 
             For Each node In GetAllSelectableNodes(tv2013.Nodes)
-                If lvExcluded.Items.Cast(Of ListViewItem).Any(Function(x) DirectCast(x.Tag, Exclusion).Host.Equals(node.Name)) Then
+                If lvExcluded.Items.Cast(Of ListViewItem).Any(Function(x) DirectCast(x.Tag, Exclusion).Host.Equals(node.Name, StringComparison.OrdinalIgnoreCase)) Then
                     node.CheckedState = CheckState.Checked
                 Else
                     node.CheckedState = CheckState.Unchecked
