@@ -25,6 +25,7 @@ Partial Public Class frmCASSelector
         grp2010OtherHosts.Hide()
         tv2010.Enabled = True
         btn2010SelectorCancel.Enabled = ComponentFactory.Krypton.Toolkit.ButtonEnabled.True
+        btn2010SelectorOK.Enabled = ComponentFactory.Krypton.Toolkit.ButtonEnabled.True
         btnGet2010ExclusionsFromOtherHost.Type = ComponentFactory.Krypton.Toolkit.PaletteButtonSpecStyle.ArrowUp
 
         If list2010OtherHosts.SelectedIndex <> -1 Then
@@ -91,6 +92,7 @@ Partial Public Class frmCASSelector
 
         grp2013OtherHosts.Hide()
         tv2013.Enabled = True
+        btn2013SelectorOk.Enabled = ComponentFactory.Krypton.Toolkit.ButtonEnabled.True
         btnGet2013ExclusionsFromOtherHost.Type = ComponentFactory.Krypton.Toolkit.PaletteButtonSpecStyle.ArrowUp
 
         If list2013OtherHosts.SelectedIndex <> -1 Then
@@ -212,6 +214,13 @@ Partial Public Class frmCASSelector
         Private _dict As Dictionary(Of String, Exclusion) = New Dictionary(Of String, Exclusion)(StringComparer.OrdinalIgnoreCase)
 
         Public Sub SyncListView(lv As ListView, casServers As DirectoryEntry(), sharedNames As String())
+            ' Off the UI thread, the whole sync is queued to the UI thread, since it reads and
+            ' clears the list view.
+            If lv.InvokeRequired Then
+                lv.BeginInvoke(Sub() SyncListView(lv, casServers, sharedNames))
+                Return
+            End If
+
             Dim newItems As New List(Of ListViewItem)
             ' This query is lazy. GetFQDNFromNetworkAddress runs again over every server each
             ' time Contains is called below, once per exclusion.
@@ -246,21 +255,10 @@ Partial Public Class frmCASSelector
                 End If
             Next
 
-            ' Off the UI thread, adding the rows and resizing the columns are queued to the UI
-            ' thread. This method returns before they run.
-            If lv.InvokeRequired Then
-                lv.BeginInvoke(Sub()
-                                   lv.Items.AddRange(newItems.ToArray)
-                                   For Each col As System.Windows.Forms.ColumnHeader In lv.Columns
-                                       col.AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
-                                   Next
-                               End Sub)
-            Else
-                lv.Items.AddRange(newItems.ToArray)
-                For Each col As System.Windows.Forms.ColumnHeader In lv.Columns
-                    col.AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
-                Next
-            End If
+            lv.Items.AddRange(newItems.ToArray)
+            For Each col As System.Windows.Forms.ColumnHeader In lv.Columns
+                col.AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
+            Next
         End Sub
 
         Public Sub Add(item As Exclusion) Implements ICollection(Of Exclusion).Add
