@@ -1,7 +1,10 @@
 Imports ComponentFactory.Krypton.Toolkit
 Imports Microsoft.Win32
+Imports System.Collections.Generic
 
 Public Class frmLinkedCredentials
+
+    Private removedDomains As New List(Of String)
 
     Public Sub New()
 
@@ -114,6 +117,7 @@ Public Class frmLinkedCredentials
 
         If KryptonMessageBox.Show(Me, "Really remove the credential?", "Confirm Remove", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
 
+        removedDomains.Add(gridCredentials.SelectedRows(0).Cells(0).Value.ToString)
         gridCredentials.Rows.Remove(gridCredentials.SelectedRows(0))
     End Sub
 
@@ -132,6 +136,15 @@ Public Class frmLinkedCredentials
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
+
+        If removedDomains.Count > 0 Then
+            Using parentKey As RegistryKey = Ellerix.TORRADORCommon.HelperClass.GetAppSettingContainerFromRegistry("Control\LinkedMailboxOverrides\", False, "")
+                For Each dn As String In removedDomains
+                    If Array.IndexOf(parentKey.GetSubKeyNames(), dn) >= 0 Then parentKey.DeleteSubKeyTree(dn)
+                Next
+            End Using
+            removedDomains.Clear()
+        End If
 
         For Each r As DataGridViewRow In gridCredentials.Rows
             Using adminKey As RegistryKey = Ellerix.TORRADORCommon.HelperClass.GetAppSettingContainerFromRegistry("Control\LinkedMailboxOverrides\" & r.Cells(0).Value, False, "")
