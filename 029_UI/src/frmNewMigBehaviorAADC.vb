@@ -6,6 +6,6 @@ Public Class frmNewMigBehaviorAADC
     End Sub
 
     Private Sub chkDontShow_CheckedChanged(sender As Object, e As EventArgs) Handles chkDontShow.CheckedChanged
-        Ellerix.TORRADORCommon.HelperClass.PersistAppSetting("DoNotShowAADCInfo", 1, False, "")
+        Ellerix.TORRADORCommon.HelperClass.PersistAppSetting("DoNotShowAADCInfo", If(chkDontShow.Checked, 1, 0), False, "")
     End Sub
 End Class
