@@ -16,6 +16,7 @@ Public Class frmPasswordFileConfig
             If Not Me.disposedValue Then
                 If disposing Then
                     If m IsNot Nothing Then Try : m.ReleaseMutex() : Catch : End Try
+                    If m IsNot Nothing Then m.Close()
                 End If
             End If
             Me.disposedValue = True
@@ -135,7 +136,7 @@ Public Class frmPasswordFileConfig
         If Not IO.File.Exists(FileName) Then Return False
         Using m As New MutexThis(FileName)
             Dim bytes() As Byte
-            Try : bytes = IO.File.ReadAllBytes(FileName) : Catch : End Try
+            Try : bytes = IO.File.ReadAllBytes(FileName) : Catch : Return False : End Try
             If TypeOf bytes Is Array AndAlso bytes.Length < 4 Then Return False
             Dim enc As New Encryption("System.Microsoft.Windows.Forms+Services")
             Using read As New IO.BinaryReader(New IO.MemoryStream(enc.Decrypt(bytes)))
@@ -161,10 +162,10 @@ Public Class frmPasswordFileConfig
         For Each row As DataGridViewRow In Me.gridPasswords.Rows
             If Not row.IsNewRow Then
                 cnt += 1
-                outStream.Write(row.Cells(0).Value.ToString)
-                outStream.Write(row.Cells(1).Value.ToString)
-                outStream.Write(row.Cells(2).Value.ToString)
-                outStream.Write(row.Cells(3).Tag.ToString)
+                outStream.Write(Convert.ToString(row.Cells(0).Value))
+                outStream.Write(Convert.ToString(row.Cells(1).Value))
+                outStream.Write(Convert.ToString(row.Cells(2).Value))
+                outStream.Write(Convert.ToString(row.Cells(3).Tag))
                 If TypeOf row.Tag Is String() Then
                     outStream.Write(1)
                     outStream.Write(String.Join(ChrW(13), CType(row.Tag, String())))
@@ -172,7 +173,7 @@ Public Class frmPasswordFileConfig
                     outStream.Write(0)
                     outStream.Write("0000")
                 End If
-                Me.passwords.Add(row.Cells(0).Value.ToString, row)
+                Me.passwords(Convert.ToString(row.Cells(0).Value)) = row
             End If
         Next
         outStream.BaseStream.Position = 0
@@ -255,6 +256,7 @@ Public Class frmPasswordFileConfig
                 End If
             End Try
         End If
+        openFD.Dispose()
         openFD = Nothing
 
     End Sub
@@ -350,6 +352,7 @@ Public Class frmPasswordFileConfig
 
         If file.ShowDialog(Me) = DialogResult.OK Then
             For Each pfile In file.FileNames
+              Try
                 Dim input As New IO.BinaryReader(New IO.MemoryStream(IO.File.ReadAllBytes(pfile)))
                 Dim total As Integer = input.ReadInt32
                 For indx = 1 To total
@@ -367,6 +370,13 @@ Public Class frmPasswordFileConfig
                         End If
                     End If
                 Next
+              Catch ex As Exception
+                If My.Computer.Keyboard.ShiftKeyDown Then
+                    MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error Importing Data")
+                Else
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error Importing Data")
+                End If
+              End Try
             Next
         End If
         file.Dispose()
@@ -396,6 +406,7 @@ Public Class frmPasswordFileConfig
 
     Private Sub AddCreds(line As String)
         Dim values As String() = line.Split(ChrW(9))
+        If values.Length < 4 Then Exit Sub
         Dim SMTPAddress As String = values(0)
         Dim Username As String = values(1)
         Dim UserDomain As String = values(2)
@@ -436,7 +447,7 @@ Public Class frmPasswordFileConfig
         Dim s As String = InputBox("Enter the prefix here", "Setting multiple cells")
         If s = "" Then Exit Sub
         For Each c As DataGridViewCell In Me.gridPasswords.SelectedCells
-            c.Value = s & c.Value
+            c.Value = s & If(c.ColumnIndex = 3, c.Tag, c.Value)
         Next
     End Sub
 
@@ -444,7 +455,7 @@ Public Class frmPasswordFileConfig
         Dim s As String = InputBox("Enter the suffix here", "Setting multiple cells")
         If s = "" Then Exit Sub
         For Each c As DataGridViewCell In Me.gridPasswords.SelectedCells
-            c.Value &= s
+            c.Value = If(c.ColumnIndex = 3, c.Tag, c.Value) & s
         Next
     End Sub
     Private pwcFile As String = ""
