@@ -12,12 +12,12 @@ Public Class frmROHSettings
 
         If TypeOf InitialSettings Is String Then
             ' The format is "key=value|key=value". Keys match in any case and unknown keys are
-            ' ignored. Values must not contain "|", and every entry needs an "=" or Substring
-            ' throws.
+            ' ignored. Values must not contain "|", and entries without an "=" are skipped.
             Dim Svc() As String = CType(InitialSettings, String).Split("|"c)
             For Each s As String In Svc
                 ' The value is everything after the first "=", so "authmode=NTLM" gives key
                 ' "authmode" and value "NTLM", and a value may itself contain "=".
+                If s.IndexOf("=") < 0 Then Continue For
                 Dim Setting As String = s.Substring(s.IndexOf("=") + 1)
                 Select Case s.Substring(0, s.IndexOf("=")).ToLower()
                     Case "proxyserver"
@@ -195,6 +195,7 @@ Public Class frmROHSettings
         SetConfigState()
         UpdateControls()
         frm.Close()
+        frm.Dispose()
     End Sub
 
     Private Sub SetConfigState()
