@@ -184,11 +184,11 @@ Public Class MSOLPowershellProxy
     ''' <returns></returns>
     Public Function GetVariable(name As String, DefaultValue As Object) As Object
         Try
-            ' Any failure to read the variable returns Nothing instead of raising an
-            ' exception.
-            Return _ps.Variable(name)
+            ' An unset variable, or any failure to read it, returns the supplied default value
+            ' instead of raising an exception.
+            Return If(_ps.Variable(name), DefaultValue)
         Catch ex As Exception
-            Return Nothing
+            Return DefaultValue
         End Try
     End Function
 
