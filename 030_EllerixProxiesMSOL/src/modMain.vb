@@ -27,7 +27,7 @@ Friend Module modMain
         FZ.IgnoredTypeNames.Add("System.Runtime.Serialization.SafeSerializationManager")
 
         AddHandler AppDomain.CurrentDomain.UnhandledException, Sub(s, e) MsgBox("Unhandled Exception: " & e.ExceptionObject.ToString)
-        AddHandler Windows.Forms.Application.ThreadException, Sub(s, e) MsgBox("Thread Exception:" & e.ToString)
+        AddHandler Windows.Forms.Application.ThreadException, Sub(s, e) MsgBox("Thread Exception:" & e.Exception.ToString)
 
         SyncLock _exitLocker
             If Text.RegularExpressions.Regex.IsMatch(Command, "/msolInstanceID\s*=\s*[a-f0-9-]{36}", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
@@ -45,7 +45,7 @@ Friend Module modMain
             Threading.Monitor.Wait(_exitLocker)
             _exiting = True
 
-            While _queueProcessors.Any(Function(__) __.ThreadState = Threading.ThreadState.Running)
+            While _queueProcessors.Any(Function(__) (__.ThreadState And Not Threading.ThreadState.Background) = Threading.ThreadState.Running)
                 Threading.Thread.Sleep(100)
             End While
 
@@ -94,7 +94,7 @@ Friend Module modMain
         Dim newInstance As Boolean = False
         _mx = New Threading.Mutex(True, MutexName & MSOLInstanceID, newInstance)
         If newInstance = False Then
-            If Command.IndexOf("/waitclose") <> 0 Then
+            If Command.IndexOf("/waitclose") >= 0 Then
                 Dim timeout As Integer = 30
                 Dim cnt As Integer = 0
                 If Text.RegularExpressions.Regex.IsMatch(Command, "/waittimeout=[0-9]{1,3}", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
@@ -185,7 +185,7 @@ Friend Module modMain
                                                                               If _out.SlotExists = True Then Exit For
                                                                               Threading.Thread.Sleep(100)
                                                                           Next
-                                                                          If i >= 10 Then
+                                                                          If i > 10 Then
                                                                               ShutdownProxy()
                                                                               Exit Sub
                                                                           End If
@@ -218,7 +218,11 @@ Friend Module modMain
 
                 Case Method.Methods.GetVariable
                     Dim res As Object = _ps.GetVariable(CType(m.MethodParameters, Dictionary(Of String, Object))("varname").ToString, CType(m.MethodParameters, Dictionary(Of String, Object))("default"))
-                    resp = New [Return](res.GetType, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, New CoreType(res.GetType, res))
+                    If res Is Nothing Then
+                        resp = New [Return](Nothing, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, Nothing)
+                    Else
+                        resp = New [Return](res.GetType, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, New CoreType(res.GetType, res))
+                    End If
 
                 Case Method.Methods.ClearVariables
                     For Each varname As String In CType(CType(m.MethodParameters, Dictionary(Of String, Object))("varnames"), String())
@@ -235,6 +239,7 @@ Friend Module modMain
                     resp = New [Return](result.GetType, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, CType(result, TypelessObject))
 
                 Case Method.Methods.ConnectExchangePowershell
+                    If _ps IsNot Nothing AndAlso _ps.Ready = True Then _ps.CloseSession()
                     _ps = New MSOLPowershellProxy(m.CallerID)
                     _ps.ConnectMSOLPowershell(CType(m.MethodParameters, Dictionary(Of String, Object))("username"), CType(m.MethodParameters, Dictionary(Of String, Object))("password"))
                     resp = New [Return](GetType(String), Net.HttpStatusCode.OK, m.MethodID, _ps.SessionID, CType("New Office365 Exchange Powershell created.", TypelessObject))
@@ -322,6 +327,7 @@ Friend Module modMain
                     SetReturnValue(m, result, ret)
                 Catch ex As Exception
                     IO.File.AppendAllText(IO.Path.GetDirectoryName(Process.GetCurrentProcess.MainModule.FileName) & "\MSOLScriptExceptions.txt", String.Format("{0:s}:: {1} - Current Method: .DoRunMSOLPowershellScript{2}{3}{4}{5}{6}{7}{8}{9}{10}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, CType(m.MethodParameters, Dictionary(Of String, Object))("script")?.ToString.Replace(vbCrLf, vbCrLf & vbTab), vbCrLf, vbTab, ex.ToString.Replace(vbCrLf, vbCrLf & vbTab), vbCrLf, vbCrLf, vbCrLf))
+                    ret = New [Return](GetType(Exception), Net.HttpStatusCode.InternalServerError, m.MethodID, m.SessionID, CType(ex, TypelessObject))
                 End Try
             Catch ex As Exception
                 IO.File.AppendAllText(IO.Path.GetDirectoryName(Process.GetCurrentProcess.MainModule.FileName) & "\MSOLScriptExceptions.txt", String.Format("{0:s}:: {1} - Current Method: .DoRunMSOLPowershellScript{2}{3}{4}{5}{6}{7}{8}{9}{10}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, CType(m.MethodParameters, Dictionary(Of String, Object))("script")?.ToString.Replace(vbCrLf, vbCrLf & vbTab), vbCrLf, vbTab, ex.ToString.Replace(vbCrLf, vbCrLf & vbTab), vbCrLf, vbCrLf, vbCrLf))
@@ -333,7 +339,7 @@ Friend Module modMain
     End Sub
 
     Private Sub SetReturnValue(m As Method, result As Collection(Of PSObject), ByRef ret As [Return])
-        If CType(m.MethodParameters, Dictionary(Of String, Object))("returnproperties") = True Then
+        If CType(m.MethodParameters, Dictionary(Of String, Object)).ContainsKey("returnproperties") = True AndAlso CType(m.MethodParameters, Dictionary(Of String, Object))("returnproperties") = True Then
             If result Is Nothing Then
                 IO.File.AppendAllText(IO.Path.GetDirectoryName(Process.GetCurrentProcess.MainModule.FileName) & "\UnhandledExceptions.txt", String.Format("{0:s}:: {1} - Current Method: .SetReturnValue{2}{3}{4}{5}{6}A value was requested to be returned by the script call, but no value was received.{7}{8}{9}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, CType(m.MethodParameters, Dictionary(Of String, Object))("script"), vbCrLf, vbTab, vbCrLf, vbCrLf, vbCrLf))
                 ret = New [Return](Nothing, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, Nothing)
