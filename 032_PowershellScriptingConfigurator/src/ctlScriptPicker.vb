@@ -109,7 +109,7 @@ Public Class ctlScriptPicker
             If Not String.IsNullOrEmpty(_scriptingStorageFilePath) Then FileLocation = _scriptingStorageFilePath
 
             Using BinaryWriter As New BinaryWriter(New FileStream(FileLocation, FileMode.Create))
-                BinaryWriter.Write(ScriptPackageIdentifier)
+                BinaryWriter.Write(If(ScriptPackageIdentifier, ""))
                 BinaryWriter.Write(_eventList.Count)
 
                 For Each oEvent In _eventList
@@ -140,7 +140,7 @@ Public Class ctlScriptPicker
                 Try
                     Using BinaryReader As New BinaryReader(New FileStream(_scriptingStorageFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                         Dim ScriptID = BinaryReader.ReadString()
-                        If ScriptID.Equals(ScriptPackageIdentifier, StringComparison.OrdinalIgnoreCase) = False Then _
+                        If ScriptID.Equals(If(ScriptPackageIdentifier, ""), StringComparison.OrdinalIgnoreCase) = False Then _
                         Throw New NotSupportedException("The script file being loaded has a ScriptID of '" & ScriptID & "', but this application only allows for '" & ScriptPackageIdentifier & "'")
 
                         Dim scriptCount As Integer = BinaryReader.ReadInt32()
@@ -160,7 +160,10 @@ Public Class ctlScriptPicker
                             End Try
                         Next
                     End Using
+                Catch ex As NotSupportedException
+                    ' A package saved under another product's identifier is silently not taken.
                 Catch ex As Exception
+                    ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me.FindForm, ex.Message, "Scripts Could Not Be Loaded", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
             End If
@@ -207,8 +210,8 @@ Public Class ctlScriptPicker
             Return _eventList
         End Get
         Set(value As BindingList(Of ScriptEvent))
-            _eventList.Clear()
             _eventList = value
+            If cboEvent.DataSource IsNot Nothing Then cboEvent.DataSource = _eventList
         End Set
     End Property
 
@@ -253,7 +256,7 @@ Public Class ctlScriptPicker
 
         Dim oEvent As ScriptEvent = cboEvent.SelectedItem
 
-        tipDesc.ToolTipTitle = cboEvent.SelectedText
+        tipDesc.ToolTipTitle = cboEvent.GetItemText(oEvent)
         tipDesc.SetToolTip(lblDescription, oEvent.EventDescription)
 
     End Sub
