@@ -6,9 +6,11 @@ Partial Public Class NetControl
 	<System.Diagnostics.DebuggerNonUserCode()> _
 	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
 		Try
-			If disposing AndAlso components IsNot Nothing Then
-				components.Dispose()
+			If disposing Then
+				If components IsNot Nothing Then components.Dispose()
+				If _parentForm IsNot Nothing Then
 				  RemoveHandler _parentForm.FormClosing, AddressOf Handler_ParentFormClosing
+				End If
 				_parentForm = Nothing
 			End If
 		Finally
