@@ -62,12 +62,17 @@ Public Class NetControl
 	Dim _HostIsBogus As Boolean = False
 
 	Private Sub MainWorker_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs) Handles MainWorker.DoWork
-		If _UseThisIP IsNot Nothing Then
-			lblhostname.Values.ExtraText = _UseThisIP.ToString
-		Else
-			' If resolution throws here, DoWork ends before any ping is sent.
-			lblhostname.Values.ExtraText = System.Net.Dns.GetHostEntry(_hostname).AddressList(0).ToString
-		End If
+		Try
+			If _UseThisIP IsNot Nothing Then
+				Dim ipText As String = _UseThisIP.ToString
+				BeginInvoke(New MethodInvoker(Sub() lblhostname.Values.ExtraText = ipText))
+			Else
+				' If resolution throws here, the shown address is kept and the pings below still run.
+				Dim ipText As String = System.Net.Dns.GetHostEntry(_hostname).AddressList(0).ToString
+				BeginInvoke(New MethodInvoker(Sub() lblhostname.Values.ExtraText = ipText))
+			End If
+		Catch ex As Exception
+		End Try
 
 		DoLatencyTests(sender)
 
@@ -103,21 +108,23 @@ Public Class NetControl
 						Ipm = pinger.Send(_hostname, 2000)
 					End If
 
+					SyncLock _DataPoints
 					' This trims before adding, so with the default 300 the window stays at 300
 					' after the 301st ping.
 					If _DataPoints.Index.Count >= _TotalPointsTotrack Then
 						_DataPoints.RemoveLast()
 					End If
 
-					_DataPoints.Add(Date.Now.ToLocalTime.ToLongTimeString, Ipm.RoundtripTime)
+					If Ipm.Status = IPStatus.Success Then _DataPoints.Add(Date.Now.ToLocalTime.ToLongTimeString, Ipm.RoundtripTime)
 					' No average exists until 60 samples are held. After that _showAvg stays True.
 					If _DataPoints.Values.Count >= _TotalPointsToTrackForAverage Then
-						' Take reads from the front of the list, so once more than 60 are held
-						' this averages the oldest 60 in the window. Assigning the Double result
+						' Skip passes over the older samples, so once more than 60 are held
+						' this averages the newest 60 in the window. Assigning the Double result
 						' to a UInt64 rounds it, so 40.6 becomes 41.
-						avg = _DataPoints.Values.Take(_TotalPointsToTrackForAverage).Average
+						avg = _DataPoints.Values.Skip(_DataPoints.Values.Count - _TotalPointsToTrackForAverage).Average
 						_showAvg = True
 					End If
+					End SyncLock
 
 					' A ping that throws skips this count and the report, but still sleeps below.
 					_TotalPingTests += 1
@@ -169,7 +176,9 @@ Public Class NetControl
 			lbllastNetMessage.Values.ExtraText = System.Enum.GetName(GetType(System.Net.NetworkInformation.IPStatus), e.UserState.Status)
 
 			Chart1.Series("Series1").Points.Clear()
-			Chart1.Series("Series1").Points.DataBindXY(_DataPoints.Index, _DataPoints.Values)
+			SyncLock _DataPoints
+				Chart1.Series("Series1").Points.DataBindXY(_DataPoints.Index, _DataPoints.Values)
+			End SyncLock
 
 			If _showAvg = True Then
 				NetLatency.ValuesSecondary.Description = avg.ToString("N") + " ms"
@@ -204,7 +213,7 @@ Public Class NetControl
 			Chart1.ResumeLayout()
 		End Try
 
-		DoNotify(e.UserState.RoundtripTime)
+		If e.UserState.Status = IPStatus.Success Then DoNotify(e.UserState.RoundtripTime)
 	End Sub
 
 	Private Function Average(iValue As ULong, iDivide As ULong) As Double
