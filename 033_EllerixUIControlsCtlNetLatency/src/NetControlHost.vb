@@ -44,7 +44,7 @@ Public Class NetControlHost
     Public Sub RemoveHost(HostName As String)
         Dim _hidx As String = HostName
 
-        If HostName.Contains(".") Then
+        If HostName.Contains(".") AndAlso Not _hosts.ContainsKey(HostName.ToLower) Then
             _hidx = Split(HostName, ".")(0)
             If _hidx.ToLower = "www" Then
                 _hidx = Split(HostName, ".")(1)
@@ -55,6 +55,7 @@ Public Class NetControlHost
             _hosts(_hidx.ToLower).stopICMP()
             RemoveHandler _hosts(_hidx.ToLower).CollapsedChanged, AddressOf Handle_CollapsedChanged
             MainPanel.Controls.Remove(_hosts(_hidx.ToLower))
+            _hosts(_hidx.ToLower).Dispose()
             _hosts.Remove(_hidx.ToLower)
 
         End If
@@ -65,9 +66,13 @@ Public Class NetControlHost
         ' the UI thread.
         ThreadPool.QueueUserWorkItem(Sub()
                                          Thread.Sleep(1000)
-                                         MainPanel.BeginInvoke(Sub()
-                                                                   MainPanel.Refresh()
-                                                               End Sub)
+                                         Try
+                                             MainPanel.BeginInvoke(Sub()
+                                                                       MainPanel.Refresh()
+                                                                   End Sub)
+                                         Catch ex As ObjectDisposedException
+                                         Catch ex As InvalidOperationException
+                                         End Try
                                      End Sub)
     End Sub
 
