@@ -33,8 +33,8 @@ Partial Public Class frmProfConfig
         optOutlookRunningPromptAndWait.Checked = False
         optOutlookRunningPromptAndClose.Checked = False
         chkOutlookRunningReopenAfterForceClose.Checked = False
-        ' This path exits before the Try block, so its Finally does not run. Reopen is left
-        ' unchecked, and chkOutlookRunningPage is only ever set here, never set back to True.
+        ' This path exits before the Try block, so its Finally does not run, and Reopen is left
+        ' unchecked.
         If rxOutlookRunningSkipUpdate.IsMatch(configText) Then
             ' skip update if Outlook is running - disable the page in the tab
             If ValueAsBoolean(rxOutlookRunningSkipUpdate.Match(configText).Groups("val").Value, True).GetValueOrDefault() Then
@@ -74,9 +74,9 @@ Partial Public Class frmProfConfig
                 End If
             End If
         Finally
-            ' Reopen is applied only while the page checkbox is checked. A missing key keeps the
-            ' unchecked state set above.
-            If rxOutlookRunningReopen.IsMatch(configText) AndAlso chkOutlookRunningPage.Checked Then
+            ' Reopen is applied only while chkOutlookRunning is checked, as only then is it saved.
+            ' A missing key keeps the unchecked state set above.
+            If rxOutlookRunningReopen.IsMatch(configText) AndAlso chkOutlookRunning.Checked Then
                 If ValueAsBoolean(rxOutlookRunningReopen.Match(configText).Groups("val").Value, True).GetValueOrDefault() Then
                     chkOutlookRunningReopenAfterForceClose.Checked = True
                 Else
@@ -564,8 +564,8 @@ Partial Public Class frmProfConfig
     Private Sub txtTimeout_KeyDown(sender As Object, e As KeyEventArgs) Handles txtTimeout.KeyDown
     End Sub
     Private Sub txtTimeout_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtTimeout.KeyPress
-        ' Suppresses every key that is not a digit.
-        If Not Char.IsDigit(e.KeyChar) Then e.Handled = True
+        ' Suppresses every key that is not a digit or a control key such as Backspace.
+        If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then e.Handled = True
         Dim timeoutValue As Integer
         ' The check sees the text before the current key is added, so a value above 1440 is capped
         ' on the following key press.
