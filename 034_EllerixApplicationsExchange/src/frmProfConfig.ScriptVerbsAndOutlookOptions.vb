@@ -60,6 +60,7 @@ Partial Public Class frmProfConfig
             'Nothing was selected
             KryptonMessageBox.Show(Me, "No verb was selected.  Please browse for the script again and choose an appropriate verb.", "Verb required", MessageBoxButtons.OK,
                                    MessageBoxIcon.Exclamation)
+            fod.Dispose()
             Return
           End If
           ' This splits a registered command line into an optionally quoted program path and the
@@ -94,6 +95,7 @@ Partial Public Class frmProfConfig
           KryptonMessageBox.Show(Me, "Unable to determine the engine associated with the selected file.  Try browsing for the script engine EXE and making your script file the first parameter.",
                                  "Associated exe not found", MessageBoxButtons.OK,
                                  MessageBoxIcon.Exclamation)
+          fod.Dispose()
           Return
         End If
       Else
@@ -170,9 +172,9 @@ Partial Public Class frmProfConfig
       optRPCEncryptDefault.Enabled = True
       optRPCEncryptDefault.Checked = True
       optRPCEncryptForceOff.Enabled = True
-      optRPCEncryptForceOff.Checked = True
+      optRPCEncryptForceOff.Checked = False
       optRPCEncryptForceOn.Enabled = True
-      optRPCEncryptForceOn.Checked = True
+      optRPCEncryptForceOn.Checked = False
     End If
   End Sub
 
