@@ -1568,10 +1568,10 @@ Partial Public Class Migration
                                                 Try
                                                     Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, targetMsolUser.ID, args)
                                                     Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys") = curEmails
+                                                    curEmails.Add("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
                                                 Catch ex4 As Exception
                                                     ErrorEvent(Selection, "Failed to update target object for Delegate resolution. ", ex4, False)
                                                 End Try
-                                                curEmails.Add("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
                                             End If
                                         End If
                                     End If
