@@ -42,6 +42,21 @@ Public Class PowerShellHelperTests
         End Using
     End Sub
 
+    ' Mailbox creation with an alias other than the account name: the mailbox takes that alias and its address.
+    <Fact>
+    Sub EnableMailboxGivesTheMailboxTheAliasAsked()
+        Using ps = Connected("P@ssw0rd")
+            Dim errs As String = Nothing
+            Try
+                ps.MailboxEnableExistingADUser(MigrationOptions.MailboxCreateType.MailboxEnabledUser, Dan, ps.GetDatabases().Single().Name, "dan.dunn", errs)
+                Assert.Equal("dan.dunn", Common.GetStringProp(Entry(Dan), "mailNickname"))
+                Assert.Equal("SMTP:dan.dunn@target.local", Common.GetStringProp(Entry(Dan), "proxyAddresses"))
+            Finally
+                ps.RemoveExchangeMailboxFromExistingADUser(Dan)
+            End Try
+        End Using
+    End Sub
+
     ' Session start: a wrong administrator password fails at Connect.
     <Fact>
     Sub AWrongPasswordFailsAtConnect()
