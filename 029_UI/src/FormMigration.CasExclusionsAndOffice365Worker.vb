@@ -308,12 +308,13 @@ Partial Public Class FormMigration
                         Exit For
                     End If
                 Next
-            Else
+            End If
+            ' The mailbox is created when the search returned no users, or when users came back but
+            ' none matched exactly.
+            If jumpMailbox Is Nothing Then
                 bgw.ReportProgress(2, "Creating Ellerix 'jump' mailbox.")
                 jumpMailbox = CreateOffice365ServiceAccount_JumpMailbox()
             End If
-            ' If users came back but none matched exactly, Nothing is reported as the jump
-            ' mailbox.
             bgw.ReportProgress(40, jumpMailbox)
         Catch ex As Exception
             _office365UsersCollected = False
