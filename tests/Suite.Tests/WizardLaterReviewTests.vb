@@ -77,4 +77,16 @@ Public Class WizardLaterReviewTests
             Assert.Single(Directory.GetFiles(batch, "*.drpkg"))
         End Using
     End Sub
+
+    ' Review & Migrate with an existing console: the added mailbox's package joins that console's batch folder.
+    <Fact>
+    Sub AppendingToAnExistingBatchWritesThePackageOfTheAddedMailbox()
+        Using f = AtPage("pageLast")
+            Ready(f)
+            Dim batch = CStr(Invoke(f, "DoExtraction", Pack(f), Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString), True, False))
+            Matched(f, "bob")
+            Assert.Equal(batch, CStr(Invoke(f, "DoExtraction", Pack(f), batch, False, True)))
+            Assert.Equal({"alice", "bob"}, Directory.GetFiles(batch, "*.mp").Select(Function(k) MigrationPackage.LoadFromFile(k).MigrationSelections.Single.SourceRecipient.SamAccountName).OrderBy(Function(n) n))
+        End Using
+    End Sub
 End Class
