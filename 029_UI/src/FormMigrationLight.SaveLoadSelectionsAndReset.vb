@@ -313,6 +313,7 @@ Partial Public Class FormMigrationLight
                         MessageBox.Show(eX.Message, "Access denied", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Catch s As Exception
                         MessageBox.Show(EnumAndConstant.InvalidPmsmFile, "Invalid PMSM file", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        myStream.Close()
                         Exit Sub
                     End Try
 
