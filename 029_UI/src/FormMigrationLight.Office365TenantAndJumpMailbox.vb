@@ -26,17 +26,17 @@ Partial Public Class FormMigrationLight
     ''' <summary>
     ''' This runs on the BackgroundWorker thread. It touches no controls and passes every result to
     ''' the UI thread as a ReportProgress code: 1 start, 2 status text, 40 jump mailbox, 41 security
-    ''' group, 999 error.
+    ''' group, 44 collected, 999 error.
     ''' </summary>
     Private Sub DoTargetOffice365TenantCollection(ByVal bgw As BackgroundWorker, ByVal UserName As String, ByVal Password As String)
         bgw.ReportProgress(1)
         Try
             _Office365Helper_Target = New Office365Helper(UserName, Password, True)
             _Office365Helper_Target.DoTenantCollection()
-            ' The flag is set before the dry run scan, the security group and the jump mailbox
-            ' steps. If any of these throws, the catch resets it, so the whole collection counts
-            ' as failed.
-            _office365UsersCollected = True
+            ' Code 44 sets the flag on the UI thread after code 1 has cleared it, before the dry
+            ' run scan, the security group and the jump mailbox steps. If any of these throws,
+            ' the catch resets it, so the whole collection counts as failed.
+            bgw.ReportProgress(44)
 
             'Check for the DryRun users
             bgw.ReportProgress(2, "Scanning for Dry Run Users..")
