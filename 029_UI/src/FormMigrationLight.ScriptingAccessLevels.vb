@@ -77,27 +77,37 @@ Partial Public Class FormMigrationLight
                     ElseIf creds.UserName.Contains("@") Then
                         uid = creds.UserName.Split("@")(0)
                         domain = creds.UserName.Split("@")(1)
+                    Else
+                        uid = creds.UserName
+                        domain = credsSourceAD.Domain
                     End If
 
                     Dim s As New Ellerix.CommonClasses.SolutionSettingsManager.SolutionSettings(credsSourceAD.Server, credsSourceAD.Port, uid, domain, creds.Password)
-                    With s.EllerixContainer
-                        ' A missing value is treated as Low and written back, so even a plain read
-                        ' leaves the container holding a level.
-                        Dim currLevel = .Settings.Value("SAL")
-                        If String.IsNullOrEmpty(currLevel) Then
-                            currLevel = "Low"
-                        End If
-                        .Settings.Value("SAL") = currLevel
+                    Try
+                        Using c = s.EllerixContainer
+                            With c
+                                ' A missing value is treated as Low and written back, so even a plain read
+                                ' leaves the container holding a level.
+                                Dim currLevel = .Settings.Value("SAL")
+                                If String.IsNullOrEmpty(currLevel) Then
+                                    currLevel = "Low"
+                                End If
+                                .Settings.Value("SAL") = currLevel
 
-                        lblScriptingAccessLevelSource.Text = "Access: " & currLevel
-                        cboScriptingSourceLevel.SelectedItem = currLevel
+                                lblScriptingAccessLevelSource.Text = "Access: " & currLevel
+                                cboScriptingSourceLevel.SelectedItem = currLevel
 
-                        ' The Tag carries the settings object to the save handler, which writes
-                        ' through it and cancels when it is Nothing.
-                        Me.LockPageForScriptAccessChange(New Control() {btnScriptingSourceAccessLevel}, New Control() {grpScriptingSourceLevel})
-                        btnScriptingSourceAccessLevel.Tag = s
+                                ' The Tag carries the settings object to the save handler, which writes
+                                ' through it and cancels when it is Nothing.
+                                Me.LockPageForScriptAccessChange(New Control() {btnScriptingSourceAccessLevel}, New Control() {grpScriptingSourceLevel})
+                                btnScriptingSourceAccessLevel.Tag = s
 
-                    End With
+                            End With
+                        End Using
+                    Catch
+                        s.Dispose()
+                        Throw
+                    End Try
 
                 End If
 
@@ -175,7 +185,7 @@ Partial Public Class FormMigrationLight
                 End If
 
             Catch ex As Exception
-
+                KryptonMessageBox.Show(Me, "Error when querying/setting Script Access Level: " & vbCrLf & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
