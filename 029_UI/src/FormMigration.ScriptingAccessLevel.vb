@@ -40,30 +40,38 @@ Partial Public Class FormMigration
                     ElseIf c.UserName.Contains("@") Then
                         username = c.UserName.Split("@")(0)
                         domain = c.UserName.Split("@")(1)
+                    Else
+                        username = c.UserName
+                        domain = credsSourceAD.Domain
                     End If
 
                     Dim settingsHandler As New Ellerix.CommonClasses.SolutionSettingsManager.SolutionSettings(credsSourceAD.Server, credsSourceAD.Port, username, domain, c.Password)
-                    Using container = settingsHandler.EllerixContainer
-                        Dim accessLevel As String = container.Settings.Value("SAL")
+                    Try
+                        Using container = settingsHandler.EllerixContainer
+                            Dim accessLevel As String = container.Settings.Value("SAL")
 
-                        ' An unset level is treated as Low.
-                        If String.IsNullOrEmpty(accessLevel) Then
-                            accessLevel = "Low"
-                        End If
+                            ' An unset level is treated as Low.
+                            If String.IsNullOrEmpty(accessLevel) Then
+                                accessLevel = "Low"
+                            End If
 
-                        ' Written back even when unchanged, so an unset value is stored as Low. An
-                        ' account without write access fails here, before the edit group is shown.
-                        container.Settings.Value("SAL") = accessLevel
-                        lblScriptingAccessLevelSource.Text = "Access: " & accessLevel
-                        cboScriptingSourceLevel.SelectedItem = accessLevel
-                        ' Hides the button and shows only the source edit group until Save or
-                        ' Cancel.
-                        LockPageForScriptAccessChange({btnScriptingSourceAccessLevel}, {grpScriptingSourceLevel})
+                            ' Written back even when unchanged, so an unset value is stored as Low. An
+                            ' account without write access fails here, before the edit group is shown.
+                            container.Settings.Value("SAL") = accessLevel
+                            lblScriptingAccessLevelSource.Text = "Access: " & accessLevel
+                            cboScriptingSourceLevel.SelectedItem = accessLevel
+                            ' Hides the button and shows only the source edit group until Save or
+                            ' Cancel.
+                            LockPageForScriptAccessChange({btnScriptingSourceAccessLevel}, {grpScriptingSourceLevel})
 
-                    End Using
-                    ' Save reads this Tag and opens a fresh container from it, because the one
-                    ' above is disposed. It is set only after the read and write succeed.
-                    btnScriptingSourceAccessLevel.Tag = settingsHandler
+                        End Using
+                        ' Save reads this Tag and opens a fresh container from it, because the one
+                        ' above is disposed. It is set only after the read and write succeed.
+                        btnScriptingSourceAccessLevel.Tag = settingsHandler
+                    Catch
+                        settingsHandler.Dispose()
+                        Throw
+                    End Try
                 End If
 
             Catch ex As DirectoryServices.DirectoryServicesCOMException
@@ -111,23 +119,31 @@ Partial Public Class FormMigration
                     ElseIf c.UserName.Contains("@") Then
                         username = c.UserName.Split("@")(0)
                         domain = c.UserName.Split("@")(1)
+                    Else
+                        username = c.UserName
+                        domain = credsTargetAD.Domain
                     End If
 
                     Dim settingsHandler As New Ellerix.CommonClasses.SolutionSettingsManager.SolutionSettings(credsTargetAD.Server, credsTargetAD.Port, username, domain, c.Password)
-                    Using container = settingsHandler.EllerixContainer
-                        Dim accessLevel As String = container.Settings.Value("SAL")
+                    Try
+                        Using container = settingsHandler.EllerixContainer
+                            Dim accessLevel As String = container.Settings.Value("SAL")
 
-                        If String.IsNullOrEmpty(accessLevel) Then
-                            accessLevel = "Low"
-                        End If
+                            If String.IsNullOrEmpty(accessLevel) Then
+                                accessLevel = "Low"
+                            End If
 
-                        container.Settings.Value("SAL") = accessLevel
-                        lblScriptingAccessLevelTarget.Text = "Access: " & accessLevel
-                        cboScriptingTargetLevel.SelectedItem = accessLevel
-                        LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
+                            container.Settings.Value("SAL") = accessLevel
+                            lblScriptingAccessLevelTarget.Text = "Access: " & accessLevel
+                            cboScriptingTargetLevel.SelectedItem = accessLevel
+                            LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
 
-                    End Using
-                    btnScriptingTargetAccessLevel.Tag = settingsHandler
+                        End Using
+                        btnScriptingTargetAccessLevel.Tag = settingsHandler
+                    Catch
+                        settingsHandler.Dispose()
+                        Throw
+                    End Try
                 End If
 
             Catch ex As DirectoryServices.DirectoryServicesCOMException
@@ -193,38 +209,43 @@ Partial Public Class FormMigration
                     ' The container is opened with the stored source directory credentials. The
                     ' level in this branch comes from Graph, not from the container.
                     Dim settingsHandler As New Ellerix.CommonClasses.SolutionSettingsManager.SolutionSettings(credsSourceAD.Server, credsSourceAD.Port, credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password)
-                    Using container = settingsHandler.EllerixContainer
-                        Dim accessLevel As String = ""
+                    Try
+                        Using container = settingsHandler.EllerixContainer
+                            Dim accessLevel As String = ""
 
-                        ' The switch maps the identifier URI written on Save to Low, Medium or High. With
-                        ' no match nothing is output, so the level falls back to Low below.
-                        chk = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
-                        If chk.Code = HttpStatusCode.OK Then
+                            ' The switch maps the identifier URI written on Save to Low, Medium or High. With
+                            ' no match nothing is output, so the level falls back to Low below.
+                            chk = Ellerix365Proxy.ProxyClient.CallMSOLPowershellScript(Ellerix365Proxy.MsolSessionID, "$appLevel = Get-MgApplication -Search 'displayname:ellerix script access level' -ConsistencyLevel eventual|select -exp IdentifierUris; switch -Wildcard($appLevel){ '*/ScriptAccessLevel-Low' {'Low'} '*/ScriptAccessLevel-Medium'{'Medium'} '*/ScriptAccessLevel-High'{'High'} }", True)
+                            If chk.Code = HttpStatusCode.OK Then
 
-                            If chk.Value.IsCoreType Then
-                                accessLevel = CStr(chk.Value.ToCoreType.Value)
+                                If chk.Value.IsCoreType Then
+                                    accessLevel = CStr(chk.Value.ToCoreType.Value)
+                                End If
+
                             End If
 
-                        End If
+                            If (String.IsNullOrEmpty(accessLevel)) Then
+                                accessLevel = "Low"
+                            End If
 
-                        If (String.IsNullOrEmpty(accessLevel)) Then
-                            accessLevel = "Low"
-                        End If
+                            lblScriptingAccessLevelTarget.Text = "Access: " & accessLevel
+                            cboScriptingTargetLevel.SelectedItem = accessLevel
+                            LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
 
-                        lblScriptingAccessLevelTarget.Text = "Access: " & accessLevel
-                        cboScriptingTargetLevel.SelectedItem = accessLevel
-                        LockPageForScriptAccessChange({btnScriptingTargetAccessLevel}, {grpScriptingTargetLevel})
+                        End Using
 
-                    End Using
-
-                    ' Kept for symmetry with the directory branch. The Office 365 Save path does
-                    ' not read this Tag.
-                    btnScriptingTargetAccessLevel.Tag = settingsHandler
+                        ' Kept for symmetry with the directory branch. The Office 365 Save path does
+                        ' not read this Tag.
+                        btnScriptingTargetAccessLevel.Tag = settingsHandler
+                    Catch
+                        settingsHandler.Dispose()
+                        Throw
+                    End Try
 
 
                 End If
             Catch ex As Exception
-
+                KryptonMessageBox.Show(Me, "Error when querying/setting Script Access Level: " & vbCrLf & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub
