@@ -158,6 +158,8 @@ Partial Public Class FormMigration
             Me.Cursor = Cursors.Default
 
             System.Windows.Forms.MessageBox.Show(ex.Message, "Source Directory", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+        Finally
+            uBrowsForRecipients.Dispose()
         End Try
     End Sub
     
@@ -241,6 +243,8 @@ Partial Public Class FormMigration
                 Me.cbotargetExchangeVersion.SelectedIndex = -1
                 MsgBox("Could not verify Microsoft Windows Powershell V2.0 or WinRM as installed. The error was: " & ex.ToString, MsgBoxStyle.Exclamation, "Exchange Requirements Not Met:")
                 Exit Sub
+            Finally
+                If psRegKey IsNot Nothing Then psRegKey.Close()
             End Try
 
             ElseIf Not (Me.cbotargetExchangeVersion.Text.EndsWith("2003")) Then
