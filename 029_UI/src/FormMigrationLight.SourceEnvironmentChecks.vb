@@ -215,8 +215,7 @@ Partial Public Class FormMigrationLight
                     Dim foundUser As MSOL.MsolUser = Nothing
 
                     ' The display-name search can return several users, so only an exact
-                    ' DisplayName match is updated. If users come back but none matches exactly,
-                    ' Nothing is stored and no account is created.
+                    ' DisplayName match is updated. If none matches exactly, an account is created.
                     Dim usrList As List(Of MSOL.MsolUser) = Me._Office365Helper_Source.FindUserBasedOnDisplayName_Live(EnumAndConstant.Office365JumpMailboxDisplayName)
 
                     If usrList Is Nothing Then usrList = New List(Of MSOL.MsolUser)
@@ -240,9 +239,8 @@ Partial Public Class FormMigrationLight
                                 Exit For
                             End If
                         Next
-                    Else 'found user should be nothing. 
-                        ' A new service account is created only when the search returns no users
-                        ' at all.
+                    End If
+                    If foundUser Is Nothing Then
                         foundUser = Me.CreateSourceOffice365ServiceAccount_JumpMailbox()
                     End If
                     migrationPack.SourceOffice365Info.JumpMailbox.JumpMailbox = foundUser
