@@ -403,6 +403,35 @@ Public Class WizardLightTests
             Assert.Equal({"alice", "CN=Alice Able,OU=Staff,DC=target,DC=local"}, {sel.SourceRecipient.SamAccountName, sel.TargetRecipient.TargetDN})
         End Using
     End Sub
+
+    ' Grouping Source Selections by Manager puts each user under a group keyed by the user's own manager.
+    <Fact>
+    Sub GroupingSelectionsByManagerKeysEachGroupByItsManager()
+        Dim managers = {({"Alice Able", "CN=Carol Cole,OU=Staff,DC=source,DC=local"}), ({"Bob Baker", "CN=Dan Dunn,OU=Staff,DC=source,DC=local"})}
+        SetManagers(managers, True)
+        Try
+            Using f = OpenLight()
+                Import(f, "Alice Able", "Bob Baker")
+                Dim groupBy = Field(Of ComboBox)(f, "_cboGroupRecipSelectionsBy")
+                groupBy.SelectedItem = groupBy.Items.Cast(Of Object).First(Function(i) i.ToString = "Manager")
+                Dim items = Field(Of Infragistics.Win.UltraWinListView.UltraListView)(f, "_lstvSourceSelectionsLV").Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)
+                For Each m In managers
+                    Assert.Equal(m(1), items.Single(Function(i) i.Text = m(0)).Group.Key, ignoreCase:=True)
+                Next
+            End Using
+        Finally
+            SetManagers(managers, False)
+        End Try
+    End Sub
+
+    Private Shared Sub SetManagers(managers As String()(), assign As Boolean)
+        For Each m In managers
+            Using u = Ellerix.CommonClasses.LDAP.Common.GetAdObject("LDAP://dc1.source.local/CN=" & m(0) & ",OU=Staff,DC=source,DC=local", "SOURCE", "Administrator", "P@ssw0rd")
+                If assign Then u.Properties("manager").Value = m(1) Else u.Properties("manager").Clear()
+                u.CommitChanges()
+            End Using
+        Next
+    End Sub
 End Class
 
 ' The light wizard with an Office 365 target: a TAB-imported on-premises source gets its source system mailbox.
