@@ -127,6 +127,7 @@ Partial Public Class FormMigrationLight
                                 hasErrors = True
                                 Me.Invoke(New EmtpyDelegate(Sub()
                                                                 'All servers of a site have failed
+                                                                btnStartMigration.Hide()
                                                                 lblFailedServers.Show()
                                                                 lblFailedServersWarning.Hide()
 
@@ -374,6 +375,7 @@ Partial Public Class FormMigrationLight
                                 hasErrors = True
                                 Me.Invoke(New EmtpyDelegate(Sub()
                                                                 'All servers of a site have failed
+                                                                btnStartMigration.Hide()
                                                                 lblFailedServers.Show()
                                                                 lblFailedServersWarning.Hide()
 
@@ -623,6 +625,7 @@ Partial Public Class FormMigrationLight
                             hasErrors = True
                             Me.Invoke(New EmtpyDelegate(Sub()
                                                             'All servers of a site have failed
+                                                            btnStartMigration.Hide()
                                                             lblFailedServers.Show()
                                                             lblFailedServersWarning.Hide()
 
