@@ -91,4 +91,35 @@ Public Class WizardLaterMigrationOptionsTests
             Assert.Equal("pageProfileManager", Page(f))
         End Using
     End Sub
+
+    ' A linked-mailbox credential removed in the Mailbox Ownership tab's dialog and saved does not come back (the DN in lower case, as Mono's registry names its keys).
+    <Fact>
+    Sub ARemovedLinkedCredentialStaysRemoved()
+        Dim dn = "dc=linked" & Guid.NewGuid.ToString("N") & ",dc=local"
+        Using f = AtPage("pageMigrationOptions")
+            Using OnDialog(Function(d) TypeOf d Is UI.frmLinkedCredentials, Sub(d)
+                                                Field(Of Button)(d, "_btnAddCredential").PerformClick()
+                                                Field(Of TextBox)(d, "_txtDomainDN").Text = dn
+                                                Field(Of TextBox)(d, "_txtLinkedDomainController").Text = Src
+                                                Field(Of TextBox)(d, "_txtAccount").Text = "SOURCE\Administrator"
+                                                Field(Of TextBox)(d, "_txtPassword").Text = "P@ssw0rd"
+                                                Field(Of ComponentFactory.Krypton.Toolkit.ButtonSpec)(d, "_btnSaveNewCredential").PerformClick()
+                                                Field(Of Button)(d, "_btnSave").PerformClick()
+                                            End Sub)
+                Invoke(f, "btnChangeLinkedCreds_Click", Nothing, EventArgs.Empty)
+            End Using
+            Using yes As New DialogAnswerer("Yes"), remove = OnDialog(Function(d) TypeOf d Is UI.frmLinkedCredentials, Sub(d)
+                                                Dim grid = Field(Of DataGridView)(d, "_gridCredentials")
+                                                grid.ClearSelection()
+                                                grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = dn).Selected = True
+                                                Field(Of Button)(d, "_btnRemoveCredential").PerformClick()
+                                                Field(Of Button)(d, "_btnSave").PerformClick()
+                                            End Sub)
+                Invoke(f, "btnChangeLinkedCreds_Click", Nothing, EventArgs.Empty)
+            End Using
+        End Using
+        Using key = Ellerix.TORRADORCommon.HelperClass.GetAppSettingContainerFromRegistry("Control\LinkedMailboxOverrides\")
+            Assert.DoesNotContain(dn, key.GetSubKeyNames)
+        End Using
+    End Sub
 End Class
