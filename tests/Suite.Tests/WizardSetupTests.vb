@@ -167,6 +167,32 @@ Public Class WizardSetupTests
         End Using
     End Sub
 
+    ' Source RPC-over-HTTP settings whose password holds a "|" open again for a change.
+    <Fact>
+    Sub RohSettingsWithABarInThePasswordOpenAgain()
+        Using f As New FormMigration
+            SetField(f, "_PromptFormClose", False)
+            f.Show()
+            Using OnDialog(Function(d) TypeOf d Is frmROHSettings, Sub(d)
+                                                                      Field(Of Control)(d, "_txtProxyServer").Text = "mail.source.local"
+                                                                      Field(Of RadioButton)(d, "_optSharedAccess").Checked = True
+                                                                      Field(Of Control)(d, "_txtUsername").Text = "SOURCE\Administrator"
+                                                                      Field(Of Control)(d, "_txtPassword").Text = "P@ss|w0rd"
+                                                                      Field(Of Button)(d, "_btnOK").PerformClick()
+                                                                  End Sub)
+                Invoke(f, "btnConfigureROHSource_Click", Nothing, EventArgs.Empty)
+            End Using
+            Dim proxy = ""
+            Using OnDialog(Function(d) TypeOf d Is frmROHSettings, Sub(d)
+                                                                      proxy = Field(Of Control)(d, "_txtProxyServer").Text
+                                                                      Field(Of Button)(d, "_btnCancel").PerformClick()
+                                                                  End Sub)
+                Invoke(f, "btnConfigureROHSource_Click", Nothing, EventArgs.Empty)
+            End Using
+            Assert.Equal("mail.source.local", proxy)
+        End Using
+    End Sub
+
     <Fact>
     Sub PlatformChoiceSetsTheMigrationTypeAndTheTargetCredentialTabs()
         Using f = Open("Microsoft Office 365", "pagePlatformSelections")
