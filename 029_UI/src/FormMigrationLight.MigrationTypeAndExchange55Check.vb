@@ -20,7 +20,7 @@ Partial Public Class FormMigrationLight
             btnNext.Enabled = True
             success = True
         End If
-        Dim sourceVersion As String = cboSourceExchangeVersion.SelectedItem.ToString()
+        Dim sourceVersion As String = Convert.ToString(cboSourceExchangeVersion.SelectedItem)
 
         Select Case sourceVersion
             Case "Microsoft Exchange 2010"
@@ -43,7 +43,7 @@ Partial Public Class FormMigrationLight
                 migrationPack.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.O365
         End Select
 
-        Dim targetVersion As String = cbotargetExchangeVersion.SelectedItem.ToString()
+        Dim targetVersion As String = Convert.ToString(cbotargetExchangeVersion.SelectedItem)
 
         Select Case targetVersion
             Case "Microsoft Exchange 2000"
