@@ -1786,7 +1786,7 @@ Public Class DelegateMigration
                 Dim EmailAddress As String = adinfo.EmailAddress
                 If String.IsNullOrEmpty(EmailAddress) Then
                     If SmtpAddress.StartsWith("/o=", StringComparison.OrdinalIgnoreCase) Then
-                        EmailAddress = Text.RegularExpressions.Regex.Match(SmtpAddress, "/cn=[^/]+$", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.Substring(3)
+                        EmailAddress = Text.RegularExpressions.Regex.Match(SmtpAddress, "/cn=[^/]+$", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.Substring(4)
                     Else
                         EmailAddress = SmtpAddress
                     End If
@@ -1811,7 +1811,7 @@ Public Class DelegateMigration
             Dim EmailAddress As String = AutoDiscoverUtils.EmailAddressFromADXml(profData)
             If String.IsNullOrEmpty(EmailAddress) Then
                 If SmtpAddress.StartsWith("/o=", StringComparison.OrdinalIgnoreCase) Then
-                    EmailAddress = Text.RegularExpressions.Regex.Match(SmtpAddress, "/cn=[^/]+$", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.Substring(3)
+                    EmailAddress = Text.RegularExpressions.Regex.Match(SmtpAddress, "/cn=[^/]+$", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value.Substring(4)
                 Else
                     EmailAddress = SmtpAddress
                 End If
