@@ -243,4 +243,23 @@ Public Class EngineTests
         Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))
         Assert.Contains("Before mailbox: Executing configured script", File.ReadAllText(Path.Combine(Work, "home", "Migration Logs", "Production", "Alice Able (alice@source.local).hta")))
     End Sub
+
+    ' A script on the engine's "after open source mailbox store" event, saved as the wizard's script picker saves it with the
+    ' event's own variables (no values yet), is handed the source store's properties ($mbxInfo) and the store ($mbxUtils); a
+    ' script that fails is logged to ScriptErrors.txt beside the worker.
+    <Fact>
+    Sub AStoreOpenEventScriptGetsTheSourceMailboxInfo()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Dim ev As New ScriptEvent With {.EventName = "After open source mailbox store", .EventID = "OpenSourceMailboxStore", .EventDescription = "", .EventEnabled = True, .AppVariables = New ScriptVariableCollection,
+            .EventScript = "if ($mbxInfo['0x3001001F'] -ne 'Mailbox - Alice Able' -or $mbxUtils -eq $null) { throw 'no mailbox info' }"}
+        ev.AppVariables.Add("mbxInfo", "mailbox info", Nothing, "System.Collections.Hashtable", ScriptingLevels.Low)
+        ev.AppVariables.Add("mbxUtils", "store", Nothing, "EllerixScripting.MapiStoreUtils", ScriptingLevels.Medium)
+        Call New ctlScriptPicker With {.ScriptPackageIdentifier = "TORRADOR", .PersistedStorageFileLocation = Path.Combine(Batch, "EventScripts.sdf"), .DesignerEventsList = New BindingList(Of ScriptEvent) From {ev}}.SaveScripts()
+        Dim errors = Path.Combine(Root, "bin", "ScriptErrors.txt")
+        File.Delete(errors)
+
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))
+        Assert.False(File.Exists(errors), If(File.Exists(errors), File.ReadAllText(errors), ""))
+    End Sub
 End Class
