@@ -80,7 +80,7 @@ Partial Public Class FormMigration
                        "rdn", "mail", "public-delegates", "displayname", "manager", "useraccountcontrol", "proxyaddresses", _
                        "msexchhomeservername", "samaccountname", "adspath", "legacyexchangedn", "publicdelegates", _
                        "description", "wwwhomepage", "postofficebox", "homemdb", _
-                       "url"}) ' get the url at the end to get the mailbox size
+                       "url", "objectGUID"}) ' get the url at the end to get the mailbox size
                 End If
 
                 ' Exit Sub inside Try still runs the Finally block, so buttons and cursor are
@@ -137,12 +137,12 @@ Partial Public Class FormMigration
                                     .HomeServer = NZ(row.Item("msexchhomeservername"), GetType(System.String))
 
                                     ' GUID collection can be turned off by setting. The GUID
-                                    ' column is "Object ID" in legacy browse mode and "ObjectGUID"
-                                    ' otherwise. The value must be a byte array, or the cast
+                                    ' column is "objectGUID", which the legacy attribute set also
+                                    ' requests. The value must be a byte array, or the cast
                                     ' throws and the pick fails.
                                     If HelperClass.ObtainAppSetting("SkipSourceUserGuidCollection", HelperClass.AppSettingType.Control, "Control", False, "") = False Then
                                         If HelperClass.ObtainAppSetting("UseLegacySourceBrowseMode", HelperClass.AppSettingType.Control, "Control", False, "") = True Then
-                                            .AdditionalProperties("GUID") = New System.Guid(CType(row.Item("Object ID"), Byte())).ToString
+                                            .AdditionalProperties("GUID") = New System.Guid(CType(row.Item("objectGUID"), Byte())).ToString
                                         Else
                                             .AdditionalProperties("GUID") = New System.Guid(CType(row.Item("ObjectGUID"), Byte())).ToString
                                         End If
