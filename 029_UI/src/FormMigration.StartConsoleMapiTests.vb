@@ -43,6 +43,7 @@ Partial Public Class FormMigration
 #Region " Console Runner Functions "
     Private Sub StartConsole_MapiTests()
         Dim needToCancel As Boolean = False
+        Dim sourceDatabaseFailed As Boolean = False
         Dim sourceResults As MapiConnectionResults
         Try
             ' Every control access in this method goes through Me.Invoke, so the UI thread
@@ -130,6 +131,7 @@ Partial Public Class FormMigration
                 ' server labels are hidden, and only the database label is shown.
                 If sourceResults.DBList.Any(Function(__) Not __.Success) Then
                     needToCancel = True
+                    sourceDatabaseFailed = True
                     Me.Invoke(Sub()
                                   Me.btnStartMigration.Hide()
                                   Me.lblFailedServersWarning.Hide()
@@ -207,6 +209,9 @@ Partial Public Class FormMigration
                     MsgBox(String.Concat(ex.Message, vbCrLf, vbCrLf, ex.StackTrace), MsgBoxStyle.Critical, "Error while updating the Ellerix Office 365 Service Mailbox.")
                     needToCancel = True
                 End Try
+            End If
+            If Me.cancelMapiTests Then
+                GoTo skipout
             End If
             Try
                 ' Item(0) cannot be out of range here, because an empty ServiceAccounts list
@@ -307,7 +312,9 @@ Partial Public Class FormMigration
                     ElseIf byServer.Any(Function(__) Not __.Success) Then
                         needToCancel = True
                         Me.Invoke(Sub()
-                                      Me.btnStartMigration.Show()
+                                      If Not sourceDatabaseFailed Then
+                                          Me.btnStartMigration.Show()
+                                      End If
                                       Me.lblFailedServersWarning.Show()
                                       Me.lblFailedServers.Hide()
                                   End Sub)
