@@ -190,9 +190,13 @@ Partial Public Class FormMigrationLight
         If ofdBox.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' The chosen file overwrites the persisted package. The picker then reloads from that
             ' location.
-            System.IO.File.Copy(ofdBox.FileName, ScriptPickerControl.PersistedStorageFileLocation, True)
+            Try
+                System.IO.File.Copy(ofdBox.FileName, ScriptPickerControl.PersistedStorageFileLocation, True)
 
-            ScriptPickerControl.LoadScripts(Nothing)
+                ScriptPickerControl.LoadScripts(Nothing)
+            Catch ex As Exception
+                KryptonMessageBox.Show(Me, ex.Message, "Failed to load the file.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
 
         ofdBox.Dispose()
