@@ -4,13 +4,14 @@ using static Ellerix.TORRADORCommon.EllerixADHelperClass;
 
 namespace Ellerix.TORRADORCommon.DomainObjects
 {
+    // The numbers are the wizard's option sets (DataValue): 0 "Dont change", 1 "Copy setting from source",
+    // 2 "Enable on target", 3 "Disable on target". The Office 365 paths call the copy PlugIn_Specific.
     public enum UIOptionsSet
     {
-        Use_Source_Setting, CopyFromSource = Use_Source_Setting,
-        Enable_on_target, On = Enable_on_target, Yes = Enable_on_target, Set = Enable_on_target,
-        Disable_on_target, Off = Disable_on_target, No = Disable_on_target,
         Leave_target_as_it_is,
-        PlugIn_Specific
+        Use_Source_Setting, CopyFromSource = Use_Source_Setting, PlugIn_Specific = Use_Source_Setting,
+        Enable_on_target, On = Enable_on_target, Yes = Enable_on_target, Set = Enable_on_target,
+        Disable_on_target, Off = Disable_on_target, No = Disable_on_target
     }
 
     public enum UISizeLimitOption
