@@ -1,4 +1,5 @@
 Imports System.IO
+Imports Ellerix.CommonClasses.LDAP
 Imports Ellerix.TORRADORCommon.DomainObjects
 Imports Infragistics.Win.UltraWinTree
 Imports UI
@@ -62,6 +63,10 @@ msExchRecipientTypeDetails: 1
             End Using
         End Sub)
         ConsoleMoves({"Alice Able", "alice"}, {"Hana Hill", "hana"})
+        ' The Exchange options' default, "Copy setting from source", keeps the mailbox as visible in the address book as its source.
+        Using target = Common.GetAdObject("LDAP://127.0.0.3/CN=Alice Able,OU=Staff,DC=target,DC=local", "TARGET", "Administrator", "P@ssw0rd")
+            Assert.NotEqual("TRUE", Common.GetStringProp(target, "msExchHideFromAddressLists"))
+        End Using
     End Sub
 
     <Fact>
