@@ -458,6 +458,19 @@ Public Class WizardLightTests
             End Using
         Next
     End Sub
+
+    ' Migration Options' pre-batch script: a script file whose name has no extension is taken.
+    <Fact>
+    Sub APreBatchScriptWithoutAnExtensionIsTaken()
+        Dim script = Path.Combine(Path.GetTempPath, "prebatch" & Guid.NewGuid.ToString("N"))
+        File.WriteAllText(script, "")
+        Using f As New FormMigrationLight(), fd = OnFileDialog(script)
+            f.Show()
+            Invoke(f, "butprebatchscriptfile_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(script, Field(Of EllerixOptionsSet)(f, "_txtprebatchscriptScriptFile").OptionValue)
+        End Using
+        File.Delete(script)
+    End Sub
 End Class
 
 ' The light wizard with an Office 365 target: a TAB-imported on-premises source gets its source system mailbox.
