@@ -419,12 +419,9 @@ Partial Public Class FormMigration
                 chkUseROHforSource.Checked = False
                 chkUseROHforSource.Enabled = False
             Else
-                ' This writes a machine-wide value under HKLM, so it needs rights to open that key
-                ' for writing, and it affects every process on the host. Nothing here catches a
-                ' failure to open or write it.
-                Using regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\LSA", True)
-                    regkey.SetValue("lmCompatibilityLevel", 2)
-                End Using
+                ' This raises a machine-wide value under HKLM to 2 only when it is lower, so it
+                ' affects every process on the host; a failed write is reported.
+                FormMigrationLight.EnsureLmCompatibilityLevel()
             End If
         End If
         chkUseROHforSource.Tag = "OK"
@@ -440,9 +437,7 @@ Partial Public Class FormMigration
                 chkUseROHforTarget.Checked = False
                 chkUseROHforTarget.Enabled = False
             Else
-                Using regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\LSA", True)
-                    regkey.SetValue("lmCompatibilityLevel", 2)
-                End Using
+                FormMigrationLight.EnsureLmCompatibilityLevel()
             End If
         End If
         chkUseROHforTarget.Tag = "OK"
