@@ -449,7 +449,7 @@ Partial Public Class FormMigration
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
         umPolicy.Dispose()
 
@@ -474,7 +474,7 @@ Partial Public Class FormMigration
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
         aSPolicy.Dispose()
     End Sub
@@ -498,7 +498,7 @@ Partial Public Class FormMigration
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
         mrmPolicy.Dispose()
     End Sub
