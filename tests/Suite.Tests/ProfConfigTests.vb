@@ -30,4 +30,17 @@ Public Class ProfConfigTests
             Assert.Equal(3, Field(Of ComboBox)(f, "_cboHeaderMode").SelectedIndex)
         End Using
     End Sub
+
+    ' Closing Outlook with reopen afterwards comes back from a load and a save as it was.
+    <Fact>
+    Sub ReopenAfterClosingOutlookIsKeptThroughLoadAndSave()
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllText(path, "[Profile Update Manager]" & vbCrLf & "ForceCloseOutlook=TRUE" & vbCrLf & "ReopenOutlookAfterClose=TRUE" & vbCrLf)
+        Using f = Open(path)
+            Using New DialogAnswerer("Yes")
+                Invoke(f, "btnSaveConfig_Click", Nothing, EventArgs.Empty)
+            End Using
+        End Using
+        Assert.Contains("ReopenOutlookAfterClose=True", File.ReadAllText(path))
+    End Sub
 End Class
