@@ -600,6 +600,7 @@ Partial Public Class frmProfConfig
                         ' Without a chosen verb, the parameters stay cleared and the script box
                         ' keeps its previous value.
                         KryptonMessageBox.Show(Me, "No verb was selected.  Please browse for the script again and choose an appropriate verb.", "Verb required", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        ofd.Dispose()
                         Exit Sub
                     End If
                     td = Nothing
@@ -622,6 +623,7 @@ Partial Public Class frmProfConfig
                     'Could not determine the exe that handles that file type.
                     KryptonMessageBox.Show(Me, "Unable to determine the engine associated with the selected file.  Try browsing for the script engine EXE and making your script file the first parameter.", "Associated exe not found", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ' No registered verbs means no engine can be derived, so nothing is filled in.
+                    ofd.Dispose()
                     Exit Sub
                 End If
             Else
