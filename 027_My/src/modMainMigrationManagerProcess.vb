@@ -666,6 +666,7 @@ SkipMigration:
                         _mux.ReleaseMutex()
                     Catch
                     End Try
+                    _mux.Close()
 
                 End If
             End If
