@@ -311,6 +311,7 @@ Partial Public Class FrmNewConsole
                         Me.m.ReleaseMutex()
                     Catch ex As Exception
                     End Try
+                    Me.m.Close()
                 End If
             End If
             disposedValue = True
