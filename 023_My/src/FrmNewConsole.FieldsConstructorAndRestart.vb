@@ -355,6 +355,7 @@ Partial Public Class FrmNewConsole
             ' written.
             LogDir = Path.Combine(LogDir, fileName)
             Dim writer As New StreamWriter(LogDir, False)
+            Try
             ' Only String and Exception entries are written; log entries of any other type are
             ' skipped.
             For Each entry As Object In Selection.MigratedState.MigrationLogs
@@ -364,7 +365,9 @@ Partial Public Class FrmNewConsole
                     writer.WriteLine(CType(entry, Exception).ToString())
                 End If
             Next
-            writer.Close()
+            Finally
+                writer.Close()
+            End Try
             writer = Nothing
         Catch ex As Exception
             If EError IsNot Nothing AndAlso ex.Message IsNot Nothing Then
