@@ -312,10 +312,13 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
                 If logs.Count <> 0 Then
                     Directory.CreateDirectory(Path.GetDirectoryName(FileName))
                     Dim sw As New StreamWriter(FileName, True)
+                    Try
                     For Each i As String In logs
                         sw.WriteLine(i)
                     Next
-                    sw.Close()
+                    Finally
+                        sw.Close()
+                    End Try
                     sw = Nothing
                 Else
                     Return False
