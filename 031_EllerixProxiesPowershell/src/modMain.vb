@@ -146,7 +146,7 @@ Module modMain
             Threading.Monitor.Wait(_exitLocker)
             _exiting = True
             'Wait for the method queue processor threads to stop
-            While _queueProcessors.Any(Function(__) __.ThreadState = Threading.ThreadState.Running)
+            While _queueProcessors.Any(Function(__) (__.ThreadState And Not Threading.ThreadState.Background) = Threading.ThreadState.Running)
                 System.Threading.Thread.Sleep(100)
             End While
             System.Environment.Exit(0)
@@ -740,7 +740,7 @@ Module modMain
                     If _expsSessions.ContainsKey(m.SessionID) Then
                         Dim o As Object = _expsSessions(m.SessionID).GetVariable(CType(m.MethodParameters, Dictionary(Of String, Object))("varname").ToString,
                                                                                 CType(m.MethodParameters, Dictionary(Of String, Object))("default"))
-                        ret = New [Return](o.GetType, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, TypelessObject.CreateFromObject(o))
+                        ret = New [Return](o?.GetType, Net.HttpStatusCode.OK, m.MethodID, m.SessionID, TypelessObject.CreateFromObject(o))
                     ElseIf _msolpsSessions.ContainsKey(m.SessionID) Then
                         Dim r As [Return] = _msolpsSessions(m.SessionID).GetVariable(m)
                         'Note that the Return.Value return value is likely a String.  Constructing the new return to convert to string would result in failure
