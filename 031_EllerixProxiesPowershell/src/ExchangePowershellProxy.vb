@@ -244,7 +244,7 @@ Public Class ExchangePowershellProxy
         Try
             Return If(_ps.Variable(name), DefaultValue)
         Catch
-            Return Nothing
+            Return DefaultValue
         Finally
 
             Threading.Interlocked.Decrement(_activeCallCount)
