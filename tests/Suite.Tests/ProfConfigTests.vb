@@ -43,4 +43,18 @@ Public Class ProfConfigTests
         End Using
         Assert.Contains("ReopenOutlookAfterClose=True", File.ReadAllText(path))
     End Sub
+
+    ' Turning anonymous MAPI authentication off again goes back to leaving RPC encryption as it is.
+    <Fact>
+    Sub UncheckingAnonymousAuthenticationLeavesRpcEncryptionAlone()
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllText(path, "[Profile Update Manager]" & vbCrLf & "mapiAuthAnon=YES" & vbCrLf)
+        Using f = Open(path)
+            Field(Of CheckBox)(f, "_chkMapiAuthAnon").Checked = False
+            Using New DialogAnswerer("Yes")
+                Invoke(f, "btnSaveConfig_Click", Nothing, EventArgs.Empty)
+            End Using
+        End Using
+        Assert.DoesNotContain("enableRPCEncryption", File.ReadAllText(path))
+    End Sub
 End Class
