@@ -39,6 +39,7 @@ Partial Public Class FormMigrationLight
                             m.ReleaseMutex()
                         Catch
                         End Try
+                        m.Close()
                     End If
                 End If
             End If
