@@ -72,26 +72,26 @@ Partial Public Class frmProfConfig
     Private rxOSTSlider2013 As New Regex("^cachedmodesyncage2013\s*=\s*(?<val>[12369otsn].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
     Private rxOSTSlider2016 As New Regex("^cachedmodesyncage2016\s*=\s*(?<val>[12369otsn].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
     ''' <summary>
-    ''' Only the first character is checked against the set, and ".+" demands at least one more, so
-    ''' "yes", "true" or "no" match but a lone "1", "0", "y" or "n" leaves the line unmatched.
+    ''' Only the first character is checked against the set, and ".*" allows any further characters, so
+    ''' "yes", "true" or "no" match and so does a lone "1", "0", "y" or "n".
     ''' </summary>
-    Private rxOSTSliderPreserveSetting As New Regex("^cachedmodesyncagepreserveexisting\s*=\s*(?<val>[tfyn10o-].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
+    Private rxOSTSliderPreserveSetting As New Regex("^cachedmodesyncagepreserveexisting\s*=\s*(?<val>[tfyn10o-].*)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
     ''' <summary>
-    ''' Same value rule as the sync-age preserve setting: two or more characters, first one from the
-    ''' set.
+    ''' Same value rule as the sync-age preserve setting: first character from the set, any
+    ''' characters after it.
     ''' </summary>
-    Private rxOutlookRunningSkipUpdate As New Regex("^skipupdateifoutlookrunning\s*=\s*(?<val>[tfyn10o-].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
-    Private rxOutlookRunningForceClose As New Regex("^forcecloseoutlook\s*=\s*(?<val>[tfyn10o-].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
-    Private rxOutlookRunningPromptClose As New Regex("^promptcloseoutlook\s*=\s*(?<val>[tfyn10o-].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
+    Private rxOutlookRunningSkipUpdate As New Regex("^skipupdateifoutlookrunning\s*=\s*(?<val>[tfyn10o-].*)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
+    Private rxOutlookRunningForceClose As New Regex("^forcecloseoutlook\s*=\s*(?<val>[tfyn10o-].*)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
+    Private rxOutlookRunningPromptClose As New Regex("^promptcloseoutlook\s*=\s*(?<val>[tfyn10o-].*)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
     ''' <summary>
     ''' Seconds, 0 to 9999; longer values are not read.
     ''' </summary>
     Private rxOutlookRunningPromptDelay As New Regex("^forcecloseoutlookafterpromptdelayseconds\s*=\s*(?<val>[0-9]{1,4})\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
-    Private rxOutlookRunningReopen As New Regex("^reopenoutlookafterclose\s*=\s*(?<val>[tfyn10o-].+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
+    Private rxOutlookRunningReopen As New Regex("^reopenoutlookafterclose\s*=\s*(?<val>[tfyn10o-].*)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
     ''' <summary>
     ''' Any non-empty text is accepted, with no URL check.
     ''' </summary>
-    Private rxOL2016AutoDiscover As New Regex("^TargetAutoDiscoverURL\s*=\s*(?<val>.+)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
+    Private rxOL2016AutoDiscover As New Regex("^TargetAutoDiscoverURL\s*=\s*(?<val>.+?)\s*$", RegexOptions.Compiled + RegexOptions.IgnoreCase + RegexOptions.Multiline)
     ''' <summary>
     ''' Accepts 32 to 36 hex digits or hyphens in any arrangement, so the bare and hyphenated GUID
     ''' forms both pass. Braces do not.
