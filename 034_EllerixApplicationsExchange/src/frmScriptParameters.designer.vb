@@ -755,7 +755,7 @@ Partial Class frmScriptParameters
         Me.copyPrimaryMbxServer.Name = "copyPrimaryMbxServer"
         Me.copyPrimaryMbxServer.Size = New System.Drawing.Size(27, 18)
         Me.copyPrimaryMbxServer.TabIndex = 23
-        Me.copyPrimaryMbxServer.Tag = "%PrimaryMbxServer%"
+        Me.copyPrimaryMbxServer.Tag = "%PrimaryMbxServername%"
         Me.copyPrimaryMbxServer.Values.Image = CType(resources.GetObject("KryptonLabel3.Values.Image"), System.Drawing.Image)
         Me.copyPrimaryMbxServer.Values.Text = " "
         '
