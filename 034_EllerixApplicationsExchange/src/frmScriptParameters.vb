@@ -44,10 +44,11 @@ Public Class frmScriptParameters
     End Sub
 
     ''' <summary>
-    ''' Every close request is cancelled and the form is only hidden, whatever the close reason, so
+    ''' A close request by the user is cancelled and the form is only hidden, so
     ''' the same instance stays alive and can be shown again.
     ''' </summary>
     Private Sub frmScriptParameters_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Return
         Me.Hide()
         e.Cancel = True
 
