@@ -43,13 +43,14 @@ Public Class frmEndpointEditor
             Try
                 txtProfileManagerExe.Text = fileDialog.FileName
                 btnReload.Enabled = True
-                ' PerformClick runs the reload handler at once, so read errors from it land in the
-                ' Catch below.
+                ' PerformClick runs the reload handler at once; that handler reports its own read
+                ' errors.
                 btnReload.PerformClick()
             Catch ex As Exception
                 MsgBox("Unable to open the file.  It may be in use, the configuration app " & vbNewLine & _
                        "is not running elevated, or your permissions to the file mail be insufficient.", MsgBoxStyle.OkCancel, "Open Failed!")
 
+                fileDialog.Dispose()
                 Return
             End Try
         End If
@@ -65,43 +66,49 @@ Public Class frmEndpointEditor
     ''' are decoded, trimmed, and displayed.
     ''' </summary>
     Private Sub btnReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReload.Click
+        Try
 
-        Dim raw() As Byte = File.ReadAllBytes(txtProfileManagerExe.Text)
-        ' The string index of the marker is used as a byte offset: Latin-1 maps each byte to one char.
-        Dim s As String = Encoding.GetEncoding(28591).GetString(raw)
+            Dim raw() As Byte = File.ReadAllBytes(txtProfileManagerExe.Text)
+            ' The string index of the marker is used as a byte offset: Latin-1 maps each byte to one char.
+            Dim s As String = Encoding.GetEncoding(28591).GetString(raw)
 
-        Dim tempPos As Integer = -1
+            Dim tempPos As Integer = -1
 
-        ' IndexOf returns -1 when the marker is absent, which the check below treats as a wrong
-        ' file.
-        tempPos = s.IndexOf("//////////-//////////-//////////")
-        If tempPos > 0 Then
-            tempPos += "//////////-//////////-//////////".Length
-        End If
+            ' IndexOf returns -1 when the marker is absent, which the check below treats as a wrong
+            ' file.
+            tempPos = s.IndexOf("//////////-//////////-//////////")
+            If tempPos > 0 Then
+                tempPos += "//////////-//////////-//////////".Length
+            End If
 
-        If tempPos = -1 Then
-            MsgBox("The selected file is either not the correct version of the" & _
-                   " profile manager application or is not the correct file.", _
-                   MsgBoxStyle.OkOnly, "Incorrect file")
-            txtProfileManagerExe.Clear()
-            txtURL.Clear()
-            btnReload.Enabled = False
-            btnApply.Enabled = False
-            txtURL.Enabled = False
-            Return
-        Else
-            endpointPos = tempPos
-            ' Throws if fewer than 2048 bytes follow the marker; Trim drops the space padding
-            ' Apply writes.
-            s = Encoding.UTF8.GetString(raw, tempPos, 2048)
-            Dim url As String = s.Trim()
-            ' Must be set before txtURL.Text so the TextChanged it raises sees a match and does
-            ' not mark the label.
-            urlFromFile = url
-            txtURL.Text = url
-            btnApply.Enabled = False
-            btnReload.Enabled = False
-        End If
+            If tempPos = -1 Then
+                MsgBox("The selected file is either not the correct version of the" & _
+                       " profile manager application or is not the correct file.", _
+                       MsgBoxStyle.OkOnly, "Incorrect file")
+                txtProfileManagerExe.Clear()
+                txtURL.Clear()
+                btnReload.Enabled = False
+                btnApply.Enabled = False
+                txtURL.Enabled = False
+                Return
+            Else
+                endpointPos = tempPos
+                ' Throws if fewer than 2048 bytes follow the marker; Trim drops the space padding
+                ' Apply writes.
+                s = Encoding.UTF8.GetString(raw, tempPos, 2048)
+                Dim url As String = s.Trim()
+                ' Must be set before txtURL.Text so the TextChanged it raises sees a match and does
+                ' not mark the label.
+                urlFromFile = url
+                txtURL.Text = url
+                btnApply.Enabled = False
+                btnReload.Enabled = False
+            End If
+        Catch ex As Exception
+            MsgBox("Unable to open the file.  It may be in use, the configuration app " & vbNewLine & _
+                   "is not running elevated, or your permissions to the file mail be insufficient." & vbNewLine & ex.Message, _
+                   MsgBoxStyle.OkOnly, "Open Failed!")
+        End Try
     End Sub
 
     ''' <summary>
