@@ -26,4 +26,21 @@ Public Class EndpointEditorTests
         Assert.Equal("https://new.example/ep", Encoding.UTF8.GetString(after, head.Length + Marker.Length, 2048).Trim())
         Assert.EndsWith("tail", Encoding.ASCII.GetString(after))
     End Sub
+
+    ' Reloading after the executable was moved away reports it, and the form stays as it was.
+    <Fact>
+    Sub ReloadingAMovedExecutableReportsIt()
+        Dim exe = Path.GetTempFileName()
+        File.WriteAllBytes(exe, Encoding.ASCII.GetBytes("MZ" & Marker & "https://old.example/ep" & Space(2048)))
+        Using frm As New ProfileManagerEndpointEditor.frmEndpointEditor()
+            Field(Of TextBox)(frm, "_txtProfileManagerExe").Text = exe
+            Invoke(frm, "btnReload_Click", Nothing, EventArgs.Empty)
+            File.Delete(exe)
+            Using answer As New DialogAnswerer("OK")
+                Invoke(frm, "btnReload_Click", Nothing, EventArgs.Empty)
+                Assert.StartsWith("Open Failed!", Assert.Single(answer.Seen))
+            End Using
+            Assert.Equal("https://old.example/ep", Field(Of TextBox)(frm, "_txtURL").Text)
+        End Using
+    End Sub
 End Class

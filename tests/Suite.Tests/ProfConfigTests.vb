@@ -1,4 +1,5 @@
 Imports System.IO
+Imports ComponentFactory.Krypton.Toolkit
 Imports Ellerix.Applications.Exchange
 Imports Xunit
 
@@ -56,5 +57,16 @@ Public Class ProfConfigTests
             End Using
         End Using
         Assert.DoesNotContain("enableRPCEncryption", File.ReadAllText(path))
+    End Sub
+
+    ' A config with Windows line endings, its last line a one-character switch with no line end, loads as written.
+    <Fact>
+    Sub ACrLfConfigWithAOneCharacterSwitchLoadsAsWritten()
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllText(path, "[Profile Update Manager]" & vbCrLf & "TargetAutoDiscoverURL=https://autodiscover.example/x" & vbCrLf & "CachedModeSyncAgePreserveExisting=0")
+        Using f = Open(path)
+            Assert.Equal("https://autodiscover.example/x", Field(Of KryptonTextBox)(f, "_txtOL2016Autodiscover").Text)
+            Assert.False(Field(Of KryptonCheckBox)(f, "_chkPreserveExistingValueFirst").Checked)
+        End Using
     End Sub
 End Class
