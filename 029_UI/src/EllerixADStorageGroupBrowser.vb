@@ -159,164 +159,91 @@ Public Class EllerixADStorageGroupBrowser
                             If String.IsNullOrEmpty(exSrvInfo.ServerName) Then
                                 exSrvInfoNode.Text = exSrvInfo.LDAPPath & " (" & exSrvInfo.VersionInformation & ")"
                                 exSrvInfoNode.Tag = exSrvInfo
-
-                                Select Case TargetVersion
-
-                                    Case "2000"
-                                        If exSrvInfo.ServerIs2000() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            ' Servers that do not match the target version are
-                                            ' hidden and disabled, so they can be neither seen nor
-                                            ' expanded.
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2003"
-
-                                        If exSrvInfo.ServerIs2003() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2007"
-
-                                        If exSrvInfo.ServerIs2007() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2010"
-
-                                        If exSrvInfo.ServerIs2010() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2013", " 365"
-
-                                        If exSrvInfo.ServerIs2013() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2016"
-
-                                        If exSrvInfo.ServerIs2016() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2019"
-
-                                        If exSrvInfo.ServerIs2019() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                End Select
                             Else
                                 exSrvInfoNode.Text = String.Format("{0} ({1})", exSrvInfo.ServerName, exSrvInfo.VersionInformation)
                                 exSrvInfoNode.Tag = exSrvInfo
-
-                                Select Case TargetVersion
-
-                                    Case "2000"
-                                        If exSrvInfo.ServerIs2000() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2003"
-
-                                        If exSrvInfo.ServerIs2003() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2007"
-
-                                        If exSrvInfo.ServerIs2007() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-
-                                    Case "2010"
-
-                                        If exSrvInfo.ServerIs2010() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    ' A " 365" target accepts the same servers as 2013.
-                                    Case "2013", " 365"
-
-                                        If exSrvInfo.ServerIs2013() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-                                    Case "2016"
-
-                                        If exSrvInfo.ServerIs2016() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-
-                                    Case "2019"
-
-                                        If exSrvInfo.ServerIs2019() Then
-                                            exSrvInfoNode.Nodes.Add(DummyNode.Clone())
-                                        Else
-                                            exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
-                                            exSrvInfoNode.Enabled = False
-                                            exSrvInfoNode.Visible = False
-                                        End If
-
-
-                                End Select
-
                             End If
+
+                            Select Case TargetVersion
+
+                                Case "2000"
+                                    If exSrvInfo.ServerIs2000() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        ' Servers that do not match the target version are
+                                        ' hidden and disabled, so they can be neither seen nor
+                                        ' expanded.
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+                                Case "2003"
+
+                                    If exSrvInfo.ServerIs2003() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+                                Case "2007"
+
+                                    If exSrvInfo.ServerIs2007() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+
+                                Case "2010"
+
+                                    If exSrvInfo.ServerIs2010() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+                                ' A " 365" target accepts the same servers as 2013.
+                                Case "2013", " 365"
+
+                                    If exSrvInfo.ServerIs2013() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+                                Case "2016"
+
+                                    If exSrvInfo.ServerIs2016() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+
+                                Case "2019"
+
+                                    If exSrvInfo.ServerIs2019() Then
+                                        exSrvInfoNode.Nodes.Add(DummyNode.Clone())
+                                    Else
+                                        exSrvInfoNode.Override.NodeAppearance.AlphaLevel = 75
+                                        exSrvInfoNode.Enabled = False
+                                        exSrvInfoNode.Visible = False
+                                    End If
+
+
+                            End Select
+
                         End If
 
                     Next
