@@ -352,31 +352,31 @@ Public Class frmPasswordFileConfig
 
         If file.ShowDialog(Me) = DialogResult.OK Then
             For Each pfile In file.FileNames
-              Try
-                Dim input As New IO.BinaryReader(New IO.MemoryStream(IO.File.ReadAllBytes(pfile)))
-                Dim total As Integer = input.ReadInt32
-                For indx = 1 To total
-                    Dim smtp As String = New String(input.ReadChars(input.ReadInt32))
-                    Dim length As Integer = input.ReadInt32
-                    If length > 0 Then
-                        'No autoprofile data present
-                        If input.ReadInt32 = 987654321 Then
-                            input.BaseStream.Position += (length - 4)
-                        Else 'Extra data present
-                            input.BaseStream.Position -= 4
-                            Dim epass As String = New String(input.ReadChars(length))
-                            Dim original() As String = Decrypt(epass, "Ellerix•StoredPa$$word•File").Split(ChrW(13))
-                            AddCreds(smtp, original)
+                Try
+                    Dim input As New IO.BinaryReader(New IO.MemoryStream(IO.File.ReadAllBytes(pfile)))
+                    Dim total As Integer = input.ReadInt32
+                    For indx = 1 To total
+                        Dim smtp As String = New String(input.ReadChars(input.ReadInt32))
+                        Dim length As Integer = input.ReadInt32
+                        If length > 0 Then
+                            'No autoprofile data present
+                            If input.ReadInt32 = 987654321 Then
+                                input.BaseStream.Position += (length - 4)
+                            Else 'Extra data present
+                                input.BaseStream.Position -= 4
+                                Dim epass As String = New String(input.ReadChars(length))
+                                Dim original() As String = Decrypt(epass, "Ellerix•StoredPa$$word•File").Split(ChrW(13))
+                                AddCreds(smtp, original)
+                            End If
                         End If
+                    Next
+                Catch ex As Exception
+                    If My.Computer.Keyboard.ShiftKeyDown Then
+                        MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error Importing Data")
+                    Else
+                        MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error Importing Data")
                     End If
-                Next
-              Catch ex As Exception
-                If My.Computer.Keyboard.ShiftKeyDown Then
-                    MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error Importing Data")
-                Else
-                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error Importing Data")
-                End If
-              End Try
+                End Try
             Next
         End If
         file.Dispose()
