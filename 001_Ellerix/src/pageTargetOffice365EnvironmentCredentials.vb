@@ -49,33 +49,28 @@ Public Class pageTargetOffice365EnvironmentCredentials
             '  Connect to MSOnline
             Dim via As Proxies.Powershell.Return
             ' If a session already exists for this account, it is reused only when the page was
-            ' validated before. Otherwise it is closed: a successful close leaves the loop, and a
+            ' validated before. Otherwise it is closed: a successful close goes on to connect, and a
             ' failed close cancels the validation.
-            Do
-                '  ... check if already connected
-                via = _proxy.MSOLSessionExists(credsOffice365.Account)
-                If via.Code = HttpStatusCode.OK AndAlso CType(via.Value, Proxies.CoreType).Value = True Then
-                    ' Connection already exists, check if the page was already validated
-                    If PageValidated Then
-                        ' Page already validated, reuse the proxy
-                        PageData("TargetPowershellProxy") = _proxy
-                        ' Leaving here keeps e.Cancel False, so the page passes. Finally still
-                        ' restores the cursor and frees the page.
-                        Exit Sub
-                    Else
-                        ' Connection exists but the page is not validated, close the connection and retry
-                        via = _proxy.CloseMSOLPowershellSession(Me.credsOffice365.Account)
-                        If via.Code <> HttpStatusCode.OK Then
-                            Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, "The existing MSOnline session could not be closed.", "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
-                            e.Cancel = True
-                            Exit Sub
-                        End If
-                    End If
+            '  ... check if already connected
+            via = _proxy.MSOLSessionExists(credsOffice365.Account)
+            If via.Code = HttpStatusCode.OK AndAlso CType(via.Value, Proxies.CoreType).Value = True Then
+                ' Connection already exists, check if the page was already validated
+                If PageValidated Then
+                    ' Page already validated, reuse the proxy
+                    PageData("TargetPowershellProxy") = _proxy
+                    ' Leaving here keeps e.Cancel False, so the page passes. Finally still
+                    ' restores the cursor and frees the page.
+                    Exit Sub
                 Else
-                    ' No connection exists or connection was closed, create a new one
-                    Exit Do
+                    ' Connection exists but the page is not validated, close the connection
+                    via = _proxy.CloseMSOLPowershellSession(Me.credsOffice365.Account)
+                    If via.Code <> HttpStatusCode.OK Then
+                        Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, "The existing MSOnline session could not be closed.", "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                 End If
-            Loop While via.Code <> HttpStatusCode.OK
+            End If
 
             '  ... connect to MSOnline (make MSOL session)
             via = _proxy.ConnectToMSOLPowershell(credsOffice365.Account, credsOffice365.Password)
