@@ -14,9 +14,6 @@ Public Class pageSourceOnPremExchangeVersions
         ' Without this key the page does no setup and skips the base OnPageActivated.
         If PageData.ContainsKey("SourceExchangeVersions") = True Then
 
-            ' Reset here because the checkbox handler writes this key only when the box changes.
-            PageData("SourceSetupForPublicFolders") = False 'default
-
             Dim thdPageSetup As New Thread(AddressOf SetupPage)
 
             thdPageSetup.Name = "SetupPage"
