@@ -43,12 +43,6 @@ Public Module PowerShellExtensions
         ElseIf TypeOf obj.Value Is PSObject Then
             Return Not True = IsNullOrEmpty(obj.Value)
         Else
-            If TypeOf obj.Value Is Collection(Of PSObject) Then
-                With CType(obj.Value, Collection(Of PSObject))
-                    Return .Any(Function(__) Not True = __.IsNullOrEmpty)
-                End With
-            End If
-
             Return True
         End If
     End Function
