@@ -287,10 +287,7 @@ Namespace System.Collections.ObjectModel
 
         Public Function AddNode(key As TKey, value As TValue) As KeyedTreeNode(Of TKey, TValue)
             Dim node As New KeyedTreeNode(Of TKey, TValue)(key, value)
-            DetachChild(node.ID)
-            node._parent = Me
-            _children(node.ID) = node
-            _index.Add(node)
+            AddNode(node)
             Return node
         End Function
 
