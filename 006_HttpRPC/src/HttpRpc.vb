@@ -116,11 +116,9 @@ Public Class HttpRpc
                                                     End Function)
                     If expired.Count = 0 Then Continue For
 
-                    SyncLock _connectionTokens
-                        For Each expiredToken In expired.ToArray()
-                            callerGroup.Remove(expiredToken.Key)
-                        Next
-                    End SyncLock
+                    For Each expiredToken In expired.ToArray()
+                        callerGroup.Remove(expiredToken.Key)
+                    Next
                 Next
                 For Each emptyCallerGroup In _connectionTokens.
                     Where(Function(__) __.Value Is Nothing OrElse __.Value.Count = 0).ToArray()
