@@ -222,20 +222,17 @@ Public Class DataObject
         Dim obj
 
         Dim IsGenericDict As Boolean
+        Dim TargetDictType As Type
         SyncLock _genericDictKeyTypes
-            IsGenericDict = _genericDictKeyTypes.ContainsKey(TargetType)
+            IsGenericDict = _genericDictKeyTypes.TryGetValue(TargetType, TargetDictType)
         End SyncLock
         Dim isNonGenericDictType As Boolean
-        Dim TargetDictType As Type
 
         Dim isFixedTypeDictionary As Boolean
         Dim isArray As Boolean
         Dim isList As Boolean
 
         If IsGenericDict Then
-            SyncLock _genericDictKeyTypes
-                TargetDictType = _genericDictKeyTypes(TargetType)
-            End SyncLock
             isFixedTypeDictionary = True
         Else
             If TargetType.InheritsOrImplements(GetType(IDictionary)) AndAlso
