@@ -156,13 +156,13 @@ Public Class htmlLogger
                     data.Length = 0
                     data.Append(sr.ReadToEnd)
                 Loop
-                ' The marker's distance from the end is the UTF-8 byte count of the text from the
-                ' marker onward, which is the same text kept as the tail below.
-                _detailInsertPos = Text.Encoding.UTF8.GetByteCount(data.ToString.Substring(data.ToString.IndexOf("<!--\\\\-->")))
                 ' The tail is taken from the file itself, so later writes restore exactly what
                 ' followed the marker, including any script added through the constructor
                 ' arguments.
                 _detailInsertTail = data.ToString.Substring(data.ToString.IndexOf("<!--\\\\-->"))
+                ' The marker's distance from the end is the UTF-8 byte count of the tail, the text
+                ' from the marker onward.
+                _detailInsertPos = Text.Encoding.UTF8.GetByteCount(_detailInsertTail)
             End Using
         End Using
 
