@@ -500,10 +500,7 @@ Public Class AdBrowser
             End If
             RaiseEvent SelectionMade()
 
-        End If
-
-        ' A background fill rebuilds the entry in RunWorkerCompleted instead.
-        If oSelectedNodesCollection.Count <= 50 Then
+            ' A background fill rebuilds the entry in RunWorkerCompleted instead.
             Try
                 ' Rebuilt from whatever _SelectedObject holds after filling. Any failure is ignored
                 ' and the field keeps the entry closed above.
@@ -511,6 +508,7 @@ Public Class AdBrowser
             Catch ex As Exception
 
             End Try
+
         End If
 
     End Sub
