@@ -23,7 +23,8 @@ Public Class ctlPageTemplate
                                                          editorService.CloseDropDown()
                                                      End Sub
             listBox.Items.Add(GetType(NoPage))
-            For Each pageType As System.Type In CType(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)), System.ComponentModel.Design.IDesignerHost).GetType(CStr(provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost)).RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
+            Dim designerHost As Object = provider.GetService(GetType(System.ComponentModel.Design.IDesignerHost))
+            For Each pageType As System.Type In CType(designerHost, System.ComponentModel.Design.IDesignerHost).GetType(CStr(designerHost.RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
                 listBox.Items.Add(pageType)
             Next
             listBox.Width = 350

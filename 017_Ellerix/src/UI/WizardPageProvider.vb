@@ -90,7 +90,8 @@ Public Class WizardPageProvider
             ' when its direct base is named ctlPageTemplate, and the match is by name only, so
             ' deeper subclasses are left out. If the root class name does not resolve, GetType
             ' returns Nothing and .Assembly throws.
-            For Each t As Type In CType(provider.GetService(GetType(IDesignerHost)), IDesignerHost).GetType(CStr(provider.GetService(GetType(IDesignerHost)).RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
+            Dim designerHost As Object = provider.GetService(GetType(IDesignerHost))
+            For Each t As Type In CType(designerHost, IDesignerHost).GetType(CStr(designerHost.RootComponentClassName)).Assembly.GetTypes().Where(Function(__) __.BaseType IsNot Nothing AndAlso __.BaseType.Name.Equals("ctlPageTemplate"))
                 listBox.Items.Add(t)
 
             Next
