@@ -55,18 +55,18 @@ Friend Class ConnectionManager
       End If
 
       SyncLock _instances
-      If Not _instances.ContainsKey(dataSource) Then
-        Dim newItem = New ConnectionManager(connectionBuilder)
-        _instances(dataSource) = newItem
-      Else
-        ' A different password for the same data source disposes the existing manager, closing
-        ' connections on all threads, and replaces it.
-        If _instances(dataSource)._connBuilder.Password <> connectionBuilder.Password Then
-          _instances(dataSource).Dispose()
-          _instances(dataSource) = New ConnectionManager(connectionBuilder)
+        If Not _instances.ContainsKey(dataSource) Then
+          Dim newItem = New ConnectionManager(connectionBuilder)
+          _instances(dataSource) = newItem
+        Else
+          ' A different password for the same data source disposes the existing manager, closing
+          ' connections on all threads, and replaces it.
+          If _instances(dataSource)._connBuilder.Password <> connectionBuilder.Password Then
+            _instances(dataSource).Dispose()
+            _instances(dataSource) = New ConnectionManager(connectionBuilder)
+          End If
         End If
-      End If
-      Return _instances(dataSource)
+        Return _instances(dataSource)
       End SyncLock
     End Get
   End Property
