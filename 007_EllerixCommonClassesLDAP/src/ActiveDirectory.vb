@@ -85,58 +85,58 @@ Public Class ActiveDirectory
         ' The bitwise-AND matching rule selects DSA objects whose options attribute has bit 1
         ' set, which marks a global catalog.
         Try
-        Using src As DirectorySearcher = Common.CreateDirectorySearcher(False, configcontainer, SearchScope.Subtree, "(&(objectCategory=nTDSDSA)(options:1.2.840.113556.1.4.803:=1))", New String() {})
-            Using res As SearchResultCollection = src.FindAll()
+            Using src As DirectorySearcher = Common.CreateDirectorySearcher(False, configcontainer, SearchScope.Subtree, "(&(objectCategory=nTDSDSA)(options:1.2.840.113556.1.4.803:=1))", New String() {})
+                Using res As SearchResultCollection = src.FindAll()
 
-                For Each r As SearchResult In res
-                    Using rEntry As DirectoryEntry = r.GetDirectoryEntry
-                        Using EntryParent As DirectoryEntry = rEntry.Parent
-                            Dim serverRef As String = Common.GetStringProp(EntryParent, "serverReference", vbCr)
-                            'Skip any DSA objects under the SERVERS container that are in a different
-                            'domain.  This can occur in OpenLDAP environments as well as special cases
-                            'of a child domain in a different forest.
-                            If serverRef.IndexOf(domainDN, StringComparison.OrdinalIgnoreCase) <> serverRef.IndexOf("dc=", StringComparison.OrdinalIgnoreCase) Then
-                                Continue For
-                            End If
-                            Dim dnshostName As String = Common.GetStringProp(EntryParent, "dnsHostName", vbCr)
-                            Dim v As String = CType(rk.GetValue(dnshostName), String)
-                            If v Is Nothing OrElse Not v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
-                                ' Every GC host seen without a value gets an empty one, so the
-                                ' registry comes to list each host and a preferred mark can be
-                                ' entered later. Empty data never counts as preferred.
-                                If v Is Nothing Then rk.SetValue(dnshostName, "", RegistryValueKind.String)
-                                If OnlyUsePreferredDCs Then
+                    For Each r As SearchResult In res
+                        Using rEntry As DirectoryEntry = r.GetDirectoryEntry
+                            Using EntryParent As DirectoryEntry = rEntry.Parent
+                                Dim serverRef As String = Common.GetStringProp(EntryParent, "serverReference", vbCr)
+                                'Skip any DSA objects under the SERVERS container that are in a different
+                                'domain.  This can occur in OpenLDAP environments as well as special cases
+                                'of a child domain in a different forest.
+                                If serverRef.IndexOf(domainDN, StringComparison.OrdinalIgnoreCase) <> serverRef.IndexOf("dc=", StringComparison.OrdinalIgnoreCase) Then
                                     Continue For
                                 End If
-                                ' Matches DSAs whose path ends in the caller's site DN built
-                                ' above. ServerRelSitePath stays empty when sorting is off,
-                                ' but the test is then skipped.
-                                If SortSameSiteAtTopOfList AndAlso r.Path.EndsWith(ServerRelSitePath, StringComparison.OrdinalIgnoreCase) Then
-                                    If gcHash.ContainsKey("samesite:" & dnshostName) Then
-                                        ' The same host appearing twice in one group is raised
-                                        ' as a configuration error rather than merged.
+                                Dim dnshostName As String = Common.GetStringProp(EntryParent, "dnsHostName", vbCr)
+                                Dim v As String = CType(rk.GetValue(dnshostName), String)
+                                If v Is Nothing OrElse Not v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
+                                    ' Every GC host seen without a value gets an empty one, so the
+                                    ' registry comes to list each host and a preferred mark can be
+                                    ' entered later. Empty data never counts as preferred.
+                                    If v Is Nothing Then rk.SetValue(dnshostName, "", RegistryValueKind.String)
+                                    If OnlyUsePreferredDCs Then
+                                        Continue For
+                                    End If
+                                    ' Matches DSAs whose path ends in the caller's site DN built
+                                    ' above. ServerRelSitePath stays empty when sorting is off,
+                                    ' but the test is then skipped.
+                                    If SortSameSiteAtTopOfList AndAlso r.Path.EndsWith(ServerRelSitePath, StringComparison.OrdinalIgnoreCase) Then
+                                        If gcHash.ContainsKey("samesite:" & dnshostName) Then
+                                            ' The same host appearing twice in one group is raised
+                                            ' as a configuration error rather than merged.
+                                            Throw New DuplicateNameException("The dnsHostName '" & dnshostName & "' from '" & serverRef & "' already exists in the GC list being build.  This represents a configuration issue in the environment that must be addressed.")
+                                        End If
+                                        gcHash.Add("samesite:" & dnshostName, Common.CloneDirEntry(Entry, "GC://" & dnshostName, ""))
+                                    Else
+                                        If gcHash.ContainsKey("unordered:" & dnshostName) Then
+                                            Throw New DuplicateNameException("The dnsHostName '" & dnshostName & "' from '" & serverRef & "' already exists in the GC list being build.  This represents a configuration issue in the environment that must be addressed.")
+                                        End If
+                                        gcHash.Add("unordered:" & dnshostName, Common.CloneDirEntry(Entry, "GC://" & dnshostName, ""))
+                                    End If
+                                ElseIf v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
+                                    If gcHash.ContainsKey(v & ":" & dnshostName) Then
                                         Throw New DuplicateNameException("The dnsHostName '" & dnshostName & "' from '" & serverRef & "' already exists in the GC list being build.  This represents a configuration issue in the environment that must be addressed.")
                                     End If
-                                    gcHash.Add("samesite:" & dnshostName, Common.CloneDirEntry(Entry, "GC://" & dnshostName, ""))
-                                Else
-                                    If gcHash.ContainsKey("unordered:" & dnshostName) Then
-                                        Throw New DuplicateNameException("The dnsHostName '" & dnshostName & "' from '" & serverRef & "' already exists in the GC list being build.  This represents a configuration issue in the environment that must be addressed.")
-                                    End If
-                                    gcHash.Add("unordered:" & dnshostName, Common.CloneDirEntry(Entry, "GC://" & dnshostName, ""))
+                                    ' The whole registry data forms the key prefix, so differing
+                                    ' preferred values order the preferred hosts among themselves.
+                                    gcHash.Add(v & ":" & dnshostName, Common.CloneDirEntry(Entry, "GC://" & dnshostName, ""))
                                 End If
-                            ElseIf v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
-                                If gcHash.ContainsKey(v & ":" & dnshostName) Then
-                                    Throw New DuplicateNameException("The dnsHostName '" & dnshostName & "' from '" & serverRef & "' already exists in the GC list being build.  This represents a configuration issue in the environment that must be addressed.")
-                                End If
-                                ' The whole registry data forms the key prefix, so differing
-                                ' preferred values order the preferred hosts among themselves.
-                                gcHash.Add(v & ":" & dnshostName, Common.CloneDirEntry(Entry, "GC://" & dnshostName, ""))
-                            End If
+                            End Using
                         End Using
-                    End Using
-                Next
+                    Next
+                End Using
             End Using
-        End Using
         Finally
             rk.Close()
         End Try
@@ -402,41 +402,41 @@ Public Class ActiveDirectory
         Dim configcontainer As DirectoryEntry = Common.GetConfigContainer(Entry, "")
 
         Try
-        Using src As DirectorySearcher = Common.CreateDirectorySearcher(False, configcontainer, SearchScope.Subtree, "(&(objectCategory=nTDSDSA)(!objectClass=nTDSDSARO))", New String() {})
-            Using res As SearchResultCollection = src.FindAll()
+            Using src As DirectorySearcher = Common.CreateDirectorySearcher(False, configcontainer, SearchScope.Subtree, "(&(objectCategory=nTDSDSA)(!objectClass=nTDSDSARO))", New String() {})
+                Using res As SearchResultCollection = src.FindAll()
 
-                For Each r As SearchResult In res
-                    Using rEntry As DirectoryEntry = r.GetDirectoryEntry
-                        Using EntryParent As DirectoryEntry = rEntry.Parent
-                            Dim serverRef As String = Common.GetStringProp(EntryParent, "serverReference", vbCr)
-                            'Skip any DSA objects under the SERVERS container that are in a different
-                            'domain.  This can occur in OpenLDAP environments as well as special cases
-                            'of a child domain in a different forest.
-                            If serverRef.IndexOf(domainDN, StringComparison.OrdinalIgnoreCase) <> serverRef.IndexOf("dc=", StringComparison.OrdinalIgnoreCase) Then
-                                Continue For
-                            End If
-                            Dim dnshostName As String = Common.GetStringProp(EntryParent, "dnsHostName", vbCr)
-                            Dim v As String = CType(rk.GetValue(dnshostName), String)
-                            If v Is Nothing OrElse Not v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
-                                If v Is Nothing Then rk.SetValue(dnshostName, "", RegistryValueKind.String)
-                                If OnlyUsePreferredDCs Then
+                    For Each r As SearchResult In res
+                        Using rEntry As DirectoryEntry = r.GetDirectoryEntry
+                            Using EntryParent As DirectoryEntry = rEntry.Parent
+                                Dim serverRef As String = Common.GetStringProp(EntryParent, "serverReference", vbCr)
+                                'Skip any DSA objects under the SERVERS container that are in a different
+                                'domain.  This can occur in OpenLDAP environments as well as special cases
+                                'of a child domain in a different forest.
+                                If serverRef.IndexOf(domainDN, StringComparison.OrdinalIgnoreCase) <> serverRef.IndexOf("dc=", StringComparison.OrdinalIgnoreCase) Then
                                     Continue For
                                 End If
-                                If SortSameSiteToTopOfList AndAlso r.Path.EndsWith(ServerRelSitePath, StringComparison.OrdinalIgnoreCase) Then
-                                    dcHash.Add("samesite:" & dnshostName, Common.CloneDirEntry(Entry, EntryParent.Path, ""))
+                                Dim dnshostName As String = Common.GetStringProp(EntryParent, "dnsHostName", vbCr)
+                                Dim v As String = CType(rk.GetValue(dnshostName), String)
+                                If v Is Nothing OrElse Not v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
+                                    If v Is Nothing Then rk.SetValue(dnshostName, "", RegistryValueKind.String)
+                                    If OnlyUsePreferredDCs Then
+                                        Continue For
+                                    End If
+                                    If SortSameSiteToTopOfList AndAlso r.Path.EndsWith(ServerRelSitePath, StringComparison.OrdinalIgnoreCase) Then
+                                        dcHash.Add("samesite:" & dnshostName, Common.CloneDirEntry(Entry, EntryParent.Path, ""))
+                                    Else
+                                        dcHash.Add("unordered:" & dnshostName, Common.CloneDirEntry(Entry, EntryParent.Path, ""))
+                                    End If
                                 Else
-                                    dcHash.Add("unordered:" & dnshostName, Common.CloneDirEntry(Entry, EntryParent.Path, ""))
+                                    If v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
+                                        dcHash.Add(v & ":" & dnshostName, Common.CloneDirEntry(Entry, EntryParent.Path, ""))
+                                    End If
                                 End If
-                            Else
-                                If v.StartsWith("preferred", StringComparison.OrdinalIgnoreCase) Then
-                                    dcHash.Add(v & ":" & dnshostName, Common.CloneDirEntry(Entry, EntryParent.Path, ""))
-                                End If
-                            End If
+                            End Using
                         End Using
-                    End Using
-                Next
+                    Next
+                End Using
             End Using
-        End Using
         Finally
             rk.Close()
         End Try
