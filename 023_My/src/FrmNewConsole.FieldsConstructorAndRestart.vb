@@ -354,21 +354,17 @@ Partial Public Class FrmNewConsole
             ' LogDir is ByRef, so the caller's variable now holds the full path of the file being
             ' written.
             LogDir = Path.Combine(LogDir, fileName)
-            Dim writer As New StreamWriter(LogDir, False)
-            Try
-            ' Only String and Exception entries are written; log entries of any other type are
-            ' skipped.
-            For Each entry As Object In Selection.MigratedState.MigrationLogs
-                If TypeOf entry Is String Then
-                    writer.WriteLine(entry)
-                ElseIf TypeOf entry Is Exception Then
-                    writer.WriteLine(CType(entry, Exception).ToString())
-                End If
-            Next
-            Finally
-                writer.Close()
-            End Try
-            writer = Nothing
+            Using writer As New StreamWriter(LogDir, False)
+                ' Only String and Exception entries are written; log entries of any other type are
+                ' skipped.
+                For Each entry As Object In Selection.MigratedState.MigrationLogs
+                    If TypeOf entry Is String Then
+                        writer.WriteLine(entry)
+                    ElseIf TypeOf entry Is Exception Then
+                        writer.WriteLine(CType(entry, Exception).ToString())
+                    End If
+                Next
+            End Using
         Catch ex As Exception
             If EError IsNot Nothing AndAlso ex.Message IsNot Nothing Then
                 EError = ex.Message

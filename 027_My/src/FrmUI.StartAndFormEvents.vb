@@ -229,19 +229,15 @@ Partial Public Class FrmUI
                 Not Selection.MigratedState.MigrationLogs Is Nothing AndAlso _
                 Selection.MigratedState.MigrationLogs.Count <> 0 Then
 
-                Dim LogFile As New StreamWriter(FileNameOnly, True)
-                Try
-                For Each LogItem As Object In Selection.MigratedState.MigrationLogs
-                    If TypeOf LogItem Is String Then
-                        LogFile.WriteLine(LogItem)
-                    ElseIf TypeOf LogItem Is System.Exception Then
-                        LogFile.WriteLine(DirectCast(LogItem, System.Exception).ToString)
-                    End If
-                Next
-                Finally
-                    LogFile.Close()
-                End Try
-                LogFile = Nothing
+                Using LogFile As New StreamWriter(FileNameOnly, True)
+                    For Each LogItem As Object In Selection.MigratedState.MigrationLogs
+                        If TypeOf LogItem Is String Then
+                            LogFile.WriteLine(LogItem)
+                        ElseIf TypeOf LogItem Is System.Exception Then
+                            LogFile.WriteLine(DirectCast(LogItem, System.Exception).ToString)
+                        End If
+                    Next
+                End Using
             Else
                 Return False
             End If

@@ -311,15 +311,11 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
             If logs IsNot Nothing Then
                 If logs.Count <> 0 Then
                     Directory.CreateDirectory(Path.GetDirectoryName(FileName))
-                    Dim sw As New StreamWriter(FileName, True)
-                    Try
-                    For Each i As String In logs
-                        sw.WriteLine(i)
-                    Next
-                    Finally
-                        sw.Close()
-                    End Try
-                    sw = Nothing
+                    Using sw As New StreamWriter(FileName, True)
+                        For Each i As String In logs
+                            sw.WriteLine(i)
+                        Next
+                    End Using
                 Else
                     Return False
                 End If
