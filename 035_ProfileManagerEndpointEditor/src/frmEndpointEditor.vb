@@ -49,9 +49,6 @@ Public Class frmEndpointEditor
             Catch ex As Exception
                 MsgBox("Unable to open the file.  It may be in use, the configuration app " & vbNewLine & _
                        "is not running elevated, or your permissions to the file mail be insufficient.", MsgBoxStyle.OkCancel, "Open Failed!")
-
-                fileDialog.Dispose()
-                Return
             End Try
         End If
         ' Housekeeping
