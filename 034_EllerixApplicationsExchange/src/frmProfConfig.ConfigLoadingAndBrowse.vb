@@ -427,7 +427,6 @@ Partial Public Class frmProfConfig
         DoOSTSlider2013(configText)
         DoOSTSlider2016(configText)
         DoOSTSliderPreserveExisting(configText)
-        ' Must run last among these, because it reads chkOutlookRunningPage and can exit early.
         DoOutlookRunning(configText)
 
         DoOL2016AutoDiscover(configText)
