@@ -109,8 +109,8 @@ Public Class NetControl
 					End If
 
 					SyncLock _DataPoints
-					' This trims before adding, so with the default 300 the window stays at 300
-					' after the 301st ping.
+					' This trims before adding, so with the default 300 the window never exceeds 300.
+					' Only a successful ping adds a sample, so a failed ping on a full window leaves 299.
 					If _DataPoints.Index.Count >= _TotalPointsTotrack Then
 						_DataPoints.RemoveLast()
 					End If
