@@ -28,148 +28,148 @@ Partial Public Class FrmNewConsole
         BabySitter.Enabled = False
         Try
 
-        If ToolTip1.Active Then
-            ToolTip1.RemoveAll()
-            ToolTip1.Active = False
-        End If
-        ' UnlockAccount is retried on every tick while lockout is set. Failures are ignored so the
-        ' tick continues.
-        If Not lockout Is Nothing Then
-            Try
-                lockout.UnlockAccount()
-            Catch ex As Exception
+            If ToolTip1.Active Then
+                ToolTip1.RemoveAll()
+                ToolTip1.Active = False
+            End If
+            ' UnlockAccount is retried on every tick while lockout is set. Failures are ignored so the
+            ' tick continues.
+            If Not lockout Is Nothing Then
+                Try
+                    lockout.UnlockAccount()
+                Catch ex As Exception
 
-            End Try
-        End If
-
-
-        ' The memory manager runs only when EnableMemoryManager is True; the setting defaults to
-        ' False.
-        If HelperClass.ObtainAppSetting("EnableMemoryManager", HelperClass.AppSettingType.SystemEnv, "Control", False, "") = True Then
-
-            Try
-                'MemMgr -----------------------------------Do memory check on workers
-                If Not Workers Is Nothing Then
-                    For Each Worker As System.Diagnostics.Process In Workers
-                        ' Each worker has its own Try so an exited or inaccessible process does
-                        ' not stop checks on the rest.
-                        Try
-                            If Worker.HasExited = False Then
+                End Try
+            End If
 
 
-                                ' Each worker PID is checked at most once every 20 minutes. A PID
-                                ' seen for the first time is checked at once. Example: first seen
-                                ' at 10:00, checked, next check due at 10:20; ticks before 10:20
-                                ' skip it, and the check at 10:20 moves the due time to 10:40.
-                                Dim CheckThis As Boolean = False
-                                If WorkerMemHelper.ContainsKey(Worker.Id) Then
-                                    If DateTime.Now >= WorkerMemHelper(Worker.Id) Then
-                                        ' WorkingSet64 is in bytes, so _max is compared as a byte
-                                        ' count.
+            ' The memory manager runs only when EnableMemoryManager is True; the setting defaults to
+            ' False.
+            If HelperClass.ObtainAppSetting("EnableMemoryManager", HelperClass.AppSettingType.SystemEnv, "Control", False, "") = True Then
+
+                Try
+                    'MemMgr -----------------------------------Do memory check on workers
+                    If Not Workers Is Nothing Then
+                        For Each Worker As System.Diagnostics.Process In Workers
+                            ' Each worker has its own Try so an exited or inaccessible process does
+                            ' not stop checks on the rest.
+                            Try
+                                If Worker.HasExited = False Then
+
+
+                                    ' Each worker PID is checked at most once every 20 minutes. A PID
+                                    ' seen for the first time is checked at once. Example: first seen
+                                    ' at 10:00, checked, next check due at 10:20; ticks before 10:20
+                                    ' skip it, and the check at 10:20 moves the due time to 10:40.
+                                    Dim CheckThis As Boolean = False
+                                    If WorkerMemHelper.ContainsKey(Worker.Id) Then
+                                        If DateTime.Now >= WorkerMemHelper(Worker.Id) Then
+                                            ' WorkingSet64 is in bytes, so _max is compared as a byte
+                                            ' count.
+                                            If Worker.WorkingSet64 > _max Then
+                                                CheckThis = True
+                                            End If
+                                            WorkerMemHelper(Worker.Id) = DateTime.Now.AddMinutes(20)
+                                        End If
+                                    Else
                                         If Worker.WorkingSet64 > _max Then
                                             CheckThis = True
                                         End If
-                                        WorkerMemHelper(Worker.Id) = DateTime.Now.AddMinutes(20)
-                                    End If
-                                Else
-                                    If Worker.WorkingSet64 > _max Then
-                                        CheckThis = True
-                                    End If
-                                    WorkerMemHelper.Add(Worker.Id, DateTime.Now.AddMinutes(20))
+                                        WorkerMemHelper.Add(Worker.Id, DateTime.Now.AddMinutes(20))
 
-                                End If
+                                    End If
 
-                                If System.Environment.OSVersion.Platform = System.PlatformID.Win32NT Then
-                                    'MemMgr
-                                    If CheckThis Then
-                                        ' Passing -1 for both sizes asks Windows to trim the
-                                        ' process's working set as far as it can. A zero return
-                                        ' means failure, and the Win32 error code is appended to
-                                        ' MemMgr.txt next to the executable.
-                                        If SetProcessWorkingSetSize(Worker.Handle, -1, -1) = 0 Then
-                                            Dim err As Integer = System.Runtime.InteropServices.Marshal.GetLastWin32Error()
-                                            File.AppendAllText(My.Application.Info.DirectoryPath + "\MemMgr.txt", "Error on setprocessworkingset on PID:" + Worker.Id.ToString + " = " + err.ToString)
+                                    If System.Environment.OSVersion.Platform = System.PlatformID.Win32NT Then
+                                        'MemMgr
+                                        If CheckThis Then
+                                            ' Passing -1 for both sizes asks Windows to trim the
+                                            ' process's working set as far as it can. A zero return
+                                            ' means failure, and the Win32 error code is appended to
+                                            ' MemMgr.txt next to the executable.
+                                            If SetProcessWorkingSetSize(Worker.Handle, -1, -1) = 0 Then
+                                                Dim err As Integer = System.Runtime.InteropServices.Marshal.GetLastWin32Error()
+                                                File.AppendAllText(My.Application.Info.DirectoryPath + "\MemMgr.txt", "Error on setprocessworkingset on PID:" + Worker.Id.ToString + " = " + err.ToString)
+                                            End If
+
                                         End If
 
                                     End If
 
                                 End If
+                            Catch ex As Exception
 
-                            End If
-                        Catch ex As Exception
+                            End Try
+                        Next
 
-                        End Try
-                    Next
+                    End If
+                Catch ex As Exception
 
-                End If
-            Catch ex As Exception
-
-            End Try
-        End If
+                End Try
+            End If
 
 
-        ' Views are refreshed only when the dispatcher is neither scheduled nor running, so a
-        ' refresh does not compete with a dispatch cycle. The grid-timer flag is cleared only once
-        ' nothing is pending and no workers remain.
-        If DispatchTimer.Enabled = False Then
-            If BGWDispatcher.IsBusy = False Then
-                If DoRefeshFromGridTimer OrElse RefreshNeeded Then
-                    DataChanged = True
+            ' Views are refreshed only when the dispatcher is neither scheduled nor running, so a
+            ' refresh does not compete with a dispatch cycle. The grid-timer flag is cleared only once
+            ' nothing is pending and no workers remain.
+            If DispatchTimer.Enabled = False Then
+                If BGWDispatcher.IsBusy = False Then
+                    If DoRefeshFromGridTimer OrElse RefreshNeeded Then
+                        DataChanged = True
 
-                    DoUIViews(Refreshmode.ModeDefault, "", Nothing)
-                    If GetPendingCount() = 0 AndAlso Workers.Count = 0 Then
-                        DoRefeshFromGridTimer = False
+                        DoUIViews(Refreshmode.ModeDefault, "", Nothing)
+                        If GetPendingCount() = 0 AndAlso Workers.Count = 0 Then
+                            DoRefeshFromGridTimer = False
+                        End If
                     End If
                 End If
             End If
-        End If
 
-        If GetPendingCount() = 0 AndAlso Workers.Count = 0 AndAlso _DelegateProcessKickedOffOnce = False Then
-            'ok, we have just restored all the pending items, set flag to kick off the delegate rerun
-            _DelegateProcessKickedOffOnce = False
+            If GetPendingCount() = 0 AndAlso Workers.Count = 0 AndAlso _DelegateProcessKickedOffOnce = False Then
+                'ok, we have just restored all the pending items, set flag to kick off the delegate rerun
+                _DelegateProcessKickedOffOnce = False
 
-            ' FileInfo caches Exists from its first read, so Refresh is needed before each test.
-            ' The _conrun file is deleted only when nothing is pending, no workers run and
-            ' delegate processing has not been flagged. In every other case it is created empty if
-            ' absent.
-            _conrun.Refresh()
+                ' FileInfo caches Exists from its first read, so Refresh is needed before each test.
+                ' The _conrun file is deleted only when nothing is pending, no workers run and
+                ' delegate processing has not been flagged. In every other case it is created empty if
+                ' absent.
+                _conrun.Refresh()
 
-            If _conrun.Exists = True Then
-                _conrun.Delete()
-            End If
-        Else
-            _conrun.Refresh()
-            If _conrun.Exists = False Then
-                _conrun.Create().Close()
-            End If
-        End If
-
-
-        ' This is called on every tick; the method itself checks the pending and worker counts and
-        ' its once flag.
-        KickoffDelegateProcessor()
-
-        ' Stage two starts automatically at most once per console run. It needs background mode,
-        ' AutoStartStageTwo, an idle batch and a stopped dispatch timer. The selection is replaced
-        ' with exactly the StageOneComplete rows before DoStageTwo runs.
-        If _IsBackGround = True AndAlso StageTwoKickoffOnce = False Then
-
-            If _ConsoleSettings.HasProp("AutoStartStageTwo") AndAlso _ConsoleSettings.GetProp("AutoStartStageTwo") = True Then
-                If GetPendingCount() = 0 AndAlso Workers.Count = 0 AndAlso DispatchTimer.Enabled = False Then
-                    UltraGrid1.Selected.Rows.Clear()
-                    For Each row As UltraGridRow In UltraGrid1.Rows
-                        If row.Cells("gridstate").Value = GridState.StageOneComplete Then
-                            row.Selected = True
-                        End If
-                    Next
-                    DoStageTwo()
-                    StageTwoKickoffOnce = True
+                If _conrun.Exists = True Then
+                    _conrun.Delete()
+                End If
+            Else
+                _conrun.Refresh()
+                If _conrun.Exists = False Then
+                    _conrun.Create().Close()
                 End If
             End If
-        End If
+
+
+            ' This is called on every tick; the method itself checks the pending and worker counts and
+            ' its once flag.
+            KickoffDelegateProcessor()
+
+            ' Stage two starts automatically at most once per console run. It needs background mode,
+            ' AutoStartStageTwo, an idle batch and a stopped dispatch timer. The selection is replaced
+            ' with exactly the StageOneComplete rows before DoStageTwo runs.
+            If _IsBackGround = True AndAlso StageTwoKickoffOnce = False Then
+
+                If _ConsoleSettings.HasProp("AutoStartStageTwo") AndAlso _ConsoleSettings.GetProp("AutoStartStageTwo") = True Then
+                    If GetPendingCount() = 0 AndAlso Workers.Count = 0 AndAlso DispatchTimer.Enabled = False Then
+                        UltraGrid1.Selected.Rows.Clear()
+                        For Each row As UltraGridRow In UltraGrid1.Rows
+                            If row.Cells("gridstate").Value = GridState.StageOneComplete Then
+                                row.Selected = True
+                            End If
+                        Next
+                        DoStageTwo()
+                        StageTwoKickoffOnce = True
+                    End If
+                End If
+            End If
 
         Finally
-        BabySitter.Enabled = True
+            BabySitter.Enabled = True
         End Try
     End Sub
 
