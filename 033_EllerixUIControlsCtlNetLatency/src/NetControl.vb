@@ -109,21 +109,21 @@ Public Class NetControl
 					End If
 
 					SyncLock _DataPoints
-					' This trims before adding, so with the default 300 the window never exceeds 300.
-					' Only a successful ping adds a sample, so a failed ping on a full window leaves 299.
-					If _DataPoints.Index.Count >= _TotalPointsTotrack Then
-						_DataPoints.RemoveLast()
-					End If
+						' This trims before adding, so with the default 300 the window never exceeds 300.
+						' Only a successful ping adds a sample, so a failed ping on a full window leaves 299.
+						If _DataPoints.Index.Count >= _TotalPointsTotrack Then
+							_DataPoints.RemoveLast()
+						End If
 
-					If Ipm.Status = IPStatus.Success Then _DataPoints.Add(Date.Now.ToLocalTime.ToLongTimeString, Ipm.RoundtripTime)
-					' No average exists until 60 samples are held. After that _showAvg stays True.
-					If _DataPoints.Values.Count >= _TotalPointsToTrackForAverage Then
-						' Skip passes over the older samples, so once more than 60 are held
-						' this averages the newest 60 in the window. Assigning the Double result
-						' to a UInt64 rounds it, so 40.6 becomes 41.
-						avg = _DataPoints.Values.Skip(_DataPoints.Values.Count - _TotalPointsToTrackForAverage).Average
-						_showAvg = True
-					End If
+						If Ipm.Status = IPStatus.Success Then _DataPoints.Add(Date.Now.ToLocalTime.ToLongTimeString, Ipm.RoundtripTime)
+						' No average exists until 60 samples are held. After that _showAvg stays True.
+						If _DataPoints.Values.Count >= _TotalPointsToTrackForAverage Then
+							' Skip passes over the older samples, so once more than 60 are held
+							' this averages the newest 60 in the window. Assigning the Double result
+							' to a UInt64 rounds it, so 40.6 becomes 41.
+							avg = _DataPoints.Values.Skip(_DataPoints.Values.Count - _TotalPointsToTrackForAverage).Average
+							_showAvg = True
+						End If
 					End SyncLock
 
 					' A ping that throws skips this count and the report, but still sleeps below.
