@@ -9,7 +9,7 @@ Partial Public Class NetControl
 			If disposing Then
 				If components IsNot Nothing Then components.Dispose()
 				If _parentForm IsNot Nothing Then
-				  RemoveHandler _parentForm.FormClosing, AddressOf Handler_ParentFormClosing
+					RemoveHandler _parentForm.FormClosing, AddressOf Handler_ParentFormClosing
 				End If
 				_parentForm = Nothing
 			End If
