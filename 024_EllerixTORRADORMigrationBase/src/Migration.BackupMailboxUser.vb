@@ -396,9 +396,7 @@ Partial Public Class Migration
                 Dim allMailboxesAbDn As String = ""
                 Dim allRecipientsAbDn As String = ""
 
-                Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, "")
-                Using abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"})
-                Using abSearchResults As SearchResultCollection = abSearcher.FindAll()
+                Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, ""), abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"}), abSearchResults As SearchResultCollection = abSearcher.FindAll()
                     For Each abSearchResult As SearchResult In abSearchResults
                         Dim GuidStr As String = LDAPCommon.GetSRStringProp(abSearchResult, "cn", vbCr, False)
 
@@ -408,8 +406,6 @@ Partial Public Class Migration
                             allRecipientsAbDn = (LDAPCommon.GetSRStringProp(abSearchResult, "distinguishedName", vbCr, False))
                         End If
                     Next
-                End Using
-                End Using
                 End Using
                 Try
                     ' A container that was not found leaves an empty DN in the array. A failed
@@ -423,9 +419,7 @@ Partial Public Class Migration
                 Dim allUsersAbDn As String = ""
                 Dim globalAddressListAbDn As String = ""
 
-                Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, "")
-                Using abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"})
-                Using abSearchResults As SearchResultCollection = abSearcher.FindAll()
+                Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, ""), abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"}), abSearchResults As SearchResultCollection = abSearcher.FindAll()
                     For Each abSearchResult As SearchResult In abSearchResults
                         Dim abCommonName As String = LDAPCommon.GetSRStringProp(abSearchResult, "cn", vbCr, False)
 
@@ -435,8 +429,6 @@ Partial Public Class Migration
                             globalAddressListAbDn = (LDAPCommon.GetSRStringProp(abSearchResult, "distinguishedName", vbCr, False))
                         End If
                     Next
-                End Using
-                End Using
                 End Using
                 Try
                     LDAPCommon.SetProp(NewContact, "showInAddressBook", New String() {allUsersAbDn, globalAddressListAbDn}, True)
