@@ -136,20 +136,15 @@ Partial Public Class Migration
                 ' derived from distinguishedName by DNtoX500.
                 If _MigrationPackage.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.ActiveDirectory Then
                     ' The looked-up value is written back onto SourceRecipient, so later calls
-                    ' take the ElseIf branch and skip the lookup.
+                    ' find it set and skip the lookup.
                     Selection.SourceRecipient.LegacyExchangeDN = DNtoX500(GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "distinguishedName", True))
                 Else
                     Selection.SourceRecipient.LegacyExchangeDN = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, EnumAndConstant.Prop_LegacyExchangeDN, True)
                 End If
-                ' The prefix is added only when the value does not already start with "x500:" in
-                ' any case. "X500:/o=Org" is kept as it is, and "/o=Org" becomes "x500:/o=Org".
-                If Selection.SourceRecipient.LegacyExchangeDN <> String.Empty Then
-                    AdditionalAddresses.Add(IIf(Selection.SourceRecipient.LegacyExchangeDN.ToLower.StartsWith("x500:"), "", "x500:") & Selection.SourceRecipient.LegacyExchangeDN)
-                Else
-                    ErrorEvent(Selection, STR_TheSourceLegacyExchangeDNCouldNotBeSetAsAnX500Ad, New Exception(STR_LegacyExchangeDNNotFoundOnSourceMailbox), False)
-                End If
-
-            ElseIf Selection.SourceRecipient.LegacyExchangeDN <> String.Empty Then
+            End If
+            ' The prefix is added only when the value does not already start with "x500:" in
+            ' any case. "X500:/o=Org" is kept as it is, and "/o=Org" becomes "x500:/o=Org".
+            If Selection.SourceRecipient.LegacyExchangeDN <> String.Empty Then
                 AdditionalAddresses.Add(IIf(Selection.SourceRecipient.LegacyExchangeDN.ToLower.StartsWith("x500:"), "", "x500:") & Selection.SourceRecipient.LegacyExchangeDN)
             Else
                 ErrorEvent(Selection, STR_TheSourceLegacyExchangeDNCouldNotBeSetAsAnX500Ad, New Exception(STR_LegacyExchangeDNNotFoundOnSourceMailbox), False)
