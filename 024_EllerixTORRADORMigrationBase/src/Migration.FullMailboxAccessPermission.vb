@@ -64,7 +64,6 @@ RetrySetPermission:
 
 
             ElseIf _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010 Then
-                Dim UseSecondaryObject As Boolean = False
                 Dim theBackUPCity As Object = Nothing
                 'Copy the city prop value so we can restore it to the backup source user at the end of this process
                 'This prevents the migrated object from being hidden from the GAL by this process.
