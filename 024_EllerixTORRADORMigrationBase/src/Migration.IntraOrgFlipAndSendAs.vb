@@ -483,25 +483,15 @@ Partial Public Class Migration
     ''' credentials. Returns True when a user with the given objectGuid is found there.
     ''' </summary>
     Private Function DoesBackupCoExistenceObjectStillExistInSource(ByVal BackupObjectGuid As String) As Boolean
-        Dim LDAPServerConnectionObj As DirectoryEntry = Nothing
-
-        LDAPServerConnectionObj = New DirectoryEntry(("LDAP://" & _MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort.ToString), (_MigrationPackage.SourceEnvironment.DomainController.Domain & "\" & _MigrationPackage.SourceEnvironment.DomainController.UserName), _MigrationPackage.SourceEnvironment.DomainController.Password, (AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind))
-
-        Try
-            If Not LDAPServerConnectionObj Is Nothing Then
-                Using searcher As DirectorySearcher = Ellerix.CommonClasses.LDAP.Common.CreateDirectorySearcher(False, LDAPServerConnectionObj, System.DirectoryServices.SearchScope.Subtree, "", New String() {})
-                    searcher.PropertiesToLoad.Add("distinguishedName")
-                    ' objectGuid is binary, so the filter must use the escaped bytes; the dashed
-                    ' text form of the GUID would never match.
-                    searcher.Filter = String.Format("(&(ObjectCategory=user)(objectGuid={0}))", ConvertGuidToOctectString(BackupObjectGuid))
-                    If Not (searcher.FindOne Is Nothing) Then Return True Else Return False
-                End Using
-            Else
-                Return False
-            End If
-        Finally
-            If Not LDAPServerConnectionObj Is Nothing Then LDAPServerConnectionObj.Dispose()
-        End Try
+        Using LDAPServerConnectionObj As New DirectoryEntry(("LDAP://" & _MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort.ToString), (_MigrationPackage.SourceEnvironment.DomainController.Domain & "\" & _MigrationPackage.SourceEnvironment.DomainController.UserName), _MigrationPackage.SourceEnvironment.DomainController.Password, (AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind))
+            Using searcher As DirectorySearcher = Ellerix.CommonClasses.LDAP.Common.CreateDirectorySearcher(False, LDAPServerConnectionObj, System.DirectoryServices.SearchScope.Subtree, "", New String() {})
+                searcher.PropertiesToLoad.Add("distinguishedName")
+                ' objectGuid is binary, so the filter must use the escaped bytes; the dashed
+                ' text form of the GUID would never match.
+                searcher.Filter = String.Format("(&(ObjectCategory=user)(objectGuid={0}))", ConvertGuidToOctectString(BackupObjectGuid))
+                If Not (searcher.FindOne Is Nothing) Then Return True Else Return False
+            End Using
+        End Using
     End Function
 
     ''' <summary>
