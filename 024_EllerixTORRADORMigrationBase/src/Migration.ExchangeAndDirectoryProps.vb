@@ -427,7 +427,6 @@ Partial Public Class Migration
                         De.RefreshCache()
                     Catch ex1 As Exception
                         _Exceptions.Add(ex1)
-                        Return False
                     End Try
                     Return False
                 End Try
