@@ -419,7 +419,7 @@ Partial Public Class Migration : Implements IDisposable
             For i As Int32 = 0 To ClassCount
                 Dim SplitAddress() As String = SourceProxyAddresses(i).Split(":".ToCharArray, 2)
                 If SplitAddress.Length < 2 Then Continue For
-                If Char.IsUpper(SourceProxyAddresses(i).Chars(0)) AndAlso SourceProxyAddresses(i).Contains(":") Then
+                If Char.IsUpper(SourceProxyAddresses(i).Chars(0)) Then
                     Try
                         ' If one type has a second primary, the Add fails and is ignored, so the
                         ' first one is kept.
@@ -445,7 +445,7 @@ Partial Public Class Migration : Implements IDisposable
                 Dim SplitAddress() As String = TargetProxyAddresses(i).Split(":".ToCharArray, 2)
                 If SplitAddress.Length < 2 Then Continue For
 
-                If Char.IsUpper(TargetProxyAddresses(i).Chars(0)) AndAlso TargetProxyAddresses(i).Contains(":") Then
+                If Char.IsUpper(TargetProxyAddresses(i).Chars(0)) Then
                     If Not TargetPrimaryAddresses.ContainsKey(SplitAddress(0).ToLower) Then
                         TargetPrimaryAddresses.Add(SplitAddress(0).ToLower, SplitAddress(1))
                     End If
