@@ -265,31 +265,26 @@ Partial Public Class MailboxMigration
                                         If Not x Is Nothing AndAlso x.Length >= 4 Then
                                             FreeBusyMessageEntryID = x(3)
                                         End If
+                                    End If
 
-                                        If Not (FreeBusyMessageEntryID Is Nothing) AndAlso FreeBusyMessageEntryID.Length > 0 Then
-                                            Try
-                                                ' If the folder named in entry 3 cannot be opened, a
-                                                ' "Freebusy Data" folder under the non-IPM root is
-                                                ' opened or created instead.
-                                                FreeBusyFolder = targetStore.FolderFromID(FreeBusyMessageEntryID, Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
+                                    If Not (FreeBusyMessageEntryID Is Nothing) AndAlso FreeBusyMessageEntryID.Length > 0 Then
+                                        Try
+                                            ' If the folder named in entry 3 cannot be opened, a
+                                            ' "Freebusy Data" folder under the non-IPM root is
+                                            ' opened or created instead.
+                                            FreeBusyFolder = targetStore.FolderFromID(FreeBusyMessageEntryID, Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
 
-                                            Catch ex As Exception
+                                        Catch ex As Exception
 
-                                                Using TargetRoot As Folder = targetStore.GetNonIPMSubTreeFolder(Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
-                                                    FreeBusyFolder = TargetRoot.NewFolder("Freebusy Data", Flags.CreateFolderFlags.OpenIfExists Or Flags.CreateFolderFlags.Unicode, "IPF.Note", Nothing, False)
-
-                                                End Using
-
-                                            End Try
-                                        Else
                                             Using TargetRoot As Folder = targetStore.GetNonIPMSubTreeFolder(Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
                                                 FreeBusyFolder = TargetRoot.NewFolder("Freebusy Data", Flags.CreateFolderFlags.OpenIfExists Or Flags.CreateFolderFlags.Unicode, "IPF.Note", Nothing, False)
+
                                             End Using
-                                        End If
+
+                                        End Try
                                     Else
                                         Using TargetRoot As Folder = targetStore.GetNonIPMSubTreeFolder(Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
                                             FreeBusyFolder = TargetRoot.NewFolder("Freebusy Data", Flags.CreateFolderFlags.OpenIfExists Or Flags.CreateFolderFlags.Unicode, "IPF.Note", Nothing, False)
-
                                         End Using
                                     End If
 
