@@ -126,10 +126,9 @@ Public Class MigrationMetrics2
         ' The title is taken from the name before ".html" may be appended.
         sbHTML.Replace("{6}", IO.Path.GetFileNameWithoutExtension(Filename))
 
-        ' The extension check is case-sensitive, so "Report.HTM" becomes "Report.HTM.html".
-        If (Not String.IsNullOrEmpty(Filename)) AndAlso (Not Filename.EndsWith(".htm")) AndAlso (Not Filename.EndsWith(".html")) Then Filename &= ".html"
-
         If Not String.IsNullOrEmpty(Filename) Then
+            ' The extension check is case-sensitive, so "Report.HTM" becomes "Report.HTM.html".
+            If (Not Filename.EndsWith(".htm")) AndAlso (Not Filename.EndsWith(".html")) Then Filename &= ".html"
             IO.File.WriteAllText(Filename, sbHTML.ToString())
         End If
 
