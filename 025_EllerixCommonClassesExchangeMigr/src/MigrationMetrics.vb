@@ -68,8 +68,9 @@ Public Class MigrationMetrics
             Dim SummaryInfo As String = "Mailbox Details:\r\nSource Count Before Migration:\t{0}\r\nSource Count After Migration:\t{1}\r\nTarget Count Before Migration:\t{2}\r\nTarget Count After Migration:\t{3}\r\n\r\nFolder Details:\r\n".Replace("\t", vbTab).Replace("\r\n", vbCrLf)
             ' {0} becomes one tab per nesting level plus one, so the first numeric header sits
             ' above the first numeric column.
-            Dim Headers As String = "Folder Name{0}Source Count Before Copy\tSource Count After Copy\tItems Copied\tItems Filtered\tItems Previously Copied\tItems Not Found\tItems Failed\tTarget Count Before Copy\tTarget Count After Copy".Replace("\t", vbTab) & vbCrLf
-            If IncludeSizeMetrics Then Headers = Headers.Insert(Headers.Length - vbCrLf.Length, "\tSource KB Before Copy\tSource KB After Copy\tKB Copied\tTarget KB Before Copy\tTarget KB After Copy".Replace("\t", vbTab))
+            Dim Headers As String = "Folder Name{0}Source Count Before Copy\tSource Count After Copy\tItems Copied\tItems Filtered\tItems Previously Copied\tItems Not Found\tItems Failed\tTarget Count Before Copy\tTarget Count After Copy".Replace("\t", vbTab)
+            If IncludeSizeMetrics Then Headers &= "\tSource KB Before Copy\tSource KB After Copy\tKB Copied\tTarget KB Before Copy\tTarget KB After Copy".Replace("\t", vbTab)
+            Headers &= vbCrLf
             ' The 14-column format follows Totals indexes 0 to 13. The 9-column one drops the
             ' five size columns.
             Dim RowFormat As String = If(IncludeSizeMetrics, "{0}\t{1}\t{2}\t{3}\t{4}\t{5}\t{6}\t{7}\t{8}\t{9}\t{10}\t{11}\t{12}\t{13}".Replace("\t", vbTab), "{0}\t{1}\t{2}\t{3}\t{4}\t{5}\t{6}\t{7}\t{8}".Replace("\t", vbTab))
