@@ -21,19 +21,19 @@ Partial Public Class MailboxMigration
         Dim TargetSearchRoot As Folder = Me.targetStore.WellKnonwFolder(Store.WellKnownFolderTypes.SearchFolders, Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
 
         Using SourceSearchRoot
-        Using TargetSearchRoot
-            For Each SourceSearchFolder As Folder In SourceSearchRoot.Subfolders
-                ' Null entries in the subfolder list are skipped.
-                If SourceSearchFolder IsNot Nothing Then
-                    Using SourceSearchFolder
-                        Try
-                            Dim Criteria As SearchFolderCriteria = SourceSearchFolder.GetSearchCriteria()
-                            ' A recursive source search replaces SearchFlags with RecursiveSearch
-                            ' alone; the background flag is then added in either case.
-                            If (Criteria.SearchState And Flags.SearchStateFlags.Recursive) <> 0 Then
-                                Criteria.SearchFlags = Flags.SetSearchCriteriaFlags.RecursiveSearch
-                            End If
-                            Criteria.SearchFlags = Criteria.SearchFlags Or Flags.SetSearchCriteriaFlags.BackgroundSearch
+            Using TargetSearchRoot
+                For Each SourceSearchFolder As Folder In SourceSearchRoot.Subfolders
+                    ' Null entries in the subfolder list are skipped.
+                    If SourceSearchFolder IsNot Nothing Then
+                        Using SourceSearchFolder
+                            Try
+                                Dim Criteria As SearchFolderCriteria = SourceSearchFolder.GetSearchCriteria()
+                                ' A recursive source search replaces SearchFlags with RecursiveSearch
+                                ' alone; the background flag is then added in either case.
+                                If (Criteria.SearchState And Flags.SearchStateFlags.Recursive) <> 0 Then
+                                    Criteria.SearchFlags = Flags.SetSearchCriteriaFlags.RecursiveSearch
+                                End If
+                                Criteria.SearchFlags = Criteria.SearchFlags Or Flags.SetSearchCriteriaFlags.BackgroundSearch
 
                                 ' A search folder with no containers has no scope to remap and is
                                 ' not recreated.
@@ -60,13 +60,13 @@ Partial Public Class MailboxMigration
                                         End If
                                     End Using
                                 End If
-                        Catch ex As Exception
-                            Throw ex
-                        End Try
-                    End Using
-                End If
-            Next
-        End Using
+                            Catch ex As Exception
+                                Throw ex
+                            End Try
+                        End Using
+                    End If
+                Next
+            End Using
         End Using
     End Sub
 
@@ -170,28 +170,28 @@ Partial Public Class MailboxMigration
             ' is opened once per group.
             For Each FolderMessages As IGrouping(Of EntryID, Structs.NOTIFICATION) In Me.newMessageTrackingSink.Notifications.Where(Function(n) n.EventType = Flags.AdviseFlags.NewMail).GroupBy(Function(n) n.AsNewMail.ParentID)
                 Try
-                If SourceFolder Is Nothing OrElse SourceFolder.EntryID <> FolderMessages.Key Then
-                    If SourceFolder IsNot Nothing Then SourceFolder.Dispose()
-                    If TargetFolder IsNot Nothing Then TargetFolder.Dispose()
-                    SourceFolder = Nothing
-                    TargetFolder = Nothing
+                    If SourceFolder Is Nothing OrElse SourceFolder.EntryID <> FolderMessages.Key Then
+                        If SourceFolder IsNot Nothing Then SourceFolder.Dispose()
+                        If TargetFolder IsNot Nothing Then TargetFolder.Dispose()
+                        SourceFolder = Nothing
+                        TargetFolder = Nothing
 
-                    SourceFolder = Me.sourceStore.FolderFromID(FolderMessages.Key, Flags.StoreOpenEntryFlags.BestAccess)
-                    ' A new message in a folder missing from folderMap throws here. The
-                    ' group's Catch logs it and copying goes on with the next group.
-                    TargetFolder = Me.targetStore.FolderFromID(Me.folderMap(FolderMessages.Key), Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
-                End If
-
-                For Each NewMessage As Structs.NOTIFICATION In FolderMessages
-                    Try
-                    ' Only items whose verification result has a value are counted.
-                    If SourceFolder.CopyItemsWithVerification(New EntryID() {NewMessage.AsNewMail.EntryID}, TargetFolder, True).First.Value IsNot Nothing Then
-                        Metrics.Current.NewItemCopyCount += 1
+                        SourceFolder = Me.sourceStore.FolderFromID(FolderMessages.Key, Flags.StoreOpenEntryFlags.BestAccess)
+                        ' A new message in a folder missing from folderMap throws here. The
+                        ' group's Catch logs it and copying goes on with the next group.
+                        TargetFolder = Me.targetStore.FolderFromID(Me.folderMap(FolderMessages.Key), Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
                     End If
-                    Catch ex As Exception
-                        File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.DoNewMessageCopy{2}{3}{4}{5}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, ex.ToString, vbCrLf))
-                    End Try
-                Next
+
+                    For Each NewMessage As Structs.NOTIFICATION In FolderMessages
+                        Try
+                            ' Only items whose verification result has a value are counted.
+                            If SourceFolder.CopyItemsWithVerification(New EntryID() {NewMessage.AsNewMail.EntryID}, TargetFolder, True).First.Value IsNot Nothing Then
+                                Metrics.Current.NewItemCopyCount += 1
+                            End If
+                        Catch ex As Exception
+                            File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.DoNewMessageCopy{2}{3}{4}{5}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, ex.ToString, vbCrLf))
+                        End Try
+                    Next
                 Catch ex As Exception
                     File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.DoNewMessageCopy{2}{3}{4}{5}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, ex.ToString, vbCrLf))
                 End Try
