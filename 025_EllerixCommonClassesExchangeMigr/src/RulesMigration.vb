@@ -406,12 +406,12 @@ Public Module RulesMigration
         If OutOfOffice IsNot Nothing Then
             Using in_msg As Message = _srcMailboxStore.ItemFromID(OutOfOffice.ReplyID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                 If in_msg IsNot Nothing Then
-                Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
-                    ' The template ID on the copy is set to the action's ReplyTemplateID so the
-                    ' copied template carries the ID the rule's action names.
-                    out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice.ReplyTemplateID.ToByteArray
-                    out_msg.SaveChanges(False)
-                End Using
+                    Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
+                        ' The template ID on the copy is set to the action's ReplyTemplateID so the
+                        ' copied template carries the ID the rule's action names.
+                        out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice.ReplyTemplateID.ToByteArray
+                        out_msg.SaveChanges(False)
+                    End Using
                 End If
             End Using
         End If
@@ -431,10 +431,10 @@ Public Module RulesMigration
             If OutOfOffice2 IsNot Nothing Then
                 Using in_msg As Message = _srcMailboxStore.ItemFromID(OutOfOffice2.ReplyID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                     If in_msg IsNot Nothing Then
-                    Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
-                        out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice2.ReplyTemplateID.ToByteArray
-                        out_msg.SaveChanges(False)
-                    End Using
+                        Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
+                            out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice2.ReplyTemplateID.ToByteArray
+                            out_msg.SaveChanges(False)
+                        End Using
                     End If
                 End Using
             End If
