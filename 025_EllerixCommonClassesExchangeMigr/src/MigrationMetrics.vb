@@ -109,12 +109,12 @@ Public Class MigrationMetrics
                     If Not Buffer.ContainsKey(BufferKey.ToString) Then
                         Buffer.Add(BufferKey.ToString, New STlist() With {.Name = F.Name, .Indent = Depth})
                     End If
-                        ' Each STlist holds one slot per pass, at index pass number minus one.
-                        ' A folder first seen in pass 3 gets two Nothing slots, so its data
-                        ' lands at index 2.
-                        For i As Integer = Buffer(BufferKey.ToString).Count To PassCount - 1
-                            Buffer(BufferKey.ToString).Add(Nothing)
-                        Next
+                    ' Each STlist holds one slot per pass, at index pass number minus one.
+                    ' A folder first seen in pass 3 gets two Nothing slots, so its data
+                    ' lands at index 2.
+                    For i As Integer = Buffer(BufferKey.ToString).Count To PassCount - 1
+                        Buffer(BufferKey.ToString).Add(Nothing)
+                    Next
 
                     Dim STdata As New ST
                     ' Source and target are paired by position. The n-th source ID registered
