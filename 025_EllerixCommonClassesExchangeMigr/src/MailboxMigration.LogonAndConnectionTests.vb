@@ -377,84 +377,84 @@ Partial Public Class MailboxMigration
 
                 If Not String.IsNullOrEmpty(sysMbx) Then
                     Using tmpsysmbxde = Common.CloneDirEntry(homeMdb, sysMbx, "")
-                    Dim legDn As String = Common.GetStringProp(tmpsysmbxde, "legacyExchangeDN", vbCr)
-                    Dim mail As String = Common.GetStringProp(tmpsysmbxde, "mail", vbCr)
-                    Dim pid As Integer = Process.GetCurrentProcess.Id
-                    Mapi.NET.Utils.Utils.Initialize(True, False)
-                    Dim profName As String = String.Format("EllerixTestProfile-{0}-{1:X}", pid, Date.Now.Ticks)
-                    Try
+                        Dim legDn As String = Common.GetStringProp(tmpsysmbxde, "legacyExchangeDN", vbCr)
+                        Dim mail As String = Common.GetStringProp(tmpsysmbxde, "mail", vbCr)
+                        Dim pid As Integer = Process.GetCurrentProcess.Id
+                        Mapi.NET.Utils.Utils.Initialize(True, False)
+                        Dim profName As String = String.Format("EllerixTestProfile-{0}-{1:X}", pid, Date.Now.Ticks)
+                        Try
 
-                        If ProfileNames.Contains(profName, StringComparer.OrdinalIgnoreCase) Then DeleteProfile(profName)
-                        Dim prof As Profiles.Profile = Profiles.Profiles.CreateProfile(profName)
+                            If ProfileNames.Contains(profName, StringComparer.OrdinalIgnoreCase) Then DeleteProfile(profName)
+                            Dim prof As Profiles.Profile = Profiles.Profiles.CreateProfile(profName)
 
-                        If prof IsNot Nothing Then
-                            Dim exVersion As String = Common.GetStringProp(exServerContainer, "serialNumber", vbCr)
-                            ' Only version 14 proceeds; 6, 8 and 15.x throw NotSupportedException.
-                            If exVersion.Contains("ersion 6") OrElse exVersion.Contains("ersion 8") Then
-                                Throw New NotSupportedException("This version of the method is not for Exchange 2007 or earlier.  Use the MapiConnectionTest2007AndEarlier method.")
+                            If prof IsNot Nothing Then
+                                Dim exVersion As String = Common.GetStringProp(exServerContainer, "serialNumber", vbCr)
+                                ' Only version 14 proceeds; 6, 8 and 15.x throw NotSupportedException.
+                                If exVersion.Contains("ersion 6") OrElse exVersion.Contains("ersion 8") Then
+                                    Throw New NotSupportedException("This version of the method is not for Exchange 2007 or earlier.  Use the MapiConnectionTest2007AndEarlier method.")
 
-                            ElseIf exVersion.Contains("ersion 14") Then
-                                'New Exchange 2010 version
-                                prof.AddExchangeMailbox(CASHostname, ExchangeServerDN, legDn, Nothing, True, Nothing, True, False, True, "", mail)
-                                Try
-                                    '''The profile is set, so create a session and attempt logon
-                                    Dim testResult As Boolean = False
-                                    Using testses = prof.CreateSession()
-                                        Try
-                                            testses.LogonCredentials = InlineCreds
-                                            Dim logonresult = testses.Logon(MapiLogonFlags.DoNotNotify Or MapiLogonFlags.MultiValue Or MapiLogonFlags.DoNotShowDialog Or MapiLogonFlags.NewSession Or MapiLogonFlags.NoMail)
-                                            If logonresult.Success Then
-                                                '''logon was successful, perform a small set of tests to ensure the logon was adequate and then return success
-                                                Try
-                                                    Using teststore = testses.OpenDefaultStore(OpenMsgStoreFlags.Public Or OpenMsgStoreFlags.NoAdminAttachments Or OpenMsgStoreFlags.NoCatchup)
+                                ElseIf exVersion.Contains("ersion 14") Then
+                                    'New Exchange 2010 version
+                                    prof.AddExchangeMailbox(CASHostname, ExchangeServerDN, legDn, Nothing, True, Nothing, True, False, True, "", mail)
+                                    Try
+                                        '''The profile is set, so create a session and attempt logon
+                                        Dim testResult As Boolean = False
+                                        Using testses = prof.CreateSession()
+                                            Try
+                                                testses.LogonCredentials = InlineCreds
+                                                Dim logonresult = testses.Logon(MapiLogonFlags.DoNotNotify Or MapiLogonFlags.MultiValue Or MapiLogonFlags.DoNotShowDialog Or MapiLogonFlags.NewSession Or MapiLogonFlags.NoMail)
+                                                If logonresult.Success Then
+                                                    '''logon was successful, perform a small set of tests to ensure the logon was adequate and then return success
+                                                    Try
+                                                        Using teststore = testses.OpenDefaultStore(OpenMsgStoreFlags.Public Or OpenMsgStoreFlags.NoAdminAttachments Or OpenMsgStoreFlags.NoCatchup)
 
-                                                    End Using
-                                                    testResult = True
+                                                        End Using
+                                                        testResult = True
 
-                                                Catch ex As Exception
-                                                    testResult = False
-                                                Finally
-                                                    testses.Logoff(0)
+                                                    Catch ex As Exception
+                                                        testResult = False
+                                                    Finally
+                                                        testses.Logoff(0)
 
-                                                End Try
+                                                    End Try
 
-                                            End If
+                                                End If
 
-                                        Catch ex As Exception
-                                            If testses.LoggedOn Then testses.Logoff(0)
+                                            Catch ex As Exception
+                                                If testses.LoggedOn Then testses.Logoff(0)
 
-                                        End Try
+                                            End Try
 
-                                    End Using
-                                    ' Returned after the Using block ends, so the session is
-                                    ' disposed before the result leaves.
-                                    Return testResult
+                                        End Using
+                                        ' Returned after the Using block ends, so the session is
+                                        ' disposed before the result leaves.
+                                        Return testResult
 
-                                Catch ex As Exception
-                                    Throw ex
+                                    Catch ex As Exception
+                                        Throw ex
 
-                                End Try
+                                    End Try
 
-                            ElseIf exVersion.Contains("ersion 15.0") Then
-                                Throw New NotSupportedException("This version of the method is not for Exchange 2013.  Use MapiConnectionTestOutlookAnywhere to test Exchange 2013 connections")
+                                ElseIf exVersion.Contains("ersion 15.0") Then
+                                    Throw New NotSupportedException("This version of the method is not for Exchange 2013.  Use MapiConnectionTestOutlookAnywhere to test Exchange 2013 connections")
 
-                            ElseIf exVersion.Contains("ersion 15.1") Then
-                                Throw New NotSupportedException("This version of the method is not for Exchange 2016.  Use MapiConnectionTestOutlookAnywhere to test Exchange 2016 connections")
+                                ElseIf exVersion.Contains("ersion 15.1") Then
+                                    Throw New NotSupportedException("This version of the method is not for Exchange 2016.  Use MapiConnectionTestOutlookAnywhere to test Exchange 2016 connections")
 
-                            ElseIf exVersion.Contains("ersion 15.2") Then
-                                Throw New NotSupportedException("This version of the method is not for Exchange 2019.  Use MapiConnectionTestOutlookAnywhere to test Exchange 2019 connections")
+                                ElseIf exVersion.Contains("ersion 15.2") Then
+                                    Throw New NotSupportedException("This version of the method is not for Exchange 2019.  Use MapiConnectionTestOutlookAnywhere to test Exchange 2019 connections")
+
+                                End If
 
                             End If
 
-                        End If
+                        Finally
+                            ' Skipped while KeepTestProfile.log exists. Uninitialize still runs when a
+                            ' version check throws.
+                            If Not File.Exists(String.Format("{0}KeepTestProfile.log", AppDomain.CurrentDomain.BaseDirectory)) Then DeleteProfile(profName)
+                            Mapi.NET.Utils.Utils.Uninitialize(False)
 
-                    Finally
-                        ' Skipped while KeepTestProfile.log exists. Uninitialize still runs when a
-                        ' version check throws.
-                        If Not File.Exists(String.Format("{0}KeepTestProfile.log", AppDomain.CurrentDomain.BaseDirectory)) Then DeleteProfile(profName)
-                        Mapi.NET.Utils.Utils.Uninitialize(False)
-
-                    End Try
+                        End Try
 
                     End Using
 
@@ -518,22 +518,22 @@ Partial Public Class MailboxMigration
 
             If prof IsNot Nothing Then
                 Try
-                Dim mbxADXInfo As AutoDiscoverInfo = GetAutoDiscoverInfo(MailboxLegDN, _
-                                                                         "https://outlook.office365.com/autodiscover/autodiscover.xml", _
-                                                                         InlineCreds, _
-                                                                         True, _
-                                                                         "", _
-                                                                         False)
+                    Dim mbxADXInfo As AutoDiscoverInfo = GetAutoDiscoverInfo(MailboxLegDN, _
+                                                                             "https://outlook.office365.com/autodiscover/autodiscover.xml", _
+                                                                             InlineCreds, _
+                                                                             True, _
+                                                                             "", _
+                                                                             False)
 
-                prof.AddExchangeMailboxFromADXInfo(mbxADXInfo, _
-                                                   "outlook.office365.com", _
-                                                   "", _
-                                                   False, _
-                                                   "", _
-                                                   Nothing, _
-                                                   "", _
-                                                   Nothing, _
-                                                   InlineCreds)
+                    prof.AddExchangeMailboxFromADXInfo(mbxADXInfo, _
+                                                       "outlook.office365.com", _
+                                                       "", _
+                                                       False, _
+                                                       "", _
+                                                       Nothing, _
+                                                       "", _
+                                                       Nothing, _
+                                                       InlineCreds)
 
                     Using adminSession = prof.CreateSession
                         adminSession.LogonCredentials = InlineCreds
