@@ -250,16 +250,13 @@ Partial Public Class FormMigration
                 ' appends.
                 If IO.File.Exists(.FileName) Then IO.File.Delete(.FileName)
                 Using sw As StreamWriter = IO.File.CreateText(.FileName)
-                sw.WriteLine("DISPLAYNAME" & vbTab & "DISTINGUISHEDNAME")
-                Me.Cursor = Cursors.WaitCursor
-                For Each unmatched As UltraListViewItem In lstvUnmatchedRecipients.Items
-                    ' One row per item, as quoted DisplayName, a tab, then the quoted DN. The
-                    ' header line above is unquoted.
-                    sw.WriteLine(ControlChars.Quote & unmatched.Text & ControlChars.Quote & vbTab & ControlChars.Quote & unmatched.SubItems("DN").Value.ToString & ControlChars.Quote)
-                Next
-                sw.Flush()
-                sw.Close()
-                sw.Dispose()
+                    sw.WriteLine("DISPLAYNAME" & vbTab & "DISTINGUISHEDNAME")
+                    Me.Cursor = Cursors.WaitCursor
+                    For Each unmatched As UltraListViewItem In lstvUnmatchedRecipients.Items
+                        ' One row per item, as quoted DisplayName, a tab, then the quoted DN. The
+                        ' header line above is unquoted.
+                        sw.WriteLine(ControlChars.Quote & unmatched.Text & ControlChars.Quote & vbTab & ControlChars.Quote & unmatched.SubItems("DN").Value.ToString & ControlChars.Quote)
+                    Next
                 End Using
 
             End With
