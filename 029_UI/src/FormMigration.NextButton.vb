@@ -65,18 +65,16 @@ Partial Public Class FormMigration
                     'if it's not windows 2012 
                     If Environment.OSVersion.Version.Major <> 6 OrElse Environment.OSVersion.Version.Minor <> 2 Then  ' This catches Windows 2012 Server
                         Using sc As New ServiceController("SysMain")
-                        If sc.Status = ServiceControllerStatus.Stopped Then
-                            Dim result As MsgBoxResult = MsgBox("The Windows Superfetch service is stopped on this host. It's recommended that you enable this service as it can improve system performance during the migration. Would you like us to attempt to start it now?", MsgBoxStyle.YesNo, "Superfetch not running..")
-                            If result = MsgBoxResult.Yes Then
-                                Try
-                                    sc.Start()
-                                    sc.Close()
-                                    sc.Dispose()
-                                Catch ex As Exception
-                                    MsgBox("We were unable to start the service on this host. If could be disabled. Please see the error below and try to start the service yourself. Error: " & ex.Message.ToString, MsgBoxStyle.Critical, "Cant start service")
-                                End Try
+                            If sc.Status = ServiceControllerStatus.Stopped Then
+                                Dim result As MsgBoxResult = MsgBox("The Windows Superfetch service is stopped on this host. It's recommended that you enable this service as it can improve system performance during the migration. Would you like us to attempt to start it now?", MsgBoxStyle.YesNo, "Superfetch not running..")
+                                If result = MsgBoxResult.Yes Then
+                                    Try
+                                        sc.Start()
+                                    Catch ex As Exception
+                                        MsgBox("We were unable to start the service on this host. If could be disabled. Please see the error below and try to start the service yourself. Error: " & ex.Message.ToString, MsgBoxStyle.Critical, "Cant start service")
+                                    End Try
+                                End If
                             End If
-                        End If
                         End Using
                     End If
                     'look for more so that I can wrap it in try / catch for safety.
