@@ -460,21 +460,20 @@ Partial Public Class FormMigration
                     End If
                     Try
                         Using purgeDryRunForm2 As New FormProgressBar
-                        With purgeDryRunForm2
-                            .TargetEnvironment = migrationPack.TargetEnvironment
-                            .DryRunUsers = DryRunUsers
-                            .ActionToPerform = FormProgressBar.RequiredOperation.PurgeDryRunUser
-                            .SetDryRunState = migrationPack.IsDryRunMode
-                            .IsOffice365 = migrationPack.IsOffice365BasedTarget
-                            .Office365Helper = _Office365Helper
-                            .Office365Password = credsTargetOffice365.Password
-                            .Office365UserName = credsTargetOffice365.Account
-                            If .ShowDialog = Windows.Forms.DialogResult.OK Then
-                                .Close()
-                                .Dispose()
-                            End If
+                            With purgeDryRunForm2
+                                .TargetEnvironment = migrationPack.TargetEnvironment
+                                .DryRunUsers = DryRunUsers
+                                .ActionToPerform = FormProgressBar.RequiredOperation.PurgeDryRunUser
+                                .SetDryRunState = migrationPack.IsDryRunMode
+                                .IsOffice365 = migrationPack.IsOffice365BasedTarget
+                                .Office365Helper = _Office365Helper
+                                .Office365Password = credsTargetOffice365.Password
+                                .Office365UserName = credsTargetOffice365.Account
+                                If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                                    .Close()
+                                End If
 
-                        End With
+                            End With
                         End Using
                         'Now we are done, clean up the collection
                         DryRunUsers.Clear()
