@@ -196,8 +196,7 @@ Partial Public Class FormMigration
         lblO365TotalServiceAccounts.Text = String.Format(CStr(lblO365TotalServiceAccounts.Tag), migrationPack.TargetOffice365Info.ServiceAccounts.Count)
     End Sub
 
-    Private Function CreateOffice365MEUServiceAccounts(ByVal count As Integer, ByVal statusUpdate As [Delegate]) As EllerixOffice365ServiceAccount()
-        Dim rVal As New List(Of EllerixOffice365ServiceAccount)
+    Private Sub CreateOffice365MEUServiceAccounts(ByVal count As Integer, ByVal statusUpdate As [Delegate])
         Dim defaultDomain As String = GetInitialOffice365Domain()
         Dim pwSecure As New Security.SecureString
         ' The password reaches the remote session only as the SecureString variable $pw, never as
@@ -239,7 +238,7 @@ Partial Public Class FormMigration
                                                                                 True)
 
             ' Only an OK result reads back $newUser. A non-OK result that does not carry an
-            ' Exception adds nothing, so fewer than count accounts can be returned.
+            ' Exception adds nothing, so fewer than count accounts can be added.
             If lastRet.Code = Net.HttpStatusCode.OK Then
                 lastRet = Ellerix365Proxy.ProxyClient.GetVariable(Ellerix365Proxy.ExchSessionID,
                                                                    "newUser",
@@ -254,7 +253,6 @@ Partial Public Class FormMigration
                                                                             upn.Value,
                                                                             exid.Value,
                                                                             PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID)))
-                rVal.Add(newOffice13MEUSA)
                 migrationPack.TargetOffice365Info.ServiceAccounts.Add(newOffice13MEUSA)
 
             ElseIf lastRet.ValueType Is GetType(Exception) Then
@@ -268,8 +266,7 @@ Partial Public Class FormMigration
         ' be added to this list too.
         Ellerix365Proxy.ProxyClient.ClearVariables(Ellerix365Proxy.ExchSessionID,
                                                     New String() {"defDom", "uName", "lName", "pw", "CA1", "upnName", "upn", "newUser"})
-        Return rVal.ToArray
-    End Function
+    End Sub
 
     Private Function CreateOffice365ServiceAccount_JumpMailbox() As MsolUser
         ' UI calls go through Me.Invoke so this method can run off the UI thread.
