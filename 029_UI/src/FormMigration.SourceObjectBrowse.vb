@@ -137,15 +137,12 @@ Partial Public Class FormMigration
                                     .HomeServer = NZ(row.Item("msexchhomeservername"), GetType(System.String))
 
                                     ' GUID collection can be turned off by setting. The GUID
-                                    ' column is "objectGUID", which the legacy attribute set also
-                                    ' requests. The value must be a byte array, or the cast
-                                    ' throws and the pick fails.
+                                    ' column is "ObjectGUID" by default and "objectGUID" in the
+                                    ' legacy attribute set; the column lookup ignores case. The
+                                    ' value must be a byte array, or the cast throws and the pick
+                                    ' fails.
                                     If HelperClass.ObtainAppSetting("SkipSourceUserGuidCollection", HelperClass.AppSettingType.Control, "Control", False, "") = False Then
-                                        If HelperClass.ObtainAppSetting("UseLegacySourceBrowseMode", HelperClass.AppSettingType.Control, "Control", False, "") = True Then
-                                            .AdditionalProperties("GUID") = New System.Guid(CType(row.Item("objectGUID"), Byte())).ToString
-                                        Else
-                                            .AdditionalProperties("GUID") = New System.Guid(CType(row.Item("ObjectGUID"), Byte())).ToString
-                                        End If
+                                        .AdditionalProperties("GUID") = New System.Guid(CType(row.Item("ObjectGUID"), Byte())).ToString
                                     End If
                                     ' proxyaddresses may come back as an array or as a single
                                     ' string. Both forms become an ArrayList. Any other result
