@@ -150,8 +150,6 @@ Partial Public Class FormMigration
                 End If
             End If
 
-            uBrowsForRecipients.Dispose()
-
 
         Catch ex As Exception
             Me.lstvSourceSelectionsLV.EndUpdate()
