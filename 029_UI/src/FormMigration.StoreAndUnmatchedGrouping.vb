@@ -349,9 +349,7 @@ Partial Public Class FormMigration
                             End If
                         End With
                     End If
-                End If
-                If ms.Matched = False AndAlso grpColl.Count <> 0 Then
-                    item.Group = itemgroup
+                    If grpColl.Count <> 0 Then item.Group = itemgroup
                 End If
                 found = False
             End While
