@@ -262,8 +262,8 @@ Partial Public Class FormMigration
 
             _Office365Helper = New Office365Helper(UserName, Password, True)
             _Office365Helper.DoTenantCollection()
-            ' The flag is set as soon as tenant data is in. Any later failure in this method
-            ' clears it again in the Catch block.
+            ' Once tenant data is in, code 44 sets the flag on the UI thread. Any later failure in
+            ' this method clears it again, in the Catch block and in the 999 handler.
             bgw.ReportProgress(44)
             bgw.ReportProgress(2, "Scanning for Dry Run Users..")
             Me.FindOffice365DryRunUsers()

@@ -85,8 +85,8 @@ Partial Public Class FormMigration
                     ' Repopulate the listview
                     lstvSourceSelectionsLV.BeginUpdate()
                     lstvSourceSelectionsLV.Items.Clear()
-                    ' Items are taken before the system-mailbox details are filled in, but they
-                    ' are added to the list only after the loop succeeds for every selection.
+                    ' Items are taken before the system-mailbox details are filled in. They are
+                    ' added to the list after the loop, or by the Catch below if the rebuild fails.
                     itmx = migrationPack.MigrationSelections.GetListViewItems_SourceSelections()
                     For Each sourceEntry As MigrationSelection In migrationPack.MigrationSelections
                         ' Index 0 derives the system mailbox from the recipient's home-mdb

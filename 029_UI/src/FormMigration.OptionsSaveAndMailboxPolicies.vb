@@ -437,7 +437,7 @@ Partial Public Class FormMigration
         umPolicy.Text = "Select UM Policy"
         Try
             ' OK stores both the display value and the selection's tag. Cancel clears any earlier
-            ' choice, and Abort keeps it. Any exception from the dialog is discarded.
+            ' choice, and Abort keeps it. Any exception from the dialog is shown in a message box.
             Select Case umPolicy.ShowDialog
                 Case DialogResult.OK
                     txtUMMailBoxPolicy.Text = umPolicy.Selection.Value
