@@ -46,27 +46,25 @@ Partial Public Class FormMigrationLight
                     ' (Superfetch) service state.
                     If Environment.OSVersion.Version.Major <> 6 OrElse Environment.OSVersion.Version.Minor <> 2 Then ' then it is not 2012
                         Using scSuperFetch As New ServiceController("SysMain")
-                        ' Reading Status throws when the service does not exist; the outer empty
-                        ' Catch swallows that, so this check never blocks the wizard.
-                        If scSuperFetch.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
-                            Dim result As MsgBoxResult = MsgBox("The Windows Superfetch service is stopped on this host. It's recommended that you enable this service as it can improve system performance during the migration." &
-                                                                " Would you like us to attempt to start it now?", MsgBoxStyle.YesNo, "Superfetch not running..")
-                            If result = MsgBoxResult.Yes Then
-                                Try
-                                    ' Start only requests the start and does not wait for the
-                                    ' service to run. A failure is shown to the user but does not
-                                    ' stop the move to the next page.
-                                    scSuperFetch.Start()
-                                    scSuperFetch.Close()
-                                    scSuperFetch.Dispose()
-                                Catch ex As Exception
-                                    MsgBox("We were unable to start the service on this host. If could be disabled. Please see the error below and try to" &
-                                           " start the service yourself. Error: " & ex.Message.ToString, MsgBoxStyle.Critical, "Cant start service")
-                                End Try
+                            ' Reading Status throws when the service does not exist; the outer empty
+                            ' Catch swallows that, so this check never blocks the wizard.
+                            If scSuperFetch.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
+                                Dim result As MsgBoxResult = MsgBox("The Windows Superfetch service is stopped on this host. It's recommended that you enable this service as it can improve system performance during the migration." &
+                                                                    " Would you like us to attempt to start it now?", MsgBoxStyle.YesNo, "Superfetch not running..")
+                                If result = MsgBoxResult.Yes Then
+                                    Try
+                                        ' Start only requests the start and does not wait for the
+                                        ' service to run. A failure is shown to the user but does not
+                                        ' stop the move to the next page.
+                                        scSuperFetch.Start()
+                                    Catch ex As Exception
+                                        MsgBox("We were unable to start the service on this host. If could be disabled. Please see the error below and try to" &
+                                               " start the service yourself. Error: " & ex.Message.ToString, MsgBoxStyle.Critical, "Cant start service")
+                                    End Try
+
+                                End If
 
                             End If
-
-                        End If
                         End Using
                     End If
 
