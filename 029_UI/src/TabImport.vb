@@ -130,11 +130,7 @@ Public Class TabImport
 
                         End Try
                     End If
-                    Try
-                        Line = sR.ReadLine()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    Line = sR.ReadLine()
                 Loop
             Else
                 Return Nothing
