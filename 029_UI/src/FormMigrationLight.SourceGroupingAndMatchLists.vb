@@ -35,7 +35,6 @@ Partial Public Class FormMigrationLight
 
 
         Dim SelectedGroup As String = String.Empty
-        Dim GroupManager As String = String.Empty
 
         'filter str 
         '-----------------------------
