@@ -52,32 +52,26 @@ Partial Public Class FormMigrationLight
             If x Is Nothing Then
                 x = New List(Of MsolUser)
             End If
-            ' The mailbox is created when the search returned no candidates, or when candidates
-            ' exist but none matches exactly.
-            If x.Count = 0 Then
-                bgw.ReportProgress(2, "Creating Ellerix 'jump' mailbox.")
-                JumpMbx = CreateOffice365ServiceAccount_JumpMailbox()
-            Else
-                For Each p As MsolUser In x
-                    If p.DisplayName = EnumAndConstant.Office365JumpMailboxDisplayName Then
-                        JumpMbx = p
-                        ' An existing jump mailbox gets the same calculated password and settings
-                        ' a newly created one receives, so both paths leave it in the same state.
-                        Ellerix365Proxy.SetMsolUserPassword(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, p.ID, PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID)), False)
-                        Dim rr As New Dictionary(Of String, Object)
-                        rr.Add("PasswordPolicies", "DisablePasswordExpiration")
-                        rr.Add("AccountEnabled:$true", Nothing)
-                        Ellerix365Proxy.SetMsolUser(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, p.UserPrincipalName, rr, True)
-                        Exit For
-                    End If
-
-                Next
-
-                If JumpMbx Is Nothing Then
-                    bgw.ReportProgress(2, "Creating Ellerix 'jump' mailbox.")
-                    JumpMbx = CreateOffice365ServiceAccount_JumpMailbox()
+            For Each p As MsolUser In x
+                If p.DisplayName = EnumAndConstant.Office365JumpMailboxDisplayName Then
+                    JumpMbx = p
+                    ' An existing jump mailbox gets the same calculated password and settings
+                    ' a newly created one receives, so both paths leave it in the same state.
+                    Ellerix365Proxy.SetMsolUserPassword(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, p.ID, PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID)), False)
+                    Dim rr As New Dictionary(Of String, Object)
+                    rr.Add("PasswordPolicies", "DisablePasswordExpiration")
+                    rr.Add("AccountEnabled:$true", Nothing)
+                    Ellerix365Proxy.SetMsolUser(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, p.UserPrincipalName, rr, True)
+                    Exit For
                 End If
 
+            Next
+
+            ' The mailbox is created when the search returned no candidates, or when candidates
+            ' exist but none matches exactly.
+            If JumpMbx Is Nothing Then
+                bgw.ReportProgress(2, "Creating Ellerix 'jump' mailbox.")
+                JumpMbx = CreateOffice365ServiceAccount_JumpMailbox()
             End If
             bgw.ReportProgress(40, JumpMbx)
 
