@@ -315,7 +315,6 @@ Partial Public Class FormMigrationLight
             If frmProgress.ShowDialog() = DialogResult.OK Then
                 frmProgress.DontPromptClose = True
                 frmProgress.Close()
-                frmProgress.Dispose()
                 Me.Refresh()
             End If
             frmProgress.Dispose()

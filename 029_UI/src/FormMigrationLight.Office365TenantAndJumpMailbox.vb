@@ -267,7 +267,6 @@ Partial Public Class FormMigrationLight
 
                             If ProgressBarToShow.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                                 ProgressBarToShow.Close()
-                                ProgressBarToShow.Dispose()
                             End If
                         End Using
                         ' The list is dropped whatever the progress form returned, so the prompt
