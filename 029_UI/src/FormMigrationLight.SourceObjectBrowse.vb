@@ -427,19 +427,15 @@ Partial Public Class FormMigrationLight
                                         .DN = NZ(row("distinguishedname"), GetType(String))
                                         .HomeServer = NZ(row("msexchhomeservername"), GetType(String))
                                         If ObtainAppSetting("SkipSourceUserGuidCollection", AppSettingType.Control, "Control", False, "") = False Then
-                                            ' The GUID is read from the "objectGUID" column, which
-                                            ' the legacy attribute set also requests. A value
+                                            ' The GUID is read from the "objectGUID" column. Both
+                                            ' attribute sets request it (the default one as
+                                            ' "ObjectGUID"), and the row lookup ignores case. A value
                                             ' that is not a 16-byte array makes the Guid
                                             ' constructor throw, and the row fails. When
                                             ' SkipSourceUserGuidCollection is set, no GUID
                                             ' property is written at all.
-                                            If ObtainAppSetting("UseLegacySourceBrowseMode", AppSettingType.Control, "Control", False, "") = True Then
-                                                Dim tmpguid As New Guid(CType(row("objectGUID"), Byte()))
-                                                .AdditionalProperties.Item("GUID") = CType(tmpguid.ToString, Object)
-                                            Else
-                                                Dim tmpguid As New Guid(CType(row("ObjectGUID"), Byte()))
-                                                .AdditionalProperties.Item("GUID") = CType(tmpguid.ToString, Object)
-                                            End If
+                                            Dim tmpguid As New Guid(CType(row("objectGUID"), Byte()))
+                                            .AdditionalProperties.Item("GUID") = CType(tmpguid.ToString, Object)
                                         End If
 
                                         Dim tmpobj = NZ(row("proxyaddresses"), GetType(Array))
