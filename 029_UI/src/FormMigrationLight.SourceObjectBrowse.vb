@@ -148,15 +148,6 @@ Partial Public Class FormMigrationLight
 
                 UpdateSelectedMBLabel(lvItems)
 
-                ' A nonzero count converts to True.
-                If lstvSourceSelectionsLV.Items.Count Then
-                    btnNext.Enabled = True
-                    butReportSourceObjects.Enabled = True
-                Else
-                    btnNext.Enabled = False
-                    butReportSourceObjects.Enabled = False
-                End If
-
                 Dim selectedCount As Integer = lstvSourceSelectionsLV.Items.Count
                 lblRecipisSelectedforMig.Text = String.Format(EnumAndConstant.RecipientSelectedForMigration, selectedCount)
 
@@ -171,9 +162,8 @@ Partial Public Class FormMigrationLight
 
                 End Try
             Finally
-                ' Finally runs after the count check above. It enables Next and the report
-                ' button only when the list has items, and it also runs when the browse added
-                ' nothing.
+                ' Finally enables Next and the report button only when the list has items, and
+                ' it also runs when the browse added nothing.
                 lstvSourceSelectionsLV.EndUpdate()
                 lblSourceSelections.Hide()
                 pbarSourceSelections.Hide()
@@ -579,14 +569,6 @@ Partial Public Class FormMigrationLight
 
 
                         UpdateSelectedMBLabel(lvItems)
-
-                        If lstvSourceSelectionsLV.Items.Count Then
-                            btnNext.Enabled = True
-                            butReportSourceObjects.Enabled = True
-                        Else
-                            btnNext.Enabled = False
-                            butReportSourceObjects.Enabled = False
-                        End If
 
                         Dim selectedCount As Integer = lstvSourceSelectionsLV.Items.Count
                         lblRecipisSelectedforMig.Text = String.Format(EnumAndConstant.RecipientSelectedForMigration, selectedCount)
