@@ -366,9 +366,9 @@ Partial Public Class FormMigrationLight
                             End Select
                         End With
                     End If
-                End If
-                If myGroups.Count <> 0 AndAlso Not CurrentSelection.Matched Then
-                    LI.Group = CurrentGroup
+                    If myGroups.Count <> 0 Then
+                        LI.Group = CurrentGroup
+                    End If
                 End If
                 found = False
             Next
