@@ -173,13 +173,12 @@ Partial Public Class FormMigrationLight
             ' masterCopyofMP points into the batch folder only when MakeDir is True. The per-user
             ' loop reloads the package from this path.
             masterCopyofMP = directoryForBatch & "\Master.dat"
-            MP.SaveToFile(masterCopyofMP)
         Else
             ' An existing folder keeps its Master.dat, so the package is saved to a temporary copy,
             ' deleted when the per-user step ends.
             masterCopyofMP = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
-            MP.SaveToFile(masterCopyofMP)
         End If
+        MP.SaveToFile(masterCopyofMP)
 
         Dim scriptFile = ScriptPickerControl.PersistedStorageFileLocation
         ' Make sure the file exists
