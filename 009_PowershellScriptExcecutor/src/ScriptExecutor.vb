@@ -77,29 +77,25 @@ Public Class ScriptExecutor
 
 
         If File.Exists(sourcefile) Then
-            Try
-                Using sr As New IO.BinaryReader(New FileStream(sourcefile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-                    Dim PackageIdentifier As String = sr.ReadString
-                    ScriptPackageIdentifier = PackageIdentifier
+            Using sr As New IO.BinaryReader(New FileStream(sourcefile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                Dim PackageIdentifier As String = sr.ReadString
+                ScriptPackageIdentifier = PackageIdentifier
 
-                    Dim Count As Integer = sr.ReadInt32
+                Dim Count As Integer = sr.ReadInt32
 
-                    For i = 0 To Count - 1
-                        Try
-                            Dim bytes = CType(sr.ReadBytes(sr.ReadInt32), Byte())
-                            Dim enc As New Encryption.Symmetric(Encryption.Symmetric.Provider.TripleDES, True)
-                            Dim decrypted As Encryption.Data = enc.Decrypt(New Encryption.Data(bytes), _
-                                                                           New Encryption.Data(New Guid("00000000-0000-0000-0000-000000000000").ToByteArray))
-                            Dim scre As ScriptEvent = ScriptEvent.FromBytes(decrypted.Bytes)
-                            RET(scre.EventID) = scre
-                        Catch ex As Exception
-                            Throw New InvalidDataException("Script entry " & i & " in " & sourcefile & " could not be loaded.", ex)
-                        End Try
-                    Next
-                End Using
-            Catch ex As Exception
-                Throw
-            End Try
+                For i = 0 To Count - 1
+                    Try
+                        Dim bytes = CType(sr.ReadBytes(sr.ReadInt32), Byte())
+                        Dim enc As New Encryption.Symmetric(Encryption.Symmetric.Provider.TripleDES, True)
+                        Dim decrypted As Encryption.Data = enc.Decrypt(New Encryption.Data(bytes), _
+                                                                       New Encryption.Data(New Guid("00000000-0000-0000-0000-000000000000").ToByteArray))
+                        Dim scre As ScriptEvent = ScriptEvent.FromBytes(decrypted.Bytes)
+                        RET(scre.EventID) = scre
+                    Catch ex As Exception
+                        Throw New InvalidDataException("Script entry " & i & " in " & sourcefile & " could not be loaded.", ex)
+                    End Try
+                Next
+            End Using
         End If
 
         Return RET

@@ -696,11 +696,7 @@ Public Class ConfigSettingsManager
         If PropertyName.IndexOf("+") >= 0 Then
             'This is a special case and this property name was setup manually
             'Loading of value must be handled by the control (See ListBox Control as an example)
-            Try
-                RaiseEvent LoadingCustomValue(Ctrl, PropertyName, Value)
-            Catch ex As Exception
-                Throw
-            End Try
+            RaiseEvent LoadingCustomValue(Ctrl, PropertyName, Value)
         ElseIf PropertyName.IndexOf(".") >= 0 Then
             'Loading of value MAY be able to be handled with recursive call to itself
             Dim AfterSplit As String = PropertyName.Split((".").ToCharArray, 2)(1)
