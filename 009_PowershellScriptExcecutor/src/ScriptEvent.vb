@@ -284,19 +284,19 @@ Public Class ScriptEvent
     End Class
 
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Dim roth As New ScriptEvent
+        Dim copy As New ScriptEvent
         For Each var In AppVariables
-            roth.AppVariables.Add(CType(var.Clone, ScriptVariable))
+            copy.AppVariables.Add(CType(var.Clone, ScriptVariable))
         Next
-        roth.EventDescription = EventDescription
-        roth.EventEnabled = EventEnabled
-        roth.EventName = EventName
-        roth.EventScript = EventScript
-        roth.EventTrigger = EventTrigger
-        roth.EventID = EventID
-        roth.Executor = Executor
-        roth.MinimumScriptLevel = MinimumScriptLevel
-        Return roth
+        copy.EventDescription = EventDescription
+        copy.EventEnabled = EventEnabled
+        copy.EventName = EventName
+        copy.EventScript = EventScript
+        copy.EventTrigger = EventTrigger
+        copy.EventID = EventID
+        copy.Executor = Executor
+        copy.MinimumScriptLevel = MinimumScriptLevel
+        Return copy
     End Function
 
     ''' <summary>
@@ -334,21 +334,21 @@ Public Class ScriptEvent
     ''' Loads this ScriptEvent component from a byte array.  This component should have <i>previously</i> been serialized using the <see cref="ToBytes()" /> function.
     ''' </summary>
     Public Shared Function FromBytes(ByVal bytes As Byte()) As ScriptEvent
-        Dim roth As New ScriptEvent
+        Dim loaded As New ScriptEvent
         Dim sr = New BinaryReader(New MemoryStream(bytes))
-        roth.EventID = sr.ReadString()
-        roth.EventName = sr.ReadString
-        roth.EventDescription = sr.ReadString
+        loaded.EventID = sr.ReadString()
+        loaded.EventName = sr.ReadString
+        loaded.EventDescription = sr.ReadString
         Select Case sr.ReadString()
             Case "True"
-                roth.EventEnabled = True
+                loaded.EventEnabled = True
             Case "False"
-                roth.EventEnabled = False
+                loaded.EventEnabled = False
         End Select
         Try
             Dim etstring = sr.ReadString
             If Not String.IsNullOrEmpty(etstring) Then
-                roth.EventTrigger = [Enum].Parse(GetType(EventTriggerType), etstring)
+                loaded.EventTrigger = [Enum].Parse(GetType(EventTriggerType), etstring)
             End If
         Catch ex As Exception
             Dim mex = ex
@@ -356,12 +356,12 @@ Public Class ScriptEvent
         Try
             Dim etstring = sr.ReadString
             If Not String.IsNullOrEmpty(etstring) Then
-                roth.MinimumScriptLevel = [Enum].Parse(GetType(ScriptingLevels), etstring)
+                loaded.MinimumScriptLevel = [Enum].Parse(GetType(ScriptingLevels), etstring)
             End If
         Catch ex As Exception
             Dim mex = ex
         End Try
-        roth.EventScript = sr.ReadString
+        loaded.EventScript = sr.ReadString
         Dim varCount = sr.ReadInt32
         For i = 1 To varCount
             Dim varname = sr.ReadString
@@ -372,9 +372,9 @@ Public Class ScriptEvent
                 expandedVar.VariableType = avarTypeName
             End If
             expandedVar.AccessLevel = sr.ReadInt32
-            roth.AppVariables.Add(expandedVar)
+            loaded.AppVariables.Add(expandedVar)
         Next
-        Return roth
+        Return loaded
     End Function
 
 End Class
