@@ -346,17 +346,17 @@ Public Class ScriptEvent
                 loaded.EventEnabled = False
         End Select
         Try
-            Dim etstring = sr.ReadString
-            If Not String.IsNullOrEmpty(etstring) Then
-                loaded.EventTrigger = [Enum].Parse(GetType(EventTriggerType), etstring)
+            Dim triggerText = sr.ReadString
+            If Not String.IsNullOrEmpty(triggerText) Then
+                loaded.EventTrigger = [Enum].Parse(GetType(EventTriggerType), triggerText)
             End If
         Catch ex As Exception
             Dim mex = ex
         End Try
         Try
-            Dim etstring = sr.ReadString
-            If Not String.IsNullOrEmpty(etstring) Then
-                loaded.MinimumScriptLevel = [Enum].Parse(GetType(ScriptingLevels), etstring)
+            Dim levelText = sr.ReadString
+            If Not String.IsNullOrEmpty(levelText) Then
+                loaded.MinimumScriptLevel = [Enum].Parse(GetType(ScriptingLevels), levelText)
             End If
         Catch ex As Exception
             Dim mex = ex
