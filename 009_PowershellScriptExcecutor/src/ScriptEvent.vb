@@ -126,7 +126,6 @@ Public Class ScriptEvent
                     End If
                     MsgBox("Pasted")
                 Catch ex As Exception
-                    Dim mex = ex
                     MsgBox("Error pasting variables: " & ex.Message)
                 End Try
             End If
@@ -351,7 +350,6 @@ Public Class ScriptEvent
                 loaded.EventTrigger = [Enum].Parse(GetType(EventTriggerType), triggerText)
             End If
         Catch ex As Exception
-            Dim mex = ex
         End Try
         Try
             Dim levelText = sr.ReadString
@@ -359,7 +357,6 @@ Public Class ScriptEvent
                 loaded.MinimumScriptLevel = [Enum].Parse(GetType(ScriptingLevels), levelText)
             End If
         Catch ex As Exception
-            Dim mex = ex
         End Try
         loaded.EventScript = sr.ReadString
         Dim varCount = sr.ReadInt32
