@@ -85,7 +85,7 @@ Public Class ScriptExecutor
 
                 For i = 0 To Count - 1
                     Try
-                        Dim bytes = CType(sr.ReadBytes(sr.ReadInt32), Byte())
+                        Dim bytes = sr.ReadBytes(sr.ReadInt32)
                         Dim enc As New Encryption.Symmetric(Encryption.Symmetric.Provider.TripleDES, True)
                         Dim decrypted As Encryption.Data = enc.Decrypt(New Encryption.Data(bytes), _
                                                                        New Encryption.Data(New Guid("00000000-0000-0000-0000-000000000000").ToByteArray))
