@@ -89,8 +89,8 @@ Public Class ScriptExecutor
                         Dim enc As New Encryption.Symmetric(Encryption.Symmetric.Provider.TripleDES, True)
                         Dim decrypted As Encryption.Data = enc.Decrypt(New Encryption.Data(bytes), _
                                                                        New Encryption.Data(New Guid("00000000-0000-0000-0000-000000000000").ToByteArray))
-                        Dim scre As ScriptEvent = ScriptEvent.FromBytes(decrypted.Bytes)
-                        RET(scre.EventID) = scre
+                        Dim loadedEvent As ScriptEvent = ScriptEvent.FromBytes(decrypted.Bytes)
+                        RET(loadedEvent.EventID) = loadedEvent
                     Catch ex As Exception
                         Throw New InvalidDataException("Script entry " & i & " in " & sourcefile & " could not be loaded.", ex)
                     End Try
