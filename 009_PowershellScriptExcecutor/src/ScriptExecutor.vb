@@ -67,7 +67,7 @@ Public Class ScriptExecutor
     Public Shared Function LoadScripts(ByVal ScriptStorageFile As String, Optional ByRef ScriptPackageIdentifier As String = "") As Dictionary(Of String, ScriptEvent)
         Dim RET As New Dictionary(Of String, ScriptEvent)(StringComparer.OrdinalIgnoreCase)
 
-        Dim sourcefile = ""
+        Dim sourcefile As String
 
         If Not ScriptStorageFile.Contains("\") Then
             sourcefile = IO.Path.Combine(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), Application.CompanyName & "\" & Application.ProductName), ScriptStorageFile)
@@ -78,8 +78,7 @@ Public Class ScriptExecutor
 
         If File.Exists(sourcefile) Then
             Using sr As New IO.BinaryReader(New FileStream(sourcefile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-                Dim PackageIdentifier As String = sr.ReadString
-                ScriptPackageIdentifier = PackageIdentifier
+                ScriptPackageIdentifier = sr.ReadString
 
                 Dim Count As Integer = sr.ReadInt32
 
