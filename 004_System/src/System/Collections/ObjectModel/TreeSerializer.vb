@@ -144,16 +144,16 @@ Namespace System.Collections.ObjectModel
 
         Private Sub SerializeValue(ByVal value As Object, ByVal bw As BinaryWriter, ByVal serializer As Func(Of Byte()))
             ' Tag 0 means null, and no type entry follows it.
-            If value Is Nothing Then bw.Write(CSByte(0)) : Exit Sub
+            If value Is Nothing Then bw.Write(CSByte(ValueTypeMarker.Null)) : Exit Sub
 
             Dim typeName As String = value.GetType.AgnosticAssemblyQualifiedName
             ' Tag 10 reuses a type name by its index, and tag 9 writes the name once and assigns
             ' it the next index.
             If refs.ContainsKey(typeName) Then
-                bw.Write(CSByte(10)) 'The previous table value index
+                bw.Write(CSByte(ValueTypeMarker.TypeNameRef)) 'The previous table value index
                 bw.Write(refs.Item(typeName))
             Else
-                bw.Write(CSByte(9)) 'This is the new reference
+                bw.Write(CSByte(ValueTypeMarker.TypeName)) 'This is the new reference
                 bw.Write(typeName)
                 refs.Add(typeName, refs.Count)
             End If
@@ -161,43 +161,43 @@ Namespace System.Collections.ObjectModel
             ' Value tags: 1 primitive, 2 DateTime ticks, 3 value-type payload, 4 object payload, 5
             ' GUID bytes, 6/7/8 back-references to an object, value type or GUID.
             If TypeOf value Is DateTime Then
-                bw.Write(CSByte(2)) : bw.Write(CDate(value).Ticks) : Exit Sub   'Write as DateTime in a quicker manner
+                bw.Write(CSByte(ValueTypeMarker.DateTime)) : bw.Write(CDate(value).Ticks) : Exit Sub   'Write as DateTime in a quicker manner
             ElseIf TypeOf value Is Guid Then    'The first condition matters because a Guid is a type of ValueType.
                 If vals.ContainsKey(value) Then
-                    bw.Write(CSByte(8)) 'Index pointer to a reused value
+                    bw.Write(CSByte(ValueTypeMarker.GuidRef)) 'Index pointer to a reused value
                     bw.Write(vals.Item(value))
                     Exit Sub
                 Else
-                    bw.Write(CSByte(5)) : bw.Write(CType(value, Guid).ToByteArray) 'Write as a guid in a quicker manner
+                    bw.Write(CSByte(ValueTypeMarker.Guid)) : bw.Write(CType(value, Guid).ToByteArray) 'Write as a guid in a quicker manner
                     vals.Add(value, vals.Count)
                     Exit Sub
                 End If
             ElseIf TypeOf value Is ValueType AndAlso Not value.GetType.IsPrimitive Then
                 If vals.ContainsKey(value) Then
-                    bw.Write(CSByte(7)) 'Index pointer to a reused value
+                    bw.Write(CSByte(ValueTypeMarker.ValRef)) 'Index pointer to a reused value
                     bw.Write(vals.Item(value))
                     Exit Sub
                 Else
                     ' Payloads are written as an Int32 length followed by the bytes.
-                    bw.Write(CSByte(3)) : Dim val = serializer.Invoke : bw.Write(val.Length) : bw.Write(val) : vals.Add(value, vals.Count)   'Value Type
+                    bw.Write(CSByte(ValueTypeMarker.SerializedValueType)) : Dim val = serializer.Invoke : bw.Write(val.Length) : bw.Write(val) : vals.Add(value, vals.Count)   'Value Type
                     Exit Sub
                 End If
             ElseIf TypeOf value Is ValueType AndAlso value.GetType.IsPrimitive Then
-                bw.Write(CSByte(1)) : bw.Write(CInt(Type.GetTypeCode(value.GetType))) : bw.Write(value) 'Write as a primitive type in a quicker manner
+                bw.Write(CSByte(ValueTypeMarker.Primative)) : bw.Write(CInt(Type.GetTypeCode(value.GetType))) : bw.Write(value) 'Write as a primitive type in a quicker manner
                 Exit Sub
             ElseIf TypeOf value Is Object Then
                 ' A back-reference is taken for any earlier object that Equals this one, not only
                 ' the same instance.
                 If refs.ContainsKey(value) Then
-                    bw.Write(CSByte(6)) 'Index pointer to a reused object
+                    bw.Write(CSByte(ValueTypeMarker.ObjRef)) 'Index pointer to a reused object
                     bw.Write(refs.Item(value))
 
                     Exit Sub
                 Else
-                    bw.Write(CSByte(4)) : Dim val = serializer.Invoke() : bw.Write(val.Length) : bw.Write(val) : refs.Add(value, refs.Count) : Exit Sub
+                    bw.Write(CSByte(ValueTypeMarker.SerializedObject)) : Dim val = serializer.Invoke() : bw.Write(val.Length) : bw.Write(val) : refs.Add(value, refs.Count) : Exit Sub
                 End If
             Else        '<-- Guessing
-                bw.Write(CSByte(1)) : bw.Write(CInt(Type.GetTypeCode(value.GetType))) : bw.Write(value) 'Write as a primitive type in a quicker manner
+                bw.Write(CSByte(ValueTypeMarker.Primative)) : bw.Write(CInt(Type.GetTypeCode(value.GetType))) : bw.Write(value) 'Write as a primitive type in a quicker manner
                 Exit Sub
             End If
         End Sub
