@@ -195,9 +195,9 @@ Public Class HttpRpc
         Dim objectName As String = ""
 
         If query IsNot Nothing Then
-            For Each line In query.Keys.Cast(Of String)
-                If line.Equals("objectName", StringComparison.OrdinalIgnoreCase) Then
-                    objectName = query(line)
+            For Each queryKey In query.Keys.Cast(Of String)
+                If queryKey.Equals("objectName", StringComparison.OrdinalIgnoreCase) Then
+                    objectName = query(queryKey)
                     Exit For
                 End If
             Next
