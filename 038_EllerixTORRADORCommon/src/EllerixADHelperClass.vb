@@ -575,10 +575,10 @@ Public Module EllerixADHelperClass
                 _Last = Query()
                 If _Last <> ServiceStatus.Running Then Throw New ServiceNotRunningException(String.Format("The service {0} is not running on {1}.", ServiceName, OnHost))
                 _Timer = New Threading.Timer(Sub()
-                                                 Dim now = Query()
-                                                 If now <> _Last Then
-                                                     _Last = now
-                                                     RaiseEvent ServiceStatusChanged(_Name, _Host, now)
+                                                 Dim currentStatus = Query()
+                                                 If currentStatus <> _Last Then
+                                                     _Last = currentStatus
+                                                     RaiseEvent ServiceStatusChanged(_Name, _Host, currentStatus)
                                                  End If
                                              End Sub, Nothing, 30000, 30000)
             End Sub
