@@ -468,7 +468,7 @@ Public Module EllerixADHelperClass
                 ServerName = GetStringProp(de, "name") : DN = GetStringProp(de, "distinguishedName") : LDAPPath = de.Path
                 LegacyExchangeDN = GetStringProp(de, "legacyExchangeDN") : VersionInformation = GetStringProp(de, "serialNumber")
                 ServerSite = GetStringProp(de, "msExchServerSite") : ServerRoles = GetInt32Prop(de, "msExchCurrentServerRoles")
-                NetworkAddress = GetStringProp(de, "networkAddress").Split(New Char() {ChrW(13)}, StringSplitOptions.RemoveEmptyEntries)
+                NetworkAddress = GetStringProp(de, "networkAddress").Split(New Char() {ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries)
             End Sub
             Public ReadOnly Property DistinguishedName As String
                 Get
