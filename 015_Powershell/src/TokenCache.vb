@@ -115,10 +115,6 @@ Public Class TokenCache
         Return False
     End Function
     Public Sub Save()
-        Dim sb As New Text.StringBuilder
-        For Each t In Me
-            sb.AppendLine(t.UPN & vbTab & t.AccessToken & vbTab & t.RefreshToken & vbTab & t.DateCreated.ToFileTime.ToString("X"))
-        Next
         Using mutex As New MutexThis("Ellerix.ModernAuth.TokenCache")
             If IO.File.Exists(_cacheLocation) Then
                 Using m As New IO.MemoryStream(Compression.SevenZipHelper.Decompress(IO.File.ReadAllBytes(_cacheLocation)))
