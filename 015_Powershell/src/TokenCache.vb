@@ -52,10 +52,8 @@ Public Class TokenCache
         If cdata IsNot Nothing Then
             Using m As New IO.MemoryStream(Compression.SevenZipHelper.Decompress(cdata))
                 Dim sr As New IO.BinaryReader(m)
-                Dim guid As Guid = New Guid(sr.ReadString())
-                If guid = New Guid(CacheV1) Then
-                    Dim ct As Integer = sr.ReadInt32
-                    For i As Integer = 1 To ct
+                If New Guid(sr.ReadString()) = New Guid(CacheV1) Then
+                    For i As Integer = 1 To sr.ReadInt32
                         Dim UPN As String = sr.ReadString
                         Dim OID As String = sr.ReadString
                         Dim TID As String = sr.ReadString
@@ -153,10 +151,8 @@ Public Class TokenCache
         If cdata IsNot Nothing Then
             Using m As New IO.MemoryStream(Compression.SevenZipHelper.Decompress(cdata))
                 Dim sr As New IO.BinaryReader(m)
-                Dim guid As Guid = New Guid(sr.ReadString())
-                If guid = New Guid(CacheV1) Then
-                    Dim ct As Integer = sr.ReadInt32
-                    For i As Integer = 1 To ct
+                If New Guid(sr.ReadString()) = New Guid(CacheV1) Then
+                    For i As Integer = 1 To sr.ReadInt32
                         Dim UPN As String = sr.ReadString
                         Dim OID As String = sr.ReadString
                         Dim TID As String = sr.ReadString
