@@ -194,8 +194,8 @@ WaitAgain:
         ' Work that no worker has taken yet is discarded, not run. A job already in progress
         ' finishes before its worker sees _exiting.
         Do Until Me._workQueue.Count = 0
-            Dim tmp As ([Delegate], Object())
-            Me._workQueue.TryDequeue(tmp)
+            Dim discardedWork As ([Delegate], Object())
+            Me._workQueue.TryDequeue(discardedWork)
         Loop
 
         ' Each worker removes itself from _threads on the way out, whether it ended normally or by
