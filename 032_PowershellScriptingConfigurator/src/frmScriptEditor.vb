@@ -260,22 +260,22 @@ Public Class frmScriptEditor
 
       Dim reader As New StringReader(txtScript.Text)
       Dim str As String = reader.ReadLine()
-      Dim finS As Boolean
-      Dim db As Boolean
+      Dim keeping As Boolean
+      Dim breakFound As Boolean
       Dim sb As New StringBuilder
 
       While str IsNot Nothing
         ' Matched by substring, so the marker line itself is dropped along with everything above
         ' it. If the marker was removed, the whole editor text, header included, becomes the
         ' script.
-        If str.IndexOf("Description Break: Do not remove") >= 0 Then db = True
+        If str.IndexOf("Description Break: Do not remove") >= 0 Then breakFound = True
         str = reader.ReadLine
         ' Blank lines directly after the marker are skipped; keeping starts at the first non-empty
         ' line.
-        If db AndAlso Not finS AndAlso Not String.IsNullOrEmpty(str) Then finS = True
-        If finS Then sb.AppendLine(str)
+        If breakFound AndAlso Not keeping AndAlso Not String.IsNullOrEmpty(str) Then keeping = True
+        If keeping Then sb.AppendLine(str)
       End While
-      If Not db Then
+      If Not breakFound Then
         _scriptEvent.EventScript = txtScript.Text
       Else
         _scriptEvent.EventScript = sb.ToString
@@ -293,17 +293,17 @@ Public Class frmScriptEditor
     If _scriptChanged Then
       Dim reader As New StringReader(txtScript.Text)
       Dim str As String = reader.ReadLine()
-      Dim db As Boolean
+      Dim breakFound As Boolean
 
       Dim sb As New StringBuilder
       While str IsNot Nothing
-        If str.IndexOf("Description Break: Do not remove") >= 0 Then db = True
+        If str.IndexOf("Description Break: Do not remove") >= 0 Then breakFound = True
 
         str = reader.ReadLine
         ' Unlike OK, every line after the marker is kept, including leading blank lines.
-        If db Then sb.AppendLine(str)
+        If breakFound Then sb.AppendLine(str)
       End While
-      If Not db Then
+      If Not breakFound Then
         _scriptEvent.EventScript = txtScript.Text
       Else
         _scriptEvent.EventScript = sb.ToString
