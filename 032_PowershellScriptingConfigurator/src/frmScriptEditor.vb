@@ -111,29 +111,29 @@ Public Class frmScriptEditor
       Using rk = Registry.ClassesRoot
         ' The lookup follows .ps1, then its default value as a class name, then that class's
         ' Shell\Edit\Command. Each missing step returns Nothing with a message in ErrorText.
-        Dim isekey = rk.OpenSubKey(".ps1")
-        If isekey Is Nothing Then
+        Dim extensionKey = rk.OpenSubKey(".ps1")
+        If extensionKey Is Nothing Then
           ErrorText = "Unable to find a powershell script editor.  No application is registered for *.ps1 file types."
           Return Nothing
         End If
-        Using isekey
-          Dim iseval = isekey.GetValue("")
-          If String.IsNullOrEmpty(iseval) Then
+        Using extensionKey
+          Dim fileClass = extensionKey.GetValue("")
+          If String.IsNullOrEmpty(fileClass) Then
             ErrorText = "Unable to find a powershell script editor.  No application is registered correctly for *.ps1 file types."
             Return Nothing
           End If
-          Dim keyval = rk.OpenSubKey(iseval)
-          If keyval Is Nothing Then
-            ErrorText = "Unable to find powershell script editor.  No application is registered correctly for " & iseval & "."
+          Dim classKey = rk.OpenSubKey(fileClass)
+          If classKey Is Nothing Then
+            ErrorText = "Unable to find powershell script editor.  No application is registered correctly for " & fileClass & "."
             Return Nothing
           End If
-          Using keyval
-            Dim verval = keyval.OpenSubKey("Shell\Edit\Command")
-            If verval Is Nothing Then
+          Using classKey
+            Dim editCommandKey = classKey.OpenSubKey("Shell\Edit\Command")
+            If editCommandKey Is Nothing Then
               ErrorText = "Unable to find a powershell script editor.  No application is registered for the 'Edit' verb for *.ps1 files."
               Return Nothing
             End If
-            ISEPath = verval.GetValue("")
+            ISEPath = editCommandKey.GetValue("")
             If String.IsNullOrEmpty(ISEPath) Then
               ErrorText = "Unable to find a powershell script editor.  No application is registered correctly for the 'Edit' verb for *.ps1 files."
               Return Nothing
