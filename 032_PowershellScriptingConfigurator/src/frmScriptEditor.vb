@@ -156,8 +156,7 @@ Public Class frmScriptEditor
       ErrorText = "Unable to open the editor.  The syntax of the configured application association is invalid: " & ISEPath
       Return Nothing
     End If
-    Dim proc As Process = Process.Start(m.Groups("file").Value, m.Groups("args").Value.Replace("%1", fileToOpen))
-    Return proc
+    Return Process.Start(m.Groups("file").Value, m.Groups("args").Value.Replace("%1", fileToOpen))
   End Function
 
   Private Sub btnShowMore_Click(sender As Object, e As EventArgs) Handles btnShowMore.Click
