@@ -175,8 +175,7 @@ Public Class ExchangePowershellProxy
             ' One script at a time on the session; the Last* error and warning lists refer to the
             ' call made inside this lock.
             SyncLock _ps
-                Dim out As Collection(Of PSObject) = New Collection(Of PSObject)
-                out = _ps.RunScript(script)
+                Dim out As Collection(Of PSObject) = _ps.RunScript(script)
                 ' Each completed script restarts the idle countdown at the full timeout.
                 _idleTimeLeftSeconds = _idleTimeoutSeconds
                 If _ps.LastInvocationWarnings.Count <> 0 Then
