@@ -140,8 +140,7 @@ Public Class MSOLPowershellProxy
                                 End If
                             End Sub
             ScriptLog("Preparing to call script: " & script)
-            Dim resultVar As Collection(Of PSObject)
-            resultVar = Me._ps.RunScript(script)
+            Dim resultVar As Collection(Of PSObject) = Me._ps.RunScript(script)
             If Me._ps.LastInvocationWarnings.Count <> 0 Then
                 For Each warn In Me._ps.LastInvocationWarnings
                     ' Warnings are not logged, as they are also thrown for some normal messages
