@@ -112,12 +112,6 @@ Friend Class ProxyHostUI
     ''' instead of picking defaultChoice.
     ''' </summary>
     Public Overrides Function PromptForChoice(caption As String, message As String, choices As Collections.ObjectModel.Collection(Of ChoiceDescription), defaultChoice As Integer) As Integer
-        Dim loopCounter = 0
-        Dim q = ""
-        For Each c In choices
-            q &= loopCounter & " = " & c.Label & vbTab & vbTab & c.HelpMessage + vbCrLf
-            loopCounter += 1
-        Next
         Throw New PSNotImplementedException("The 'PromptForChoice' method is not implemented in this PowershellHost")
     End Function
 
