@@ -98,9 +98,9 @@ namespace Ellerix.Classes.ADObjectBrowser
 
             // A root that points at RootDSE holds no naming context in its path, so the directory
             // type has to be read from RootDSE attributes instead.
-            int ADorADAM = RootDE.Path.IndexOf("rootdse", StringComparison.OrdinalIgnoreCase);
+            int rootDseIndex = RootDE.Path.IndexOf("rootdse", StringComparison.OrdinalIgnoreCase);
 
-            if (ADorADAM >= 0)
+            if (rootDseIndex >= 0)
             {
 
                 try
