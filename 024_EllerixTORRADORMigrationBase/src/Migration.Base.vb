@@ -261,7 +261,7 @@ Partial Public Class Migration
         ' restrictions for the whole package. An empty MigrationSelections throws here. A
         ' mailbox created on a hybrid target and reused skips this block and keeps the
         ' unrestricted settings set above.
-        If DirectCast(_MigrationPackage.MigrationSelections(0), MigrationSelection).MigratedState.CurrentState <> Ellerix.TORRADORCommon.EnumAndConstant.MigrationState.MailboxCreatedOnHybridTargetAndRiused Then
+        If _MigrationPackage.MigrationSelections(0).MigratedState.CurrentState <> Ellerix.TORRADORCommon.EnumAndConstant.MigrationState.MailboxCreatedOnHybridTargetAndRiused Then
             If CBool(HelperClass.ObtainAppSetting("EnableSpecificMessageTypeCopyOnly", HelperClass.AppSettingType.AppSettingConfigurationSection, "Control", False, "")) Then
                 _MapiClass.CopySpecificMessageTypesOnly = True
                 _MapiClass.OnlyCopyMessagesOfTheseTypes = CType(HelperClass.ObtainAppSetting("MessageClassesAlwaysCopied", HelperClass.AppSettingType.AppSettingStringArray, "Control", False, ""), String())

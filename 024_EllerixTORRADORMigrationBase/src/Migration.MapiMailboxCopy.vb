@@ -755,7 +755,7 @@ Partial Public Class Migration
                     If System.Text.RegularExpressions.Regex.IsMatch(_MigrationPackage.MigrationType.SourceExchangeVersion.ToString, "201[369]$") Then
                         If _MigrationPackage.MigrationType.IntraOrgMigration AndAlso IntraOrgMailboxGUIDsFlipped Then
                             _MapiClass.UseROHProfileTarget = True
-                            _MapiClass.SetTargetROHSettings(True, CType(Selection.TargetRecipient.AdditionalProperties("TargetExProxy"), String), CType(Selection.TargetRecipient.AdditionalProperties("TargetMsstd"), String), CBool(CType(Selection.TargetRecipient.AdditionalProperties("TargetUseSSL"), Object)), True, True, CType(CType(Selection.TargetRecipient.AdditionalProperties("TargetROHAuthType"), Object), ROHAuthMode))
+                            _MapiClass.SetTargetROHSettings(True, CType(Selection.TargetRecipient.AdditionalProperties("TargetExProxy"), String), CType(Selection.TargetRecipient.AdditionalProperties("TargetMsstd"), String), CBool(Selection.TargetRecipient.AdditionalProperties("TargetUseSSL")), True, True, CType(Selection.TargetRecipient.AdditionalProperties("TargetROHAuthType"), ROHAuthMode))
 
                             If System.Text.RegularExpressions.Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "201[369]$") Then
                                 _MapiClass.UseROHProfileSource = True

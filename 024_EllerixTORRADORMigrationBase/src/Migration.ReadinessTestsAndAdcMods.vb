@@ -205,10 +205,10 @@ Partial Public Class Migration
             Try
                 ' The server comes from the first selection in the package, not from Selection. A
                 ' reprovision server takes priority over the normal target server.
-                If CType(_MigrationPackage.MigrationSelections(0), DomainObjects.MigrationSelection).TargetRecipient.TargetReprovisionServerName <> String.Empty Then
-                    ExServer = CType(_MigrationPackage.MigrationSelections(0), DomainObjects.MigrationSelection).TargetRecipient.TargetReprovisionServerName
+                If _MigrationPackage.MigrationSelections(0).TargetRecipient.TargetReprovisionServerName <> String.Empty Then
+                    ExServer = _MigrationPackage.MigrationSelections(0).TargetRecipient.TargetReprovisionServerName
                 Else
-                    ExServer = CType(_MigrationPackage.MigrationSelections(0), DomainObjects.MigrationSelection).TargetRecipient.TargetServerName
+                    ExServer = _MigrationPackage.MigrationSelections(0).TargetRecipient.TargetServerName
                 End If
                 Me._TargetExSvrMonitor = New EllerixADHelperClass.EllerixADHelper.ServiceWatcher("MSExchangeIS", ExServer)
             Catch notRunningEx As EllerixADHelperClass.EllerixADHelper.ServiceNotRunningException
@@ -280,7 +280,7 @@ Partial Public Class Migration
                         ' that commit fails, RefreshCache throws away both this addition and the
                         ' clear. Add is outside the Try, so an exception here propagates to the
                         ' caller.
-                        SourceADObject.Properties("otherMailbox").Add("ADCREP$" & CStr(selection.TargetRecipient.CurrentDirectoryObject.Path.GetHashCode.ToString("X2")))
+                        SourceADObject.Properties("otherMailbox").Add("ADCREP$" & selection.TargetRecipient.CurrentDirectoryObject.Path.GetHashCode.ToString("X2"))
                         Try
                             SourceADObject.Properties("msExchADCGlobalNames").Clear()
                             SourceADObject.CommitChanges()

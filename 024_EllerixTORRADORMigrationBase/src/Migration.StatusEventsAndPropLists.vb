@@ -229,10 +229,10 @@ Partial Public Class Migration
             If HelperClass.ObtainAppSetting(Ellerix.TORRADORCommon.EnumAndConstant.RegSetting_UseExRestPropsFromRegistry, HelperClass.AppSettingType.IntegerSetting, "Control", False, "") = 1 Then
                 ADProps = CStr(ObtainAppSetting(Ellerix.TORRADORCommon.EnumAndConstant.RegSetting_ExRestProps, HelperClass.AppSettingType.StringSetting, "Control", False, ""))
                 If ADProps = "XXX" Then
-                    ADProps = CStr(EnumAndConstant.Props_ResetExchange)
+                    ADProps = EnumAndConstant.Props_ResetExchange
                 End If
             Else
-                ADProps = CStr(EnumAndConstant.Props_ResetExchange)
+                ADProps = EnumAndConstant.Props_ResetExchange
             End If
             ' Splits on commas, drops empty entries and trims each name, so "mail, cn,,sn"
             ' gives mail, cn, sn. A whitespace-only entry survives as an empty string after
@@ -324,10 +324,10 @@ Partial Public Class Migration
             If HelperClass.ObtainAppSetting(Ellerix.TORRADORCommon.EnumAndConstant.RegSetting_UseExPropsFromRegistry, HelperClass.AppSettingType.IntegerSetting, "Control", False, "") = 1 Then
                 ADProps = CStr(ObtainAppSetting(Ellerix.TORRADORCommon.EnumAndConstant.RegSetting_DefaultExProps, HelperClass.AppSettingType.StringSetting, "Control", False, ""))
                 If ADProps = "XXX" Then
-                    ADProps = CStr(EnumAndConstant.Props_ExProps)
+                    ADProps = EnumAndConstant.Props_ExProps
                 End If
             Else
-                ADProps = CStr(EnumAndConstant.Props_ExProps)
+                ADProps = EnumAndConstant.Props_ExProps
             End If
 
             Try
@@ -394,10 +394,10 @@ Partial Public Class Migration
                 ADProps = CStr(ObtainAppSetting("DefaultContactDisplayProps", HelperClass.AppSettingType.StringSetting, "Control", False, ""))
                 ' In this reader the built-in list also replaces an empty stored value.
                 If ADProps = String.Empty OrElse ADProps = "XXX" Then
-                    ADProps = CStr(EnumAndConstant.Props_ContactDefaultDisplay)
+                    ADProps = EnumAndConstant.Props_ContactDefaultDisplay
                 End If
             Else
-                ADProps = CStr(EnumAndConstant.Props_ContactDefaultDisplay)
+                ADProps = EnumAndConstant.Props_ContactDefaultDisplay
             End If
             Try
                 AL = EllerixADHelperClass.EllerixADHelper.ParseDirProps(ADProps)
