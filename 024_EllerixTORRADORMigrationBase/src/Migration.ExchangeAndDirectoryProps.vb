@@ -126,7 +126,6 @@ Partial Public Class Migration
 
         Try
 
-            Dim SrcGuid As String = String.Empty
             Try
                 ' Reading NativeGuid forces a bind, which shows whether the cached entry still
                 ' works. The target is probed only when the source probe failed. An account
@@ -248,7 +247,6 @@ Partial Public Class Migration
 
         Try
 
-            Dim SrcGuid As String = String.Empty
             Try
                 Dim Test = Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid
             Catch ex As Exception

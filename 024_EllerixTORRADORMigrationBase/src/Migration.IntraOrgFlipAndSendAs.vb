@@ -256,7 +256,7 @@ Partial Public Class Migration
                             Dim NewDelegateList As New List(Of String)
                             ' TargetDN holds the source object's own DN; the delegate list is
                             ' filtered against it.
-                            Dim SourceDN As String = String.Empty, TargetDN As String = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "distinguishedName", True)
+                            Dim TargetDN As String = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "distinguishedName", True)
                             Dim msExchDelegateListLink = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "msExchDelegateListLink", True)
                             If Not msExchDelegateListLink Is Nothing Then
                                 ' The attribute may come back as an array when it has several
@@ -309,8 +309,6 @@ Partial Public Class Migration
     End Function
 
     Private Sub DoMigrationSendAsPermissions(selection As MigrationSelection)
-        Dim NTAcntList As New List(Of IdentityReference)
-
         Dim srcEntry As DirectoryEntry = selection.SourceRecipient.CurrentDirectoryObject
 
         StatusEvent(selection, "Analyzing source mailbox for explicit Send-As permissions...", True, 200, Nothing)

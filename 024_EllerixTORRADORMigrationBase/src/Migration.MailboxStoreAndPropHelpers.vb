@@ -421,9 +421,6 @@ Partial Class Migration
     ''' </summary>
     ''' <remarks>Parameter from the registry or the default threshold</remarks>
     Private Function GetExchangeServerFreeSpaceMegabytes() As Integer
-        Dim ExchangeServerName As String = String.Empty
-        Dim FreeSpaceMegaBytes As Integer = 0
-
         Try
             'Set reg setting if empty
             Try
@@ -463,9 +460,6 @@ Partial Class Migration
     ''' </summary>
     ''' <remarks>Parameter from the registry or the default threshold</remarks>
     Private Function GetExchangeServerFreeSpacePercentage() As Integer
-        Dim ExchangeServerName As String = String.Empty
-        Dim FreeSpacePercentage As Integer = 0
-
         Try
             'Set reg setting if empty
             Try

@@ -1033,7 +1033,6 @@ Partial Public Class Migration
                             Using targetMbxSearcher As DirectorySearcher = LDAP.Common.CreateDirectorySearcher(False, gcEntry, SearchScope.Subtree, "legacyExchangeDN=" & EscapeLdapFilterValue(targetExchangeServerDN), {"mail"})
                                 Dim srr As SearchResult = targetMbxSearcher.FindOne
                                 If Not srr Is Nothing Then
-                                    Dim pDir As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
                                     ' A non-empty CustomTargetADXMLUser setting makes the target
                                     ' autodiscover XML come from that user instead of from the
                                     ' system mailbox found here.

@@ -445,8 +445,6 @@ Partial Public Class Migration
             Return String.Empty
         End If
 
-        Dim ReturnValue As String = String.Empty
-
         Try
 
             Using objGc As DirectoryEntry = Ellerix.CommonClasses.LDAP.ActiveDirectory.GetFirstGCInDomain(selection.SourceRecipient.CurrentDirectoryObject, True, Nothing)
