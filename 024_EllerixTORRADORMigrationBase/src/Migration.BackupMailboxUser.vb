@@ -242,8 +242,7 @@ Partial Public Class Migration
                 If lExcludedProperties.Contains(aProp, StringComparer.OrdinalIgnoreCase) Then
                 Else
                     Try
-                        Dim oValue As Object = Nothing
-                        oValue = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, aProp, True)
+                        Dim oValue As Object = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, aProp, True)
                         If oValue IsNot Nothing Then
                             ' The original value is pushed for rollback before the copy is
                             ' attempted, so it is kept even when the copy fails.

@@ -145,16 +145,14 @@ Partial Public Class Migration
                     ' source value is empty.
                     SmtpNamespace = Guid.NewGuid.ToString() & .SmtpNamespaceOption.SmtpNamespace
                 ElseIf (.SmtpNamespaceOption.SourceAlias = True) Then
-                    Dim SourceAlias = ""
-                    SourceAlias = CType(GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "mailNickname", True), String)
+                    Dim SourceAlias = CType(GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "mailNickname", True), String)
                     If String.IsNullOrEmpty(SourceAlias) = False Then
                         SmtpNamespace = SourceAlias & .SmtpNamespaceOption.SmtpNamespace
                     Else
                         SmtpNamespace = Guid.NewGuid.ToString() & .SmtpNamespaceOption.SmtpNamespace
                     End If
                 ElseIf (.SmtpNamespaceOption.UseTargetSamAccountName = True) Then
-                    Dim value = ""
-                    value = CType(GetProp(Selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True), String)
+                    Dim value = CType(GetProp(Selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True), String)
                     If value <> String.Empty Then
                         SmtpNamespace = value & .SmtpNamespaceOption.SmtpNamespace
                     Else
@@ -503,8 +501,7 @@ Partial Public Class Migration
         If Not memberList Is Nothing Then
             Dim StrAddedGroups As String = String.Empty
             For i As Integer = 0 To memberList.Count - 1
-                Dim groupToAddUserDe As DirectoryEntry = Nothing
-                groupToAddUserDe = EllerixADHelperClass.EllerixADHelper.GetAdObject(_MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort & "/" & memberList(i),
+                Dim groupToAddUserDe As DirectoryEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject(_MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort & "/" & memberList(i),
                                                                                       _MigrationPackage.SourceEnvironment.DomainController.Domain,
                                                                                       _MigrationPackage.SourceEnvironment.DomainController.UserName,
                                                                                       _MigrationPackage.SourceEnvironment.DomainController.Password,

@@ -118,8 +118,7 @@ Partial Public Class Migration
                                        & CustRecOptions.SmtpNamespaceOption.SmtpNamespace
 
             ElseIf CustRecOptions.SmtpNamespaceOption.SourceAlias Then
-                Dim SourceAlias As String = String.Empty
-                SourceAlias = CStr(GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "uid", True))
+                Dim SourceAlias As String = CStr(GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "uid", True))
                 If SourceAlias <> String.Empty Then
                     'The source alias is not empty.
                     NewContactTargetSmtp = SourceAlias & CustRecOptions.SmtpNamespaceOption.SmtpNamespace
@@ -130,8 +129,7 @@ Partial Public Class Migration
                                         & CustRecOptions.SmtpNamespaceOption.SmtpNamespace
                 End If
             ElseIf CustRecOptions.SmtpNamespaceOption.UseTargetSamAccountName Then
-                Dim TargetSamAccountName As String = String.Empty
-                TargetSamAccountName = CStr(GetProp(Selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True))
+                Dim TargetSamAccountName As String = CStr(GetProp(Selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True))
                 If TargetSamAccountName <> String.Empty Then
                     'The target sAMAccountName object is not empty.
                     NewContactTargetSmtp = TargetSamAccountName & CustRecOptions.SmtpNamespaceOption.SmtpNamespace

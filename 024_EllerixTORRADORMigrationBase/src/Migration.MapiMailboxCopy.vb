@@ -1376,8 +1376,7 @@ Partial Public Class Migration
                             ' Must run before the enterprise log path fields are read below.
                             LoadEnterpriseWideSettings()
 
-                            Dim tDetailfileName As String = String.Empty
-                            tDetailfileName = $"{Selection.SourceRecipient.DisplayName} ({Selection.SourceRecipient.PrimarySmtp(False)}).detail.txt"
+                            Dim tDetailfileName As String = $"{Selection.SourceRecipient.DisplayName} ({Selection.SourceRecipient.PrimarySmtp(False)}).detail.txt"
                             For Each s As Char In IO.Path.GetInvalidFileNameChars
                                 tDetailfileName = tDetailfileName.Replace(s, " ")
                             Next

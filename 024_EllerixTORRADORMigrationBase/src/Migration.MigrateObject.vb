@@ -580,10 +580,8 @@ Partial Public Class Migration
                         str.AppendLine()
                     Next
 
-                    Dim strDocsFolderPath As String = String.Empty
-                    strDocsFolderPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments
-                    Dim strFileName As String = String.Empty
-                    strFileName = String.Format("{0} ({1}).IEX.txt", CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName, CType(Selection.SourceRecipient(), DomainObjects.Recipient).PrimarySmtp(False))
+                    Dim strDocsFolderPath As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+                    Dim strFileName As String = String.Format("{0} ({1}).IEX.txt", CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName, CType(Selection.SourceRecipient(), DomainObjects.Recipient).PrimarySmtp(False))
                     If strFileName.Length + 5 + strDocsFolderPath.Length > 260 Then
                         Dim int As Integer = CType(strFileName.Length + 5 + strDocsFolderPath - 260, Int32)
                         If CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName > int Then

@@ -159,8 +159,7 @@ Partial Public Class Migration
                 ' Popping undoes the newest change first, so a property changed twice during the
                 ' migration ends at the value it had before the first change.
                 While _RollBackProps.Count <> 0
-                    Dim RBP As RollBackProp = Nothing
-                    RBP = _RollBackProps.Pop
+                    Dim RBP As RollBackProp = _RollBackProps.Pop
                     If RBP IsNot Nothing Then
                         If RBP.Owner = FocusObject.Source Then
                             ' A recorded value of Nothing means the property had no value before

@@ -371,9 +371,7 @@ Partial Public Class Migration
 
     Private Sub PreserveIdentityData(ByVal selection As DomainObjects.MigrationSelection)
         Dim src As DirectoryEntry = selection.SourceRecipient.CurrentDirectoryObject
-        Dim targ As DirectoryEntry = Nothing
-
-        targ = selection.TargetRecipient.CurrentDirectoryObject
+        Dim targ As DirectoryEntry = selection.TargetRecipient.CurrentDirectoryObject
 
         ' Tells the helper which attribute layout to read the source SID from.
         Dim isEx2003 As Boolean = _MigrationPackage.MigrationType.SourceExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.ex2003

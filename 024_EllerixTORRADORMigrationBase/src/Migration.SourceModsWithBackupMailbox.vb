@@ -246,16 +246,14 @@ Partial Public Class Migration
                 If CoExistence.SmtpNamespaceOption.GenerateNewGuid Then
                     NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                 ElseIf CoExistence.SmtpNamespaceOption.SourceAlias Then
-                    Dim srctargetAddress As String = String.Empty
-                    srctargetAddress = SourceMailNickName
+                    Dim srctargetAddress As String = SourceMailNickName
                     If Not [String].IsNullOrEmpty(srctargetAddress) Then
                         NewTargetAddress = srctargetAddress & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     Else
                         NewTargetAddress = Guid.NewGuid.ToString() & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     End If
                 ElseIf CoExistence.SmtpNamespaceOption.UseTargetSamAccountName Then
-                    Dim samAccountName As String = String.Empty
-                    samAccountName = CStr(GetProp(selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True))
+                    Dim samAccountName As String = CStr(GetProp(selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", True))
                     If samAccountName <> String.Empty Then
                         NewTargetAddress = samAccountName & CoExistence.SmtpNamespaceOption.SmtpNamespace
                     Else

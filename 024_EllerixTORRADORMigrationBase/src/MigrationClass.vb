@@ -412,8 +412,6 @@ Partial Public Class Migration
             Return String.Empty
         End If
 
-        Dim ReturnValue As String = String.Empty
-
         Try
 
             Using objGc As DirectoryEntry = Ellerix.CommonClasses.LDAP.ActiveDirectory.GetFirstGCInDomain(selection.SourceRecipient.CurrentDirectoryObject, True, Nothing)
@@ -422,8 +420,7 @@ Partial Public Class Migration
                 Using objSearcher As DirectorySearcher = Ellerix.CommonClasses.LDAP.Common.CreateDirectorySearcher(False, objGc, SearchScope.Subtree, "(&(objectCategory=person)(objectClass=contact)(proxyAddresses=x500:" & EscapeLdapFilterValue(GetProp(selection.SourceRecipient.CurrentDirectoryObject, "legacyExchangeDN", True)) & "))", New String() {"cn", "distinguishedName"})
                     ' FindOne returns Nothing when no contact matches. The resulting exception is
                     ' caught below, so a miss yields an empty string.
-                    ReturnValue = CStr(objSearcher.FindOne.Properties("distinguishedName")(0))
-                    Return ReturnValue
+                    Return CStr(objSearcher.FindOne.Properties("distinguishedName")(0))
                 End Using
             End Using
 

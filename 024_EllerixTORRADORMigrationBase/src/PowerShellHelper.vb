@@ -143,9 +143,7 @@ Public Class PowerShellHelper
         End If
 
         Dim oCollection As Collection(Of PSObject) = Me.ps.RunScript("Get-MailboxDatabase", oHashtable)
-        Dim oRTN As List(Of EllerixADHelper.Ex2010Database) = Me.ReturnDataBaseValuesFromPSObject(CommandReturnObject:=oCollection)
-
-        Return oRTN
+        Return Me.ReturnDataBaseValuesFromPSObject(CommandReturnObject:=oCollection)
     End Function
     Private Function ReturnDataBaseValuesFromPSObject(ByVal CommandReturnObject As Collection(Of PSObject)) As List(Of EllerixADHelper.Ex2010Database)
         Try
