@@ -245,7 +245,6 @@ Partial Public Class Migration : Implements IDisposable
                             Selection.TargetRecipient.CurrentDirectoryObject.CommitChanges()
                             StatusEvent(Selection, "Completed adding " & sourceTrustee & STR_WithFullMailboxRightsToTheTargetExchange20002003, True)
                         Else
-                            '//bugid 2217
                             If Not String.IsNullOrEmpty(setExchangeAttributesFailedMsg) Then
                                 WarningEvent(setExchangeAttributesFailedMsg, 2217)
                             End If
