@@ -236,15 +236,15 @@ Partial Public Class Migration
                                     ' is handed over empty rather than failing.
                                     If MigrationPackage.MigrationType.SourceExchangeVersion = ExchangeVersion.Exchange2016 Then
                                         If Not Selection.SourceRecipient.SourceMSOLUser Is Nothing Then
-                                            Dim sour As Ellerix.MSOL.MsolUser = Selection.SourceRecipient.SourceMSOLUser
-                                            h("DisplayName") = sour.DisplayName
-                                            h("ObjectID") = sour.ID
-                                            h("UserPrincipalName") = sour.UserPrincipalName
+                                            Dim o365User As Ellerix.MSOL.MsolUser = Selection.SourceRecipient.SourceMSOLUser
+                                            h("DisplayName") = o365User.DisplayName
+                                            h("ObjectID") = o365User.ID
+                                            h("UserPrincipalName") = o365User.UserPrincipalName
                                             ' Addresses are joined with "; ", for example two
                                             ' addresses give "a; b". The directory branch at 229
                                             ' uses the same separator, so scripts see one
                                             ' format.
-                                            h("ProxyAddresses") = String.Join("; ", sour.ProxyAddresses.ToArray)
+                                            h("ProxyAddresses") = String.Join("; ", o365User.ProxyAddresses.ToArray)
                                         End If
                                     Else
                                         h("DisplayName") = Selection.SourceRecipient.DisplayName
@@ -259,11 +259,11 @@ Partial Public Class Migration
                                     Dim h As New Hashtable(StringComparer.OrdinalIgnoreCase)
                                     If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                         If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserData") Then
-                                            Dim sour As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
-                                            h("DisplayName") = sour.DisplayName
-                                            h("ObjectID") = sour.ID
-                                            h("UserPrincipalName") = sour.UserPrincipalName
-                                            h("ProxyAddresses") = String.Join("; ", sour.ProxyAddresses.ToArray)
+                                            Dim o365User As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
+                                            h("DisplayName") = o365User.DisplayName
+                                            h("ObjectID") = o365User.ID
+                                            h("UserPrincipalName") = o365User.UserPrincipalName
+                                            h("ProxyAddresses") = String.Join("; ", o365User.ProxyAddresses.ToArray)
                                         End If
                                     Else
                                         h("DisplayName") = Selection.TargetRecipient.TargetDisplayName
@@ -287,10 +287,10 @@ Partial Public Class Migration
                                         ' added to the user type as a property, not a field,
                                         ' will not reach the script.
                                         Dim o365fields() As FieldInfo = Selection.SourceRecipient.SourceMSOLUser.GetType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
-                                        For Each fxf As FieldInfo In o365fields
+                                        For Each o365Field As FieldInfo In o365fields
 
-                                            Dim kidding As Object = fxf.GetValue(Selection.SourceRecipient.SourceMSOLUser)
-                                            h(fxf.Name) = kidding
+                                            Dim fieldValue As Object = o365Field.GetValue(Selection.SourceRecipient.SourceMSOLUser)
+                                            h(o365Field.Name) = fieldValue
                                         Next
                                     Else
                                         Dim enum1 As IDictionaryEnumerator = Selection.SourceRecipient.CurrentDirectoryObject.Properties.GetEnumerator
@@ -325,11 +325,11 @@ Partial Public Class Migration
                                     ' grab all of the user props when they are either already in office 365, the EXO connector (iOP) has done a first round of import.
                                     If Selection.TargetRecipient.IsOffice365Based Then
                                         If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserData") Then
-                                            Dim source As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
-                                            Dim o365fields() As FieldInfo = source.GetType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
-                                            For Each fxf As FieldInfo In o365fields
-                                                Dim kidding As Object = fxf.GetValue(source)
-                                                h(fxf.Name) = kidding
+                                            Dim targetO365User As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
+                                            Dim o365fields() As FieldInfo = targetO365User.GetType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
+                                            For Each o365Field As FieldInfo In o365fields
+                                                Dim fieldValue As Object = o365Field.GetValue(targetO365User)
+                                                h(o365Field.Name) = fieldValue
                                             Next
                                         End If
                                     Else
@@ -890,11 +890,11 @@ Partial Public Class Migration
 
                                 If MigrationPackage.MigrationType.SourceExchangeVersion = ExchangeVersion.Exchange2016 Then
                                     If Not Selection.SourceRecipient.SourceMSOLUser Is Nothing Then
-                                        Dim sour As Ellerix.MSOL.MsolUser = Selection.SourceRecipient.SourceMSOLUser
-                                        h("DisplayName") = sour.DisplayName
-                                        h("ObjectID") = sour.ID
-                                        h("UserPrincipalName") = sour.UserPrincipalName
-                                        h("ProxyAddresses") = String.Join("; ", sour.ProxyAddresses.ToArray)
+                                        Dim o365User As Ellerix.MSOL.MsolUser = Selection.SourceRecipient.SourceMSOLUser
+                                        h("DisplayName") = o365User.DisplayName
+                                        h("ObjectID") = o365User.ID
+                                        h("UserPrincipalName") = o365User.UserPrincipalName
+                                        h("ProxyAddresses") = String.Join("; ", o365User.ProxyAddresses.ToArray)
                                     End If
                                 Else
                                     h("DisplayName") = Selection.SourceRecipient.DisplayName
@@ -910,11 +910,11 @@ Partial Public Class Migration
                                 Dim h As New Hashtable(StringComparer.OrdinalIgnoreCase)
                                 If MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
                                     If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserData") Then
-                                        Dim sour As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
-                                        h("DisplayName") = sour.DisplayName
-                                        h("ObjectID") = sour.ID
-                                        h("UserPrincipalName") = sour.UserPrincipalName
-                                        h("ProxyAddresses") = String.Join("; ", sour.ProxyAddresses.ToArray)
+                                        Dim o365User As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
+                                        h("DisplayName") = o365User.DisplayName
+                                        h("ObjectID") = o365User.ID
+                                        h("UserPrincipalName") = o365User.UserPrincipalName
+                                        h("ProxyAddresses") = String.Join("; ", o365User.ProxyAddresses.ToArray)
                                     End If
                                 Else
                                     h("DisplayName") = Selection.TargetRecipient.TargetDisplayName
@@ -932,10 +932,10 @@ Partial Public Class Migration
 
                                 If Selection.SourceRecipient.IsSourceOffice365based Then
                                     Dim o365fields() As FieldInfo = Selection.SourceRecipient.SourceMSOLUser.GetType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
-                                    For Each fxf As FieldInfo In o365fields
+                                    For Each o365Field As FieldInfo In o365fields
 
-                                        Dim kidding As Object = fxf.GetValue(Selection.SourceRecipient.SourceMSOLUser)
-                                        h(fxf.Name) = kidding
+                                        Dim fieldValue As Object = o365Field.GetValue(Selection.SourceRecipient.SourceMSOLUser)
+                                        h(o365Field.Name) = fieldValue
                                     Next
 
                                 Else
@@ -967,11 +967,11 @@ Partial Public Class Migration
                                 ' grab all of the user props when they are either already in office 365, the EXO connector (iOP) has done a first round of import.
                                 If Selection.TargetRecipient.IsOffice365Based Then
                                     If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserData") Then
-                                        Dim source As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
-                                        Dim o365fields() As FieldInfo = source.GetType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
-                                        For Each fxf As FieldInfo In o365fields
-                                            Dim kidding As Object = fxf.GetValue(source)
-                                            h(fxf.Name) = kidding
+                                        Dim targetO365User As Ellerix.MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
+                                        Dim o365fields() As FieldInfo = targetO365User.GetType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
+                                        For Each o365Field As FieldInfo In o365fields
+                                            Dim fieldValue As Object = o365Field.GetValue(targetO365User)
+                                            h(o365Field.Name) = fieldValue
                                         Next
                                     End If
                                 Else
