@@ -734,8 +734,8 @@ Step99Mailbox:
 
             End Try
 
-            Dim EmailAddFranchise As RunState = DoEmailAddresses(Selection, boolDoEmail, positiveIdentification)
-            If positiveIdentification Then Return EmailAddFranchise
+            Dim AbortEmail As RunState = DoEmailAddresses(Selection, boolDoEmail, positiveIdentification)
+            If positiveIdentification Then Return AbortEmail
 
             'Must decouple the legacyexchangeDN from the MSOLUser value on the target.
             Try

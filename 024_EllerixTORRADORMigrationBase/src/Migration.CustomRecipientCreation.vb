@@ -428,7 +428,7 @@ Partial Public Class Migration
         Dim strAccount As String = Nothing
         Dim StrGroupSiteDn As String = Nothing
         Dim StrTargetSiteDn As String = Nothing
-        Dim StrTargetDcFqdn As String = Nothing
+        Dim StrTargetDn As String = Nothing
 
         Dim StrAddedGroups As String = String.Empty
         Dim strDomain As String
@@ -444,8 +444,8 @@ Partial Public Class Migration
 
             ' Despite its name, this holds the contact's distinguished name; it is used as both
             ' the site lookup key and the member value.
-            StrTargetDcFqdn = EllerixADHelperClass.GetStringProp(customRecipient, "distinguishedName", vbCr)
-            StrTargetSiteDn = EllerixADHelperClass.GetSiteDn(StrTargetDcFqdn)
+            StrTargetDn = EllerixADHelperClass.GetStringProp(customRecipient, "distinguishedName", vbCr)
+            StrTargetSiteDn = EllerixADHelperClass.GetSiteDn(StrTargetDn)
 
             strAccount = _MigrationPackage.SourceEnvironment.DomainController.UserName
             strServer = _MigrationPackage.SourceEnvironment.DomainController.Password
@@ -462,7 +462,7 @@ Partial Public Class Migration
                     targetDc = EllerixADHelperClass.ObtainDCfromSiteDn(StrGroupSiteDn, strAccount, strServer, strDomain, CType(targetDc, String))
                 End If
                 'targetDc is empty when the function exits w/o a DC! Each function that calls it must check
-                If EllerixADHelperClass.AddDnToGroup(groupDn, StrTargetDcFqdn, CType(targetDc, String), strDomain, strAccount, strServer) Then
+                If EllerixADHelperClass.AddDnToGroup(groupDn, StrTargetDn, CType(targetDc, String), strDomain, strAccount, strServer) Then
                     StrAddedGroups = StrAddedGroups & groupDn & Enums.EvtLogSpace
 
                 End If
@@ -486,7 +486,7 @@ Partial Public Class Migration
     ''' tab-separated file.
     ''' </summary>
     Private Sub AddContactToAllDls(ByVal Selection As MigrationSelection, ByVal Sde As DirectoryEntry, ByVal Tde As DirectoryEntry)
-        Dim StrTargetDcFqdn As String
+        Dim StrTargetDn As String
 
         Dim strFailedGroups = New System.Text.StringBuilder
         Dim memberList As PropertyValueCollection = Nothing
@@ -496,7 +496,7 @@ Partial Public Class Migration
         'Obtain group membership of source user
         memberList = Sde.Properties("memberof")
 
-        StrTargetDcFqdn = EllerixADHelperClass.GetStringProp(Tde, "distinguishedName", vbCr)
+        StrTargetDn = EllerixADHelperClass.GetStringProp(Tde, "distinguishedName", vbCr)
 
         If Not memberList Is Nothing Then
             Dim StrAddedGroups As String = String.Empty
@@ -513,7 +513,7 @@ Partial Public Class Migration
                     ' message.
                     If strAlias <> "" Then
                         Try
-                            groupToAddUserDe.Properties("member").Add(StrTargetDcFqdn)
+                            groupToAddUserDe.Properties("member").Add(StrTargetDn)
                             groupToAddUserDe.CommitChanges()
                             ' The group's DN is listed only after CommitChanges succeeds. A failed
                             ' commit produces a warning and no entry.
@@ -527,7 +527,7 @@ Partial Public Class Migration
                     WarningEvent("Could not add the new contact object to the following group " & memberList(i) & ". This could be caused by the group being in an untrusted domain, not having the required directory permissions, or the group was created in a remote site that has not replicated the group locally.", 988)
                     ' Each failure is written as one line: the group DN, a tab, the contact DN,
                     ' then CRLF.
-                    strFailedGroups.Append(memberList(i)).Append(Chr(9)).Append(StrTargetDcFqdn).Append(ChrW(13) & ChrW(10))
+                    strFailedGroups.Append(memberList(i)).Append(Chr(9)).Append(StrTargetDn).Append(ChrW(13) & ChrW(10))
                 End If
             Next
             ' A non-zero Length converts to True, so the file is written only when at least one

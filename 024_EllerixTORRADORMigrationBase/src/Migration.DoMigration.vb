@@ -625,22 +625,22 @@ Partial Public Class Migration
 
                 Try
                     Using adom As DirectoryEntry = CommonClasses.LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, domscontainer, "")
-                        Dim qx As String = ""
+                        Dim acceptedDomainName As String = ""
 
-                        ' qx always holds the name of the last domain read. The loop stops at
+                        ' acceptedDomainName always holds the name of the last domain read. The loop stops at
                         ' the first domain whose flags have bit 4 set; flags 6 stops (6 And 4
                         ' = 4), flags 1 goes on. If no domain has bit 4, the name of the last
-                        ' child is kept anyway. So qx is empty only when there are no children
+                        ' child is kept anyway. So acceptedDomainName is empty only when there are no children
                         ' or the last name read was empty.
                         For Each de As DirectoryEntry In adom.Children
-                            qx = CommonClasses.LDAP.Common.GetStringProp(de, "msExchAcceptedDomainName", vbCr)
+                            acceptedDomainName = CommonClasses.LDAP.Common.GetStringProp(de, "msExchAcceptedDomainName", vbCr)
                             ' 2013 CAS requires 4 flag skip non authoritive domains 
                             If (CommonClasses.LDAP.Common.GetInt32Prop(de, "msExchAcceptedDomainFlags") And 4) = 4 Then
                                 Exit For
                             End If
 
                         Next
-                        If String.IsNullOrEmpty(qx) Then
+                        If String.IsNullOrEmpty(acceptedDomainName) Then
                             ' Unable to get the Accepted Domain Name. Fail and roll back the company. This is a show stopper for Ex2013 or Ex2016 if not O365
                             ErrorEvent(Selection, "Unable to find an Accepted Domain Name.  Please ensure there is at least one Accepted Domain Name configured in Exchange 2013", Nothing, True)
                             ' Unlike the stage cancels earlier, a missing accepted domain
@@ -649,7 +649,7 @@ Partial Public Class Migration
                         Else
                             ' The server ID is the mailbox GUID text, then "@", then the
                             ' chosen accepted domain name, for example "<guid>@corp.local".
-                            Selection.TargetRecipient.Ex2013ServerID = Selection.TargetRecipient.MailboxGuid & "@" & qx
+                            Selection.TargetRecipient.Ex2013ServerID = Selection.TargetRecipient.MailboxGuid & "@" & acceptedDomainName
                         End If
                     End Using
                 Catch ex As Exception

@@ -224,11 +224,11 @@ Partial Public Class Migration : Implements IDisposable
                 _TargetEntry.Properties(EnumAndConstant.Prop_ProxyAddresses).AddRange(DoEmailAddressesReturnValueObject)
             Else
                 StatusEvent(Selection, "Getting list of Accepted Domains from Office 365.", True, 4543, Nothing)
-                Dim OfficOfficeDomains As List(Of Ellerix.MSOL.MSOLDomain) = Ellerix365Proxy.GetMSOLDomains(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password)
+                Dim office365Domains As List(Of Ellerix.MSOL.MSOLDomain) = Ellerix365Proxy.GetMSOLDomains(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password)
                 Dim DomainListString As New StringBuilder
                 DomainListString.Append("                Domain Name").Append(" | ").Append("Domain Status").AppendLine(" | Capabilities")
                 Dim ExchangeSMTPDomains As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-                For Each Domain In OfficOfficeDomains
+                For Each Domain In office365Domains
                     DomainListString.Append("                ").Append(Domain.Name).Append(" | ").Append(Domain.Status).Append(" | ").AppendLine(Domain.Capabilities.ToString)
                     ' Only verified domains with the EXCH capability count as accepted SMTP
                     ' domains.

@@ -69,28 +69,28 @@ Partial Public Class Migration
             'a MCC has been selected
             Dim CustRecOptions As ContactCreationOptions = UICOExist.ContactCreationOptions
             'where do we create the custom recipent?
-            Dim ContainerX As DirectoryEntry = Nothing
+            Dim contactContainer As DirectoryEntry = Nothing
             ' The contact is put in the same container as the source object. Otherwise the
             ' configured path is bound with the source domain controller's credentials.
             If CustRecOptions.SameLocationAsSource Then
-                ContainerX = Selection.SourceRecipient.CurrentDirectoryObject.Parent
+                contactContainer = Selection.SourceRecipient.CurrentDirectoryObject.Parent
             Else
                 Dim ContactContainerPath As String = String.Empty
-                Dim O As EllerixDomainController = _MigrationPackage.SourceEnvironment.DomainController
+                Dim sourceDC As EllerixDomainController = _MigrationPackage.SourceEnvironment.DomainController
                 ContactContainerPath = _MigrationPackage.UISettings.UICOExistenceSettings.ContactCreationOptions.ContactLocationInSource
                 Try
-                    ContainerX = EllerixADHelper.GetAdObject( _
-                                    ContactContainerPath, O.Domain, O.UserName, O.Password, True)
+                    contactContainer = EllerixADHelper.GetAdObject( _
+                                    ContactContainerPath, sourceDC.Domain, sourceDC.UserName, sourceDC.Password, True)
                 Catch ex As Exception
                     'Move along here......
                     _Exceptions.Add(ex)
-                    ContainerX = Nothing
+                    contactContainer = Nothing
                 End Try
-                O = Nothing
+                sourceDC = Nothing
             End If
             ' A failed bind is already recorded in _Exceptions and is turned into a hard
             ' failure here, because there is nowhere to create the contact.
-            If ContainerX Is Nothing Then
+            If contactContainer Is Nothing Then
                 Throw New Exception(EnumAndConstant.STR_CouldNotBindToTargetContainerToCreateContactObje55)
             End If
             Dim NewContact As DirectoryEntry = Nothing
@@ -98,7 +98,7 @@ Partial Public Class Migration
                 ' The CN is a fresh GUID with its dashes removed (32 hex characters), so each
                 ' call names a new object and never collides with an existing contact in the
                 ' container.
-                NewContact = ContainerX.Children.Add("CN=" & System.Guid.NewGuid().ToString().Replace("-", ""), "Remote-Address")
+                NewContact = contactContainer.Children.Add("CN=" & System.Guid.NewGuid().ToString().Replace("-", ""), "Remote-Address")
             Catch ex As Exception
                 _Exceptions.Add(ex)
                 NewContact = Nothing
@@ -280,7 +280,7 @@ Partial Public Class Migration
             SetProp(TargetEntry, "textEncodedORaddress", GetStringProp(Selection.SourceRecipient.CurrentDirectoryObject, "textEncodedORaddress"))
 
 
-            StatusEvent(Selection, EnumAndConstant.STR_NewContactCreatedWithTheTargetaddressOf & NewContactTargetSmtp & EnumAndConstant.STR_InTheFollowingLocation & GetStringProp(ContainerX, "distinguishedName"))
+            StatusEvent(Selection, EnumAndConstant.STR_NewContactCreatedWithTheTargetaddressOf & NewContactTargetSmtp & EnumAndConstant.STR_InTheFollowingLocation & GetStringProp(contactContainer, "distinguishedName"))
 
             'Is a PDL or DL specified?
             If CustRecOptions.AddContactToDistribution Then

@@ -51,13 +51,13 @@ Partial Public Class Migration
 
         ' These settings come from the package's UI choices, so every selection processed gets the
         ' same options.
-        Dim ope As TORRADORCommon.DomainObjects.ExchangeGeneralProperties = _MigrationPackage.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings
+        Dim generalSettings As TORRADORCommon.DomainObjects.ExchangeGeneralProperties = _MigrationPackage.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings
 
 
         'GENERAL
         Try
             StatusEvent(Selection, STR_CheckingSendingMessageSizeLimits, True, 200, Nothing)
-            Dim SL As TORRADORCommon.DomainObjects.SizeLimit = ope.SendingMessageSizeLimit
+            Dim SL As TORRADORCommon.DomainObjects.SizeLimit = generalSettings.SendingMessageSizeLimit
             ' UISetting 0 copies from the source, 1 clears the target, and 2 writes SL.Maximum.
             ' Any other value changes nothing.
             If SL.UISetting = 0 Then
@@ -102,7 +102,7 @@ Partial Public Class Migration
 
         Try
             StatusEvent(Selection, STR_CheckingReceivingMessageSizeLimits, True, 200, Nothing)
-            Dim SL As TORRADORCommon.DomainObjects.SizeLimit = ope.ReceivingMessageSizeLimit
+            Dim SL As TORRADORCommon.DomainObjects.SizeLimit = generalSettings.ReceivingMessageSizeLimit
             Dim attr As String = "delivContLength"
             Dim attrs55 As String = "delivContLength"
 
@@ -145,7 +145,7 @@ Partial Public Class Migration
         If _MigrationPackage.MigrationType.SourceExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
             Try
                 StatusEvent(Selection, STR_CheckingRecipientLimits, True, 200, Nothing)
-                Dim SL As TORRADORCommon.DomainObjects.SizeLimit = ope.RecipientLimit
+                Dim SL As TORRADORCommon.DomainObjects.SizeLimit = generalSettings.RecipientLimit
                 Dim attr As String = "msExchRecipLimit"
 
                 If SL.UISetting = 0 Then
@@ -179,19 +179,19 @@ Partial Public Class Migration
             ' 2007.
             If _MigrationPackage.MigrationType.TargetExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V2007 Then
                 'GET THE SECURITY PROTOCOLS VALUE FROM BOTH
-                Dim targes55 As String = "security-Protocol"
+                Dim source55Attribute As String = "security-Protocol"
                 Dim targ As String = "securityProtocol"
                 ' The source value is copied whole, not only the bit that the Enable and Disable
                 ' branches change. A 5.5 source is read through the hyphenated name, and the
                 ' target always gets the undashed one.
-                If ope.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting Then
+                If generalSettings.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting Then
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
-                        SetProp(de, targ, GetProp(sde, targes55, True), True) 'PREVIOUSLY WAS FALSE, BUT THIS IS A LISTBINDING
+                        SetProp(de, targ, GetProp(sde, source55Attribute, True), True) 'PREVIOUSLY WAS FALSE, BUT THIS IS A LISTBINDING
                     Else
                         SetProp(de, targ, GetProp(sde, targ, True), True)
                     End If
 
-                ElseIf ope.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Enable_on_target Then
+                ElseIf generalSettings.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Enable_on_target Then
                     ' CType throws InvalidCastException if the value read is not an array. The
                     ' Catch below records that under DowngradeX400.
                     Dim exist As System.Array
@@ -205,7 +205,7 @@ Partial Public Class Migration
                         exist(3) = exist(3) Or 128
                         SetProp(de, targ, exist, True)
                     End If
-                ElseIf ope.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Disable_on_target Then
+                ElseIf generalSettings.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Disable_on_target Then
                     ' SET THE PROPERTY VALUE TO OFF IF IT CURRENTLY IS ON ON THE TARGET
                     'UNLESS THERE ISN'T VALUE PRESENT ON THE TARGET. 
                     Dim exist As System.Array
@@ -232,7 +232,7 @@ Partial Public Class Migration
             ' protocolSettings in an Enable or Disable branch does this.
             StatusEvent(Selection, "Starting Mailbox Feature analysis", True, 200, Nothing)
 
-            Select Case ope.SetIMAP4Access
+            Select Case generalSettings.SetIMAP4Access
 
                 Case TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting
                     ' Only copying is refused for a 5.5 source. The Enable and Disable branches
@@ -415,7 +415,7 @@ Partial Public Class Migration
 
             End Select
 
-            Select Case ope.SetPOP3Access
+            Select Case generalSettings.SetPOP3Access
 
                 Case TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
@@ -572,7 +572,7 @@ Partial Public Class Migration
 
             End Select
 
-            Select Case ope.SetMapiAccess
+            Select Case generalSettings.SetMapiAccess
 
                 Case TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
@@ -732,7 +732,7 @@ Partial Public Class Migration
             End Select
 
             '************** OUTLOOK ANYWHERE PER USER SETTING ************** 
-            Select Case ope.SetOutlookAnywhere
+            Select Case generalSettings.SetOutlookAnywhere
                 Case TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting
                     ' Copying is skipped for a 5.5 or 2000 source and for a 2000 target.
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
@@ -921,7 +921,7 @@ Partial Public Class Migration
             '************** EAS PER USER SETTING ************** 
             'a dword value of 4 means ActiveSync enabled.
             'a dword value of any other value does not impact the ActiveSync setting.
-            Select Case ope.SetEASAccess
+            Select Case generalSettings.SetEASAccess
                 Case TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
                         'EXCHANGE 5.5 DOES NOT HAVE THIS FEATURE
@@ -1002,7 +1002,7 @@ Partial Public Class Migration
             End Select
 
             '************** OWA PER USER SETTING ************** 
-            Select Case ope.SetOWAAccess
+            Select Case generalSettings.SetOWAAccess
                 Case TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
                         'NOT SUPPORTED
@@ -1235,7 +1235,7 @@ Partial Public Class Migration
         End Try
 
         ' Only the local reference is dropped; the package's settings are untouched.
-        ope = Nothing
+        generalSettings = Nothing
 
         Return mtable
 

@@ -64,18 +64,18 @@ RetrySetPermission:
 
 
             ElseIf _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010 Then
-                Dim theBackUPCity As Object = Nothing
+                Dim savedCountry As Object = Nothing
                 'Copy the city prop value so we can restore it to the backup source user at the end of this process
                 'This prevents the migrated object from being hidden from the GAL by this process.
                 Try
-                    If EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) <> "" Then theBackUPCity = GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) : Selection.TargetRecipient.CurrentCoexistanceObject.Properties("c").Clear() : Selection.TargetRecipient.CurrentCoexistanceObject.CommitChanges()
+                    If EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) <> "" Then savedCountry = GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) : Selection.TargetRecipient.CurrentCoexistanceObject.Properties("c").Clear() : Selection.TargetRecipient.CurrentCoexistanceObject.CommitChanges()
                 Catch ex As Exception
                     _Exceptions.Add(ex)
 
                 End Try
                 If _Exchange10SourceHelper.SetMailboxRight_FullAccess(GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "distinguishedname", vbCr), tr, MigrationPackage.SourceEnvironment.DomainController.DomainControllerFQDN) = False Then
                     Try
-                        If theBackUPCity IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", theBackUPCity, True)
+                        If savedCountry IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", savedCountry, True)
 
                     Catch ex As Exception
                         _Exceptions.Add(ex)
@@ -88,7 +88,7 @@ RetrySetPermission:
                     GoTo RetrySetPermission
                 Else
                     Try
-                        If theBackUPCity IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", theBackUPCity, True)
+                        If savedCountry IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", savedCountry, True)
 
                     Catch ex As Exception
                         _Exceptions.Add(ex)
@@ -99,13 +99,13 @@ RetrySetPermission:
 
             Else
 
-                Dim theBackUPCity As Object = Nothing
+                Dim savedCountry As Object = Nothing
                 'Copy the city prop value so we can restore it to the backup source user at the end of this process
                 'This prevents the migrated object from being hidden from the GAL by this process.
                 Try
                     ' The "c" value is cleared and committed before the grant, and it is put back
                     ' on both the success and the failure path.
-                    If EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) <> "" Then theBackUPCity = GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) : Selection.TargetRecipient.CurrentCoexistanceObject.Properties("c").Clear() : Selection.TargetRecipient.CurrentCoexistanceObject.CommitChanges()
+                    If EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) <> "" Then savedCountry = GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) : Selection.TargetRecipient.CurrentCoexistanceObject.Properties("c").Clear() : Selection.TargetRecipient.CurrentCoexistanceObject.CommitChanges()
                 Catch ex As Exception
                     _Exceptions.Add(ex)
 
@@ -117,7 +117,7 @@ RetrySetPermission:
                         ' Restore before retrying so that the next pass reads the original "c"
                         ' value again. Restore errors are only collected, so they never stop the
                         ' retry loop.
-                        If theBackUPCity IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", theBackUPCity, True)
+                        If savedCountry IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", savedCountry, True)
 
                     Catch ex As Exception
                         _Exceptions.Add(ex)
@@ -137,7 +137,7 @@ RetrySetPermission:
                     GoTo RetrySetPermission
                 Else
                     Try
-                        If theBackUPCity IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", theBackUPCity, True)
+                        If savedCountry IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", savedCountry, True)
 
                     Catch ex As Exception
                         _Exceptions.Add(ex)

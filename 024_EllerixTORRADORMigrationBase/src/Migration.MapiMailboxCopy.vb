@@ -462,18 +462,18 @@ Partial Public Class Migration
                                     ' ExServerVersion.Exchange2010, Exchange2016 becomes
                                     ' Exchange2013, and Exchange2019 becomes Exchange2016. The
                                     ' regex guard above ensures one of these three always applies.
-                                    Dim casEBerVersion As ExServerVersion = ExServerVersion.Unknown
+                                    Dim casServerVersion As ExServerVersion = ExServerVersion.Unknown
                                     Select Case _MigrationPackage.MigrationType.SourceExchangeVersion
                                         Case ExchangeVersion.Exchange2013
-                                            casEBerVersion = ExServerVersion.Exchange2010
+                                            casServerVersion = ExServerVersion.Exchange2010
                                         Case ExchangeVersion.Exchange2016
-                                            casEBerVersion = ExServerVersion.Exchange2013
+                                            casServerVersion = ExServerVersion.Exchange2013
                                         Case ExchangeVersion.Exchange2019
-                                            casEBerVersion = ExServerVersion.Exchange2016
+                                            casServerVersion = ExServerVersion.Exchange2016
                                     End Select
 
 
-                                    Dim entry As SolutionSettings.CASLoadBalancedEntry = lbSiteEntry.GetLeastUsedCAS(casEBerVersion)
+                                    Dim entry As SolutionSettings.CASLoadBalancedEntry = lbSiteEntry.GetLeastUsedCAS(casServerVersion)
                                     If entry Is Nothing Then
                                         Dim sb As New StringBuilder
                                         Try

@@ -113,30 +113,30 @@ Partial Public Class Migration
                             fp.WriteDataToFIle()
                         End Using
                         Try
-                            Dim a1 As New MigrationEventStatus
-                            a1.HasError = False
-                            a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                            a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                            a1.Status = "!- Provisioning Pass Completed -!"
+                            Dim eventStatus As New MigrationEventStatus
+                            eventStatus.HasError = False
+                            eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                            eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            eventStatus.Status = "!- Provisioning Pass Completed -!"
                             ' The TargetMailboxNotReady retry uses the same StatusType, so
                             ' listeners cannot tell these two apart by type alone.
-                            a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_RPC_Message_MAPI_E_INTERFACE_NOT_SUPPORTED
-                            RaiseEvent Migration_Failed(a1)
+                            eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_RPC_Message_MAPI_E_INTERFACE_NOT_SUPPORTED
+                            RaiseEvent Migration_Failed(eventStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try
                     Case RunState.RemotePowerShellNotReady
                         StatusEvent(Selection, "Remote Powershell session could not be created. This is normally due to a throttling Policy limiting the number of remote PowerShell sessions. Please see Get-ThrottlingPolicy for limits, the Migration Console will automatically make another attempt to migrate this mailbox.\nNo user Interaction is required.".Replace("\n", vbCrLf), True, 1100, Nothing)
                         Try
-                            Dim a1 As New MigrationEventStatus
-                            a1.HasError = False
-                            a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                            a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                            a1.Status = "Remote Powershell session could not be created.  Will Retry."
-                            a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NO_ACCESS
-                            RaiseEvent Migration_Failed(a1)
+                            Dim eventStatus As New MigrationEventStatus
+                            eventStatus.HasError = False
+                            eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                            eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            eventStatus.Status = "Remote Powershell session could not be created.  Will Retry."
+                            eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NO_ACCESS
+                            RaiseEvent Migration_Failed(eventStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try
@@ -162,14 +162,14 @@ Partial Public Class Migration
                         If FailMailbox = False Then
                             StatusEvent(Selection, "The target mailbox is not yet ready for logins, the Migration Console will automatically make another attempt to migrate this mailbox.\nNo user Interaction is required.\nOften this is a indicator that the mailbox has not been provisioned yet in exchange.\nNetwork topology and replication are often related to such delays.".Replace("\n", vbCrLf), True, 1100, Nothing)
                             Try
-                                Dim a1 As New MigrationEventStatus
-                                a1.HasError = False
-                                a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                                a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                                a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                                a1.Status = "Mailbox not ready for logins at this time.  Will Retry."
-                                a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_RPC_Message_MAPI_E_INTERFACE_NOT_SUPPORTED
-                                RaiseEvent Migration_Failed(a1)
+                                Dim eventStatus As New MigrationEventStatus
+                                eventStatus.HasError = False
+                                eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                                eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                                eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                                eventStatus.Status = "Mailbox not ready for logins at this time.  Will Retry."
+                                eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_RPC_Message_MAPI_E_INTERFACE_NOT_SUPPORTED
+                                RaiseEvent Migration_Failed(eventStatus)
                             Catch ex As Exception
                                 _Exceptions.Add(ex)
                             End Try
@@ -188,14 +188,14 @@ Partial Public Class Migration
                             ' that triggered the failure.
                             StatusEvent(Selection, "This object has been in a not ready state for more than " & ObtainAppSetting("NotReadyTimeToFailInMinutes", AppSettingType.General, "Control", False, "").ToString() & " minutes based on the registry setting of 'NotReadyTimeToFailInMinutes' being set of using the default value of 60. This object will now be marked as failed as too much time has elapsed and the object is not becoming ready. Please check the logs to determine the objects status.", True, 107, Nothing)
                             Try
-                                Dim a1 As New MigrationEventStatus
-                                a1.HasError = True
-                                a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                                a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                                a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                                a1.Status = STR_MigrationFailed
-                                a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NOT_FOUND
-                                RaiseEvent Migration_Failed(a1)
+                                Dim eventStatus As New MigrationEventStatus
+                                eventStatus.HasError = True
+                                eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                                eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                                eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                                eventStatus.Status = STR_MigrationFailed
+                                eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NOT_FOUND
+                                RaiseEvent Migration_Failed(eventStatus)
                             Catch ex As Exception
                                 _Exceptions.Add(ex)
                             End Try
@@ -208,30 +208,30 @@ Partial Public Class Migration
                     Case RunState.Ex2007EnvironmentNotReadyForMailbox
                         StatusEvent(Selection, "The target environment is not yet ready for mailbox creation.  This is typically because of a replication delay between DCs and GCs. The Migration Console will automatically make another attempt to migrate this mailbox.\nNo user Interaction is required.".Replace("\n", vbCrLf), True, 1102, Nothing)
                         Try
-                            Dim a1 As New MigrationEventStatus
-                            a1.HasError = False
-                            a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                            a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                            a1.Status = "The target environment is not yet ready for mailbox creation."
-                            a1.StatusType = MigrationEventStatus.StatusEventType.Microsoft_Management_Release_Projects_Mail_Exchange_IntSiteEndpoint_Change
-                            RaiseEvent Migration_Failed(a1)
+                            Dim eventStatus As New MigrationEventStatus
+                            eventStatus.HasError = False
+                            eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                            eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            eventStatus.Status = "The target environment is not yet ready for mailbox creation."
+                            eventStatus.StatusType = MigrationEventStatus.StatusEventType.Microsoft_Management_Release_Projects_Mail_Exchange_IntSiteEndpoint_Change
+                            RaiseEvent Migration_Failed(eventStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try
                     Case RunState.NoLicense
                         WarningEvent(Selection, "There are no licenses available for migration.  If you need more licenses please contact sales@vendor.example", 1)
                         Try
-                            Dim a1 As New MigrationEventStatus
-                            a1.HasError = False
-                            a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                            a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                            a1.Status = "No License are available for migration"
-                            a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_MESSAGE_IN_MISSING_DOC
+                            Dim eventStatus As New MigrationEventStatus
+                            eventStatus.HasError = False
+                            eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                            eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            eventStatus.Status = "No License are available for migration"
+                            eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_MESSAGE_IN_MISSING_DOC
                             ' The no-license message becomes the last error, so it is written to
                             ' the data file before the event is raised.
-                            _LastErrorMessage = a1.Status
+                            _LastErrorMessage = eventStatus.Status
                             _LastErrorTime = Date.Now
                             If _LastErrorTime <> Nothing Then
                                 Using fp As Ellerix.TORRADORCommon.FileProps = New Ellerix.TORRADORCommon.FileProps(Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
@@ -241,7 +241,7 @@ Partial Public Class Migration
                                     fp.WriteDataToFIle()
                                 End Using
                             End If
-                            RaiseEvent Migration_Failed(a1)
+                            RaiseEvent Migration_Failed(eventStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try
@@ -266,15 +266,15 @@ Partial Public Class Migration
                             fp.WriteDataToFIle()
                         End Using
                         Try
-                            Dim a1 As New MigrationEventStatus
-                            a1.HasError = False
-                            a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                            a1.Status = "The selected mailbox was canceled by the result of a script." & _
+                            Dim eventStatus As New MigrationEventStatus
+                            eventStatus.HasError = False
+                            eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            eventStatus.Status = "The selected mailbox was canceled by the result of a script." & _
                                         "  This mailbox will be placed in the 'Removed from Migration' state and will not be restarted unless included in the batch again." & _
                                         "  'Removed' mailboxes can be re-processed from the console by right-click."
-                            a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_UNKNOWN_ENTRYID
-                            RaiseEvent Migration_Failed(a1)
+                            eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_UNKNOWN_ENTRYID
+                            RaiseEvent Migration_Failed(eventStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try
@@ -294,14 +294,14 @@ Partial Public Class Migration
                         End If
                         StatusEvent(Selection, STR_MigrationJobFailed, True, 106, Nothing)
                         Try
-                            Dim a1 As New MigrationEventStatus
-                            a1.HasError = True
-                            a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                            a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                            a1.Status = STR_MigrationFailed
-                            a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NOT_FOUND
-                            RaiseEvent Migration_Failed(a1)
+                            Dim eventStatus As New MigrationEventStatus
+                            eventStatus.HasError = True
+                            eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                            eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            eventStatus.Status = STR_MigrationFailed
+                            eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NOT_FOUND
+                            RaiseEvent Migration_Failed(eventStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try
@@ -332,14 +332,14 @@ Partial Public Class Migration
                                 StatusEvent(Selection, STR_MigrationJobFailedWithRollBack, True, 107, Nothing)
 
                                 Try
-                                    Dim a1 As New MigrationEventStatus
-                                    a1.HasError = True
-                                    a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                                    a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                                    a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                                    a1.Status = STR_MigrationFailed
-                                    a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_RPC_Message_MAPI_E_CALL_FAILED
-                                    RaiseEvent Migration_Failed(a1)
+                                    Dim eventStatus As New MigrationEventStatus
+                                    eventStatus.HasError = True
+                                    eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                                    eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                                    eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                                    eventStatus.Status = STR_MigrationFailed
+                                    eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_RPC_Message_MAPI_E_CALL_FAILED
+                                    RaiseEvent Migration_Failed(eventStatus)
                                 Catch ex As Exception
                                     _Exceptions.Add(ex)
                                 End Try
@@ -349,14 +349,14 @@ Partial Public Class Migration
                             Else
                                 StatusEvent(Selection, STR_MigrationJobFailed, True, 106, Nothing)
                                 Try
-                                    Dim a1 As New MigrationEventStatus
-                                    a1.HasError = True
-                                    a1.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                                    a1.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                                    a1.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
-                                    a1.Status = STR_MigrationFailed
-                                    a1.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NOT_FOUND
-                                    RaiseEvent Migration_Failed(a1)
+                                    Dim eventStatus As New MigrationEventStatus
+                                    eventStatus.HasError = True
+                                    eventStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                                    eventStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                                    eventStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                                    eventStatus.Status = STR_MigrationFailed
+                                    eventStatus.StatusType = MigrationEventStatus.StatusEventType.microsoft_rpc_Message_MAPI_E_NOT_FOUND
+                                    RaiseEvent Migration_Failed(eventStatus)
                                 Catch ex As Exception
                                     _Exceptions.Add(ex)
                                 End Try
@@ -371,26 +371,26 @@ Partial Public Class Migration
                     Case RunState.OK
                         StatusEvent(Selection, STR_MigrationJobCompleted, True, 105, Nothing)
 
-                        Dim ccco As New MigrationEventStatus
+                        Dim completedStatus As New MigrationEventStatus
                         Try
-                            ccco.HasError = False
-                            ccco.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
-                            ccco.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
-                            ccco.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
+                            completedStatus.HasError = False
+                            completedStatus.Errors.AllErrors = ReturnCleanArraylist(_Exceptions, _TaskID)
+                            completedStatus.User_Details.UserDisplayName = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName
+                            completedStatus.User_Details.UserSourceDN = CType(Selection.SourceRecipient(), DomainObjects.Recipient).DN
                             ' Legacy DNs are reported only when mailbox data was migrated and both
                             ' mailboxes were resolved.
                             If _MigrationPackage.UISettings.UIDataMigrationOptions.MigrateMailboxFoldersAndData Then
                                 If targetMailbox IsNot Nothing AndAlso sourceMailbox IsNot Nothing Then
-                                    ccco.User_Details.TargetUserLegacyExchangeDN = targetMailbox.MailboxDN
-                                    ccco.User_Details.TargetServerLegacyExchangeDN = targetMailbox.MailboxServerDN
-                                    ccco.User_Details.SourceServerLegacyExchangeDN = sourceMailbox.MailboxServerDN
-                                    ccco.User_Details.SourceUserLegacyExchangeDN = sourceMailbox.MailboxDN
+                                    completedStatus.User_Details.TargetUserLegacyExchangeDN = targetMailbox.MailboxDN
+                                    completedStatus.User_Details.TargetServerLegacyExchangeDN = targetMailbox.MailboxServerDN
+                                    completedStatus.User_Details.SourceServerLegacyExchangeDN = sourceMailbox.MailboxServerDN
+                                    completedStatus.User_Details.SourceUserLegacyExchangeDN = sourceMailbox.MailboxDN
                                 End If
 
                             End If
-                            ccco.Status = "Migration Completed"
-                            ccco.StatusType = MigrationEventStatus.StatusEventType.Microsoft_Management_Release_Projects_Mail_Exchange_IntSiteEndpoint_Add
-                            RaiseEvent Migration_Completed(ccco)
+                            completedStatus.Status = "Migration Completed"
+                            completedStatus.StatusType = MigrationEventStatus.StatusEventType.Microsoft_Management_Release_Projects_Mail_Exchange_IntSiteEndpoint_Add
+                            RaiseEvent Migration_Completed(completedStatus)
                         Catch ex As Exception
                             _Exceptions.Add(ex)
                         End Try

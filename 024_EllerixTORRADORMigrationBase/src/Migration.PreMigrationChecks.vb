@@ -311,36 +311,36 @@ Partial Public Class Migration
                     Filter.Add("Filter", "externaldirectoryobjectid -eq '" & msolTargetUser.ID & "'")
                     Try
                         StatusEvent(Selection, "Testing if Mailbox (ObjectID=" & msolTargetUser.ID & ") has been provisioned in Exchange Online.", True, 4523, Nothing)
-                        Dim T2Mailbox As MSOL.Office365Mailbox = Nothing
+                        Dim targetMailbox As MSOL.Office365Mailbox = Nothing
                         ' This inner Catch reports a failed GetMailbox call as Failed. Errors
                         ' after it reach the outer Catch, which reports TargetMailboxNotReady
                         ' instead.
                         Try
 
-                            T2Mailbox = Ellerix365Proxy.GetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, Filter)
+                            targetMailbox = Ellerix365Proxy.GetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, Filter)
 
                         Catch ex As Exception
                             ErrorEvent(Selection, "Error checking if the target Office 365 mailbox is ready for further processing. The Error was: " & ex.Message.ToString, ex, True)
                             shouldReturn = True
                             Return RunState.Failed
                         End Try
-                        If T2Mailbox IsNot Nothing Then
-                            Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = T2Mailbox
-                            If T2Mailbox.LegacyExchangeDN = String.Empty Then
+                        If targetMailbox IsNot Nothing Then
+                            Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = targetMailbox
+                            If targetMailbox.LegacyExchangeDN = String.Empty Then
                                 StatusEvent(Selection, "The target Office 365 mailbox is not yet ready (missing LegacyExchangeDN) for further processing. Often this is a indicator that the mailbox has not been provisioned yet in the cloud.", True, 3235, Nothing)
                                 shouldReturn = True
                                 Return RunState.TargetMailboxNotReady
                             Else
-                                Selection.TargetRecipient.TargetLegacyExchangeDN = T2Mailbox.LegacyExchangeDN
+                                Selection.TargetRecipient.TargetLegacyExchangeDN = targetMailbox.LegacyExchangeDN
                                 ' New Guid throws if the ID is not GUID text, and the outer Catch
                                 ' turns that into TargetMailboxNotReady.
                                 Dim targetGuid As New Guid(msolTargetUser.ID)
                                 Selection.TargetRecipient.AdditionalProperties("GUIDasGUID") = targetGuid
-                                Selection.TargetRecipient.TargetDN = T2Mailbox.DistinguishedName
+                                Selection.TargetRecipient.TargetDN = targetMailbox.DistinguishedName
                                 Using objFilePropHandler = New FileProps(Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
                                     objFilePropHandler.GetDatafromFile(False)
-                                    objFilePropHandler.SetProp("TargetExchServer", T2Mailbox.ServerName)
-                                    objFilePropHandler.SetProp("TargetMailboxStore", T2Mailbox.Database)
+                                    objFilePropHandler.SetProp("TargetExchServer", targetMailbox.ServerName)
+                                    objFilePropHandler.SetProp("TargetMailboxStore", targetMailbox.Database)
                                     ' Server and database are saved before the permission step, so
                                     ' they stay recorded even if the grant fails.
                                     objFilePropHandler.WriteDataToFIle()
@@ -352,7 +352,7 @@ Partial Public Class Migration
                                     If Not objFilePropHandler.HasProp("Office365FullAccessGranted") Then
                                         Try
                                             StatusEvent(Selection, "Granting FullAccess permission to the target Office 365 user mailbox to the Ellerix Security Group in preparation for data migration.", True, 4677, Nothing)
-                                            Ellerix365Proxy.AddFullAccessMailboxPermission(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, T2Mailbox.Guid.ToString, MigrationPackage.TargetOffice365Info.Office365SecurityGroup.Group.Guid.ToString)
+                                            Ellerix365Proxy.AddFullAccessMailboxPermission(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, targetMailbox.Guid.ToString, MigrationPackage.TargetOffice365Info.Office365SecurityGroup.Group.Guid.ToString)
                                             objFilePropHandler.SetProp("Office365FullAccessGranted", True)
                                             objFilePropHandler.SetProp("Office365FullAccessGrantedDateTime", DateTime.Now)
                                             objFilePropHandler.WriteDataToFIle()

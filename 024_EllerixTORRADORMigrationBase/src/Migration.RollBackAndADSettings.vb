@@ -10,15 +10,15 @@ Partial Public Class Migration
 
 #Region "UI SETTINGS ACCOMMODATION"
     Private Sub DoPropsMigration_ContactCreate(ByVal Sde As DirectoryEntry, ByVal Tde As DirectoryEntry)
-        Dim X As ArrayList = Nothing
+        Dim displayProps As ArrayList = Nothing
         If _MigrationPackage.MigrationType.SourceExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange5AndLegacy Then
-            X = GetContactDisplayProps55()
+            displayProps = GetContactDisplayProps55()
         Else
-            X = GetContactDisplayProps()
+            displayProps = GetContactDisplayProps()
         End If
 
-        If X Is Nothing = False Then
-            For Each DirProp As EllerixADHelper.DirectoryProperty In X
+        If displayProps Is Nothing = False Then
+            For Each DirProp As EllerixADHelper.DirectoryProperty In displayProps
                 ' A mapping with either side empty is skipped.
                 If DirProp.TargetProp <> String.Empty AndAlso DirProp.SourceProp <> String.Empty Then
                     Try

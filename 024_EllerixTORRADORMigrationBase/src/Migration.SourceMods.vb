@@ -270,7 +270,7 @@ Partial Public Class Migration
             Try
                 ' The note goes in front of any existing info text with no separator. CStr(Now())
                 ' formats the date in the current culture.
-                Dim roc As String = "Migrated to " & [Enum].GetName(GetType(MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion) & " on " & CStr(Now())
+                Dim migratedNote As String = "Migrated to " & [Enum].GetName(GetType(MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion) & " on " & CStr(Now())
                 If EllerixADHelperClass.GetStringProp(sourceADEntry, "info", vbCr) <> "" Then
                     Dim rollbp As New RollBackProp
                     rollbp.Owner = FocusObject.Source
@@ -278,15 +278,15 @@ Partial Public Class Migration
                     rollbp.Value = EllerixADHelperClass.GetStringProp(sourceADEntry, "info", vbCr)
                     _RollBackProps.Push(rollbp)
 
-                    sourceADEntry.Properties("info").Value = roc & EllerixADHelperClass.GetStringProp(sourceADEntry, "info", vbCr)
+                    sourceADEntry.Properties("info").Value = migratedNote & EllerixADHelperClass.GetStringProp(sourceADEntry, "info", vbCr)
                 Else
-                    Dim obp As New RollBackProp
-                    obp.Owner = FocusObject.Source
-                    obp.PropName = "info"
-                    obp.Value = Nothing
-                    _RollBackProps.Push(obp)
+                    Dim infoRollBack As New RollBackProp
+                    infoRollBack.Owner = FocusObject.Source
+                    infoRollBack.PropName = "info"
+                    infoRollBack.Value = Nothing
+                    _RollBackProps.Push(infoRollBack)
 
-                    sourceADEntry.Properties("info").Value = roc
+                    sourceADEntry.Properties("info").Value = migratedNote
                 End If
                 ' If this commit fails, the exception is only recorded, with no warning.
                 sourceADEntry.CommitChanges()

@@ -353,16 +353,16 @@ Partial Public Class Migration
                     Else
                         'Check Mailbox status
                         If GetStringProp(TargetDirectoryEntry, EnumAndConstant.Prop_HomeMDB) <> "" Then
-                            Dim MailboxStuff As String = GetStringProp(TargetDirectoryEntry, EnumAndConstant.Prop_HomeMDB)
+                            Dim targetHomeMDB As String = GetStringProp(TargetDirectoryEntry, EnumAndConstant.Prop_HomeMDB)
                             ' In an intra-org migration, an existing homeMDB is accepted
                             ' without comparing it. In a cross-org migration, it must match
                             ' the planned target store or the result is Inconsistent.
                             If Not _MigrationPackage.MigrationType.IntraOrgMigration Then
-                                If MailboxStuff.Equals(Selection.TargetRecipient.TargetMailStoreDN) Then
+                                If targetHomeMDB.Equals(Selection.TargetRecipient.TargetMailStoreDN) Then
                                     WarningEvent(Selection, STR_TargetUserAlreadyHasATargetExchangeMailboxTheTar, EventLogID.Other)
                                     Selection.MailboxMergeState = MailboxState.Present
                                 Else
-                                    strMessage = STR_TheTargetAccountAlreadyHasAMailbox & MailboxStuff & STR_ItsCurrentStateIsNotCorrectForTheApplicationToCr
+                                    strMessage = STR_TheTargetAccountAlreadyHasAMailbox & targetHomeMDB & STR_ItsCurrentStateIsNotCorrectForTheApplicationToCr
                                     Return VerifiedState.Inconsistent
                                 End If
                             End If
