@@ -267,29 +267,29 @@ Partial Public Class Migration : Implements IDisposable
         ElseIf MigrationPackage.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Office365 Then
             ' MsolUserData must already be loaded for the target. The rest of this branch reads
             ' UserPrincipalName and UsageLocation from it.
-            Dim drtO365User As MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
+            Dim targetO365User As MsolUser = Selection.TargetRecipient.AdditionalProperties("MsolUserData")
             Dim strO365License As String
 
             ' The usage location is filled in before the license is assigned, because Office 365
             ' rejects license assignment for a user without one. The registry override
             ' SetAllMissingMsolUserUsageLocationsTo takes precedence over the package default.
-            If drtO365User.UsageLocation = String.Empty Then
+            If targetO365User.UsageLocation = String.Empty Then
                 If HelperClass.ObtainAppSetting("SetAllMissingMsolUserUsageLocationsTo", HelperClass.AppSettingType.String, "Control") <> String.Empty Then
                     Dim oPropertyCollection As New Dictionary(Of String, Object)
                     oPropertyCollection.Add("UsageLocation", HelperClass.ObtainAppSetting("SetAllMissingMsolUserUsageLocationsTo", HelperClass.AppSettingType.String, "Control"))
                     StatusEvent(Selection, "Setting override (from registry) UsageLocation for Office 365 user.", True, 4548, Nothing)
-                    drtO365User = Ellerix365Proxy.SetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, drtO365User.UserPrincipalName, oPropertyCollection, True)
+                    targetO365User = Ellerix365Proxy.SetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, targetO365User.UserPrincipalName, oPropertyCollection, True)
                     StatusEvent(Selection, "Set override (from registry) UsageLocation for Office 365 user.", True, 4548, Nothing)
                     ' The local copy is set explicitly so that the license call below sees the new
                     ' location whatever SetMsolUser returned.
-                    drtO365User.UsageLocation = HelperClass.ObtainAppSetting("SetAllMissingMsolUserUsageLocationsTo", HelperClass.AppSettingType.String, "Control")
+                    targetO365User.UsageLocation = HelperClass.ObtainAppSetting("SetAllMissingMsolUserUsageLocationsTo", HelperClass.AppSettingType.String, "Control")
                 Else
                     Dim oPropertyCollection As New Dictionary(Of String, Object)
                     oPropertyCollection.Add("UsageLocation", MigrationPackage.TargetOffice365Info.DefaultOffice365UsageLocation)
                     StatusEvent(Selection, "Setting default UsageLocation for Office 365 user to " & MigrationPackage.TargetOffice365Info.DefaultOffice365UsageLocation, True, 4548, Nothing)
-                    drtO365User = Ellerix365Proxy.SetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, drtO365User.UserPrincipalName, oPropertyCollection, True)
+                    targetO365User = Ellerix365Proxy.SetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, targetO365User.UserPrincipalName, oPropertyCollection, True)
                     StatusEvent(Selection, "Set UsageLocation for Office 365 user.", True, 4548, Nothing)
-                    drtO365User.UsageLocation = MigrationPackage.TargetOffice365Info.DefaultOffice365UsageLocation
+                    targetO365User.UsageLocation = MigrationPackage.TargetOffice365Info.DefaultOffice365UsageLocation
                 End If
 
 
@@ -307,22 +307,22 @@ Partial Public Class Migration : Implements IDisposable
             End If
 
             Try
-                StatusEvent(Selection, "Assigning license " & strO365License & " to MsolUser " & drtO365User.UserPrincipalName, True, 53213, Nothing)
+                StatusEvent(Selection, "Assigning license " & strO365License & " to MsolUser " & targetO365User.UserPrincipalName, True, 53213, Nothing)
                 ' If the usage location is still empty, for example because the package default
                 ' was empty, "US" is passed instead.
                 Ellerix365Proxy.EnableMsOlMailbox(MigrationPackage.TargetOffice365Info.Office365UserName,
                                                  MigrationPackage.TargetOffice365Info.Office365Password,
-                                                 drtO365User.UserPrincipalName,
+                                                 targetO365User.UserPrincipalName,
                                                  strO365License,
-                                                 IIf((drtO365User.UsageLocation = String.Empty), "US", drtO365User.UsageLocation))
-                StatusEvent(Selection, "Assigned license " & strO365License & " to MsolUser " & drtO365User.UserPrincipalName, True, 53214, Nothing)
+                                                 IIf((targetO365User.UsageLocation = String.Empty), "US", targetO365User.UsageLocation))
+                StatusEvent(Selection, "Assigned license " & strO365License & " to MsolUser " & targetO365User.UserPrincipalName, True, 53214, Nothing)
 
                 StatusEvent(Selection, "Refreshing MSOL User data for Office365 user.", True, 4521, Nothing)
                 ' The user is re-read and stored back in AdditionalProperties so that later steps
                 ' see the licensed state rather than the copy loaded with the batch.
-                drtO365User = Ellerix365Proxy.GetMsoluser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, drtO365User.UserPrincipalName)
+                targetO365User = Ellerix365Proxy.GetMsoluser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, targetO365User.UserPrincipalName)
                 StatusEvent(Selection, "Refreshed MSOL User data for Office365 user.", True, 4521, Nothing)
-                Selection.TargetRecipient.AdditionalProperties("MsolUserData") = drtO365User
+                Selection.TargetRecipient.AdditionalProperties("MsolUserData") = targetO365User
 
                 Using props As New TORRADORCommon.FileProps(IO.Path.ChangeExtension(Me._MigPackageFileLocation, ".dat"))
                     props.GetDatafromFile()

@@ -397,11 +397,11 @@ Partial Public Class Migration
 
                 Using ConfigContainer As DirectoryEntry = LDAPCommon.GetConfigContainer(Selection.SourceRecipient.CurrentDirectoryObject, ""), abSearcher As DirectorySearcher = LDAPCommon.CreateDirectorySearcher(True, ConfigContainer, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", New String() {"distinguishedName", "cn", "objectGuid"}), abSearchResults As SearchResultCollection = abSearcher.FindAll()
                     For Each abSearchResult As SearchResult In abSearchResults
-                        Dim GuidStr As String = LDAPCommon.GetSRStringProp(abSearchResult, "cn", vbCr, False)
+                        Dim abCommonName As String = LDAPCommon.GetSRStringProp(abSearchResult, "cn", vbCr, False)
 
-                        If GuidStr.Equals("All Mailboxes(VLV)", StringComparison.OrdinalIgnoreCase) Then
+                        If abCommonName.Equals("All Mailboxes(VLV)", StringComparison.OrdinalIgnoreCase) Then
                             allMailboxesAbDn = (LDAPCommon.GetSRStringProp(abSearchResult, "distinguishedName", vbCr, False))
-                        ElseIf GuidStr.Equals("All Recipients(VLV)", StringComparison.OrdinalIgnoreCase) Then
+                        ElseIf abCommonName.Equals("All Recipients(VLV)", StringComparison.OrdinalIgnoreCase) Then
                             allRecipientsAbDn = (LDAPCommon.GetSRStringProp(abSearchResult, "distinguishedName", vbCr, False))
                         End If
                     Next

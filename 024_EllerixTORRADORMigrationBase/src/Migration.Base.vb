@@ -140,11 +140,11 @@ Partial Public Class Migration
         End If
 
         If (Me._MigrationPackage.MigrationType.TargetExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Office365) Then
-            Dim uHostFile As String = System.Environment.GetEnvironmentVariable("UseOffice365HostIP")
+            Dim useOffice365HostIP As String = System.Environment.GetEnvironmentVariable("UseOffice365HostIP")
 
             ' The fixed address is used only when UseOffice365HostIP equals "true", ignoring
             ' case. Any other value, or no variable at all, leaves DNSHijackEnabled untouched.
-            If (String.IsNullOrEmpty(uHostFile) = False AndAlso uHostFile.Equals("true", StringComparison.OrdinalIgnoreCase)) Then
+            If (String.IsNullOrEmpty(useOffice365HostIP) = False AndAlso useOffice365HostIP.Equals("true", StringComparison.OrdinalIgnoreCase)) Then
                 Dim ip As String = System.Environment.GetEnvironmentVariable("Office365HostIP")
                 ' Office365HostDNSName only appears in the status text. If it is missing,
                 ' String.Concat prints it as empty.
@@ -182,10 +182,10 @@ Partial Public Class Migration
     ''' system-mailbox values are passed on as stored in AdditionalProperties.
     ''' </summary>
     Private Function DoMAPI_TargetMailboxReady(ByRef tMbx As Mailbox, ByVal targetRecipient As TargetRecipient, Optional ByVal inlineCreds As NetworkCredential = Nothing) As OperationResult
-        Dim TS4xVersionString As String = CType(targetRecipient.AdditionalProperties.Item("TargetSysMbxServer"), String)
-        Dim TS4xDN As String = CType(targetRecipient.AdditionalProperties.Item("TargetSysMbxServerDN"), String)
+        Dim targetSysMbxServer As String = CType(targetRecipient.AdditionalProperties.Item("TargetSysMbxServer"), String)
+        Dim targetSysMbxServerDN As String = CType(targetRecipient.AdditionalProperties.Item("TargetSysMbxServerDN"), String)
 
-        Return _MapiClass.TargetMailboxReady(tMbx, TS4xVersionString, TS4xDN, CType(targetRecipient.AdditionalProperties.Item("TargetSysMbxDN"), String), inlineCreds)
+        Return _MapiClass.TargetMailboxReady(tMbx, targetSysMbxServer, targetSysMbxServerDN, CType(targetRecipient.AdditionalProperties.Item("TargetSysMbxDN"), String), inlineCreds)
     End Function
 
     ''' <summary>

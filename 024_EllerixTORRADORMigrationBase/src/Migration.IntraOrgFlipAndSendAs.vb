@@ -254,9 +254,8 @@ Partial Public Class Migration
                         Thread.Sleep(15000)
                         Try
                             Dim NewDelegateList As New List(Of String)
-                            ' TargetDN holds the source object's own DN; the delegate list is
-                            ' filtered against it.
-                            Dim TargetDN As String = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "distinguishedName", True)
+                            ' The delegate list is filtered against the source object's own DN.
+                            Dim SourceDN As String = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "distinguishedName", True)
                             Dim msExchDelegateListLink = GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "msExchDelegateListLink", True)
                             If Not msExchDelegateListLink Is Nothing Then
                                 ' The attribute may come back as an array when it has several
@@ -266,10 +265,10 @@ Partial Public Class Migration
                                     For Each dObj In msExchDelegateListLink
                                         ' Drops empty entries and the object's own DN and
                                         ' keeps every other delegate.
-                                        If dObj <> String.Empty AndAlso dObj <> TargetDN Then NewDelegateList.Add(dObj)
+                                        If dObj <> String.Empty AndAlso dObj <> SourceDN Then NewDelegateList.Add(dObj)
                                     Next
                                 ElseIf TypeOf (msExchDelegateListLink) Is String Then
-                                    If msExchDelegateListLink <> String.Empty AndAlso msExchDelegateListLink <> TargetDN Then NewDelegateList.Add(CStr(msExchDelegateListLink))
+                                    If msExchDelegateListLink <> String.Empty AndAlso msExchDelegateListLink <> SourceDN Then NewDelegateList.Add(CStr(msExchDelegateListLink))
                                 End If
                                 ' When no delegates remain, the attribute is cleared and
                                 ' committed instead of being written as an empty array.

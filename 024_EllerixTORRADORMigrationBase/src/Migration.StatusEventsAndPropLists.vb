@@ -61,8 +61,8 @@ Partial Public Class Migration
                     Catch ex As Exception
                         Try
                             Ellerix.TORRADORCommon.Logger.Write(logmsg, EventLogEntryType.Information, EventID, _ApplicationLog)
-                        Catch exxxxx As Exception
-                            _Exceptions.Add(exxxxx)
+                        Catch ex1 As Exception
+                            _Exceptions.Add(ex1)
                         End Try
                     End Try
                     logmsg = String.Empty

@@ -39,19 +39,19 @@ Partial Public Class Migration
 
         End Try
 
-        Dim l As List(Of String) = New List(Of String)
+        Dim attributeNames As List(Of String) = New List(Of String)
 
         For Each s As String In DE.Properties.PropertyNames
-            l.Add(s.ToUpper)
+            attributeNames.Add(s.ToUpper)
         Next
 
         ' PROXYADDRESSES is always listed, so the text shows "<not set>" when the object lacks it.
-        If Not (l.Contains("PROXYADDRESSES")) Then
-            l.Add("PROXYADDRESSES")
+        If Not (attributeNames.Contains("PROXYADDRESSES")) Then
+            attributeNames.Add("PROXYADDRESSES")
         End If
 
         Dim psArray() As String
-        psArray = l.ToArray
+        psArray = attributeNames.ToArray
         ' Sorting gives a fixed attribute order whatever order the directory returns them in.
         Array.Sort(psArray)
         Dim ps As String
@@ -346,17 +346,17 @@ Partial Public Class Migration
 
             Dim SOBDelegates As New List(Of String)
 
-            For Each virtProperty As Object In objProperty
+            For Each delegateDn As Object In objProperty
                 ' Values that are not strings are skipped without any event.
-                If TypeOf (virtProperty) Is String Then
-                    StatusEvent(Selection, "Processing SOB-Delegate: " & virtProperty, True, 3056, Nothing)
+                If TypeOf (delegateDn) Is String Then
+                    StatusEvent(Selection, "Processing SOB-Delegate: " & delegateDn, True, 3056, Nothing)
 
                     Select Case _MigrationPackage.MigrationType.SourceExchangeVersion
                         Case MigrationType.ExchangeVersion.Exchange5X
                             Try
                                 ' Path is "server:port/DN", binding to the delegate at the source
                                 ' domain controller's LDAP port.
-                                Using objSOB As DirectoryEntry = EllerixADHelper.GetAdObject(_MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort & "/" & virtProperty, _
+                                Using objSOB As DirectoryEntry = EllerixADHelper.GetAdObject(_MigrationPackage.SourceEnvironment.DomainController.DomainControllerName & ":" & _MigrationPackage.SourceEnvironment.DomainController.LdapPort & "/" & delegateDn, _
                                        _MigrationPackage.SourceEnvironment.DomainController.Domain, _MigrationPackage.SourceEnvironment.DomainController.UserName, _MigrationPackage.SourceEnvironment.DomainController.Password, True, False, Nothing)
                                     Dim strDN As String = GetStringProp(objSOB, "distinguishedName", vbCr)
                                     If strDN <> "" Then
@@ -367,7 +367,7 @@ Partial Public Class Migration
                             Catch ex As Exception
                                 ' A delegate that cannot be bound is reported as a warning and
                                 ' skipped, so one bad entry does not stop the rest.
-                                WarningEvent(SobCantBind & virtProperty & vbCrLf & ex.Message, 3057)
+                                WarningEvent(SobCantBind & delegateDn & vbCrLf & ex.Message, 3057)
                             End Try
 
                         Case Else
@@ -376,7 +376,7 @@ Partial Public Class Migration
                                     ' Appending the delegate's DN binds to that object through the
                                     ' global catalog. Its legacyExchangeDN is stored as is as the
                                     ' X500 address.
-                                    objGc.Path &= "/" & virtProperty
+                                    objGc.Path &= "/" & delegateDn
                                     Dim SOBLegacyExchangeDN As String = GetStringProp(objGc, "legacyExchangeDN", vbCr)
                                     If SOBLegacyExchangeDN <> String.Empty Then
                                         SOBDelegates.Add(SOBLegacyExchangeDN)
@@ -384,7 +384,7 @@ Partial Public Class Migration
                                     End If
                                 End Using
                             Catch ex As Exception
-                                WarningEvent(SobCantBind & virtProperty & vbCrLf & ex.Message, 3057)
+                                WarningEvent(SobCantBind & delegateDn & vbCrLf & ex.Message, 3057)
                             End Try
                     End Select
                 End If

@@ -149,7 +149,7 @@ Public Class PowerShellHelper
         Try
 
             Dim oReturn As New List(Of EllerixADHelper.Ex2010Database)
-            Dim PSObjectIndex As Integer = 0
+            Dim PropertyCount As Integer = 0
             For Each item As PSObject In CommandReturnObject
                 Dim PropertyDictionary As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
                 For Each [property] As PSMemberInfo In item.Members
@@ -172,7 +172,7 @@ Public Class PowerShellHelper
                             PropertyDictionary.Add(key:=[property].Name, value:=[property].Value)
                     End Select
 
-                    PSObjectIndex += 1
+                    PropertyCount += 1
                 Next
                 If (PropertyDictionary IsNot Nothing AndAlso
                     PropertyDictionary.Keys.Count <> 0) Then
@@ -183,7 +183,7 @@ Public Class PowerShellHelper
 
             If (oReturn.Count = 0) Then
                 Throw New Exception(message:="The commandReturnObject contained " & CommandReturnObject.Count.ToString &
-                                             " objects and " & PSObjectIndex.ToString &
+                                             " objects and " & PropertyCount.ToString &
                                              " properties, however, no data was available to return")
             End If
 
