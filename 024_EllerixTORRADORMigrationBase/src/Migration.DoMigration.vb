@@ -274,7 +274,7 @@ Partial Public Class Migration
                                         ' New Guid needs a 16-byte array, and any other length
                                         ' throws. Nothing in this method catches that throw,
                                         ' so it leaves DoMigration.
-                                        h("ObjectGuid") = CType(New Guid(CommonClasses.LDAP.Common.GetBinaryProp(Selection.TargetRecipient.CurrentDirectoryObject, "objectGuid", True)), Guid)
+                                        h("ObjectGuid") = New Guid(CommonClasses.LDAP.Common.GetBinaryProp(Selection.TargetRecipient.CurrentDirectoryObject, "objectGuid", True))
                                         h("mail") = CommonClasses.LDAP.Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "mail", vbCr)
                                     End If
                                     var.Value = h
@@ -922,7 +922,7 @@ Partial Public Class Migration
                                     h("MailNickName") = CommonClasses.LDAP.Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "mailNickName", vbCr)
                                     h("legacyExchangeDN") = CommonClasses.LDAP.Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "legacyExchangeDN", vbCr)
                                     h("ProxyAddresses") = CommonClasses.LDAP.Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "proxyAddresses", "; ")
-                                    h("ObjectGuid") = CType(New Guid(CommonClasses.LDAP.Common.GetBinaryProp(Selection.TargetRecipient.CurrentDirectoryObject, "objectGuid", True)), Guid)
+                                    h("ObjectGuid") = New Guid(CommonClasses.LDAP.Common.GetBinaryProp(Selection.TargetRecipient.CurrentDirectoryObject, "objectGuid", True))
                                     h("mail") = CommonClasses.LDAP.Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "mail", vbCr)
                                 End If
                                 var.Value = h
