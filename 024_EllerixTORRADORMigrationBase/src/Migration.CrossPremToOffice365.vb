@@ -536,8 +536,8 @@ Step3O365EverythingIsReadyToMigrate:
 
 Step2O365LicenseAssignment:
             'Step 2  - Build the mailbox in Exchange Online.
-            Dim Abort7 As RunState = DoMigration_DoMailboxCreate(Selection, positiveIdentification)
-            If positiveIdentification Then Return Abort7
+            Dim AbortMailboxCreate As RunState = DoMigration_DoMailboxCreate(Selection, positiveIdentification)
+            If positiveIdentification Then Return AbortMailboxCreate
 
             Using myFile As New Ellerix.TORRADORCommon.FileProps(IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
                 myFile.GetDatafromFile(False)
@@ -545,8 +545,8 @@ Step2O365LicenseAssignment:
                 myFile.WriteDataToFIle()
             End Using
 
-            Dim Abort8 As RunState = DoMigration_ProvisioningCheck(Selection, positiveIdentification)
-            If positiveIdentification Then Return Abort8
+            Dim AbortProvisioning As RunState = DoMigration_ProvisioningCheck(Selection, positiveIdentification)
+            If positiveIdentification Then Return AbortProvisioning
 
 Step2LF_O365LicenseCheckDone:
             'Locate the backup user if it is not yet known.
@@ -601,8 +601,8 @@ Step2LF_O365LicenseCheckDone:
 
 Step99Mailbox:
 
-            Dim Abort99 As RunState = DoMailboxReadyTests(Selection, RestartFlag, positiveIdentification)
-            If positiveIdentification Then Return Abort99
+            Dim AbortMailboxReady As RunState = DoMailboxReadyTests(Selection, RestartFlag, positiveIdentification)
+            If positiveIdentification Then Return AbortMailboxReady
 
             '4. Confirm that origin and target Email address and Legacy DN attributes exist
             Dim AbortLinkValidate As RunState = DoOffice365LinkAttributeChecks(Selection, trashObj1, trashObj3, positiveIdentification)
