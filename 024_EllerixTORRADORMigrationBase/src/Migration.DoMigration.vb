@@ -241,9 +241,9 @@ Partial Public Class Migration
                                             h("ObjectID") = o365User.ID
                                             h("UserPrincipalName") = o365User.UserPrincipalName
                                             ' Addresses are joined with "; ", for example two
-                                            ' addresses give "a; b". The directory branch at 229
-                                            ' uses the same separator, so scripts see one
-                                            ' format.
+                                            ' addresses give "a; b". The directory branch of
+                                            ' dstmbxinfo below uses the same separator, so
+                                            ' scripts see one format.
                                             h("ProxyAddresses") = String.Join("; ", o365User.ProxyAddresses.ToArray)
                                         End If
                                     Else
