@@ -752,7 +752,7 @@ Public Class rollback
 
                         Dim ShowInAB As New List(Of String)
 
-                        Dim owaplaces As Boolean = False
+                        Dim hideFromAddressLists As Boolean = False
 
                         ' url values on the backup account hold the saved visibility.
                         ' "AB|<dn>" entries are collected for showInAddressBook.
@@ -772,7 +772,7 @@ Public Class rollback
                                     ' The text after the bar is converted implicitly to
                                     ' Boolean, so it must be a Boolean literal. For example,
                                     ' "HideAB|True" gives True.
-                                    owaplaces = v.Split("|")(1)
+                                    hideFromAddressLists = v.Split("|")(1)
                                 End If
 
                             Next
@@ -798,7 +798,7 @@ Public Class rollback
                         End If
 
                         Try
-                            CommonClasses.LDAP.Common.SetProp(SourceADObject, "msExchHideFromAddressLists", owaplaces)
+                            CommonClasses.LDAP.Common.SetProp(SourceADObject, "msExchHideFromAddressLists", hideFromAddressLists)
 
                         Catch ex As Exception
 
