@@ -397,7 +397,7 @@ Public Class rollback
     ''' </summary>
     Private Function Get55Servers(ByVal dc As EllerixDomainController, ByVal site As String) As ArrayList
 
-        Dim Lvis As New ArrayList
+        Dim serverNames As New ArrayList
 
         If dc Is Nothing Then
 
@@ -429,7 +429,7 @@ Public Class rollback
                                         Dr.Properties("serialNumber")(0).ToString.ToLower.Contains("version 5.5") AndAlso _
                                         Dr.Properties.Contains("rdn") Then
 
-                                        Lvis.Add(Dr.Properties("rdn")(0))
+                                        serverNames.Add(Dr.Properties("rdn")(0))
 
                                     End If
                                 Next
@@ -445,7 +445,7 @@ Public Class rollback
 
         End If
 
-        Return Lvis
+        Return serverNames
 
     End Function
 
