@@ -71,9 +71,7 @@ Public Class rollback
 
         Else
 
-            Dim De As DirectoryEntry = Nothing
-
-            De = New DirectoryEntry("LDAP://" & dc.DomainControllerName, dc.Domain & "\" & dc.UserName, dc.Password, DirectoryServices.AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind)
+            Dim De As DirectoryEntry = New DirectoryEntry("LDAP://" & dc.DomainControllerName, dc.Domain & "\" & dc.UserName, dc.Password, DirectoryServices.AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind)
 
             If De Is Nothing Then
 
@@ -227,9 +225,7 @@ Public Class rollback
 
         Else
 
-            Dim De As DirectoryEntry = Nothing
-
-            De = EllerixADHelper.GetAdObject("LDAP://" & dc.DomainControllerName, dc.Domain, dc.UserName, dc.Password, True, False, Nothing)
+            Dim De As DirectoryEntry = EllerixADHelper.GetAdObject("LDAP://" & dc.DomainControllerName, dc.Domain, dc.UserName, dc.Password, True, False, Nothing)
 
             If De Is Nothing Then
 
@@ -286,9 +282,7 @@ Public Class rollback
 
         Else
 
-            Dim De As DirectoryEntry = Nothing
-
-            De = EllerixADHelper.GetAdObject("LDAP://" & dc.DomainControllerName, dc.Domain, dc.UserName, dc.Password, True, False, Nothing)
+            Dim De As DirectoryEntry = EllerixADHelper.GetAdObject("LDAP://" & dc.DomainControllerName, dc.Domain, dc.UserName, dc.Password, True, False, Nothing)
 
             If De Is Nothing Then
 
@@ -403,9 +397,7 @@ Public Class rollback
 
         Else
 
-            Dim De As DirectoryEntry = Nothing
-
-            De = EllerixADHelper.GetAdObject("LDAP://" & dc.DomainControllerName, dc.Domain, dc.UserName, dc.Password, True, False, Nothing)
+            Dim De As DirectoryEntry = EllerixADHelper.GetAdObject("LDAP://" & dc.DomainControllerName, dc.Domain, dc.UserName, dc.Password, True, False, Nothing)
 
             If De Is Nothing Then
 
@@ -602,9 +594,7 @@ Public Class rollback
 
                 Log.Add(DateTime.Now.ToLongDateString & " " & DateTime.Now.ToLongTimeString & " - Attempting to locate source user AD object")
 
-                Dim RootDc As DirectoryEntry = Nothing
-
-                RootDc = New DirectoryEntry("LDAP://" & dc.DomainControllerName, dc.Domain & "\" & dc.UserName, dc.Password, DirectoryServices.AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind)
+                Dim RootDc As DirectoryEntry = New DirectoryEntry("LDAP://" & dc.DomainControllerName, dc.Domain & "\" & dc.UserName, dc.Password, DirectoryServices.AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind)
 
                 Dim SourceADObject As DirectoryEntry = Nothing
 
@@ -658,11 +648,9 @@ Public Class rollback
 
                     Log.Add(DateTime.Now.ToLongDateString & " " & DateTime.Now.ToLongTimeString & " - Starting property swap from backup Windows account to source mailbox. Once complete, this change will not take effect until at least " & DateTime.Now.Add(New TimeSpan(0, 4, 30)).ToLocalTime.ToString & ". Also, the Outlook client will need to be restated and configured to connect to the source mailbox, if applicable.")
 
-                    Dim TargetAddress As String = String.Empty
-
                     ' targetAddress is read before it is cleared below, so it can then be
                     ' removed from the source's proxyAddresses.
-                    TargetAddress = CommonClasses.LDAP.Common.GetStringProp(SourceADObject, "targetAddress")
+                    Dim TargetAddress As String = CommonClasses.LDAP.Common.GetStringProp(SourceADObject, "targetAddress")
 
                     Dim AttributesToCopy As New List(Of String)
 
@@ -710,9 +698,7 @@ Public Class rollback
 
                                 Try
 
-                                    Dim PropValue As Object = Nothing
-
-                                    PropValue = CommonClasses.LDAP.Common.GetProp(De, AtTrib, True)
+                                    Dim PropValue As Object = CommonClasses.LDAP.Common.GetProp(De, AtTrib, True)
 
                                     If PropValue Is Nothing Then
 
@@ -989,9 +975,7 @@ Public Class rollback
                     Log.Add(DateTime.Now.ToLongDateString & " " & DateTime.Now.ToLongTimeString & " - Found placeholder GUID of " & PlaceHolder)
                     Log.Add(DateTime.Now.ToLongDateString & " " & DateTime.Now.ToLongTimeString & " - Attempting to locate IntraOrg PlaceHolder AD object")
 
-                    Dim RootDc As DirectoryEntry = Nothing
-
-                    RootDc = New DirectoryEntry("LDAP://" & dc.DomainControllerName, dc.Domain & "\" & dc.UserName, dc.Password, DirectoryServices.AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind)
+                    Dim RootDc As DirectoryEntry = New DirectoryEntry("LDAP://" & dc.DomainControllerName, dc.Domain & "\" & dc.UserName, dc.Password, DirectoryServices.AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind)
 
                     Dim PHADObject As DirectoryEntry = Nothing
 
