@@ -351,9 +351,9 @@ Public Class rollback
                                                 ' The values are joined with vbCr so a single
                                                 ' substring search covers all of them. Any error
                                                 ' leaves the item enabled.
-                                                Dim CoexMbArray As String = String.Join(vbCr, CType(CoexMbList.ToArray(GetType(String)), String()))
+                                                Dim CoexMbJoined As String = String.Join(vbCr, CType(CoexMbList.ToArray(GetType(String)), String()))
 
-                                                If CoexMbArray.IndexOf("ADCREP") >= 0 Then
+                                                If CoexMbJoined.IndexOf("ADCREP") >= 0 Then
                                                     If MixedmodeEnabled Then
 
                                                     Else
