@@ -11,7 +11,6 @@ Public Class FrmRollBack
     Private _RBClass As ellerix.utils.rollback = Nothing 'stores reference to migration class executor
     Private _Selections As Infragistics.Win.UltraWinListView.UltraListViewSelectedItemsCollection = Nothing
     Private Lg As ArrayList = Nothing
-    Private lg55 As ArrayList = Nothing
     Private MixedModeUnlocked As Boolean = False
     Private Logname As String = String.Empty
     Private Logname55 As String = String.Empty
@@ -22,7 +21,6 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
     End Sub
     Private Sub FrmRollBack_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Lg = New ArrayList
-        lg55 = New ArrayList
         'NOTE: IF YOUR VM IS ON A CONSOLE AND YOU GET A DLL not found exception, run this line: LoadLibrary("Migration.ActiveDirectoryObjectManagement.dll")
         Me.Text = String.Format(Me.Text, EnumAndConstant.CompnayName(My.Application.IsOem))
         ' The designer texts hold a {0} placeholder that receives the company name, so they are
