@@ -208,7 +208,7 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
                 Me.SB.Panels("PB").ProgressBarInfo.Maximum = _Selections.Count
                 Me.SB.Panels("PB").ProgressBarInfo.Value = 0
                 Me.SB.Panels("PB").Visible = True
-                Dim i As Integer = 25
+                Dim nextPumpAt As Integer = 25
                 For Each ls As Infragistics.Win.UltraWinListView.UltraListViewItem In _Selections
                     Try
                         Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Starting rollback of mailbox " & ls.Text & " - " & ls.Key)
@@ -245,12 +245,12 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
                     ' The bar advances once per item, success or failure, so it ends at the
                     ' selection count set above.
                     SB.Panels("PB").ProgressBarInfo.Value = SB.Panels("PB").ProgressBarInfo.Value + 1
-                    ' i starts at 25 and doubles after each pump, so DoEvents runs after item 25,
+                    ' nextPumpAt starts at 25 and doubles after each pump, so DoEvents runs after item 25,
                     ' 50, 100, 200 and so on. Long runs stay responsive while short runs skip the
                     ' pumping. Pumping also lets queued clicks on this form run mid-loop.
-                    If i <= SB.Panels("PB").ProgressBarInfo.Value Then
+                    If nextPumpAt <= SB.Panels("PB").ProgressBarInfo.Value Then
                         My.Application.DoEvents()
-                        i = i * 2
+                        nextPumpAt = nextPumpAt * 2
                     End If
                 Next
 
