@@ -199,7 +199,7 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
                 Me.Cursor = Cursors.WaitCursor
                 Me.Refresh()
                 Me.CmdViewLog.Enabled = True
-                Dim lst As New ArrayList
+                Dim rolledBackItems As New ArrayList
                 ' The file name comes from the culture-formatted current time with slashes and
                 ' colons turned into underscores so it is a legal file name. A new name is made on
                 ' each rollback, and View Log opens the latest one.
@@ -222,18 +222,18 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
                                 Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
                                 ' Only items whose rollback returned True are collected, so only
                                 ' they are removed from the list below.
-                                lst.Add(ls)
+                                rolledBackItems.Add(ls)
                             End If
                         ElseIf ls.SubItems("Type").Value = "BackupMailboxUser" Then
                             If _RBClass.RollBackBackupMailboxUser(_DomainInfo, EllerixADHelper.GetAdObject("LDAP://" & _DomainInfo.DomainControllerName & "/" & ls.Key, _DomainInfo.Domain, _DomainInfo.UserName, _DomainInfo.Password, False, False, Nothing), Lg, ls.Tag) = True Then
                                 Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
-                                lst.Add(ls)
+                                rolledBackItems.Add(ls)
                             End If
                             Me.Refresh()
                         Else
                             If _RBClass.RollbackIntraOrgAccount(_DomainInfo, EllerixADHelper.GetAdObject("LDAP://" & _DomainInfo.DomainControllerName & "/" & ls.Key, _DomainInfo.Domain, _DomainInfo.UserName, _DomainInfo.Password, False, False, Nothing), Lg, ls.Tag) = True Then
                                 Lg.Add(Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & " - Completed rollback of mailbox " & ls.Text & " - " & ls.Key)
-                                lst.Add(ls)
+                                rolledBackItems.Add(ls)
                             End If
                         End If
                     Catch ex As Exception
@@ -256,14 +256,14 @@ Public Shared Function LoadLibrary(ByVal libFilename As String) As IntPtr
 
                 ' The errors message shows only when no item succeeded. A partly failed run
                 ' reports plain completion.
-                If lst.Count <> 0 Then
+                If rolledBackItems.Count <> 0 Then
                     'Remove the list items
                     Try
                         Me.RollBackObjects.BeginUpdate()
-                        For j As Integer = 0 To lst.Count - 1
+                        For j As Integer = 0 To rolledBackItems.Count - 1
                             Me.SB.Panels("status").Text = "Updating view " & j.ToString
                             Me.SB.Refresh()
-                            Me.RollBackObjects.Items.Remove(lst(j))
+                            Me.RollBackObjects.Items.Remove(rolledBackItems(j))
                         Next
                         Me.SB.Panels("status").Text = "Rollback completed, see log for details"
                         Me.RollBackObjects.EndUpdate()
