@@ -51,8 +51,6 @@ Module modMainMigrationManagerProcess
             AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf UHEX
             AddHandler Application.ThreadException, AddressOf THEX
 
-            Dim sa As String
-
             '--- Find a processor that is lighty loaded.
             If HelperClass.ObtainAppSetting("UseSingleProcessorAffinity", HelperClass.AppSettingType.Registry, "Control", False, "") = True Then
                 Try
@@ -106,11 +104,9 @@ Module modMainMigrationManagerProcess
 
             End Try
 
-            sa = "$$="
-
             ' The package path follows the "$$=" marker. Quotes are stripped so a path quoted for
             ' spaces still passes File.Exists.
-            If Command.Contains(sa) Then 'WithFilePath
+            If Command.Contains("$$=") Then 'WithFilePath
                 Filepath = Command.Replace("$$=", "")
                 If Filepath.Contains(Chr(34)) Then Filepath = Filepath.Replace(Chr(34), "")
             ElseIf Command.ToLower.StartsWith("/profilestartup") Then
