@@ -45,7 +45,7 @@ Module modMainMigrationManagerProcess
         'Handled Exceptions
 
 
-        Dim pidx As Integer
+        Dim chosenProcessor As Integer
 
         Try
             AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf UHEX
@@ -55,8 +55,8 @@ Module modMainMigrationManagerProcess
             If HelperClass.ObtainAppSetting("UseSingleProcessorAffinity", HelperClass.AppSettingType.Registry, "Control", False, "") = True Then
                 Try
                     If Environment.ProcessorCount > 1 Then
-                        Dim pcnt(Environment.ProcessorCount - 1) As Integer
-                        Dim la As Integer
+                        Dim processCounts(Environment.ProcessorCount - 1) As Integer
+                        Dim leastCount As Integer
                         For Each myprc As System.Diagnostics.Process In System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName)
                             For i As Integer = 0 To Environment.ProcessorCount - 1
                                 Try
@@ -66,7 +66,7 @@ Module modMainMigrationManagerProcess
                                     ' counts against each of them. Processes whose affinity cannot
                                     ' be read are skipped.
                                     If (myprc.ProcessorAffinity.ToInt32 And CLng((2 ^ i))) = 2 ^ i Then
-                                        pcnt(i) += 1
+                                        processCounts(i) += 1
                                     End If
                                 Catch
                                 End Try
@@ -74,17 +74,17 @@ Module modMainMigrationManagerProcess
                         Next
 
                         '-- Find the processor with lease amount of workload
-                        la = Integer.MaxValue
+                        leastCount = Integer.MaxValue
                         ' Strict "<" means that on a tie the lowest-numbered processor wins.
-                        For i As Integer = 0 To pcnt.GetUpperBound(0)
-                            If pcnt(i) < la Then
-                                la = pcnt(i)
-                                pidx = i
+                        For i As Integer = 0 To processCounts.GetUpperBound(0)
+                            If processCounts(i) < leastCount Then
+                                leastCount = processCounts(i)
+                                chosenProcessor = i
                             End If
                         Next
 
-                        ' Pins this process to the chosen processor, e.g. pidx 2 gives mask 4.
-                        System.Diagnostics.Process.GetCurrentProcess.ProcessorAffinity = CType(CLng(2 ^ pidx), IntPtr)
+                        ' Pins this process to the chosen processor, e.g. chosenProcessor 2 gives mask 4.
+                        System.Diagnostics.Process.GetCurrentProcess.ProcessorAffinity = CType(CLng(2 ^ chosenProcessor), IntPtr)
 
                     Else
                         ' With a single processor the mask is just bit 0.
