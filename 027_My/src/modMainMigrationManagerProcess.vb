@@ -152,7 +152,7 @@ Module modMainMigrationManagerProcess
 
                     _isMigrating = True
 
-                    Dim myCrashTime As DateTime
+                    Dim uiWaitStart As DateTime
 
                     Try
                         ' The mail slot is named after the package file name without its
@@ -210,18 +210,18 @@ Module modMainMigrationManagerProcess
                         '--- Ok, We are processing, lets update the MP Path
                         Filepath = Filepath.Replace(".NextItem", ".Processing")
                     End Using
-                    Dim UI As New System.Threading.Thread(AddressOf StartUI)
-                    UI.IsBackground = True
-                    UI.Name = "UI thread"
-                    UI.Start()
+                    Dim uiThread As New System.Threading.Thread(AddressOf StartUI)
+                    uiThread.IsBackground = True
+                    uiThread.Name = "UI thread"
+                    uiThread.Start()
 
-                    myCrashTime = Date.Now
+                    uiWaitStart = Date.Now
                     ' StartMigration uses _UI, so it must not run until the form raises UIReady,
                     ' which clears WaitingForUI. The flag is polled every 10 ms, and a timeout
                     ' throws into the outer catch, which renames the package to .MigrationFailed.
                     While WaitingForUI
                         Threading.Thread.Sleep(10)
-                        If Date.Now.Subtract(myCrashTime).Minutes >= 5 Then
+                        If Date.Now.Subtract(uiWaitStart).Minutes >= 5 Then
                             Throw New Exception("The UI thread did not start within the maximum time allowed.")
                         End If
                     End While
