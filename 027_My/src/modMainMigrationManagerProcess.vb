@@ -410,7 +410,7 @@ SkipMigration:
             Catch ex As Exception
                 ' A failure during setup or migration reaches the form as an ErrorOccured status
                 ' after being logged, along with the first inner exception.
-                Dim tmpst As New MigrationEventStatus With {.StatusType = MigrationEventStatus.StatusEventType.ErrorOccured}
+                Dim errorStatus As New MigrationEventStatus With {.StatusType = MigrationEventStatus.StatusEventType.ErrorOccured}
                 Try
                     FileIO.FileSystem.WriteAllText(System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase & "MigProcessExceptions.txt", $"{Now:s} - {ex.Message}{vbNewLine}{ex.StackTrace}{vbNewLine}{vbNewLine}", True)
                     If ex.InnerException IsNot Nothing Then
@@ -420,7 +420,7 @@ SkipMigration:
 
                 End Try
 
-                DoStatus(tmpst)
+                DoStatus(errorStatus)
             End Try
 
             Try
