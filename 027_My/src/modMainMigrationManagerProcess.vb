@@ -628,7 +628,7 @@ SkipMigration:
 #End Region
 
 #Region "UI Events"
-    Private Sub _UI_CancleRequested() Handles _UI.CancelRequested
+    Private Sub _UI_CancelRequested() Handles _UI.CancelRequested
         MigClass.CancelMigration = True
     End Sub
 
