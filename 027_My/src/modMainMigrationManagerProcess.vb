@@ -12,7 +12,7 @@ Module modMainMigrationManagerProcess
     Private WithEvents _UI As FrmUI
     Private _isMigrating As Boolean
     Private WithEvents MigClass As Ellerix.TORRADORMigration.Base.Migration
-    Private WithEvents _msTest As MailSlotReader
+    Private WithEvents _slotReader As MailSlotReader
 
     <DllImport("kernel32.dll", EntryPoint:="LoadLibrary", CharSet:=CharSet.Unicode, SetLastError:=True)>
     Public Function LoadLibrary(ByVal libFilename As String) As IntPtr
@@ -158,7 +158,7 @@ Module modMainMigrationManagerProcess
                         ' The mail slot is named after the package file name without its
                         ' extension. If the reader cannot be created, the package is left
                         ' unrenamed and the migration is skipped.
-                        _msTest = New MailSlotReader(New SlotName(System.IO.Path.GetFileNameWithoutExtension(Filepath)))
+                        _slotReader = New MailSlotReader(New SlotName(System.IO.Path.GetFileNameWithoutExtension(Filepath)))
 
                     Catch ex As Exception
                         GoTo SkipMigration
@@ -620,7 +620,7 @@ SkipMigration:
 #End Region
 
 #Region "MailSlot Events"
-    Private Sub _msTest_DataStringArrived(Data As String) Handles _msTest.DataStringArrived
+    Private Sub _slotReader_DataStringArrived(Data As String) Handles _slotReader.DataStringArrived
         If Data.StartsWith("showform") Then
         End If
 
