@@ -349,7 +349,6 @@ SkipMigration:
 
         ' Only the first selection is used. An empty MigrationSelections list throws here.
         ms = _mp.MigrationSelections(0)
-        instanceName = String.Empty
         instanceName = ms.SourceRecipient.DisplayName
         ' The name falls back from display name to primary SMTP to DN. Characters reserved in
         ' performance counter instance names are then swapped, e.g. "Lee (Sales)#2" becomes "Lee
