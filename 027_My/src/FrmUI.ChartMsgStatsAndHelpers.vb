@@ -236,7 +236,7 @@ Partial Public Class FrmUI
                 ReleaseCapture()
                 ' A caption hit sent with the left-button message lets the borderless window be
                 ' dragged by its header.
-                SendMessage(Me.Handle, WM_NCLBUTTONDOWN, 2, 0)
+                SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HT_CAPTION, 0)
             End If
 
         End If
