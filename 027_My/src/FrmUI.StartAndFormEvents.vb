@@ -328,7 +328,7 @@ Partial Public Class FrmUI
     ''' The pin glyph doubles as the state: vertical means topmost is on. Other button types are
     ''' ignored.
     ''' </summary>
-    Private Sub btnAlwaysOnTop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTopMost.Click
+    Private Sub btnTopMost_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTopMost.Click
         Dim btn As ComponentFactory.Krypton.Toolkit.ButtonSpecAny = Me.btnTopMost
 
         If btn.Type = ComponentFactory.Krypton.Toolkit.PaletteButtonSpecStyle.PinHorizontal Then
@@ -344,7 +344,7 @@ Partial Public Class FrmUI
     ''' MinimumSize is lowered before the height changes. Otherwise the old 535 minimum would stop
     ''' the window from collapsing to 50.
     ''' </summary>
-    Private Sub btnShrinkExpand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExpandShrink.Click
+    Private Sub btnExpandShrink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExpandShrink.Click
         Dim btn As ComponentFactory.Krypton.Toolkit.ButtonSpecAny = Me.btnExpandShrink
         If btn.Type = ComponentFactory.Krypton.Toolkit.PaletteButtonSpecStyle.ArrowUp Then
             btn.Type = ComponentFactory.Krypton.Toolkit.PaletteButtonSpecStyle.ArrowDown
