@@ -148,12 +148,6 @@ Partial Public Class FrmUI
         Me.lblStartTime.Text = String.Format("{0} {1}", Date.Now.ToLongDateString, Date.Now.ToLongTimeString)
 
         Me.logFileName = String.Format("{0} ({1}).txt", sel.SourceRecipient.DisplayName, sel.SourceRecipient.PrimarySmtp(False))
-        Dim oName As Integer = (Me.logFileName.Length) + 5 + My.Computer.FileSystem.SpecialDirectories.MyDocuments.Length
-        If oName > 260 Then
-            oName = (Me.logFileName.Length) + 5 + My.Computer.FileSystem.SpecialDirectories.MyDocuments.Length - 260
-            Dim dblName As Double = Val(sel.SourceRecipient.DisplayName)
-        End If
-
         Dim combineOU As String = String.Empty
         combineOU = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         If _UseEnterpriseLogsPath AndAlso (_EnterpriseLogsPath <> String.Empty) Then
