@@ -148,8 +148,7 @@ Partial Public Class FrmUI
         Me.lblStartTime.Text = String.Format("{0} {1}", Date.Now.ToLongDateString, Date.Now.ToLongTimeString)
 
         Me.logFileName = String.Format("{0} ({1}).txt", sel.SourceRecipient.DisplayName, sel.SourceRecipient.PrimarySmtp(False))
-        Dim combineOU As String = String.Empty
-        combineOU = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+        Dim myDocumentsPath As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         If _UseEnterpriseLogsPath AndAlso (_EnterpriseLogsPath <> String.Empty) Then
             Try
                 If Not Directory.Exists(_EnterpriseLogsPath & "\Migration Logs") Then
@@ -169,11 +168,11 @@ Partial Public Class FrmUI
             End Try
         End If
 
-        If Not Directory.Exists(combineOU & "\Migration Logs") Then
-            Directory.CreateDirectory(combineOU & "\Migration Logs")
+        If Not Directory.Exists(myDocumentsPath & "\Migration Logs") Then
+            Directory.CreateDirectory(myDocumentsPath & "\Migration Logs")
         End If
-        If Not Directory.Exists(combineOU & "\Migration Logs\" & IIf(Me.MigPackage.IsDryRunMode, "DryRun\", "Production\") & "Data Detail Logs") Then
-            Directory.CreateDirectory(combineOU & "\Migration Logs\" & IIf(Me.MigPackage.IsDryRunMode, "DryRun\", "Production\") & "Data Detail Logs")
+        If Not Directory.Exists(myDocumentsPath & "\Migration Logs\" & IIf(Me.MigPackage.IsDryRunMode, "DryRun\", "Production\") & "Data Detail Logs") Then
+            Directory.CreateDirectory(myDocumentsPath & "\Migration Logs\" & IIf(Me.MigPackage.IsDryRunMode, "DryRun\", "Production\") & "Data Detail Logs")
         End If
 
         ' This must run before the folder prefix is added, because a backslash is an invalid file
@@ -194,7 +193,7 @@ Partial Public Class FrmUI
         End If
 
         ' The local log always goes under My Documents, even when enterprise logging is on.
-        Me.logFileName = String.Format("{0}\Migration Logs\" & IIf(Me.MigPackage.IsDryRunMode, "DryRun\", "Production\") & "{1}", combineOU, Me.logFileName)
+        Me.logFileName = String.Format("{0}\Migration Logs\" & IIf(Me.MigPackage.IsDryRunMode, "DryRun\", "Production\") & "{1}", myDocumentsPath, Me.logFileName)
         'Set up the logger(s) here
         If Not _UsePlainTextLogging Then
             Me.htmlLogger = New htmlLogger("---- ==== ELLERIX MAILBOX MIGRATION MANAGER LOG ==== ----", "Migration Detail Log: " & SourceName, Me.logFileName.Replace(".txt", ".hta"), My.Resources.Resources.HTMLLog_CSS, My.Resources.Resources.HTMLLog_JavaScript, My.Resources.Resources.HTMLLog_RunAfterJS)
