@@ -178,10 +178,9 @@ Partial Public Class FrmUI
             statsChartData.Rows.Clear()
             If Not statsChartData.Columns.Contains("Label") Then statsChartData.Columns.Add("Label", GetType(String))
             If Not statsChartData.Columns.Contains("Value") Then statsChartData.Columns.Add("Value", GetType(Integer))
-            Dim migPer As Double = 0 'ItemsProcessed/TotalItems * 100
             ' Example: 200 of 1000 processed and 50 skipped give 20, 5 and 75 percent remaining.
             ' The Value column is Integer, so each share is rounded when stored.
-            migPer = CDbl(ItemsProcessed) / CDbl(TotalItems) * 100.0R
+            Dim migPer As Double = CDbl(ItemsProcessed) / CDbl(TotalItems) * 100.0R
             Dim SkpPer As Double = 0 ' = ItemsSkipped/CDouble(TotalItems) * 100
             ' The double negative means "skipped is not zero".
             If Not CBool(ItemsSkipped) = False Then
