@@ -260,10 +260,8 @@ Partial Public Class FrmUI
 
     Private Sub MsgPerSec_DoWork(sender As Object, e As DoWorkEventArgs) Handles MsgPerSec.DoWork
         'Note that this thread by its nature is Thread Safe
-        Dim thisthread As Thread = Thread.CurrentThread
-        thisthread.Name = "MSGperSec Thread"
-        Dim bgw As BackgroundWorker = CType(sender, BackgroundWorker)
-        Call DoMsgStats(bgw)
+        Thread.CurrentThread.Name = "MSGperSec Thread"
+        Call DoMsgStats(CType(sender, BackgroundWorker))
     End Sub
 
     Private Sub DoMsgStats(bgw As BackgroundWorker)
