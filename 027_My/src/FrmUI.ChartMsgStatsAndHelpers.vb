@@ -277,8 +277,6 @@ Partial Public Class FrmUI
                 bgw.ReportProgress(565, PerfCounters(PerfCounterMessagesPerSec).NextSample.Calculate(MS, MS2))
                 Dim KB2 As CounterSample = PerfCounters(PerfCounterKBitsPerSec).NextSample
                 bgw.ReportProgress(566, PerfCounters(PerfCounterKBitsPerSec).NextSample.Calculate(KB, KB2))
-                MS = CType(Nothing, CounterSample)
-                KB2 = CType(Nothing, CounterSample)
             Else
                 ' Zeros are reported while the counters are missing, and the sleep keeps the loop
                 ' from spinning.
