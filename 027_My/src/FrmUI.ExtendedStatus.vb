@@ -22,7 +22,7 @@ Partial Public Class FrmUI
     ''' a transfer rate. Other tags and unknown types only reach the cancel check at the end.
     ''' statusIsBitsPerSecond and BolDontLog are set for the caller.
     ''' </summary>
-    Private Sub DoExtendedStatus(ByVal Status As MigrationEventStatus, migrationPackage As MigrationSelection,
+    Private Sub DoExtendedStatus(ByVal Status As MigrationEventStatus, selection As MigrationSelection,
                                  ByRef statusIsBitsPerSecond As Boolean, ByRef BolDontLog As Boolean)
         If TypeOf Status.Tag Is Hashtable Then
             Dim ht As Hashtable = CType(Status.Tag, Hashtable)
@@ -59,8 +59,8 @@ Partial Public Class FrmUI
                                     Catch
                                     End Try
 
-                                    migrationPackage.MigratedState.TotalMessages = _TotalItems
-                                    migrationPackage.SourceRecipient.TotalItemsInMailbox = _TotalItems
+                                    selection.MigratedState.TotalMessages = _TotalItems
+                                    selection.SourceRecipient.TotalItemsInMailbox = _TotalItems
                                     'write to data file
                                     Dim datFileName As String = Path.GetDirectoryName(_MigPackageFileLocation) & "\" &
                                                                 Path.GetFileNameWithoutExtension(_MigPackageFileLocation) & ".dat"
@@ -104,12 +104,12 @@ Partial Public Class FrmUI
                                     ' check runs.
                                     If _Migpackage.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases IsNot Nothing AndAlso
                             _Migpackage.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases.Count <> 0 AndAlso
-                            migrationPackage.MailboxMergeState <> MailboxState.AssociateAndSkip Then
+                            selection.MailboxMergeState <> MailboxState.AssociateAndSkip Then
 
-                                        If migrationPackage.MailboxMergeState = MailboxState.MergeMailbox Then
-                                            targetMB = FindMailboxStoreObject(migrationPackage.TargetRecipient.TargetMailStoreDN)
-                                        ElseIf migrationPackage.MailboxMergeState = MailboxState.ReprovisionandMerge Then
-                                            targetMB = FindMailboxStoreObject(migrationPackage.TargetRecipient.TargetReprovisionMailStoreDN)
+                                        If selection.MailboxMergeState = MailboxState.MergeMailbox Then
+                                            targetMB = FindMailboxStoreObject(selection.TargetRecipient.TargetMailStoreDN)
+                                        ElseIf selection.MailboxMergeState = MailboxState.ReprovisionandMerge Then
+                                            targetMB = FindMailboxStoreObject(selection.TargetRecipient.TargetReprovisionMailStoreDN)
                                         End If
                                     End If
                                     If targetMB IsNot Nothing Then
@@ -132,7 +132,7 @@ Partial Public Class FrmUI
                          (targetMB.ProhibitSendAndReceiveLimitKB * 1024 - minHoldByte) Then
                                                     'we have a problem then
                                                     Dim strMsg As String = "The source mailbox size of " & lbltotalSize.Text & " exceeds the allowed limit of the target mailbox store. To prevent any message loss this mailbox has been failed. You will need to increase the Send And Receive Limit of this database or remove all limits in order to migrate this mailbox."
-                                                    migrationPackage.MigratedState.MigrationLogs.Add($"[{Date.Now}] {strMsg}")
+                                                    selection.MigratedState.MigrationLogs.Add($"[{Date.Now}] {strMsg}")
                                                     If _UsePlainTextLogging Then
                                                         WriteToLog($"[{Date.Now}] {strMsg}")
                                                     Else
@@ -143,7 +143,7 @@ Partial Public Class FrmUI
                                                     ' flag and _CancelRequested are already set when
                                                     ' CancelRequested is raised. Disabling the button
                                                     ' keeps the user from cancelling a second time.
-                                                    migrationPackage.FailedOnceDueToTargetLimits = True
+                                                    selection.FailedOnceDueToTargetLimits = True
                                                     btnCancel.Enabled = False
                                                     btnCancel.Text = "Canceled...please wait..."
                                                     _CancelRequested = True
@@ -200,18 +200,18 @@ Partial Public Class FrmUI
                             Try
                                 ' A failure while saving the size is added to MigErrors instead of
                                 ' stopping status handling.
-                                migrationPackage.MigratedState.TotalMailboxSize = CLng(ht("mailboxsize"))
-                                migrationPackage.SourceRecipient.TotalMailboxSize = migrationPackage.MigratedState.TotalMailboxSize
+                                selection.MigratedState.TotalMailboxSize = CLng(ht("mailboxsize"))
+                                selection.SourceRecipient.TotalMailboxSize = selection.MigratedState.TotalMailboxSize
                                 Dim datFileName As String = Path.GetDirectoryName(_MigPackageFileLocation) & "\" &
                                                             Path.GetFileNameWithoutExtension(_MigPackageFileLocation) & ".dat"
                                 Using f As New FileProps(datFileName, False)
                                     f.GetDatafromFile(False)
-                                    f.SetProp("TotalMailboxSize", migrationPackage.MigratedState.TotalMailboxSize)
+                                    f.SetProp("TotalMailboxSize", selection.MigratedState.TotalMailboxSize)
                                     f.WriteDataToFIle()
 
                                 End Using
                             Catch ex As Exception
-                                migrationPackage.MigratedState.MigErrors.Add(ex)
+                                selection.MigratedState.MigErrors.Add(ex)
                             End Try
 
 
@@ -251,8 +251,8 @@ Partial Public Class FrmUI
                                 Catch
                                 End Try
 
-                                migrationPackage.MigratedState.TotalMessages = MessageCount
-                                migrationPackage.SourceRecipient.TotalItemsInMailbox = MessageCount
+                                selection.MigratedState.TotalMessages = MessageCount
+                                selection.SourceRecipient.TotalItemsInMailbox = MessageCount
                                 'write to data file
                                 Dim datFileName As String = Path.GetDirectoryName(_MigPackageFileLocation) & "\" &
                                                             Path.GetFileNameWithoutExtension(_MigPackageFileLocation) & ".dat"
@@ -282,7 +282,7 @@ Partial Public Class FrmUI
                         Catch
                         End Try
 
-                        migrationPackage.MigratedState.TotalMigratedMessages = _TotalMigrated
+                        selection.MigratedState.TotalMigratedMessages = _TotalMigrated
                         ' The processed count shown includes skipped items; _TotalSkipped is only
                         ' read here.
                         lblmessagesmiged.Text = (_TotalMigrated + _TotalSkipped).ToString("N0")
@@ -365,7 +365,7 @@ Partial Public Class FrmUI
                             ' "mig1", package "user1" and size 1048576, the message is
                             ' "01↓mig1↓user1↓1048576", sent as UTF-8 in Base64.
                             If _ConsoleMailSlot.SlotExists AndAlso _instanceName <> String.Empty Then
-                                Dim tb As Byte() = Encoding.UTF8.GetBytes("01↓" & _instanceName & "↓" & Path.GetFileNameWithoutExtension(_MigPackageFileLocation) & "↓" & CStr(migrationPackage.MigratedState.TotalMailboxSize))
+                                Dim tb As Byte() = Encoding.UTF8.GetBytes("01↓" & _instanceName & "↓" & Path.GetFileNameWithoutExtension(_MigPackageFileLocation) & "↓" & CStr(selection.MigratedState.TotalMailboxSize))
                                 _ConsoleMailSlot.WriteData(Convert.ToBase64String(tb), False)
                             End If
                         Catch ex As Exception
