@@ -406,8 +406,7 @@ Partial Public Class FrmUI
                             ' BpsCalc is 5.0. The rate counters below are incremented by each
                             ' sample rather than set, so every reading adds up.
                             Dim intBPS As Double = Math.Round((ht("bitspersecond") / 1024) / 1024, 2)
-                            Dim intBPS2 As Int64 = 0
-                            intBPS2 = ht("bitspersecond") / 1024
+                            Dim intBPS2 As Int64 = ht("bitspersecond") / 1024
                             BpsCalc = (ht("bitspersecond") / 1024) / 1024
                             If _PerfcountersInstalled Then
                                 'update perfcounters
