@@ -402,11 +402,11 @@ Partial Public Class FrmUI
                         ' value.
                         statusIsBitsPerSecond = True
                         If ht.ContainsKey("bitspersecond") Then
-                            ' For 5,242,880 bits per second, intBPS is 5.0, intBPS2 is 5120 and
+                            ' For 5,242,880 bits per second, megabitsPerSec is 5.0, kilobitsPerSec is 5120 and
                             ' BpsCalc is 5.0. The rate counters below are incremented by each
                             ' sample rather than set, so every reading adds up.
-                            Dim intBPS As Double = Math.Round((ht("bitspersecond") / 1024) / 1024, 2)
-                            Dim intBPS2 As Int64 = ht("bitspersecond") / 1024
+                            Dim megabitsPerSec As Double = Math.Round((ht("bitspersecond") / 1024) / 1024, 2)
+                            Dim kilobitsPerSec As Int64 = ht("bitspersecond") / 1024
                             BpsCalc = (ht("bitspersecond") / 1024) / 1024
                             If _PerfcountersInstalled Then
                                 'update perfcounters
@@ -420,11 +420,11 @@ Partial Public Class FrmUI
 
                                 End If
                                 If _PerfCounters.ContainsKey(PerfCounterKBitsPerSec) Then
-                                    _PerfCounters(PerfCounterKBitsPerSec).Incrementby(intBPS2)
+                                    _PerfCounters(PerfCounterKBitsPerSec).Incrementby(kilobitsPerSec)
 
                                 End If
                                 If _PerfCounters.ContainsKey(PerfCounterKBitsPerSec & "_Total") Then
-                                    _PerfCounters(PerfCounterKBitsPerSec & "_Total").Incrementby(intBPS2)
+                                    _PerfCounters(PerfCounterKBitsPerSec & "_Total").Incrementby(kilobitsPerSec)
 
                                 End If
                                 If _PerfCounters.ContainsKey(PerfCounterMbitsrSec) Then
@@ -438,11 +438,11 @@ Partial Public Class FrmUI
                             End If
 
                             headerMain.Values.Description =
-                                String.Format("{0} MBits Per Second (est)", intBPS.ToString)
+                                String.Format("{0} MBits Per Second (est)", megabitsPerSec.ToString)
                             ' _MaxBPS keeps the highest rate seen, in the same MBits shown in the
                             ' header.
-                            If intBPS > _MaxBPS Then
-                                _MaxBPS = intBPS
+                            If megabitsPerSec > _MaxBPS Then
+                                _MaxBPS = megabitsPerSec
                             End If
                         End If
                 End Select
