@@ -303,17 +303,17 @@ Partial Public Class FrmUI
                                         ' The MB counters are derived from the accumulated byte
                                         ' counters rather than incremented; 3,145,728 bytes gives
                                         ' 3.
-                                        Dim _Bytesmigrated As Long = _PerfCounters(PerfCounter_TotalSizeBytesMigrated).NextValue
+                                        Dim counterBytesMigrated As Long = _PerfCounters(PerfCounter_TotalSizeBytesMigrated).NextValue
                                         If _PerfCounters.ContainsKey(PerfCounter_TotalSizeMBMigrated) Then
-                                            _PerfCounters(PerfCounter_TotalSizeMBMigrated).rawvalue = CLng(_Bytesmigrated / 1024 / 1024)
+                                            _PerfCounters(PerfCounter_TotalSizeMBMigrated).rawvalue = CLng(counterBytesMigrated / 1024 / 1024)
 
                                         End If
                                     Catch
                                     End Try
                                     Try
-                                        Dim _Bytesmigrated As Long = _PerfCounters(PerfCounter_TotalSizeBytesMigrated & "_Total").NextValue
+                                        Dim counterBytesMigrated As Long = _PerfCounters(PerfCounter_TotalSizeBytesMigrated & "_Total").NextValue
                                         If _PerfCounters.ContainsKey(PerfCounter_TotalSizeMBMigrated & "_Total") Then
-                                            _PerfCounters(PerfCounter_TotalSizeMBMigrated & "_Total").rawvalue = CLng(_Bytesmigrated / 1024 / 1024)
+                                            _PerfCounters(PerfCounter_TotalSizeMBMigrated & "_Total").rawvalue = CLng(counterBytesMigrated / 1024 / 1024)
 
                                         End If
                                     Catch
