@@ -342,9 +342,7 @@ Partial Public Class FrmUI
                             ' Any perf counter failure is appended to MigProcessExceptions.txt,
                             ' and the title update below still runs.
                             Try
-                                Dim datFileName As String = $"{My.Application.Info.DirectoryPath}\MigProcessExceptions.txt"
-
-                                FileIO.FileSystem.WriteAllText(datFileName, $"{Now:s} - {ex.Message}{vbCrLf}{ex.StackTrace}{vbCrLf}{vbCrLf}", True)
+                                FileIO.FileSystem.WriteAllText($"{My.Application.Info.DirectoryPath}\MigProcessExceptions.txt", $"{Now:s} - {ex.Message}{vbCrLf}{ex.StackTrace}{vbCrLf}{vbCrLf}", True)
                             Catch
                             End Try
 
