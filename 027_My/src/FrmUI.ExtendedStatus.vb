@@ -40,8 +40,7 @@ Partial Public Class FrmUI
                                         _PerfCounters(PerfCounter_TotalItems & "_Total").IncrementBy(ht("additionalitemscount"))
                                     End If
                                 End If
-                                Dim incitemcount As Double
-                                incitemcount = ht("additionalitemscount")
+                                Dim incitemcount As Double = ht("additionalitemscount")
                                 _TotalItems += incitemcount
                                 ' The raw count is shown first. If it cannot be parsed as a Long,
                                 ' for example because it has a fractional part, the unformatted
