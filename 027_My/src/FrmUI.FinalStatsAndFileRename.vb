@@ -15,7 +15,7 @@ Partial Public Class FrmUI
     ''' the migration package, and (unless IsFailed) appends them to the daily summary and, for a
     ''' background migration before stage two, to the batch cutover file.
     ''' </summary>
-    Private Sub DoFinalStatsAndMetrics(x As MigrationSelection, Optional IsFailed As Boolean = False)
+    Private Sub DoFinalStatsAndMetrics(sel As MigrationSelection, Optional IsFailed As Boolean = False)
         Dim stats As New EllerixADHelperClass.EllerixADHelper.MigStats
         Dim dataFilePath As String = IO.Path.ChangeExtension(Me._MigPackageFileLocation, ".dat")
         Dim StageTwoCompleted As Boolean = False
@@ -47,24 +47,24 @@ Partial Public Class FrmUI
         End If
         ' Without this key a fresh random GUID is recorded, so repeated runs for the same
         ' recipient carry different IDs.
-        If x.TargetRecipient.AdditionalProperties.ContainsKey("GUIDasGUID") = False Then
+        If sel.TargetRecipient.AdditionalProperties.ContainsKey("GUIDasGUID") = False Then
             stats.TargetUserADGUID = Guid.NewGuid
         Else
-            stats.TargetUserADGUID = CType(x.TargetRecipient.AdditionalProperties.Item("GUIDasGUID"), Guid)
+            stats.TargetUserADGUID = CType(sel.TargetRecipient.AdditionalProperties.Item("GUIDasGUID"), Guid)
         End If
 
         stats.BytesMigrated = _bytesMigrated
         stats.ItemsSkipped = _ItemsSkipped
         stats.BatchGUID = Me.MigPackage.BatchGUID
         stats.MigEnded = DateTime.Now
-        stats.MigStarted = x.MigratedState.LastMigrationStartTime
+        stats.MigStarted = sel.MigratedState.LastMigrationStartTime
         stats.BatchPath = IO.Path.GetDirectoryName(Me._MigPackageFileLocation)
         stats.BatchName = Me.MigPackage.BatchName
-        stats.DisplayName = x.SourceRecipient.DisplayName
-        stats.Email = x.SourceRecipient.PrimarySmtp(True)
+        stats.DisplayName = sel.SourceRecipient.DisplayName
+        stats.Email = sel.SourceRecipient.PrimarySmtp(True)
         stats.Isbackground = Me.MigPackage.UseBackgroundMigrator
-        stats.MapiStart = x.MigratedState.MapiStart
-        stats.MapiStop = x.MigratedState.MapiStop
+        stats.MapiStart = sel.MigratedState.MapiStart
+        stats.MapiStop = sel.MigratedState.MapiStop
         stats.MigrationState = [Enum].GetName(GetType(MigrationState), EnumAndConstant.MigrationState.UserMigrationComplete)
 
         ' A background migration that has not finished stage two is reported as a backfill
@@ -75,9 +75,9 @@ Partial Public Class FrmUI
 
         stats.SourceOrgGuid = Me.MigPackage.SourceEnvironment.ExchangeOrgInfo.OrgGUID
         stats.TargetOrgGuid = Me.MigPackage.TargetEnvironment.ExchangeOrgInfo.OrgGUID
-        stats.SourceUserDN = x.SourceRecipient.DN
-        stats.TargetUserDN = x.TargetRecipient.TargetDN
-        stats.TotalSize = x.SourceRecipient.TotalMailboxSize
+        stats.SourceUserDN = sel.SourceRecipient.DN
+        stats.TargetUserDN = sel.TargetRecipient.TargetDN
+        stats.TotalSize = sel.SourceRecipient.TotalMailboxSize
         stats.MigrationDuration = stats.MigEnded.Subtract(stats.MigStarted).ToString
         stats.MigDurationTotalSec = stats.MigEnded.Subtract(stats.MigStarted).TotalSeconds.ToString
         stats.MapiDuration = stats.MapiStop.Subtract(stats.MapiStart).ToString
@@ -118,10 +118,10 @@ Partial Public Class FrmUI
             stats.MessageSec = 0
         End Try
 
-        x.SourceRecipient.ItemsSkipped = stats.ItemsSkipped
-        x.SourceRecipient.ItemsMigrated = stats.ItemsMigrated
-        x.SourceRecipient.BytesMigrated = stats.BytesMigrated
-        x.MigratedState.LastMigrationEndTime = stats.MigEnded
+        sel.SourceRecipient.ItemsSkipped = stats.ItemsSkipped
+        sel.SourceRecipient.ItemsMigrated = stats.ItemsMigrated
+        sel.SourceRecipient.BytesMigrated = stats.BytesMigrated
+        sel.MigratedState.LastMigrationEndTime = stats.MigEnded
 
         ' Column order here must stay in step with the header written in DoSummary: both have 29
         ' columns, and every row ends with a trailing tab.
