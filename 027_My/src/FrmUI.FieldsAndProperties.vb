@@ -41,7 +41,7 @@ Partial Public Class FrmUI
     Dim _ItemsThresholdMessageLoggedOnce As Boolean = False
 
     Dim PctValue As String = String.Empty
-    Dim SummayDataWritten As Boolean = False
+    Dim SummaryDataWritten As Boolean = False
     Dim statsChartData As New Data.DataTable
     Dim LastPct As Double = 0
 

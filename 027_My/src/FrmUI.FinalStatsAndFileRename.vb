@@ -254,7 +254,7 @@ Partial Public Class FrmUI
     End Sub
     Private Sub DoSummary(SFn As String, stats As EllerixADHelperClass.EllerixADHelper.MigStats)
         Using cmutex As New MutexThis("Ellerix.MigrationSummary")
-            If Me.SummayDataWritten = False Then
+            If Me.SummaryDataWritten = False Then
                 Dim tw As StreamWriter = Nothing
                 Try
                     If Not File.Exists(SFn) Then
@@ -269,7 +269,7 @@ Partial Public Class FrmUI
                     tw.Dispose()
                     ' Set before the enterprise copy, so a failed copy does not cause the row to
                     ' be appended again.
-                    Me.SummayDataWritten = True
+                    Me.SummaryDataWritten = True
                     If Me._UseEnterpriseLogsPath Then
                         ' Both the enterprise root and its Migration Summaries subfolder must
                         ' already exist; nothing is created.
