@@ -83,9 +83,7 @@ Partial Public Class FrmUI
         stats.MapiDuration = stats.MapiStop.Subtract(stats.MapiStart).ToString
         stats.MapiDurationTotalSec = stats.MapiStop.Subtract(stats.MapiStart).TotalSeconds.ToString
         stats.IsDryRun = _IsDryRun
-        Dim StartTime As DateTime = stats.MapiStart
-        Dim StopTime As DateTime = stats.MapiStop
-        Dim MapiDuration As TimeSpan = StopTime.Subtract(StartTime)
+        Dim MapiDuration As TimeSpan = stats.MapiStop.Subtract(stats.MapiStart)
         ' With nothing migrated AVgBPs is left as MigStats leaves it; only MaxBps is set.
         If stats.BytesMigrated <> 0 Then
             Try
