@@ -12,12 +12,12 @@ Class ProcessStarter
 
     Public Event HasExited(ByVal p As ProcessStarter)
 
-    Public Sub New(ByVal Exectuable As String, ByVal Style As AppWinStyle, Optional ByVal [WithEvents] As Boolean = False)
-        Me.New(Exectuable, "", Style, [WithEvents])
+    Public Sub New(ByVal Executable As String, ByVal Style As AppWinStyle, Optional ByVal [WithEvents] As Boolean = False)
+        Me.New(Executable, "", Style, [WithEvents])
     End Sub
 
-    Public Sub New(ByVal Exectuable As String, ByVal Arguments As String, ByVal Style As AppWinStyle, Optional ByVal [WithEvents] As Boolean = False)
-        Me._exe = Exectuable
+    Public Sub New(ByVal Executable As String, ByVal Arguments As String, ByVal Style As AppWinStyle, Optional ByVal [WithEvents] As Boolean = False)
+        Me._exe = Executable
         Me._args = Arguments
         Me._withEvents = [WithEvents]
         Me._style = Style
