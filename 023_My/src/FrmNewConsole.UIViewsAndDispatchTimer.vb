@@ -59,7 +59,7 @@ Partial Public Class FrmNewConsole
             End If
         Catch ex As Exception
             Try
-                Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", CDate(Now).ToString("s") & " - " & ex.Message & vbCrLf & ex.StackTrace & vbCrLf & vbCrLf, True)
+                Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", Now.ToString("s") & " - " & ex.Message & vbCrLf & ex.StackTrace & vbCrLf & vbCrLf, True)
             Catch
             End Try
             Try
@@ -100,7 +100,7 @@ Partial Public Class FrmNewConsole
                         If i.Exists = True Then
                             ' Claims touched within the last 5 minutes are left alone. One written
                             ' 4 minutes ago is skipped, one written 6 minutes ago is checked.
-                            If CDate(Now).Subtract(i.LastWriteTime).TotalMinutes < 5 Then Continue For
+                            If Now.Subtract(i.LastWriteTime).TotalMinutes < 5 Then Continue For
 
                             Dim PSFileProps As Dictionary(Of String, Object)
                             'Get the file data
@@ -161,7 +161,7 @@ Partial Public Class FrmNewConsole
             files = Nothing
         Catch ex As Exception
             Try
-                Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", CDate(Now).ToString("s") & " - " & ex.Message & vbCrLf & ex.StackTrace & vbCrLf & vbCrLf, True)
+                Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", Now.ToString("s") & " - " & ex.Message & vbCrLf & ex.StackTrace & vbCrLf & vbCrLf, True)
             Catch
             End Try
             ' Leaving through GoTo still runs the Finally, so the mutex is released before the
@@ -208,7 +208,7 @@ endfunc:
                 DoUIViews(Refreshmode.ModeDispatch)
             Catch ex As Exception
                 Try
-                    Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", CDate(Now).ToString("s") & " - " & ex.Message & vbCrLf & ex.StackTrace & vbCrLf & vbCrLf, True)
+                    Microsoft.VisualBasic.FileIO.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleExceptions.txt", Now.ToString("s") & " - " & ex.Message & vbCrLf & ex.StackTrace & vbCrLf & vbCrLf, True)
                 Catch
                 End Try
             End Try
