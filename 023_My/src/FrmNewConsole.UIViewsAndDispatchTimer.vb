@@ -236,7 +236,7 @@ endfunc:
 
                 Try
                     'Tell the dispatcher to pause
-                    Dim rKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(System.Convert.ToString(EnumAndConstant.ConsoleRegPath), True)
+                    Dim rKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
                     ' Any failure here, including a missing key that leaves rKey as Nothing, is
                     ' swallowed. The console still pauses locally.
                     rKey.SetValue("ConsolePaused", True)
@@ -315,7 +315,7 @@ endfunc:
 
                 Try
                     'Tell the dispatcher to pause
-                    Dim rKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(System.Convert.ToString(EnumAndConstant.ConsoleRegPath), True)
+                    Dim rKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
                     rKey.SetValue("ConsolePaused", True)
                 Catch ex As Exception
                     'We just ignore it.
@@ -385,7 +385,7 @@ endfunc:
                     RefreshAllViewsToolStripMenuItem.Enabled = True
                     Try
                         'Tell the dispatcher to pause
-                        Dim rKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(System.Convert.ToString(EnumAndConstant.ConsoleRegPath), True)
+                        Dim rKey As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
                         rKey.SetValue("ConsolePaused", True)
                     Catch ex As Exception
                         'We just ignore it.
