@@ -95,12 +95,11 @@ Partial Public Class FrmNewConsole
                 Dim ext As String = fi.Substring(fi.LastIndexOf("."))
                 Select Case ext
                     Case ".NextItem" 'Check to see if they are stale files
-                        Dim i As FileInfo
-                        i = New FileInfo(fi)
-                        If i.Exists = True Then
+                        Dim nextItemFile As New FileInfo(fi)
+                        If nextItemFile.Exists = True Then
                             ' Claims touched within the last 5 minutes are left alone. One written
                             ' 4 minutes ago is skipped, one written 6 minutes ago is checked.
-                            If Now.Subtract(i.LastWriteTime).TotalMinutes < 5 Then Continue For
+                            If Now.Subtract(nextItemFile.LastWriteTime).TotalMinutes < 5 Then Continue For
 
                             Dim PSFileProps As Dictionary(Of String, Object)
                             'Get the file data
@@ -125,10 +124,9 @@ Partial Public Class FrmNewConsole
                                 File.Move(fi, Path.ChangeExtension(fi, "mp"))
                             End If
 
-                            Dim j As FileInfo
-                            j = New FileInfo(Path.ChangeExtension(fi, "mp"))
+                            Dim requeuedFile As New FileInfo(Path.ChangeExtension(fi, "mp"))
                             ' The moved file gets a fresh write time.
-                            j.LastWriteTime = DateTime.Now
+                            requeuedFile.LastWriteTime = DateTime.Now
 
 
                             ' The recovered item is listed as pending with the ".mp" extension,
@@ -280,8 +278,8 @@ endfunc:
                             File.Move(fi, Path.ChangeExtension(fi, "mp"))
                         End If
 
-                        Dim k As FileInfo = New FileInfo(Path.ChangeExtension(fi, "mp"))
-                        k.LastWriteTime = System.DateTime.Now
+                        Dim requeuedFile As FileInfo = New FileInfo(Path.ChangeExtension(fi, "mp"))
+                        requeuedFile.LastWriteTime = System.DateTime.Now
                     Next
                 End If
             End Using
