@@ -42,14 +42,14 @@ Partial Public Class FrmNewConsole
 
                 'Only update the items in the Pending stage 
                 'During the dispatch process, many files are migrated and get a *.mp exension the mp extension is looked for in the loop
-                Dim tmplist As List(Of String) = New List(Of String)
-                tmplist.AddRange(Directory.GetFiles(Workingpath, "*.Pending", SearchOption.TopDirectoryOnly))
-                tmplist.AddRange(Directory.GetFiles(Workingpath, "*.mp", SearchOption.TopDirectoryOnly))
+                Dim pendingFiles As List(Of String) = New List(Of String)
+                pendingFiles.AddRange(Directory.GetFiles(Workingpath, "*.Pending", SearchOption.TopDirectoryOnly))
+                pendingFiles.AddRange(Directory.GetFiles(Workingpath, "*.mp", SearchOption.TopDirectoryOnly))
                 ' With nothing pending, files stays Nothing and the check below exits without
                 ' touching the grid.
-                If tmplist.Count <> 0 Then 'If there are no pending items, then there is no need for the rest of the subroutine to refresh the forms
-                    files = tmplist.ToArray
-                    tmplist.Clear()
+                If pendingFiles.Count <> 0 Then 'If there are no pending items, then there is no need for the rest of the subroutine to refresh the forms
+                    files = pendingFiles.ToArray
+                    pendingFiles.Clear()
                 End If
             ElseIf Mode = Refreshmode.SingleItem Then
                 ' This is a prefix match, so "abc" also picks up "abcd.Pending".
