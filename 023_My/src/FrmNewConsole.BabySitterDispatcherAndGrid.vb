@@ -129,18 +129,18 @@ Partial Public Class FrmNewConsole
                 _DelegateProcessKickedOffOnce = False
 
                 ' FileInfo caches Exists from its first read, so Refresh is needed before each test.
-                ' The _conrun file is deleted only when nothing is pending, no workers run and
+                ' The _consoleRunningFile file is deleted only when nothing is pending, no workers run and
                 ' delegate processing has not been flagged. In every other case it is created empty if
                 ' absent.
-                _conrun.Refresh()
+                _consoleRunningFile.Refresh()
 
-                If _conrun.Exists = True Then
-                    _conrun.Delete()
+                If _consoleRunningFile.Exists = True Then
+                    _consoleRunningFile.Delete()
                 End If
             Else
-                _conrun.Refresh()
-                If _conrun.Exists = False Then
-                    _conrun.Create().Close()
+                _consoleRunningFile.Refresh()
+                If _consoleRunningFile.Exists = False Then
+                    _consoleRunningFile.Create().Close()
                 End If
             End If
 

@@ -424,7 +424,7 @@ Partial Public Class FrmNewConsole
         End If
 
         ' Marker file in the per-user work queue folder.
-        _conrun = New FileInfo(queueLoc & "\Console.Running")
+        _consoleRunningFile = New FileInfo(queueLoc & "\Console.Running")
 
         UltraGrid1.DisplayLayout.Bands(0).Columns("gridstate").Hidden = True
 

@@ -64,7 +64,7 @@ Partial Public Class FrmNewConsole
     ''' FileInfo caches Exists and its other properties at first read. Refresh must be called to see
     ''' later changes, such as the file being deleted.
     ''' </summary>
-    Private _conrun As System.IO.FileInfo
+    Private _consoleRunningFile As System.IO.FileInfo
 
     ''' <summary>
     ''' A window handle can be reused after its window is destroyed. True only means some window has
