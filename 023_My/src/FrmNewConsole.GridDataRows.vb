@@ -235,14 +235,14 @@ Partial Public Class FrmNewConsole
             Dim OldState As String = Datarow.GetCellValue("State")
             Datarow.SetCellValue("State", State)
 
-            Dim IsDiskRriteRequired As Boolean = False
+            Dim IsDiskWriteRequired As Boolean = False
             If OldState.ToLower.Trim <> State.ToString.Trim Then
-                IsDiskRriteRequired = True
+                IsDiskWriteRequired = True
 
             End If
 
             If DebugLogging = True Then
-                FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleDebug.txt", "Process info for user " & Convert.ToString(Datarow.GetCellValue("Display Name")) & " DiskIORequired:" & IsDiskRriteRequired.ToString & " Current State: " & OldState.ToLower.Trim & " New State:" & State.ToString.Trim & vbCrLf & vbCrLf, True)
+                FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleDebug.txt", "Process info for user " & Convert.ToString(Datarow.GetCellValue("Display Name")) & " DiskIORequired:" & IsDiskWriteRequired.ToString & " Current State: " & OldState.ToLower.Trim & " New State:" & State.ToString.Trim & vbCrLf & vbCrLf, True)
             End If
 
 
@@ -255,7 +255,7 @@ Partial Public Class FrmNewConsole
 
                     End If
 
-                    If IsDiskRriteRequired = True Then
+                    If IsDiskWriteRequired = True Then
                         If DebugLogging = True Then
                             FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\MigConsoleDebug.txt", "Process if attempting to open .dat file name:" & Datarow.GetCellValue("FileKey") & ".dat" & vbCrLf & vbCrLf, True)
                         End If
