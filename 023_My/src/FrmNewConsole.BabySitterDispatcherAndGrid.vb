@@ -113,12 +113,12 @@ Partial Public Class FrmNewConsole
             ' nothing is pending and no workers remain.
             If DispatchTimer.Enabled = False Then
                 If BGWDispatcher.IsBusy = False Then
-                    If DoRefeshFromGridTimer OrElse RefreshNeeded Then
+                    If DoRefreshFromGridTimer OrElse RefreshNeeded Then
                         DataChanged = True
 
                         DoUIViews(Refreshmode.ModeDefault, "", Nothing)
                         If GetPendingCount() = 0 AndAlso Workers.Count = 0 Then
-                            DoRefeshFromGridTimer = False
+                            DoRefreshFromGridTimer = False
                         End If
                     End If
                 End If
@@ -424,10 +424,10 @@ Partial Public Class FrmNewConsole
             End If
         Else
             ' With nothing pending, the console is put into the paused state.
-            ' DoRefeshFromGridTimer is set so BabySitter keeps refreshing views until the
+            ' DoRefreshFromGridTimer is set so BabySitter keeps refreshing views until the
             ' remaining workers finish.
             lblStatus.Text = "Dispatcher Stopped, no more pending items."
-            DoRefeshFromGridTimer = True
+            DoRefreshFromGridTimer = True
             PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
             UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
             Registry.LocalMachine.OpenSubKey(ConsoleRegPath, True).SetValue("ConsolePaused", True)

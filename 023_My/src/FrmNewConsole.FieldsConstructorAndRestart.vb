@@ -30,7 +30,7 @@ Partial Public Class FrmNewConsole
     Private Workers As New List(Of Process)
     Private PerfCounters As New Hashtable
     Private PerfCountersInstaled As Boolean = False
-    Private DoRefeshFromGridTimer As Boolean = False
+    Private DoRefreshFromGridTimer As Boolean = False
     Private FailedSelections As New List(Of Infragistics.Win.UltraWinGrid.UltraGridRow)
     Private StageOneSelections As New List(Of Infragistics.Win.UltraWinGrid.UltraGridRow)
     Private _DelegateProcessKickedOffOnce As Boolean = False

@@ -690,7 +690,7 @@ Partial Public Class FrmNewConsole
                         If var.Name.ToLower = "cancelstart" AndAlso TypeOf var.Value Is Boolean Then
                             If CBool(var.Value) Then
                                 lblStatus.Text = "Dispatcher Stopped, un-pause to resume if required."
-                                DoRefeshFromGridTimer = True
+                                DoRefreshFromGridTimer = True
                                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                                 UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
                                 Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
@@ -835,7 +835,7 @@ Partial Public Class FrmNewConsole
                 'dont resume automatically for browsed packages, this way they have to acknowledge it
                 If StartedFromBrowsedPackage = True Then
                     lblStatus.Text = "Dispatcher Stopped, un-pause to resume if required."
-                    DoRefeshFromGridTimer = True
+                    DoRefreshFromGridTimer = True
                     PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                     UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
                     Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
@@ -853,7 +853,7 @@ Partial Public Class FrmNewConsole
                     Else
                         'Paused RegSet
                         lblStatus.Text = "Dispatcher Stopped, un-pause to resume if required."
-                        DoRefeshFromGridTimer = True
+                        DoRefreshFromGridTimer = True
                         PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                         UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
                         Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)
@@ -866,7 +866,7 @@ Partial Public Class FrmNewConsole
             Else
                 'start paused, end of batch
                 lblStatus.Text = "Dispatcher Stopped, no more pending items."
-                DoRefeshFromGridTimer = True
+                DoRefreshFromGridTimer = True
                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                 UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Resume Migration"
                 Using pausedKey As RegistryKey = Registry.LocalMachine.OpenSubKey(EnumAndConstant.ConsoleRegPath, True)

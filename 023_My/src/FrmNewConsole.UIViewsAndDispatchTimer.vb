@@ -226,7 +226,7 @@ endfunc:
             If _MigrationPackage.ProvisionandPause AndAlso GetPendingOnlyCount = 0 = True Then
                 _MigPaused = True
                 lblStatus.Text = "Dispatcher Paused, Provision and pause feature enabled."
-                DoRefeshFromGridTimer = True
+                DoRefreshFromGridTimer = True
                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                 CType(UltraToolbarsManager1.Tools("Pause").SharedProps, ToolPropsBase).Caption = "&Resume Migration"
                 MainProgressBar.Visible = False
@@ -292,7 +292,7 @@ endfunc:
             If pendingcount = 0 = True Then
 
                 lblStatus.Text = "Dispatcher Stopped, no more pending items."
-                DoRefeshFromGridTimer = True
+                DoRefreshFromGridTimer = True
                 PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                 CType(UltraToolbarsManager1.Tools("Pause").SharedProps, ToolPropsBase).Caption = "&Resume Migration"
 
@@ -376,7 +376,7 @@ endfunc:
                 ' comes back Nothing, dispatch goes on.
                 If HelperClass.DoesMigrationServerHaveFreeDiskSpace(hdd, pendingspacelimit) = False AndAlso Not hdd Is Nothing = True Then
                     lblStatus.Text = "Hard disk drive (" & hdd.Name & ") has a total of " & hdd.AvailableFreeSpace.ToString & " bytes free. This host needs at a minimum " & pendingspacelimit.ToString & " bytes free to continue."
-                    DoRefeshFromGridTimer = True
+                    DoRefreshFromGridTimer = True
                     PauseMigrationToolStripMenuItem.Text = "&Resume Migration"
                     CType(UltraToolbarsManager1.Tools("Pause").SharedProps, ToolPropsBase).Caption = "&Resume Migration"
                     MainProgressBar.Visible = False
