@@ -50,7 +50,7 @@ Partial Public Class FrmNewConsole
     ''' time is stored with ToBinary as a QWord, so it must be read back with Date.FromBinary.
     ''' Boolean values given without a kind are stored as strings such as "True".
     ''' </summary>
-    Private Sub DoRemoteRegistryBatchSpecfic(ByVal BatchName As String, starttime As Date)
+    Private Sub DoRemoteRegistryBatchSpecific(ByVal BatchName As String, starttime As Date)
         Try
             'create registry under hklm in Batch Path specfic to console run.....
             Registry.LocalMachine.CreateSubKey(ConsoleRegBatchPath & "\" & BatchName).SetValue("ActiveBatchStartTime", starttime.ToBinary(), RegistryValueKind.QWord)
@@ -90,7 +90,7 @@ Partial Public Class FrmNewConsole
     End Sub
     ''' <summary>
     ''' Grants FullControl to the current Windows identity on each key from the root down to the
-    ''' batch key. The batch key must already exist (DoRemoteRegistryBatchSpecfic creates it),
+    ''' batch key. The batch key must already exist (DoRemoteRegistryBatchSpecific creates it),
     ''' because OpenSubKey returns Nothing for a missing key.
     ''' </summary>
     Private Sub SetRegKeyPermissionsForCurrentLoginUser(ByVal BatchName As String)

@@ -98,7 +98,7 @@ Partial Public Class FrmNewConsole
         End Try
         Try
             'push batch specific global entries if any are found
-            DoRemoteRegistryBatchSpecfic(btchName, StartTime)
+            DoRemoteRegistryBatchSpecific(btchName, StartTime)
         Catch ex As Exception
             Throw ex
         End Try
