@@ -193,7 +193,6 @@ Partial Public Class FrmNewConsole
     Private MemTooHighMessage As String = "Memory use is too high: dispatching waits until memory is freed."
     Private RefreshNeeded As Boolean
 #Region "Memory Graph Vars"
-    Private GuageHeight As Integer
     Private procCount As Integer
     Private _cpuPercent As Single
 #End Region
