@@ -365,13 +365,13 @@ Partial Public Class FrmNewConsole
     End Function
     Private Function KickOffProcess(ByVal FileName As String, ByVal WinStyle As AppWinStyle, Optional ByVal CommandLine As String = "") As Process
         Dim myP As Process
-        Dim s As String = String.Empty
+        Dim shellCommand As String = String.Empty
         If Not String.IsNullOrEmpty(CommandLine) Then
             ' FileName and the whole command line are quoted separately, so the worker gets
             ' CommandLine as one argument, e.g. "C:\App\W.exe" "Batch1".
-            s = """" & FileName & """ """ & CommandLine & """"
+            shellCommand = """" & FileName & """ """ & CommandLine & """"
         Else
-            s = FileName
+            shellCommand = FileName
         End If
         'here we select office365 endpoint either in round robin or latency based
         If MigPackage.IsOffice365BasedTarget OrElse MigPackage.IsOffice365BasedSource Then
@@ -389,13 +389,12 @@ Partial Public Class FrmNewConsole
                 System.Environment.SetEnvironmentVariable("UseOffice365HostIP", "FALSE", EnvironmentVariableTarget.Process)
             End If
         End If
-        Dim WAPID As Integer = 0
-        WAPID = Shell(s, WinStyle)
-        If WAPID <> 0 Then
+        Dim workerPid As Integer = Shell(shellCommand, WinStyle)
+        If workerPid <> 0 Then
             ' If the worker exits before it can be looked up, the error is ignored and Nothing is
             ' returned.
             Try
-                myP = Process.GetProcessById(WAPID)
+                myP = Process.GetProcessById(workerPid)
             Catch ex As Exception
 
             End Try
