@@ -264,7 +264,7 @@ Partial Public Class FrmNewConsole
             If UltraGrid1.Selected.Rows.Count = 1 Then
 
                 'All Good lets kick it.
-                Dim j As Boolean = False
+                Dim removedFlagWritten As Boolean = False
                 Dim JustFileName As String = String.Empty
                 Try
                     JustFileName = System.IO.Path.GetFileNameWithoutExtension(CType(UltraGrid1.Selected.Rows(0).Cells("Tag").Value, String))
@@ -273,13 +273,13 @@ Partial Public Class FrmNewConsole
                     If File.Exists(CType(UltraGrid1.Selected.Rows(0).Cells("Tag").Value, String)) Then
                         Using P As New FileProps(Path.GetDirectoryName(CType(UltraGrid1.Selected.Rows(0).Cells("Tag").Value, String)) & "\" & JustFileName & ".dat", False)
 
-                            ' The .dat is marked and written before the rename. j records that the
+                            ' The .dat is marked and written before the rename. removedFlagWritten records that the
                             ' write succeeded, so a failed rename can undo the marks.
                             P.GetDatafromFile(False)
                             P.SetProp("RemovedFromMigration", True)
                             P.SetProp("RemovedFromMigrationOriginalState", Path.GetExtension(CType(UltraGrid1.Selected.Rows(0).Cells("Tag").Value, String)))
                             P.WriteDataToFIle()
-                            j = True
+                            removedFlagWritten = True
                         End Using
                         ' The rename comes last. If it throws, the catch below strips both props
                         ' so the .dat matches the unrenamed job file.
@@ -291,7 +291,7 @@ Partial Public Class FrmNewConsole
                     ' Rollback happens only when the marks were written. If rollback itself fails,
                     ' the original exception is appended to MigConsoleExceptions.txt before the
                     ' error is shown.
-                    If j = True Then
+                    If removedFlagWritten = True Then
                         Try
                             Using P As New FileProps(Path.GetDirectoryName(CType(UltraGrid1.Selected.Rows(0).Cells("Tag").Value, String)) & "\" & JustFileName & ".dat", False)
                                 P.GetDatafromFile(False)
@@ -322,7 +322,7 @@ Partial Public Class FrmNewConsole
                 ' Each row is handled on its own. One row's failure is collected and the loop
                 ' moves on to the remaining rows.
                 For Each row As UltraGridRow In UltraGrid1.Selected.Rows
-                    Dim j As Boolean = False
+                    Dim removedFlagWritten As Boolean = False
                     Dim JustFileName As String = String.Empty
                     Try
                         JustFileName = System.IO.Path.GetFileNameWithoutExtension(CType(row.Cells("Tag").Value, String))
@@ -335,7 +335,7 @@ Partial Public Class FrmNewConsole
                                 P.SetProp("RemovedFromMigration", True)
                                 P.SetProp("RemovedFromMigrationOriginalState", Path.GetExtension(CType(row.Cells("Tag").Value, String)))
                                 P.WriteDataToFIle()
-                                j = True
+                                removedFlagWritten = True
                             End Using
                             File.Move(CType(row.Cells("Tag").Value, String), Path.GetDirectoryName(CType(row.Cells("Tag").Value, String)) & "\" & JustFileName & ".RemovedFromMigration")
                         Else
@@ -344,7 +344,7 @@ Partial Public Class FrmNewConsole
                     Catch ex As Exception
                         ' Rollback runs only when this row's .dat was written. A failed rollback
                         ' is appended to the log file with the original exception.
-                        If j = True Then
+                        If removedFlagWritten = True Then
                             Try
                                 Using P As New FileProps(Path.GetDirectoryName(CType(row.Cells("Tag").Value, String)) & "\" & JustFileName & ".dat", False)
                                     P.GetDatafromFile(False)
