@@ -678,7 +678,7 @@ Partial Public Class FrmNewConsole
                     Try
                         PreBatchScript_Script.Run()
                     Catch ex As Exception
-                        KryptonMessageBox.Show(Me, "An error occurred when processing the PreBatch script. " & Chr(13) & Chr(10) & Chr(13) & Chr(10) & ex.Message, "Script error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        KryptonMessageBox.Show(Me, "An error occurred when processing the PreBatch script. " & vbCrLf & vbCrLf & ex.Message, "Script error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         File.AppendAllText(My.Application.Info.DirectoryPath & "\ScriptErrors.txt", Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: FrmNewConsole.FrmMain_Load" & vbCrLf & vbTab & ex.Message & vbCrLf & vbCrLf & vbCrLf)
                     End Try
 
