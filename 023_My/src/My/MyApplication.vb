@@ -37,7 +37,7 @@ Namespace My
             End If
             If Ellerix.TORRADORCommon.HelperClass.ObtainAppSetting("UseSingleProcessorAffinity", Ellerix.TORRADORCommon.HelperClass.AppSettingType.System, "Control", False, "") = True Then
                 If Environment.ProcessorCount > 1 Then
-                    Dim MyAffinity(0 To Environment.ProcessorCount - 1) As Integer
+                    Dim processCounts(0 To Environment.ProcessorCount - 1) As Integer
                     For Each prc As Process In Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
                         For prcr As Integer = 0 To Environment.ProcessorCount - 1
                             ' A process whose affinity cannot be read adds nothing to the counts.
@@ -45,7 +45,7 @@ Namespace My
                                 ' Tests bit prcr of each same-named process's affinity mask. For
                                 ' example, mask 5 (binary 101) adds one to processors 0 and 2.
                                 If (prc.ProcessorAffinity.ToInt32() And Math.Pow(2, prcr)) = Math.Pow(2, prcr) Then
-                                    MyAffinity(prcr) += 1
+                                    processCounts(prcr) += 1
                                 End If
                             Catch
                             End Try
@@ -53,16 +53,16 @@ Namespace My
                     Next
                     ' Picks the processor with the fewest such processes. Because the comparison
                     ' is strict, a tie goes to the lowest index.
-                    Dim procrCount As Integer = Int32.MaxValue
-                    Dim procrNumber As Integer
-                    For x As Integer = 0 To MyAffinity.GetUpperBound(0)
-                        If MyAffinity(x) < procrCount Then
-                            procrCount = MyAffinity(x)
-                            procrNumber = x
+                    Dim leastCount As Integer = Int32.MaxValue
+                    Dim chosenProcessor As Integer
+                    For x As Integer = 0 To processCounts.GetUpperBound(0)
+                        If processCounts(x) < leastCount Then
+                            leastCount = processCounts(x)
+                            chosenProcessor = x
                         End If
                     Next
-                    ' Sets a single-bit mask, so procrNumber 3 gives mask 8.
-                    Process.GetCurrentProcess.ProcessorAffinity = CType(Math.Pow(2, procrNumber), System.IntPtr)
+                    ' Sets a single-bit mask, so chosenProcessor 3 gives mask 8.
+                    Process.GetCurrentProcess.ProcessorAffinity = CType(Math.Pow(2, chosenProcessor), System.IntPtr)
                 Else
                     Process.GetCurrentProcess.ProcessorAffinity = CType(1, System.IntPtr)
                 End If
