@@ -221,15 +221,15 @@ Partial Public Class FormMigration
     ''' per user, and an empty primary address is checked before the migrated marker.
     ''' </summary>
     Private Function ValidateSourceSelections(oADHelper As ADHelper.iObject, ByVal FailedValidation As ArrayList) As Boolean
-        Dim flag As Boolean = False
+        Dim failed As Boolean = False
         If oADHelper.PrimarySMTP.Length = 0 Then
             FailedValidation.Add("The following user, " & oADHelper.DisplayName & ", failed validation and cannot be selected for migration because it does not have a primary SMTP address. Please correct and try again")
-            flag = True
+            failed = True
         ElseIf (oADHelper.PrimarySMTP.IndexOf("HasBeenMigratedTo.", StringComparison.OrdinalIgnoreCase) >= 0) Then
             FailedValidation.Add("The following user, " & oADHelper.DisplayName & ", failed validation and cannot be selected for migration because it has already been migrated. If you would like to migrate this object again, please reset all display attributes to their original values and try again.")
-            flag = True
+            failed = True
         End If
-        Return flag
+        Return failed
     End Function
 
     Private Function NZ(ByVal nullableObject As Object, ByVal expectedType As System.Type) As Object
