@@ -25,7 +25,7 @@ Partial Public Class FormMigration
         ' Groups are cleared before anything else, so even the early exits below leave the list
         ' ungrouped rather than showing stale groups.
         lstvMatchedRecipientsLV.Groups.Clear()
-        Dim srForBy As String = String.Empty
+        Dim groupByColumn As String = String.Empty
 
         If RebuildView Then
             DoPopulateTargetMatchingLV(MatchRemoved)
@@ -36,7 +36,7 @@ Partial Public Class FormMigration
             Exit Sub
         Else
             If cboMatching.Text <> "" Then
-                srForBy = cboMatching.Text
+                groupByColumn = cboMatching.Text
             End If
         End If
 
@@ -60,21 +60,21 @@ Partial Public Class FormMigration
                 ' Linear scan of the existing groups by key, so the cost grows with items times
                 ' distinct values.
                 For objCount As Integer = 0 To objUltraListViewGroupCollection.Count - 1
-                    If srForBy = "Display Name" Then
+                    If groupByColumn = "Display Name" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.Text Then
 
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
                         End If
 
-                    ElseIf srForBy = "Source Server" Then
+                    ElseIf groupByColumn = "Source Server" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("SourceServer").Value Then
 
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
                         End If
 
-                    ElseIf srForBy = "Target Display Name" Then
+                    ElseIf groupByColumn = "Target Display Name" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("TargetDisplayName").Value Then
 
                             blnGroupMatch = True
@@ -82,31 +82,31 @@ Partial Public Class FormMigration
                         End If
 
 
-                    ElseIf srForBy = "Target SamAccount" Then
+                    ElseIf groupByColumn = "Target SamAccount" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("TargetSamAccountName").Value Then
 
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
                         End If
 
-                    ElseIf srForBy = "Is Target Mail Enabled" Then
+                    ElseIf groupByColumn = "Is Target Mail Enabled" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("IsTargetMailEnabled").Value Then
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
                         End If
 
 
-                    ElseIf srForBy = "Target DN" Then
+                    ElseIf groupByColumn = "Target DN" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("TargetDN").Value Then
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
                         End If
-                    ElseIf srForBy = "Target Container" Then
+                    ElseIf groupByColumn = "Target Container" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("TargetContainer").Value Then
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
                         End If
-                    ElseIf srForBy = "Target UPN" Then
+                    ElseIf groupByColumn = "Target UPN" Then
                         If objUltraListViewGroupCollection(objCount).Key = objUltraListViewItem.SubItems("TargetUPN").Value Then
                             blnGroupMatch = True
                             objUltraListViewGroupMatch = objUltraListViewGroupCollection(objCount)
@@ -118,26 +118,26 @@ Partial Public Class FormMigration
                 ' No group exists yet for this value, so one is added with the value as its key
                 ' and becomes the item's group.
                 If blnGroupMatch = False Then
-                    If srForBy = "Display Name" Then
+                    If groupByColumn = "Display Name" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.Text)
 
-                    ElseIf srForBy = "Source Server" Then
+                    ElseIf groupByColumn = "Source Server" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("SourceServer").Value)
 
-                    ElseIf srForBy = "Target Display Name" Then
+                    ElseIf groupByColumn = "Target Display Name" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("TargetDisplayName").Value)
 
-                    ElseIf srForBy = "Target SamAccount" Then
+                    ElseIf groupByColumn = "Target SamAccount" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("TargetSamAccountName").Value)
 
-                    ElseIf srForBy = "Is Target Mail Enabled" Then
+                    ElseIf groupByColumn = "Is Target Mail Enabled" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("IsTargetMailEnabled").Value)
 
-                    ElseIf srForBy = "Target DN" Then
+                    ElseIf groupByColumn = "Target DN" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("TargetDN").Value)
-                    ElseIf srForBy = "Target Container" Then
+                    ElseIf groupByColumn = "Target Container" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("TargetContainer").Value)
-                    ElseIf srForBy = "Target UPN" Then
+                    ElseIf groupByColumn = "Target UPN" Then
                         objUltraListViewGroupMatch = lstvMatchedRecipientsLV.Groups.Add(objUltraListViewItem.SubItems("TargetUPN").Value)
                     End If
                 End If
@@ -159,7 +159,7 @@ Partial Public Class FormMigration
             ' stops after the first empty key.
             For objGroupCount As Integer = 0 To objUltraListViewGroupCollection.Count - 1
                 If objUltraListViewGroupCollection(objGroupCount).Key = String.Empty Then
-                    objUltraListViewGroupCollection(objGroupCount).Key = "No value for " & srForBy
+                    objUltraListViewGroupCollection(objGroupCount).Key = "No value for " & groupByColumn
                     Exit For
                 End If
             Next
