@@ -134,15 +134,15 @@ Partial Public Class FormMigration
             ' Keys shorter than 6 characters are doubled and padded, so "abc" becomes "abcabc"
             ' plus three no-break spaces, 9 characters.
             If Key.Length < 6 Then Key += (Key.PadRight(6, ChrW(160)))
-            ' Six 4-byte hashes give the 24-byte key. With 14 characters, KeyA is 2 and the last
-            ' chunk takes the 4 left over.
-            Dim KeyA As Integer = Key.Length \ 6
-            Dim BytesA As New List(Of Byte)
+            ' Six 4-byte hashes give the 24-byte key. With 14 characters, chunkLength is 2 and the
+            ' last chunk takes the 4 left over.
+            Dim chunkLength As Integer = Key.Length \ 6
+            Dim keyBytes As New List(Of Byte)
             For i As Integer = 0 To 4
-                BytesA.AddRange(BitConverter.GetBytes(Key.Substring(i * KeyA, KeyA).GetHashCode))
+                keyBytes.AddRange(BitConverter.GetBytes(Key.Substring(i * chunkLength, chunkLength).GetHashCode))
             Next
-            BytesA.AddRange(BitConverter.GetBytes(Key.Substring(5 * KeyA).GetHashCode))
-            Return BytesA.ToArray
+            keyBytes.AddRange(BitConverter.GetBytes(Key.Substring(5 * chunkLength).GetHashCode))
+            Return keyBytes.ToArray
         End Function
         Sub New(ByVal key As Byte(), ByVal iV As Byte())
             keyValue = key
