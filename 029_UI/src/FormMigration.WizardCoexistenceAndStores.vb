@@ -206,13 +206,13 @@ Partial Public Class FormMigration
         ' Any non-zero count counts as true here, so a single problem blocks moving on.
         If dupMerges.Count Then
             'build a string to show to the user of selections which need to be corrected
-            Dim sbtowFun As New System.Text.StringBuilder
-            For Each sub2Check As String In dupMerges
-                sbtowFun.AppendLine(sub2Check)
+            Dim issuesText As New System.Text.StringBuilder
+            For Each issue As String In dupMerges
+                issuesText.AppendLine(issue)
             Next
 
             MsgBox("The Following issues have been discovered with the target mailbox selections and need to be resolved in order to move forward:" & _
-                vbCrLf & vbCrLf & sbtowFun.ToString, MsgBoxStyle.Exclamation, "Target Mailbox Selections")
+                vbCrLf & vbCrLf & issuesText.ToString, MsgBoxStyle.Exclamation, "Target Mailbox Selections")
 
             If InvalidDatabaseFound Then
                 ' Even after a re-query, the step still stops, so the checks run again on the next
