@@ -148,7 +148,7 @@ Partial Public Class FormMigration
     Private Sub DoWizardSetMailboxStore(ByRef shouldReturn As Boolean)
         shouldReturn = False
         Dim dupMerges As New List(Of String)
-        Dim xcur As Cursor = Cursor.Current
+        Dim previousCursor As Cursor = Cursor.Current
         'all selected objects are assigned to a descriptive category. Can't move on If any do not have a label
         For Each oneMigMbx As DomainObjects.MigrationSelection In migrationPack.MigrationSelections
 
@@ -163,27 +163,27 @@ Partial Public Class FormMigration
             End If
         Next
 
-        Dim mergedsourcesdupli As Hashtable
+        Dim selectionsByTargetGuid As Hashtable
         ' Duplicate target mapping is not checked for Office 365 targets.
         If migrationPack.IsOffice365BasedTarget = False Then
-            mergedsourcesdupli = New Hashtable
+            selectionsByTargetGuid = New Hashtable
             'need to check if target accounts have been multi-mapped.
             For Each oneMigMbx As DomainObjects.MigrationSelection In migrationPack.MigrationSelections
                 If oneMigMbx.Matched Then
                     ' Only matched selections are checked, keyed on the target's GUID property.
                     ' The first selection seen for a GUID is kept. If three sources share one
                     ' target, two messages are produced, and both name the first source.
-                    If mergedsourcesdupli.ContainsKey(oneMigMbx.TargetRecipient.AdditionalProperties.Item("GUID")) Then
+                    If selectionsByTargetGuid.ContainsKey(oneMigMbx.TargetRecipient.AdditionalProperties.Item("GUID")) Then
                         Dim objFound As DomainObjects.MigrationSelection
 
-                        objFound = CType(mergedsourcesdupli(oneMigMbx.TargetRecipient.AdditionalProperties.Item("GUID")), DomainObjects.MigrationSelection)
+                        objFound = CType(selectionsByTargetGuid(oneMigMbx.TargetRecipient.AdditionalProperties.Item("GUID")), DomainObjects.MigrationSelection)
                         dupMerges.Add("The mailbox " & oneMigMbx.SourceRecipient.DisplayName & " is matched to a duplicate target windows account with mailbox " & objFound.SourceRecipient.DisplayName & ". This needs to be corrected to avoid issues post migration.")
                     Else
-                        mergedsourcesdupli.Add(oneMigMbx.TargetRecipient.AdditionalProperties.Item("GUID"), oneMigMbx)
+                        selectionsByTargetGuid.Add(oneMigMbx.TargetRecipient.AdditionalProperties.Item("GUID"), oneMigMbx)
                     End If
                 End If
             Next
-            mergedsourcesdupli.Clear()
+            selectionsByTargetGuid.Clear()
         End If
 
         '--->Validate ExchangeVersion
@@ -202,7 +202,7 @@ Partial Public Class FormMigration
         InvalidDatabaseFound = DoExch2010DatabaseChecks(dupMerges)
 
         ' The cursor is restored before any message box is shown.
-        Cursor.Current = xcur
+        Cursor.Current = previousCursor
         ' Any non-zero count counts as true here, so a single problem blocks moving on.
         If dupMerges.Count Then
             'build a string to show to the user of selections which need to be corrected
