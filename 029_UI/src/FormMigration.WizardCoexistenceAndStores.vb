@@ -196,7 +196,6 @@ Partial Public Class FormMigration
         DoExch2010CASServerResolve(dupMerges)
 
         'if Exchange2010 or later, check that database needed for mailbox creation can be found
-        InvalidDatabaseFound = False
         ' All three resolve checks add their problems to dupMerges. Only the database check
         ' decides whether the re-query prompt is offered.
         InvalidDatabaseFound = DoExch2010DatabaseChecks(dupMerges)
