@@ -24,7 +24,7 @@ Partial Public Class FormMigration
     ''' </summary>
     Private Function VerifySourceAD() As Boolean
 
-        Dim m As EllerixDomainController
+        Dim sourceDc As EllerixDomainController
 
         ' A port of 0 means the LDAP port was never set, so the LDAP tab is brought forward for
         ' the user to fix it.
@@ -65,7 +65,7 @@ Partial Public Class FormMigration
         lblSourceValidate.Visible = True
         Me.Refresh()
         Try
-            m = New EllerixDomainController(credsSourceAD.Server, CInt(credsSourceAD.Port), credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password,
+            sourceDc = New EllerixDomainController(credsSourceAD.Server, CInt(credsSourceAD.Port), credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password,
                                                     True)
         Catch ex As Exception
             ' The full exception text is appended only when the ShowExceptionDetail setting is
@@ -91,12 +91,12 @@ Partial Public Class FormMigration
 
         ' These values are stored only after both the connection and the org lookup have
         ' succeeded.
-        Dim oldSettingName As String = String.Empty
+        Dim previousDcName As String = String.Empty
         If migrationPack.SourceEnvironment.DomainController IsNot Nothing AndAlso Not migrationPack.SourceEnvironment.DomainController.DomainControllerName Is Nothing Then
-            oldSettingName = migrationPack.SourceEnvironment.DomainController.DomainControllerName
+            previousDcName = migrationPack.SourceEnvironment.DomainController.DomainControllerName
         End If
         migrationPack.SourceEnvironment.ExchangeOrgInfo = exOrgInfo
-        migrationPack.SourceEnvironment.DomainController = m
+        migrationPack.SourceEnvironment.DomainController = sourceDc
 
         ' Opens the shared settings container with the source credentials. Any exception here ends
         ' the step with the access message.
@@ -121,7 +121,7 @@ Partial Public Class FormMigration
         End If
 
 
-        If oldSettingName <> String.Empty AndAlso Not migrationPack.SourceEnvironment.DomainController.DomainControllerName.Equals(oldSettingName) Then
+        If previousDcName <> String.Empty AndAlso Not migrationPack.SourceEnvironment.DomainController.DomainControllerName.Equals(previousDcName) Then
             migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.ContactLocationInSource = String.Empty
             migrationPack.UISettings.UICOExistenceSettings.ContactCreationOptions.SmtpNamespaceOption = New SmtpNamespaceOptions
             contactsCreationSettings = Nothing
