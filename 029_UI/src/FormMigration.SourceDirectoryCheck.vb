@@ -46,8 +46,6 @@ Partial Public Class FormMigration
             Return False
         End If
 
-        Dim sourceLDAPPort = credsSourceAD.Port.ToString
-
         ' Only a host name is accepted here; an IP address stops the step.
         If (EllerixADHelper.IsIpAddress(credsSourceAD.Server)) Then
             MsgBox(EnumAndConstant.UseHostNameInsteadOfIPAddress, MsgBoxStyle.Exclamation, EnumAndConstant.HostNameNotProvidedCaption)
@@ -77,8 +75,6 @@ Partial Public Class FormMigration
             moveNext = False
             Return False
         End Try
-
-        Dim adEnv As New DomainObjects.ADEnvironment
 
         Dim exOrgInfo As EllerixADHelperClass.EllerixADHelper.EXOrgInfo = EllerixADHelperClass.EllerixADHelper.GetExchangeOrgInfoFromForest(credsSourceAD.Server, CInt(credsSourceAD.Port), credsSourceAD.Domain, credsSourceAD.Username, credsSourceAD.Password, use55Methods:=False)
 

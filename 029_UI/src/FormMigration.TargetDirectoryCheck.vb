@@ -469,8 +469,6 @@ Partial Public Class FormMigration
             Return False
         End Try
 
-        Dim EXO As New ADEnvironment
-
         'GET THE TARGET ORG INFO
         Dim targetOrgInfo As EllerixADHelper.EXOrgInfo
 
