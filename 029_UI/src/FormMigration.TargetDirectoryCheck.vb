@@ -598,7 +598,7 @@ Partial Public Class FormMigration
                     Dim dirEntryTarget As DirectoryEntry = EllerixADHelper.GetAdObject(EllerixADHelperClass.GetSRProp(srWorkstationObject, "distinguishedName", False), targetDc.Domain, targetDc.UserName, targetDc.Password, False, True, Nothing)
 
                     'THIS IS WHERE IT CREATES THE EXCHANGE CONFIG CONTAINER UNDER THIS TARGET WORKSTATIONS OBJECT
-                    Dim createdWorkstationTreeDirectoryEntry As DirectoryEntry = EllerixADHelperClass.CreateContainer(dirEntryTarget, EnumAndConstant.ApplicationName(My.Application.IsOem), CType(1644167168, EllerixADHelperClass.CreateObject_ConfigFlags), targetMigrationHostNameHt, Nothing, "msExchStorageGroup")
+                    Dim createdWorkstationTreeDirectoryEntry As DirectoryEntry = EllerixADHelperClass.CreateContainer(dirEntryTarget, EnumAndConstant.ApplicationName(My.Application.IsOem), EllerixADHelperClass.CreateObject_ConfigFlags.AllFlags, targetMigrationHostNameHt, Nothing, "msExchStorageGroup")
                     If dirEntryTarget IsNot Nothing Then dirEntryTarget.Dispose()
 
                     If Not createdWorkstationTreeDirectoryEntry Is Nothing Then
