@@ -321,8 +321,7 @@ Partial Public Class FormMigration
 
 
                                             Dim advsrcRemotePwsError As String = String.Empty
-                                            Dim templist As List(Of EllerixADHelper.EX2010Server) = Nothing
-                                            templist = _SourceExchange2010OrHigherPowerShellInstance.GetServers
+                                            Dim templist As List(Of EllerixADHelper.EX2010Server) = _SourceExchange2010OrHigherPowerShellInstance.GetServers
                                             ' A non-empty server list is the only proof taken
                                             ' that the source session works. The session is
                                             ' disposed in Finally whatever the outcome.
