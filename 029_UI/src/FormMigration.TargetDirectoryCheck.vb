@@ -321,11 +321,11 @@ Partial Public Class FormMigration
 
 
                                             Dim advsrcRemotePwsError As String = String.Empty
-                                            Dim templist As List(Of EllerixADHelper.EX2010Server) = _SourceExchange2010OrHigherPowerShellInstance.GetServers
+                                            Dim sourceServers As List(Of EllerixADHelper.EX2010Server) = _SourceExchange2010OrHigherPowerShellInstance.GetServers
                                             ' A non-empty server list is the only proof taken
                                             ' that the source session works. The session is
                                             ' disposed in Finally whatever the outcome.
-                                            If templist Is Nothing OrElse templist.Count = 0 Then
+                                            If sourceServers Is Nothing OrElse sourceServers.Count = 0 Then
                                                 'FAILED TO GET LIST OF SERVERS FROM A EX 2010 FOREST.
                                                 MsgBox("Failed to return a list of servers using Remote Powershell (WinRM) command Get-ExchangeServer. Please make sure the account you provided has rights, Powershell 2.0 and WinRm are installed, and this host is a member of the Exchange forest." & vbCrLf & vbCrLf & advsrcRemotePwsError, MsgBoxStyle.Exclamation, title:="Exchange Requirements")
                                                 Me.lblpowershell2010.Visible = False
