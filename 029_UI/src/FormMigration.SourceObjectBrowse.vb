@@ -259,7 +259,6 @@ Partial Public Class FormMigration
                     Dim lvItems As UltraListViewItem() = migrationPack.MigrationSelections.GetListViewItems_SourceSelections()
                     lstvSourceSelectionsLV.Items.AddRange(lvItems)
 
-                    Dim _reSelect As New List(Of UltraListViewItem)
                     For Each lvi As UltraListViewItem In lstvSourceSelectionsLV.Items
                         For Each sel As String In _listSelected
                             If CStr(lvi.SubItems.Item(1).Value).Equals(sel, StringComparison.OrdinalIgnoreCase) Then
