@@ -283,8 +283,7 @@ Partial Public Class FormMigration
                     Else
                         Me.butCreateADAccountForSelected.Enabled = False
                     End If
-                    Dim lstvCount As Integer = lstvSourceSelectionsLV.Items.Count
-                    Me.lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, lstvCount)
+                    Me.lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, lstvSourceSelectionsLV.Items.Count)
                 Catch ex As Exception
 
                     ' A failure while writing the log is swallowed, so an error in the list
