@@ -21,9 +21,7 @@ Partial Public Class FormMigration
         Me.lstvMailStoreAssigments.BeginUpdate()
         If RebuildView = True Then
             Me.lstvMailStoreAssigments.Items.Clear()
-            Dim tmpItems() As UltraListViewItem
-            tmpItems = Me.migrationPack.MigrationSelections.GetListViewItems_TargetSelections(My.Resources.AddrBookIcon)
-            Me.lstvMailStoreAssigments.Items.AddRange(tmpItems)
+            Me.lstvMailStoreAssigments.Items.AddRange(Me.migrationPack.MigrationSelections.GetListViewItems_TargetSelections(My.Resources.AddrBookIcon))
         End If
         Me.lstvMailStoreAssigments.EndUpdate()
 
