@@ -38,9 +38,6 @@ Partial Public Class FormMigration
             ' Exits with the groups already cleared. EndUpdate was already called above, so no
             ' update is left open.
             If Me.migrationPack.MigrationSelections.Count = 0 Then Exit Sub
-            Dim group As Infragistics.Win.UltraWinListView.UltraListViewGroup
-            group = New Infragistics.Win.UltraWinListView.UltraListViewGroup
-
             Dim grpColl As Infragistics.Win.UltraWinListView.UltraListViewGroupsCollection
             grpColl = Me.lstvMailStoreAssigments.Groups
             Dim item As Infragistics.Win.UltraWinListView.UltraListViewItem
@@ -251,11 +248,6 @@ Partial Public Class FormMigration
         Try
             ' With no migration selections, the groups stay cleared and nothing is regrouped.
             If Me.migrationPack.MigrationSelections.Count = 0 Then Exit Sub
-            Dim delimStr As String = "=,"
-            Dim delimiter As Char() = delimStr.ToCharArray()
-            Dim group As Infragistics.Win.UltraWinListView.UltraListViewGroup
-            group = New Infragistics.Win.UltraWinListView.UltraListViewGroup
-
             Dim grpColl As Infragistics.Win.UltraWinListView.UltraListViewGroupsCollection
             grpColl = Me.lstvUnmatchedRecipients.Groups
             Dim item As Infragistics.Win.UltraWinListView.UltraListViewItem
