@@ -42,7 +42,6 @@ Partial Public Class FormMigration
             grpColl = Me.lstvMailStoreAssigments.Groups
             Dim item As Infragistics.Win.UltraWinListView.UltraListViewItem
             Dim ms As MigrationSelection
-            ms = New MigrationSelection
             Dim itemgroup As Infragistics.Win.UltraWinListView.UltraListViewGroup
             itemgroup = New Infragistics.Win.UltraWinListView.UltraListViewGroup
             Dim found As Boolean = False
@@ -252,7 +251,6 @@ Partial Public Class FormMigration
             grpColl = Me.lstvUnmatchedRecipients.Groups
             Dim item As Infragistics.Win.UltraWinListView.UltraListViewItem
             Dim ms As MigrationSelection
-            ms = New MigrationSelection
             Dim itemgroup As Infragistics.Win.UltraWinListView.UltraListViewGroup
             itemgroup = New Infragistics.Win.UltraWinListView.UltraListViewGroup
             Dim found As Boolean = False
