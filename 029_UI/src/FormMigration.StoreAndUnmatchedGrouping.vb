@@ -317,7 +317,7 @@ Partial Public Class FormMigration
                         End If
                     Next
                     If found = False Then
-                        With CType(ms.SourceRecipient, SourceRecipient)
+                        With ms.SourceRecipient
                             If selectedText = "Department" Then
                                 itemgroup = Me.lstvUnmatchedRecipients.Groups.Add(.Department)
                             ElseIf selectedText = "First Name" Then
