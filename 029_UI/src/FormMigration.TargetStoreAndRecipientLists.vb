@@ -244,8 +244,6 @@ Partial Public Class FormMigration
     Private Sub GroupSourceRecipientScreen()
         lstvSourceSelectionsLV.Groups.Clear()
         Dim strSubItem As String = String.Empty
-        Dim strKHeader As String = String.Empty
-        Dim ssortstring() As Char = "=,".ToCharArray
 
 
         ' Index 0 or no selection leaves the list ungrouped, because the groups were already
@@ -256,7 +254,6 @@ Partial Public Class FormMigration
             End If
 
             Try
-                Dim iGroup As New Infragistics.Win.UltraWinListView.UltraListViewGroup
                 Dim grps As Infragistics.Win.UltraWinListView.UltraListViewGroupsCollection = lstvSourceSelectionsLV.Groups()
                 Dim useGroup As New Infragistics.Win.UltraWinListView.UltraListViewGroup
                 Dim b As Boolean = False
