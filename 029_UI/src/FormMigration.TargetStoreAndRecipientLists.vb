@@ -256,7 +256,7 @@ Partial Public Class FormMigration
             Try
                 Dim grps As Infragistics.Win.UltraWinListView.UltraListViewGroupsCollection = lstvSourceSelectionsLV.Groups()
                 Dim useGroup As New Infragistics.Win.UltraWinListView.UltraListViewGroup
-                Dim b As Boolean = False
+                Dim found As Boolean = False
 
 
                 lstvSourceSelectionsLV.BeginUpdate()
@@ -269,51 +269,51 @@ Partial Public Class FormMigration
 
                         If strSubItem = "Department" Then
                             If grps(j).Key = it.SubItems("Department").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
                         ElseIf strSubItem = "First Name" Then
                             If grps(j).Key = it.SubItems("FirstName").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
                         ElseIf strSubItem = "Last Name" Then
                             If grps(j).Key = it.SubItems("LastName").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
                         ElseIf strSubItem = "Display Name" Then
                             If grps(j).Key = it.Text Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
                         ElseIf strSubItem = "Manager" Then
                             If grps(j).Key = it.SubItems("Manager").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
 
                         ElseIf strSubItem = "Office" Then
                             If grps(j).Key = it.SubItems("Office").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
 
                         ElseIf strSubItem = "Home Server" Then
                             If grps(j).Key = it.SubItems("HomeServer").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
                         ElseIf strSubItem = "Has delegates" Then
                             If grps(j).Key = it.SubItems("HasDelegates").Value Then
-                                b = True
+                                found = True
                                 useGroup = grps(j)
                             End If
                         End If
                     Next
 
 
-                    If Not b Then
+                    If Not found Then
                         If strSubItem = "Department" Then
                             useGroup = Me.lstvSourceSelectionsLV.Groups.Add(it.SubItems("Department").Value)
                         ElseIf strSubItem = "First Name" Then
@@ -340,7 +340,7 @@ Partial Public Class FormMigration
                     End If
                     ' Reset for each item; otherwise a match found for one item would stop a group
                     ' being added for the next item.
-                    b = False
+                    found = False
                 Next
 
                 ' Keys are unique, so at most one group has an empty key. It is relabelled so that
