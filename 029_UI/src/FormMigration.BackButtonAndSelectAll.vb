@@ -177,7 +177,7 @@ Partial Public Class FormMigration
                 ' unmatched tab (index 1) is shown instead and matched reporting is turned off.
                 If CurrentTabPage Is Me.pageStoreAssignments Then
                     Me.lstvMatchedRecipientsLV.Items.Clear()
-                    Me.lstvMatchedRecipientsLV.Items.AddRange(CType(Me.migrationPack.MigrationSelections.GetListViewItems_MatchedView(), Infragistics.Win.UltraWinListView.UltraListViewItem()))
+                    Me.lstvMatchedRecipientsLV.Items.AddRange(Me.migrationPack.MigrationSelections.GetListViewItems_MatchedView())
                     If Me.lstvMatchedRecipientsLV.Items.Count = 0 Then
                         'No items, switch to unmatched view
                         Me.tabMatchedRecipients.SelectedTab = Me.tabMatchedRecipients.Tabs(1)
@@ -198,7 +198,7 @@ Partial Public Class FormMigration
                     Try
                         Me.lstvSourceSelectionsLV.BeginUpdate()
                         Me.lstvSourceSelectionsLV.Items.Clear()
-                        Dim ALLItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = CType(Me.migrationPack.MigrationSelections.GetListViewItems_SourceSelections(), Infragistics.Win.UltraWinListView.UltraListViewItem())
+                        Dim ALLItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = Me.migrationPack.MigrationSelections.GetListViewItems_SourceSelections()
                         Me.lstvSourceSelectionsLV.Items.AddRange(ALLItems)
 
 

@@ -368,7 +368,7 @@ Partial Public Class FormMigration
 
         Me.lstvUnmatchedRecipients.BeginUpdate()
         Me.lstvUnmatchedRecipients.Items.Clear()
-        Dim arrListViewItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = CType(migrationPack.MigrationSelections.GetListViewItems_UnMathcedView(), Infragistics.Win.UltraWinListView.UltraListViewItem())
+        Dim arrListViewItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = migrationPack.MigrationSelections.GetListViewItems_UnMathcedView()
 
         Me.lstvUnmatchedRecipients.Items.AddRange(arrListViewItems)
         Me.lstvUnmatchedRecipients.EndUpdate()
@@ -383,7 +383,7 @@ Partial Public Class FormMigration
         Dim NoOfWaringColor As Integer = 0
         Me.lstvMatchedRecipientsLV.BeginUpdate()
         Me.lstvMatchedRecipientsLV.Items.Clear()
-        Dim arrListViewItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = CType(migrationPack.MigrationSelections.GetListViewItems_MatchedView(), Infragistics.Win.UltraWinListView.UltraListViewItem())
+        Dim arrListViewItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = migrationPack.MigrationSelections.GetListViewItems_MatchedView()
         Me.lstvMatchedRecipientsLV.Items.AddRange(arrListViewItems)
 
         If Not migrationPack.IsDryRunMode Then
