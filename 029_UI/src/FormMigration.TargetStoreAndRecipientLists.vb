@@ -368,9 +368,7 @@ Partial Public Class FormMigration
 
         Me.lstvUnmatchedRecipients.BeginUpdate()
         Me.lstvUnmatchedRecipients.Items.Clear()
-        Dim arrListViewItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = migrationPack.MigrationSelections.GetListViewItems_UnMathcedView()
-
-        Me.lstvUnmatchedRecipients.Items.AddRange(arrListViewItems)
+        Me.lstvUnmatchedRecipients.Items.AddRange(migrationPack.MigrationSelections.GetListViewItems_UnMathcedView())
         Me.lstvUnmatchedRecipients.EndUpdate()
 
 
@@ -383,8 +381,7 @@ Partial Public Class FormMigration
         Dim NoOfWaringColor As Integer = 0
         Me.lstvMatchedRecipientsLV.BeginUpdate()
         Me.lstvMatchedRecipientsLV.Items.Clear()
-        Dim arrListViewItems As Infragistics.Win.UltraWinListView.UltraListViewItem() = migrationPack.MigrationSelections.GetListViewItems_MatchedView()
-        Me.lstvMatchedRecipientsLV.Items.AddRange(arrListViewItems)
+        Me.lstvMatchedRecipientsLV.Items.AddRange(migrationPack.MigrationSelections.GetListViewItems_MatchedView())
 
         If Not migrationPack.IsDryRunMode Then
             For Each s As Infragistics.Win.UltraWinListView.UltraListViewItem In Me.lstvMatchedRecipientsLV.Items
