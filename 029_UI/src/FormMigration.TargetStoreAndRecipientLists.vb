@@ -378,7 +378,7 @@ Partial Public Class FormMigration
     ''' sub-item are coloured red and counted.
     ''' </summary>
     Public Sub DoPopulateTargetMatchingLV(Optional ByVal MatchRemoved As Boolean = False)
-        Dim NoOfWaringColor As Integer = 0
+        Dim mismatchCount As Integer = 0
         Me.lstvMatchedRecipientsLV.BeginUpdate()
         Me.lstvMatchedRecipientsLV.Items.Clear()
         Me.lstvMatchedRecipientsLV.Items.AddRange(migrationPack.MigrationSelections.GetListViewItems_MatchedView())
@@ -389,7 +389,7 @@ Partial Public Class FormMigration
                 ' spacing are flagged.
                 If s.Text <> s.SubItems(2).Value Then
                     s.Appearance.ForeColor = System.Drawing.Color.Red
-                    NoOfWaringColor = NoOfWaringColor + 1
+                    mismatchCount = mismatchCount + 1
                 End If
             Next
         End If
@@ -397,11 +397,11 @@ Partial Public Class FormMigration
 
         ' Shown only outside dry run, not after a match was removed, and only when at least one
         ' row was flagged.
-        If Not migrationPack.IsDryRunMode AndAlso Not MatchRemoved AndAlso NoOfWaringColor <> 0 Then
-            Dim strElementxml As New XElement("msgTxt")
-            strElementxml.Add(vbLf & "There are ")
-            strElementxml.Add(NoOfWaringColor)
-            strElementxml.Add(" matched items that" & _
+        If Not migrationPack.IsDryRunMode AndAlso Not MatchRemoved AndAlso mismatchCount <> 0 Then
+            Dim messageElement As New XElement("msgTxt")
+            messageElement.Add(vbLf & "There are ")
+            messageElement.Add(mismatchCount)
+            messageElement.Add(" matched items that" & _
             vbLf & "do not have an exact match on their Display Name." & vbLf & vbLf & _
             "Please review the matched items on the Matched recipients tab to ensure that" & vbLf & _
             "any items in red are appropriate matches prior to moving next." & vbLf & vbLf & _
@@ -410,7 +410,7 @@ Partial Public Class FormMigration
             "'Browse for Match' button.""")
             ' Value joins the text nodes, so the count appears inline, e.g. "There are 3 matched
             ' items that...".
-            ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, strElementxml.Value, "Mismatched Display Names Exist", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, messageElement.Value, "Mismatched Display Names Exist", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
 End Class
