@@ -26,7 +26,7 @@ Partial Public Class FormMigration
 
         Dim objMigMap As MigrationSelection
 
-        Dim crs As Cursor = Cursor.Current
+        Dim previousCursor As Cursor = Cursor.Current
 
         Try
 
@@ -130,7 +130,7 @@ Partial Public Class FormMigration
             lstvMailStoreAssigments.EndUpdate()
             Throw
         Finally
-            Me.Cursor = crs
+            Me.Cursor = previousCursor
             storebrowse.Dispose()
         End Try
 
