@@ -310,7 +310,7 @@ Partial Public Class FormMigration
         butPreShowParameters.Enabled = True
     End Sub
 
-    Private Sub UltraTabControl1_SelectedTabChanging(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTabControl.SelectedTabChangingEventArgs) Handles MigOptions.SelectedTabChanging
+    Private Sub MigOptions_SelectedTabChanging(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTabControl.SelectedTabChangingEventArgs) Handles MigOptions.SelectedTabChanging
         ' This runs on every tab change in MigOptions. Without account rights, the linked and
         ' associated-external options are cleared, and clearing them runs their CheckedChanged
         ' handlers, which also clear ChkUseExistingAssocAccount.
