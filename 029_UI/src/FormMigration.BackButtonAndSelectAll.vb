@@ -459,8 +459,7 @@ Partial Public Class FormMigration
             ' items.
             Dim LVIE As Infragistics.Win.UltraWinListView.UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvSourceSelectionsLV.Items.GetEnumerator
             While LVIE.MoveNext
-                Dim LVI As Infragistics.Win.UltraWinListView.UltraListViewItem = LVIE.Current
-                tempListItems.Add(LVI)
+                tempListItems.Add(LVIE.Current)
             End While
 
             Me.lstvSourceSelectionsLV.SelectedItems.AddRange(CType(tempListItems.ToArray(GetType(Infragistics.Win.UltraWinListView.UltraListViewItem)), Infragistics.Win.UltraWinListView.UltraListViewItem()))
@@ -509,8 +508,7 @@ Partial Public Class FormMigration
 
             Dim LVIE As Infragistics.Win.UltraWinListView.UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvMatchedRecipientsLV.Items.GetEnumerator
             While LVIE.MoveNext
-                Dim LVI As Infragistics.Win.UltraWinListView.UltraListViewItem = LVIE.Current
-                tempListItems.Add(LVI)
+                tempListItems.Add(LVIE.Current)
             End While
 
             Me.lstvMatchedRecipientsLV.SelectedItems.AddRange(CType(tempListItems.ToArray(GetType(Infragistics.Win.UltraWinListView.UltraListViewItem)), Infragistics.Win.UltraWinListView.UltraListViewItem()))
@@ -544,8 +542,7 @@ Partial Public Class FormMigration
 
             Dim LVIE As Infragistics.Win.UltraWinListView.UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvUnmatchedRecipients.Items.GetEnumerator
             While LVIE.MoveNext
-                Dim LVI As Infragistics.Win.UltraWinListView.UltraListViewItem = LVIE.Current
-                tempListItems.Add(LVI)
+                tempListItems.Add(LVIE.Current)
             End While
 
             Me.lstvUnmatchedRecipients.SelectedItems.AddRange(CType(tempListItems.ToArray(GetType(Infragistics.Win.UltraWinListView.UltraListViewItem)), Infragistics.Win.UltraWinListView.UltraListViewItem()))
