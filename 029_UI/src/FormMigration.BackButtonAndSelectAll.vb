@@ -244,13 +244,11 @@ Partial Public Class FormMigration
         ' Starting at -1 keeps the total negative when no item has a "mbsize" of zero or more, and
         ' that negative total selects the "No size data available" text below.
         Dim allMBSize As Long = -1
-        Dim iCount As Integer
 
         For Each selitem As Infragistics.Win.UltraWinListView.UltraListViewItem In Items
             If selitem.SubItems.Item("mbsize").Value >= 0 Then
                 If allMBSize < 0 Then allMBSize = 0
                 allMBSize += selitem.SubItems.Item("mbsize").Value
-                iCount += 1
             End If
         Next
 
