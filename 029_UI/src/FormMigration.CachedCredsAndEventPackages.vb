@@ -107,9 +107,7 @@ Partial Public Class FormMigration
     ''' unchanged.
     ''' </summary>
     Private Sub TsUnassignUsers_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TsUnassignUsers.Click
-        Dim ittemsCollecion As Infragistics.Win.UltraWinListView.UltraListViewSelectedItemsCollection = lstvMailStoreAssigments.SelectedItems
-
-        For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In ittemsCollecion
+        For Each litm As Infragistics.Win.UltraWinListView.UltraListViewItem In lstvMailStoreAssigments.SelectedItems
             If CType(litm.Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.MailboxMerged Then
                 'Unassigne it only
                 Try
