@@ -146,10 +146,10 @@ Partial Public Class FormMigration
 
             End If
         Next
-        Dim UsersAssignedUpdater As Integer = GetMBXAssignedCount()
-        lblAssignedRecipientsCount.Text = String.Format(EnumAndConstant.RecipientsAssigned, UsersAssignedUpdater)
+        Dim assignedCount As Integer = GetMBXAssignedCount()
+        lblAssignedRecipientsCount.Text = String.Format(EnumAndConstant.RecipientsAssigned, assignedCount)
         ' Next is enabled only when every item in the list is assigned.
-        If UsersAssignedUpdater = lstvMailStoreAssigments.Items.Count Then
+        If assignedCount = lstvMailStoreAssigments.Items.Count Then
             btnNext.Enabled = True
         Else
             btnNext.Enabled = False
