@@ -193,11 +193,11 @@ Partial Public Class FormMigration
                 frmo365seatselector.PSPassword = credsTargetOffice365.Password
                 frmo365seatselector.ShowDialog(Me)
                 If frmo365seatselector.DialogResult = DialogResult.OK Then
-                    Dim selecteduser As Infragistics.Win.UltraWinListView.UltraListViewSelectedItemsCollection = Me.lstvMailStoreAssigments.SelectedItems
+                    Dim selectedItems As Infragistics.Win.UltraWinListView.UltraListViewSelectedItemsCollection = Me.lstvMailStoreAssigments.SelectedItems
                     Me.Cursor = Cursors.WaitCursor
                     Me.Refresh()
-                    For i As Integer = 0 To selecteduser.Count - 1
-                        o365user = DirectCast(selecteduser(i).Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection)
+                    For i As Integer = 0 To selectedItems.Count - 1
+                        o365user = DirectCast(selectedItems(i).Tag, Ellerix.TORRADORCommon.DomainObjects.MigrationSelection)
                         If o365user.TargetRecipient.AdditionalProperties.ContainsKey("O365LicenseToAssign") Then
                             o365user.TargetRecipient.AdditionalProperties.Item("O365LicenseToAssign") = frmo365seatselector.SelectedLicense
                         Else
@@ -206,7 +206,7 @@ Partial Public Class FormMigration
 
                     Next
                     'Update screen
-                    selecteduser.Clear()
+                    selectedItems.Clear()
                     Me.GroupMailStorreAssignmentScreen(True)
                 End If
             End Using
