@@ -32,7 +32,7 @@ Partial Public Class FormMigration
         Me.butBack.Enabled = True
         Dim cancel As Boolean
 
-        '430753 Final- Gather, validate and setup user data for migration...
+        'Gather, validate and setup user data for migration...
 
         Select Case currentPage.Name
 
@@ -894,7 +894,7 @@ Partial Public Class FormMigration
                 Me.cboMigStartDate.MinDate = System.DateTime.Now
                 Me.cboMigStarttime.Value = System.DateTime.Now
 
-                '425411 - [Office 365] Display User Selection
+                ' Office 365: the existing service accounts are collected once, on the first pass.
                 If migrationPack.IsOffice365BasedTarget AndAlso Not _Office365ServiceAccountsCollected Then
 
                     Try
