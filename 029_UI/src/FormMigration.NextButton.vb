@@ -917,12 +917,12 @@ Partial Public Class FormMigration
                             For Each user As ComplexType In CType(output.Value, ComplexList)
 
                                 Dim id As Ellerix.Proxies.CoreType = CType(user.Property("ID"), Ellerix.Proxies.CoreType)
-                                Dim dislayName As Ellerix.Proxies.CoreType = CType(user.Property("DisplayName"), Ellerix.Proxies.CoreType)
+                                Dim displayName As Ellerix.Proxies.CoreType = CType(user.Property("DisplayName"), Ellerix.Proxies.CoreType)
                                 Dim upn As Ellerix.Proxies.CoreType = CType(user.Property("UserPrincipalName"), Ellerix.Proxies.CoreType)
                                 Dim extID As Ellerix.Proxies.CoreType = CType(user.Property("ExternalDirectoryObjectID"), Ellerix.Proxies.CoreType)
 
 
-                                migrationPack.TargetOffice365Info.ServiceAccounts.Add(New EllerixOffice365ServiceAccount(id.Value, dislayName.Value, upn.Value, extID.Value, PowershellProxyInstance.Office365CalculatedPassword(New Guid(Me.migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID))))
+                                migrationPack.TargetOffice365Info.ServiceAccounts.Add(New EllerixOffice365ServiceAccount(id.Value, displayName.Value, upn.Value, extID.Value, PowershellProxyInstance.Office365CalculatedPassword(New Guid(Me.migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID))))
 
                             Next
 
@@ -983,17 +983,17 @@ Partial Public Class FormMigration
                     Exit Sub
                 End If
 
-                Dim dummUsersExist As Boolean = False
+                Dim mergeUsersExist As Boolean = False
                 For Each sel As MigrationSelection In Me.migrationPack.MigrationSelections
                     If sel.MailboxMergeState = EnumAndConstant.MailboxState.Merge Then
-                        dummUsersExist = True
+                        mergeUsersExist = True
                         Exit For
                     End If
                 Next
 
                 If Me.ChkCreateLinkEdMailboxesEx2007.Checked Then
 
-                    If dummUsersExist Then
+                    If mergeUsersExist Then
                         ' The warning about merge mailboxes with linked mailboxes appears once per
                         ' form instance, because the flag is cleared after it is shown.
                         If Me.WarnAboutLinkedMailboxes = True Then
