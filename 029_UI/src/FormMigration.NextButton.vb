@@ -1222,18 +1222,18 @@ Partial Public Class FormMigration
                         ' The text box holds the .puf file path; this takes its folder. For
                         ' example, "\\srv\share\batch.puf" gives "\\srv\share", which holds the
                         ' logs folder and prof.config.
-                        Dim fileName As String = Path.GetDirectoryName(Me.txtProfileControlFileLocation.Text)
+                        Dim profileFolder As String = Path.GetDirectoryName(Me.txtProfileControlFileLocation.Text)
 
-                        If HelperClass.VerifyWriteAccessToDir(fileName) Then
-                            CheckDeployedProfileManagerVersion(fileName)
+                        If HelperClass.VerifyWriteAccessToDir(profileFolder) Then
+                            CheckDeployedProfileManagerVersion(profileFolder)
                             Try
 
-                                If Directory.Exists(fileName & "\Logs") = False Then
-                                    IO.Directory.CreateDirectory(fileName & "\logs")
+                                If Directory.Exists(profileFolder & "\Logs") = False Then
+                                    IO.Directory.CreateDirectory(profileFolder & "\logs")
                                 End If
 
                             Catch ex As Exception
-                                MsgBox("The profile manager location " & fileName & " does not contain a logs directory and one could not be created for you. The error was: " & ex.Message.ToString, MsgBoxStyle.Exclamation, "Logs directory not present")
+                                MsgBox("The profile manager location " & profileFolder & " does not contain a logs directory and one could not be created for you. The error was: " & ex.Message.ToString, MsgBoxStyle.Exclamation, "Logs directory not present")
                                 Exit Sub
                             End Try
 
@@ -1245,7 +1245,7 @@ Partial Public Class FormMigration
                             End If
 
                             'We never need to load this screen during a same-forest migration.... the profile manager configration should be called programaticlly before the user goes any further. If it failes we will error the process....
-                            If Not File.Exists(fileName & "\prof.config") Then
+                            If Not File.Exists(profileFolder & "\prof.config") Then
                                 ' For a same-forest migration, prof.config is generated without
                                 ' asking the user. A save failure is reported, but navigation
                                 ' continues.
@@ -1276,13 +1276,13 @@ Partial Public Class FormMigration
                                     config = Regex.Replace(config, "(?!\r)\n", vbCrLf, RegexOptions.Multiline) 'Ensure consistent line termination
 
                                     Try
-                                        File.WriteAllText(fileName & "\prof.config", config)
+                                        File.WriteAllText(profileFolder & "\prof.config", config)
                                     Catch ex As Exception
-                                        MsgBox("An error occurred when trying to save the profile update configuration to: " & fileName & ControlChars.Cr & "Error: " & ex.Message, MsgBoxStyle.Critical, "Save Config Error")
+                                        MsgBox("An error occurred when trying to save the profile update configuration to: " & profileFolder & ControlChars.Cr & "Error: " & ex.Message, MsgBoxStyle.Critical, "Save Config Error")
                                     End Try
                                 Else
 
-                                    Dim doContinue As Boolean = ShowProfileConfigUI(fileName, True, True)
+                                    Dim doContinue As Boolean = ShowProfileConfigUI(profileFolder, True, True)
 
                                     If doContinue = False Then
                                         Exit Sub
@@ -1290,7 +1290,7 @@ Partial Public Class FormMigration
 
                                 End If
                             Else
-                                Dim doContinue As Boolean = ShowProfileConfigUI(fileName, True, False)
+                                Dim doContinue As Boolean = ShowProfileConfigUI(profileFolder, True, False)
 
                                 If doContinue = False Then
                                     Exit Sub
