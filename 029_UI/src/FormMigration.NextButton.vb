@@ -631,7 +631,7 @@ Partial Public Class FormMigration
 
                                 deleteExistingUsers = True
                                 'Silently remove the user items we don't want to delete...
-                                Dim newList = New List(Of EllerixADHelperClass.EllerixADHelper.DryRunUser)
+                                Dim otherHostUsers = New List(Of EllerixADHelperClass.EllerixADHelper.DryRunUser)
 
                                 ' ThisHostOnly first collects the entries to keep: those with no
                                 ' host name, or with a different host name compared ignoring case.
@@ -640,17 +640,17 @@ Partial Public Class FormMigration
                                 ' and is kept.
                                 For Each item In dryRunUsers
                                     If item.HostName = String.Empty Then
-                                        newList.Add(item)
+                                        otherHostUsers.Add(item)
                                     Else
                                         If item.HostName.ToLower <> My.Computer.Name.ToLower Then
-                                            newList.Add(item)
+                                            otherHostUsers.Add(item)
                                         End If
                                     End If
                                 Next
 
-                                'Removed the dupes....
-                                If newList.Count <> 0 Then
-                                    For Each item In newList
+                                'Remove the other hosts' objects from the purge list....
+                                If otherHostUsers.Count <> 0 Then
+                                    For Each item In otherHostUsers
                                         dryRunUsers.Remove(item)
                                     Next
                                 End If
