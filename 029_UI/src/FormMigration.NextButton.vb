@@ -618,8 +618,7 @@ Partial Public Class FormMigration
 
                     frm.DryRunUsers = dryRunUsers
 
-                    Dim result As DialogResult = frm.ShowDialog(Me)
-                    If result = Windows.Forms.DialogResult.OK Then
+                    If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
                         Select Case frm.OperationRequested
                             Case FrmPurgeDryRun.Operation.AllObjects
@@ -1282,17 +1281,13 @@ Partial Public Class FormMigration
                                     End Try
                                 Else
 
-                                    Dim doContinue As Boolean = ShowProfileConfigUI(profileFolder, True, True)
-
-                                    If doContinue = False Then
+                                    If ShowProfileConfigUI(profileFolder, True, True) = False Then
                                         Exit Sub
                                     End If
 
                                 End If
                             Else
-                                Dim doContinue As Boolean = ShowProfileConfigUI(profileFolder, True, False)
-
-                                If doContinue = False Then
+                                If ShowProfileConfigUI(profileFolder, True, False) = False Then
                                     Exit Sub
                                 End If
 
