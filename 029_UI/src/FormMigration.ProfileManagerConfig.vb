@@ -41,23 +41,23 @@ TryAgain:
                             ExchOnPremTemplateEXCH16.Add("TargetAutoDiscoverURL=autodiscover-s.outlook.com")
                             AutodiscoverTemplateXML = ExchOnPremTemplateEXCH16
                         ElseIf Me.migrationPack.MigrationType.TargetExchangeVersion = MigTypes.ExchangeVersion.Exch2013 Then
-                            Dim tres As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2013)
+                            Dim oaSettings As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2013)
                             ExchOnPremTemplateEXCH15 = New XElement("url")
                             ExchOnPremTemplateEXCH15.Add("TargetAutoDiscoverURL=")
-                            ExchOnPremTemplateEXCH15.Add(tres.ProxyServer)
+                            ExchOnPremTemplateEXCH15.Add(oaSettings.ProxyServer)
                             AutodiscoverTemplateXML = ExchOnPremTemplateEXCH15
 
                         ElseIf Me.migrationPack.MigrationType.TargetExchangeVersion = MigTypes.ExchangeVersion.Exch2016 Then
-                            Dim tres As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2016)
+                            Dim oaSettings As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2016)
                             ExchOnPremTemplateEXCH16 = New XElement("url")
                             ExchOnPremTemplateEXCH16.Add("TargetAutoDiscoverURL=")
-                            ExchOnPremTemplateEXCH16.Add(tres.ProxyServer)
+                            ExchOnPremTemplateEXCH16.Add(oaSettings.ProxyServer)
                             AutodiscoverTemplateXML = ExchOnPremTemplateEXCH16
                         ElseIf Me.migrationPack.MigrationType.TargetExchangeVersion = MigTypes.ExchangeVersion.Exch2019 Then
-                            Dim tres As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2019)
+                            Dim oaSettings As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2019)
                             ExchOnPremTemplateEXCH18 = New XElement("url")
                             ExchOnPremTemplateEXCH18.Add("TargetAutoDiscoverURL=")
-                            ExchOnPremTemplateEXCH18.Add(tres.ProxyServer)
+                            ExchOnPremTemplateEXCH18.Add(oaSettings.ProxyServer)
                             AutodiscoverTemplateXML = ExchOnPremTemplateEXCH18
                         End If
                     End If
@@ -95,7 +95,7 @@ TryAgain:
                     Dim newFileToBeWritten As String = templateXML.Value
 
                     If Me.migrationPack.MigrationType.TargetExchangeVersion >= MigTypes.ExchangeVersion.Exch2013 AndAlso Me.migrationPack.MigrationType.TargetExchangeVersion <> MigTypes.ExchangeVersion.O365 Then
-                        Dim tres As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings
+                        Dim oaSettings As CommonClasses.LDAP.Utilities.OutlookAnywhereSettings
 
                         Dim OAExchangeVersion As Int32
 
@@ -107,18 +107,18 @@ TryAgain:
                             OAExchangeVersion = CommonClasses.LDAP.Utilities.ModernExchangeVersions.Exch2019
                         End If
 
-                        tres = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), OAExchangeVersion)
+                        oaSettings = Ellerix.CommonClasses.LDAP.Utilities.GetExchangeExternalOutlookAnywhereSettings(Me.migrationPack.TargetEnvironment.DomainController.GetDirObject(False), OAExchangeVersion)
 
                         Dim OAxml As XElement = <roh>
                                                 ROHUpdateMode=ForceROH
                                                 UseRPConHTTPS=YES
-                                                ExchangeProxyServer=<%= tres.ProxyServer %>
+                                                ExchangeProxyServer=<%= oaSettings.ProxyServer %>
                                                 UseSSLonly=YES
-                                                AuthenticatePrincipalName=<%= If(String.IsNullOrEmpty(tres.PrincipalName), "NO", "YES") %>
-                                                ExchangePrincipalName=msstd:<%= tres.PrincipalName %>
+                                                AuthenticatePrincipalName=<%= If(String.IsNullOrEmpty(oaSettings.PrincipalName), "NO", "YES") %>
+                                                ExchangePrincipalName=msstd:<%= oaSettings.PrincipalName %>
                                                 HttpFirstOnFast=YES
                                                 HttpFirstOnSlow=YES
-                                                ProxyAuthStyle=<%= tres.AuthenticationType.ToString %></roh>
+                                                ProxyAuthStyle=<%= oaSettings.AuthenticationType.ToString %></roh>
 
                         ' The roh keys are appended after "[ROH Config]", the last header in the
                         ' template, so they land in that section.
