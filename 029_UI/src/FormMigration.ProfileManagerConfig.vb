@@ -127,8 +127,7 @@ TryAgain:
                     ElseIf Me.migrationPack.MigrationType.TargetExchangeVersion = MigTypes.ExchangeVersion.O365 Then
                         Try
 
-                            Dim OArpconfig As Ellerix.TORRADORCommon.HelperClass.SANinfo
-                            OArpconfig = Ellerix.TORRADORCommon.HelperClass.GetSANsFromCert("https://" & Me.migrationPack.TargetOffice365Info.JumpMailbox.AutoDiscoverInfo.RPCoverHTTPExchangeProxyServer & "/rpc")
+                            Dim OArpconfig As Ellerix.TORRADORCommon.HelperClass.SANinfo = Ellerix.TORRADORCommon.HelperClass.GetSANsFromCert("https://" & Me.migrationPack.TargetOffice365Info.JumpMailbox.AutoDiscoverInfo.RPCoverHTTPExchangeProxyServer & "/rpc")
 
                             Dim OAxml As XElement = <roh>
                                                 ROHUpdateMode=ForceROH
