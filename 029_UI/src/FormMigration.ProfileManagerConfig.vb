@@ -265,10 +265,10 @@ TryAgain:
                         rec.ISVIPUser = False
                         ' Subitem 9 mirrors ISVIPUser in the list, so both must be flipped
                         ' together.
-                        DirectCast(li.SubItems(9), UltraListViewSubItem).Value = False
+                        li.SubItems(9).Value = False
                     Else
                         rec.ISVIPUser = True
-                        DirectCast(li.SubItems(9), UltraListViewSubItem).Value = True
+                        li.SubItems(9).Value = True
                     End If
 
                 Next
