@@ -298,8 +298,7 @@ TryAgain:
             End If
             'Do removal
             Me.lstvSourceSelectionsLV.BeginUpdate()
-            Dim str As UltraListViewItem()
-            Dim strCount As Integer
+            Dim sourceItems As UltraListViewItem()
             For Each uc As UltraListViewItem In lstvselitems
                 ' Removal works on the package's selections, not on the list view. The list is
                 ' then rebuilt from that collection so both stay in step.
@@ -308,11 +307,10 @@ TryAgain:
 
             Me.lstvSourceSelectionsLV.Items.Clear()
 
-            str = migrationPack.MigrationSelections.GetListViewItems_SourceSelections
-            Me.lstvSourceSelectionsLV.Items.AddRange(str)
-            UpdateSelectedMBLabel(str)
-            strCount = lstvSourceSelectionsLV.Items.Count
-            Me.lblRecipisSelectedforMig.Text = String.Format(EnumAndConstant.RecipientSelectedForMigration, strCount)
+            sourceItems = migrationPack.MigrationSelections.GetListViewItems_SourceSelections
+            Me.lstvSourceSelectionsLV.Items.AddRange(sourceItems)
+            UpdateSelectedMBLabel(sourceItems)
+            Me.lblRecipisSelectedforMig.Text = String.Format(EnumAndConstant.RecipientSelectedForMigration, lstvSourceSelectionsLV.Items.Count)
             lstvselitems.Clear()
             ' Next and the report button stay usable only while at least one recipient remains
             ' selected for migration.
