@@ -245,15 +245,15 @@ Partial Public Class FormMigration
                                                                    Nothing)
                 Dim newUser As Proxies.ComplexType = lastRet.Value
                 Dim id As Proxies.CoreType = newUser.Properties("Id")
-                Dim dsp As Proxies.CoreType = newUser.Properties("DisplayName")
+                Dim displayName As Proxies.CoreType = newUser.Properties("DisplayName")
                 Dim upn As Proxies.CoreType = newUser.Properties("UserPrincipalName")
                 Dim exid As Proxies.CoreType = newUser.Properties("ExternalDirectoryObjectID")
-                Dim newOffice13MEUSA As New EllerixOffice365ServiceAccount(id.Value,
-                                                                            dsp.Value,
+                Dim serviceAccount As New EllerixOffice365ServiceAccount(id.Value,
+                                                                            displayName.Value,
                                                                             upn.Value,
                                                                             exid.Value,
                                                                             PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID)))
-                migrationPack.TargetOffice365Info.ServiceAccounts.Add(newOffice13MEUSA)
+                migrationPack.TargetOffice365Info.ServiceAccounts.Add(serviceAccount)
 
             ElseIf lastRet.ValueType Is GetType(Exception) Then
                 Dim cV As Proxies.CoreType = lastRet.Value
