@@ -456,8 +456,8 @@ Partial Public Class FormMigration
                         DoUnmatchSelected()
                     End If
                     Try
-                        Using purgeDryRunForm2 As New FormProgressBar
-                            With purgeDryRunForm2
+                        Using purgeProgressForm As New FormProgressBar
+                            With purgeProgressForm
                                 .TargetEnvironment = migrationPack.TargetEnvironment
                                 .DryRunUsers = DryRunUsers
                                 .ActionToPerform = FormProgressBar.RequiredOperation.PurgeDryRunUser
