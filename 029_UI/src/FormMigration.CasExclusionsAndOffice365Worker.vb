@@ -167,14 +167,14 @@ Partial Public Class FormMigration
             Me.chkDryRun.Checked = False
         End If
     End Sub
-    Private Sub LinkLabel4_LinkClicked_1(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblClearPostMailboxScriptValues.LinkClicked
+    Private Sub lblClearPostMailboxScriptValues_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblClearPostMailboxScriptValues.LinkClicked
         Me.txtPostScriptEngine.OptionValue = String.Empty
         Me.txtPostScriptFile.OptionValue = String.Empty
         Me.txtPostScriptParameters.OptionValue = String.Empty
         Me.chkWaitforPostScript.Checked = False
         Me.chkRunPostScript.Checked = False
     End Sub
-    Private Sub LinkLabel5_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblClearPreMailboxScriptValues.LinkClicked
+    Private Sub lblClearPreMailboxScriptValues_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblClearPreMailboxScriptValues.LinkClicked
         Me.txtPreScriptEngine.OptionValue = String.Empty
         Me.txtPreScriptFile.OptionValue = String.Empty
         Me.txtPreScriptParameters.OptionValue = String.Empty
