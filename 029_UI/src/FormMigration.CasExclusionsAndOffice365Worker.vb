@@ -30,30 +30,9 @@ Partial Public Class FormMigration
             Me.lblSourceCASExclusionsExist.Hide()
 
             Using s As New SolutionSettings(migrationPack.SourceEnvironment.DomainController.GetDirObject(False))
-                Dim sev As SolutionSettings.Utility.ExServerVersion
                 ' The settings are read under the running executable's product name, for this host
                 ' only. A different product name would read a different settings branch.
                 Dim excludedContainer As SolutionSettings.CASLoadBalancingContainer = s.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName).ThisHost.CASContainer
-                Select Case migrationPack.MigrationType.SourceExchangeVersion
-                    Case MigrationType.ExchangeVersion.Ex2003
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2003
-                    Case MigrationType.ExchangeVersion.Ex2007
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2007
-                    Case MigrationType.ExchangeVersion.Ex2010
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2010
-                    Case MigrationType.ExchangeVersion.Ex2013
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2013
-                    Case MigrationType.ExchangeVersion.Ex2016
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2016
-                    Case MigrationType.ExchangeVersion.Ex2019
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2019
-                    Case MigrationType.ExchangeVersion.ExchangeOnline
-                        sev = SolutionSettings.Utility.ExServerVersion.ExchangeOnline
-                    Case MigrationType.ExchangeVersion.Ex2013SE
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2000
-                    Case MigrationType.ExchangeVersion.NotSet
-                        ' Do nothing
-                End Select
                 Dim exitsdLB As IEnumerator(Of SolutionSettings.CASLoadBalancedEntry)
                 Try
                     ' The first CAS entry whose "excluded" setting equals Boolean.TrueString
@@ -84,28 +63,7 @@ Partial Public Class FormMigration
         If Not frmCASSelector.ShowDialog(Me, LDAP.Common.GetDirectoryEntry(credsTargetAD.Server & ":" & CInt(credsTargetAD.Port), credsTargetAD.Domain & "\" & credsTargetAD.Username, credsTargetAD.Password, "/RootDSE"), migrationPack.MigrationType.TargetExchangeVersion) = DialogResult.Cancel Then
             Me.lblTargetCASExclusionsExist.Hide()
             Using s As New SolutionSettings(migrationPack.TargetEnvironment.DomainController.GetDirObject(False))
-                Dim sev As SolutionSettings.Utility.ExServerVersion
                 Dim excludedContainer As SolutionSettings.CASLoadBalancingContainer = s.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName).ThisHost.CASContainer
-                Select Case migrationPack.MigrationType.TargetExchangeVersion
-                    Case MigrationType.ExchangeVersion.Ex2003
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2003
-                    Case MigrationType.ExchangeVersion.Ex2007
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2007
-                    Case MigrationType.ExchangeVersion.Ex2010
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2010
-                    Case MigrationType.ExchangeVersion.Ex2013
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2013
-                    Case MigrationType.ExchangeVersion.Ex2016
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2016
-                    Case MigrationType.ExchangeVersion.Ex2019
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2019
-                    Case MigrationType.ExchangeVersion.ExchangeOnline
-                        sev = SolutionSettings.Utility.ExServerVersion.ExchangeOnline
-                    Case MigrationType.ExchangeVersion.Ex2013SE
-                        sev = SolutionSettings.Utility.ExServerVersion.Ex2000
-                    Case MigrationType.ExchangeVersion.NotSet
-                        ' Do nothing
-                End Select
                 Dim exitsdLB As IEnumerator(Of SolutionSettings.CASLoadBalancedEntry)
                 Try
                     ' The same rules as the source button apply here, against the target directory
