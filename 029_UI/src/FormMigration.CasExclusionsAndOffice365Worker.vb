@@ -33,20 +33,20 @@ Partial Public Class FormMigration
                 ' The settings are read under the running executable's product name, for this host
                 ' only. A different product name would read a different settings branch.
                 Dim excludedContainer As SolutionSettings.CASLoadBalancingContainer = s.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName).ThisHost.CASContainer
-                Dim exitsdLB As IEnumerator(Of SolutionSettings.CASLoadBalancedEntry)
+                Dim excludedCasEntries As IEnumerator(Of SolutionSettings.CASLoadBalancedEntry)
                 Try
                     ' The first CAS entry whose "excluded" setting equals Boolean.TrueString
                     ' ("True") shows the label. Exit Try leaves the loop, and Finally still
                     ' disposes the enumerator.
-                    exitsdLB = excludedContainer.AllCASs.Where(Function(cas) cas.Settings.Value("excluded") = Boolean.TrueString).GetEnumerator
-                    While exitsdLB.MoveNext
-                        If exitsdLB.Current.Settings.Value("excluded") = Boolean.TrueString Then
+                    excludedCasEntries = excludedContainer.AllCASs.Where(Function(cas) cas.Settings.Value("excluded") = Boolean.TrueString).GetEnumerator
+                    While excludedCasEntries.MoveNext
+                        If excludedCasEntries.Current.Settings.Value("excluded") = Boolean.TrueString Then
                             Me.lblSourceCASExclusionsExist.Show()
                             Exit Try
                         End If
                     End While
                 Finally
-                    If exitsdLB IsNot Nothing Then exitsdLB.Dispose()
+                    If excludedCasEntries IsNot Nothing Then excludedCasEntries.Dispose()
                 End Try
                 If excludedContainer.CertificateNamesContainer.AllExcludedNames.Length <> 0 Then
                     ' Certificate-name exclusions only count for versions whose enum name ends in
@@ -64,19 +64,19 @@ Partial Public Class FormMigration
             Me.lblTargetCASExclusionsExist.Hide()
             Using s As New SolutionSettings(migrationPack.TargetEnvironment.DomainController.GetDirObject(False))
                 Dim excludedContainer As SolutionSettings.CASLoadBalancingContainer = s.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName).ThisHost.CASContainer
-                Dim exitsdLB As IEnumerator(Of SolutionSettings.CASLoadBalancedEntry)
+                Dim excludedCasEntries As IEnumerator(Of SolutionSettings.CASLoadBalancedEntry)
                 Try
                     ' The same rules as the source button apply here, against the target directory
                     ' and target Exchange version.
-                    exitsdLB = excludedContainer.AllCASs.Where(Function(cas) cas.Settings.Value("excluded") = Boolean.TrueString).GetEnumerator
-                    While exitsdLB.MoveNext
-                        If exitsdLB.Current.Settings.Value("excluded") = Boolean.TrueString Then
+                    excludedCasEntries = excludedContainer.AllCASs.Where(Function(cas) cas.Settings.Value("excluded") = Boolean.TrueString).GetEnumerator
+                    While excludedCasEntries.MoveNext
+                        If excludedCasEntries.Current.Settings.Value("excluded") = Boolean.TrueString Then
                             Me.lblTargetCASExclusionsExist.Show()
                             Exit Try
                         End If
                     End While
                 Finally
-                    If exitsdLB IsNot Nothing Then exitsdLB.Dispose()
+                    If excludedCasEntries IsNot Nothing Then excludedCasEntries.Dispose()
                 End Try
                 If excludedContainer.CertificateNamesContainer.AllExcludedNames.Length <> 0 Then
                     If Regex.IsMatch(Me.migrationPack.MigrationType.TargetExchangeVersion.ToString, "201[369]$") Then
