@@ -146,8 +146,7 @@ Partial Public Class FormMigration
         Me.chkrunprebatchscript.Checked = False
     End Sub
     Private Sub butprebatchscriptfile_Click(sender As Object, e As EventArgs) Handles butprebatchscriptfile.Click
-        Dim FolderName As String = String.Empty
-        FolderName = GetFileNameFromOpenFileDialog()
+        Dim FolderName As String = GetFileNameFromOpenFileDialog()
         If FolderName IsNot Nothing AndAlso FolderName <> String.Empty Then
             Dim ext As String = If(FolderName.LastIndexOf(".") >= 0, FolderName.Substring(FolderName.LastIndexOf(".")), String.Empty)
             ' The check compares upper-cased extensions, so ".pdf" and ".Pdf" are both rejected.
@@ -229,8 +228,7 @@ Partial Public Class FormMigration
             DoOffice365SecurityGroup(bgw, UserName, Password)
             bgw.ReportProgress(2, "Scanning for Ellerix 'jump' mailbox.")
             jumpMailbox = Nothing
-            Dim u As List(Of MsolUser)
-            u = _Office365Helper.FindUserBasedOnDisplayName(EnumAndConstant.Office365JumpMailboxDisplayName)
+            Dim u As List(Of MsolUser) = _Office365Helper.FindUserBasedOnDisplayName(EnumAndConstant.Office365JumpMailboxDisplayName)
             ' A null search result counts as no users, which leads to creating the jump mailbox.
             If u Is Nothing Then u = New List(Of MsolUser)
             If u.Count <> 0 Then
@@ -310,8 +308,7 @@ Partial Public Class FormMigration
     End Sub
     Private Sub DoOffice365SecurityGroup(ByVal bgw As System.ComponentModel.BackgroundWorker, ByVal UserName As String, ByVal Password As String)
         Dim found As Boolean = False
-        Dim securityGroup As List(Of Office365ExchangeGroup) = Nothing
-        securityGroup = Ellerix365Proxy.GetExchangeGroup(UserName, Password, String.Empty, EnumAndConstant.Office365ServiceAccountGroupDisplayName, True)
+        Dim securityGroup As List(Of Office365ExchangeGroup) = Ellerix365Proxy.GetExchangeGroup(UserName, Password, String.Empty, EnumAndConstant.Office365ServiceAccountGroupDisplayName, True)
         ' A Nothing result skips the search and goes straight to creating the group. A list with
         ' no exact display-name match also ends in creation.
         If Not securityGroup Is Nothing Then 'Null means we can just create a new group
@@ -324,8 +321,7 @@ Partial Public Class FormMigration
             Next
             If found Then Exit Sub 'We've found the group and everything is swell.
         End If
-        Dim newGroup As Office365ExchangeGroup = Nothing
-        newGroup = Ellerix365Proxy.NewDistributionGroup(UserName, Password, EnumAndConstant.Office365ServiceAccountGroupDisplayName,
+        Dim newGroup As Office365ExchangeGroup = Ellerix365Proxy.NewDistributionGroup(UserName, Password, EnumAndConstant.Office365ServiceAccountGroupDisplayName,
                                                          EnumAndConstant.Office365ServiceAccountGroupUserName, EnumAndConstant.Office365ServiceAccountGroupDisplayName,
                                                          NewGroupType.Security)
         Threading.Thread.Sleep(1000)
