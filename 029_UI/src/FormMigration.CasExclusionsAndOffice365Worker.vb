@@ -146,9 +146,9 @@ Partial Public Class FormMigration
         Me.chkrunprebatchscript.Checked = False
     End Sub
     Private Sub butprebatchscriptfile_Click(sender As Object, e As EventArgs) Handles butprebatchscriptfile.Click
-        Dim FolderName As String = GetFileNameFromOpenFileDialog()
-        If FolderName IsNot Nothing AndAlso FolderName <> String.Empty Then
-            Dim ext As String = If(FolderName.LastIndexOf(".") >= 0, FolderName.Substring(FolderName.LastIndexOf(".")), String.Empty)
+        Dim scriptFile As String = GetFileNameFromOpenFileDialog()
+        If scriptFile IsNot Nothing AndAlso scriptFile <> String.Empty Then
+            Dim ext As String = If(scriptFile.LastIndexOf(".") >= 0, scriptFile.Substring(scriptFile.LastIndexOf(".")), String.Empty)
             ' The check compares upper-cased extensions, so ".pdf" and ".Pdf" are both rejected.
             ' Any extension not in this list is accepted.
             If ext.ToUpper().Equals(".DOC") Or
@@ -162,10 +162,10 @@ Partial Public Class FormMigration
                 MessageBox.Show("Selected file is not in supported format", "Invalid file format",
                     MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
-                Me.txtprebatchscriptScriptFile.OptionValue = FolderName
+                Me.txtprebatchscriptScriptFile.OptionValue = scriptFile
                 Dim associatedApp As String
                 Try
-                    associatedApp = NativeMethods.FindExecutable(FolderName)
+                    associatedApp = NativeMethods.FindExecutable(scriptFile)
                 Catch ex As TorradorException
                     MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -173,12 +173,12 @@ Partial Public Class FormMigration
                 ' Nothing compares equal to String.Empty in VB, so a null result from
                 ' FindExecutable also skips this block.
                 If associatedApp <> String.Empty Then
-                    Dim tempString As String = associatedApp
+                    Dim enginePath As String = associatedApp
                     ' The final character is dropped before the path is checked. Only a valid path
                     ' fills the engine box and turns the script on.
-                    tempString = tempString.Remove(tempString.Length - 1, 1)
-                    If HelperClass.IsPathValid(tempString) Then
-                        Me.txtprebatchscriptEngine.OptionValue = tempString
+                    enginePath = enginePath.Remove(enginePath.Length - 1, 1)
+                    If HelperClass.IsPathValid(enginePath) Then
+                        Me.txtprebatchscriptEngine.OptionValue = enginePath
                         Me.chkrunprebatchscript.Checked = True
                         Me.chkrunprebatchscript.Enabled = True
                     Else
