@@ -228,11 +228,11 @@ Partial Public Class FormMigration
             DoOffice365SecurityGroup(bgw, UserName, Password)
             bgw.ReportProgress(2, "Scanning for Ellerix 'jump' mailbox.")
             jumpMailbox = Nothing
-            Dim u As List(Of MsolUser) = _Office365Helper.FindUserBasedOnDisplayName(EnumAndConstant.Office365JumpMailboxDisplayName)
+            Dim jumpMailboxCandidates As List(Of MsolUser) = _Office365Helper.FindUserBasedOnDisplayName(EnumAndConstant.Office365JumpMailboxDisplayName)
             ' A null search result counts as no users, which leads to creating the jump mailbox.
-            If u Is Nothing Then u = New List(Of MsolUser)
-            If u.Count <> 0 Then
-                For Each user As MsolUser In u
+            If jumpMailboxCandidates Is Nothing Then jumpMailboxCandidates = New List(Of MsolUser)
+            If jumpMailboxCandidates.Count <> 0 Then
+                For Each user As MsolUser In jumpMailboxCandidates
                     ' Only an exact display-name match is used, and Exit For below stops at the
                     ' first one.
                     If user.DisplayName = EnumAndConstant.Office365JumpMailboxDisplayName Then
