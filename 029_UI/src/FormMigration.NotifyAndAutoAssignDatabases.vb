@@ -314,7 +314,6 @@ Partial Public Class FormMigration
     End Sub
 
     Private Sub cboExch2013Languages_BeforeDropDown(sender As Object, e As CancelEventArgs) Handles cboExch2013Languages.BeforeDropDown
-        Dim t = cboExch2013Languages.SelectedItem
     End Sub
 
     Private Sub cboExch2013Languages_SelectionChanged(sender As Object, e As EventArgs) Handles cboExch2013Languages.SelectionChanged
