@@ -419,11 +419,9 @@ Partial Public Class FormMigration
                 End Try
             End If
         Next
-        Dim TotalAssigned As Integer = 0
-
         ' The count covers every item in the list, not just this batch. Next is enabled only when
         ' all of them are assigned.
-        TotalAssigned = Me.GetMBXAssignedCount()
+        Dim TotalAssigned As Integer = Me.GetMBXAssignedCount()
         lblAssignedRecipientsCount.Text = (String.Format(RecipientsAssigned, TotalAssigned))
         If TotalAssigned = lstvMailStoreAssigments.Items.Count Then
             btnNext.Enabled = True
