@@ -364,7 +364,7 @@ Partial Public Class FormMigration
         End If
 
 
-        Dim myList As List(Of EX2010Database)
+        Dim includedDatabases As List(Of EX2010Database)
 
         ' The filtered database list is built again for the dialog below, so both calls must give
         ' the same result.
@@ -383,7 +383,7 @@ Partial Public Class FormMigration
             Else
                 ' Only the databases kept in the dialog are candidates, and one is picked
                 ' separately for each mailbox.
-                myList = myForm.IncludedDataBases
+                includedDatabases = myForm.IncludedDataBases
             End If
         End Using
 
@@ -396,7 +396,7 @@ Partial Public Class FormMigration
         For Each myItem As UltraListViewItem In lstvMailStoreAssigments.SelectedItems
             If CType(myItem.Tag, DomainObjects.MigrationSelection).MailboxMergeState = EnumAndConstant.MailboxState.Unassigned Then
                 Try
-                    SetRandomStore(myItem, SelectNewRandomDBServerForAutoProvision(myList))
+                    SetRandomStore(myItem, SelectNewRandomDBServerForAutoProvision(includedDatabases))
                 Catch ex As Exception
                     Try
                         ' The "s" format gives a sortable timestamp. A logging failure is ignored
@@ -468,7 +468,7 @@ Partial Public Class FormMigration
             Dim NewStoreEx2010 As New EXStore
             ' The lambda reads NewStoreEx2010.Name when Any calls it, not when it is built, so it
             ' compares against Database.Name even though the name is assigned on a later line.
-            Dim GetRandomStore As New Func(Of EXStore, Boolean)(Function(xx As EXStore) xx.Name = NewStoreEx2010.Name)
+            Dim hasSameStoreName As New Func(Of EXStore, Boolean)(Function(xx As EXStore) xx.Name = NewStoreEx2010.Name)
             NewStoreEx2010.DistinguishedName = Database.Dn
             NewStoreEx2010.LegacyExchangeDN = Database.LegDN
             NewStoreEx2010.Name = Database.Name
@@ -540,7 +540,7 @@ Partial Public Class FormMigration
             End If
 
             'Set the Target Exchange organization ExchangeTargetDatabases
-            If migrationPack.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases.Any(GetRandomStore) = False Then
+            If migrationPack.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases.Any(hasSameStoreName) = False Then
                 Try
                     migrationPack.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases.Add(NewStoreEx2010)
                 Catch ex As ArgumentException
