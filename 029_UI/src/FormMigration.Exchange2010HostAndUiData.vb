@@ -191,16 +191,11 @@ Partial Public Class FormMigration
                             'connect to Exchagne 2010+ powershell host
                             Try
 
-                                Dim PowerShellHost As String = ""
-                                Dim NewPowerShellInstance As New Object()
-
                                 'checks all ip addr and tries to get the        
                                 'correct ip addr of the calling exch server
                                 'from here then these vars must be set blank
                                 'otherwise during second call its fills with previous values
                                 Dim serversIPAddress As String = String.Empty
-                                Dim TargetDomainController As New Object()
-                                Dim SouceDomainController As New Object()
                                 ' If several addresses use the ncacn_ip_tcp: prefix, the last one
                                 ' wins. Split takes only the text between the first and second
                                 ' colon.
