@@ -266,8 +266,6 @@ Partial Public Class FormMigration
     ''' Returns False at the first failed check, after telling the user which setting to change.
     ''' </summary>
     Private Function VerifyMigrationOptions() As Boolean
-        Dim StartMigration As Boolean = True
-
         Dim MigDate As Date = cboMigStartDate.Value
         Dim MigTime As Date = cboMigStarttime.Value
         If cboMigStartDate.Enabled And cboMigStarttime.Enabled Then
@@ -278,18 +276,15 @@ Partial Public Class FormMigration
                 ' clock at 14:30:20, a start of 14:30:10 is rejected and 14:31:00 is accepted.
                 If MigTime.Hour < Date.Now.Hour Then
                     MsgBox(EnumAndConstant.TimePassed, MsgBoxStyle.OkCancel, "Migration Option")
-                    StartMigration = False
                     ' The return value was never assigned, so Exit Function returns False here, as
                     ' in the two branches below. The OkCancel result is ignored: either button
                     ' rejects the options.
                     Exit Function
                 ElseIf MigTime.Hour = Date.Now.Hour And MigTime.Minute < Date.Now.Minute Then
                     MsgBox(EnumAndConstant.TimePassed, MsgBoxStyle.OkCancel, "Migration Option")
-                    StartMigration = False
                     Exit Function
                 ElseIf MigTime.Hour = Date.Now.Hour And MigTime.Minute = Date.Now.Minute And MigTime.Second < Date.Now.Second Then
                     MsgBox(EnumAndConstant.TimePassed, MsgBoxStyle.OkCancel, "Migration Option")
-                    StartMigration = False
                     Exit Function
                 End If
             End If
