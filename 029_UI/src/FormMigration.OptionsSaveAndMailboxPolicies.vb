@@ -210,7 +210,7 @@ Partial Public Class FormMigration
     ''' collapses every other group in the same bar. The UpdatingExplorerbarUI flag stops re-entry
     ''' if collapsing a group raises further group events.
     ''' </summary>
-    Private Sub exbrADOptions_GroupExpanding1(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.CancelableGroupEventArgs) Handles exbrADOptions.GroupExpanding, UltraExplorerBar2.GroupExpanding, UltraExplorerBar3.GroupExpanding, UltraExplorerBar4.GroupExpanding
+    Private Sub ExplorerBars_GroupExpanding(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.CancelableGroupEventArgs) Handles exbrADOptions.GroupExpanding, UltraExplorerBar2.GroupExpanding, UltraExplorerBar3.GroupExpanding, UltraExplorerBar4.GroupExpanding
         If Not UpdatingExplorerbarUI Then
             UpdatingExplorerbarUI = True
             For Each _group As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup In sender.Groups
