@@ -248,8 +248,7 @@ Partial Public Class FormMigration
         Try
             If File.Exists(FileName) Then
                 Dim item As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FileName)
-                Dim ver As String = If(item.FileVersion, String.Empty).Replace(",", ".").Replace(" ", "")
-                Return ver
+                Return If(item.FileVersion, String.Empty).Replace(",", ".").Replace(" ", "")
             Else
                 ' The caller treats FileNotFoundException as the sign that the tool is not
                 ' deployed and offers to copy it.
