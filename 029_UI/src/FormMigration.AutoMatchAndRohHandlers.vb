@@ -131,7 +131,7 @@ Partial Public Class FormMigration
         _AdvancedButtonClicked = True
         btnAutoMatch.CloseUp()
     End Sub
-    Private Sub CmdAutoMatchDDB_ClosedUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoMatch.ClosedUp
+    Private Sub btnAutoMatch_ClosedUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoMatch.ClosedUp
 
 
         If Me.migrationPack.IsDryRunMode Then
