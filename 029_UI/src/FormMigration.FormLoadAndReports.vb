@@ -158,9 +158,8 @@ Partial Public Class FormMigration
 
 
     Private Sub butPreScriptBrowseFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPreScriptBrowseFile.Click
-        Dim localFilePath As String = String.Empty
         Dim scriptApp As String
-        localFilePath = GetFileNameFromOpenFileDialog()
+        Dim localFilePath As String = GetFileNameFromOpenFileDialog()
         If localFilePath IsNot Nothing AndAlso localFilePath <> String.Empty Then
             Dim ext As String = IO.Path.GetExtension(localFilePath)
             ' This check exists only for the pre-script. The upper-case compare also rejects
@@ -204,9 +203,8 @@ Partial Public Class FormMigration
 
     Private Sub butBrowsePostScriptFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butBrowsePostScriptFile.Click
 
-        Dim localFilePath As String = String.Empty
         Dim scriptApp As String = String.Empty
-        localFilePath = GetFileNameFromOpenFileDialog()
+        Dim localFilePath As String = GetFileNameFromOpenFileDialog()
         If localFilePath IsNot Nothing AndAlso localFilePath <> String.Empty Then
             txtPostScriptFile.OptionValue = localFilePath
             Try
@@ -230,9 +228,8 @@ Partial Public Class FormMigration
     End Sub
 
     Private Sub butBrowseFinalizeScriptFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butBrowseFinalizeScriptFile.Click
-        Dim localFilePath As String = String.Empty
         Dim scriptApp As String
-        localFilePath = GetFileNameFromOpenFileDialog()
+        Dim localFilePath As String = GetFileNameFromOpenFileDialog()
         If localFilePath IsNot Nothing AndAlso localFilePath <> String.Empty Then
             txtFinalizeScriptFile.OptionValue = localFilePath
             Try
