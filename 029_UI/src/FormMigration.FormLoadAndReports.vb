@@ -391,11 +391,11 @@ Partial Public Class FormMigration
             Dim notificationTab As UltraWinTabControl.UltraTab
             ' FirstOrDefault returns Nothing if the tab page is not in MigOptions. Setting Visible
             ' on it would then throw and end the load.
-            notificationTab = CType(MigOptions.Tabs.OfType(Of UltraWinTabControl.UltraTab)().FirstOrDefault(Function(__) __.TabPage Is tabPageNotificationSettings), UltraWinTabControl.UltraTab)
+            notificationTab = MigOptions.Tabs.OfType(Of UltraWinTabControl.UltraTab)().FirstOrDefault(Function(__) __.TabPage Is tabPageNotificationSettings)
             notificationTab.Visible = False
 
             Dim sharePointTab As UltraWinTabControl.UltraTab
-            sharePointTab = CType(MigOptions.Tabs.OfType(Of UltraWinTabControl.UltraTab)().FirstOrDefault(Function(__) __.TabPage Is tabPageSharePoint), UltraWinTabControl.UltraTab)
+            sharePointTab = MigOptions.Tabs.OfType(Of UltraWinTabControl.UltraTab)().FirstOrDefault(Function(__) __.TabPage Is tabPageSharePoint)
             sharePointTab.Visible = False
 
             Dim outlookExe As Tuple(Of String, Version) = AutoDiscoverUtils.OutlookExe
