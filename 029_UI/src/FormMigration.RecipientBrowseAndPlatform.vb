@@ -344,11 +344,9 @@ Partial Public Class FormMigration
         Try
 
 
-            Dim CoexVal As Object = CoexDesc.DataValue
-
             ' Matching is on the item's DataValue text, and any other value leaves the groups as
             ' they are. A missing CheckedItem throws and is rethrown.
-            Select Case CoexVal
+            Select Case CoexDesc.DataValue
 
                 ' A one-time migration creates no contacts, so the contact and mode groups are
                 ' disabled.
@@ -386,9 +384,7 @@ Partial Public Class FormMigration
         If Not CoexModeDesc Is Nothing Then
             Try
 
-                Dim CoexModeVal As Object = CoexModeDesc.DataValue
-
-                Select Case CoexModeVal
+                Select Case CoexModeDesc.DataValue
                     ' Backup mode hides the contact-only options. Contact mode shows them again.
                     Case "Backup"
 
@@ -418,11 +414,9 @@ Partial Public Class FormMigration
 
         Try
 
-            Dim ContactCreationVal As Object = ContactCreateOp.DataValue
-
             ' Only the "specified location" choice lets the user type or browse a container. Other
             ' values change nothing.
-            Select Case ContactCreationVal
+            Select Case ContactCreateOp.DataValue
 
                 Case "Create contacts in the same location"
                     Me.txtContactCreateoption.Enabled = False
