@@ -124,7 +124,7 @@ Partial Public Class FormMigration
         lblMapiWait.Hide()
         lblMigStart_StartTime_Deatil.Show()
         pbjobstart.Hide()
-        Dim MigrationStartTime As New TimeSpan
+        Dim timeUntilStart As New TimeSpan
         If migrationPack.UISettings.UIMigrationOptions.MigrationStartTimeSet Then
             ' Back and Next stay disabled for the whole wait, because the form keeps handling
             ' input through DoEvents.
@@ -136,8 +136,8 @@ Partial Public Class FormMigration
             If System.DateTime.Now <= migrationPack.UISettings.UIMigrationOptions.MigrationStartTime Then
                 lblMigStart_StartTime_ButGoNow.Visible = True
                 lblMigStart_StartTime_ButCancel.Visible = True
-                MigrationStartTime = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Subtract(System.DateTime.Now)
-                lblMigStart_StartTime_Deatil.Text = "Start in " & MigrationStartTime.ToString
+                timeUntilStart = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Subtract(System.DateTime.Now)
+                lblMigStart_StartTime_Deatil.Text = "Start in " & timeUntilStart.ToString
                 ' The flags are reset before waiting so that a click from an earlier wait does
                 ' not cancel or start this one. They can only change while DoEvents pumps
                 ' messages.
@@ -164,10 +164,10 @@ Partial Public Class FormMigration
                             Exit While
                         Else
                             Application.DoEvents()
-                            MigrationStartTime = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Subtract(System.DateTime.Now)
+                            timeUntilStart = migrationPack.UISettings.UIMigrationOptions.MigrationStartTime.Subtract(System.DateTime.Now)
                             ' For example, a start 2 hours 5 minutes 30 seconds away shows
                             ' "Start in 0 D:2 H:5 M:30 Sec". The label refreshes every 500 ms.
-                            lblMigStart_StartTime_Deatil.Text = "Start in " & MigrationStartTime.Days.ToString & " D:" & MigrationStartTime.Hours.ToString & " H:" & MigrationStartTime.Minutes.ToString & " M:" & MigrationStartTime.Seconds.ToString & " Sec"
+                            lblMigStart_StartTime_Deatil.Text = "Start in " & timeUntilStart.Days.ToString & " D:" & timeUntilStart.Hours.ToString & " H:" & timeUntilStart.Minutes.ToString & " M:" & timeUntilStart.Seconds.ToString & " Sec"
                             System.Threading.Thread.Sleep(500)
                         End If
                     End If
