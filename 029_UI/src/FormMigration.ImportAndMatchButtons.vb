@@ -183,7 +183,7 @@ Partial Public Class FormMigration
     '************************************************************************************************
     '* Handle the Unmatched selected button click
     '************************************************************************************************
-    Private Sub butUnmatchSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUnmatchSelected.Click
+    Private Sub btnUnmatchSelected_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUnmatchSelected.Click
         ' Manual unmatching is blocked in dry-run and intra-org migrations, where accounts come
         ' only from the create-accounts button.
         If migrationPack.IsDryRunMode Then
@@ -284,7 +284,7 @@ Partial Public Class FormMigration
     '************************************************************************************************
     '* Handle the Source Recipient screen group selected changed event
     '************************************************************************************************
-    Private Sub GroupSelectionBy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboGroupRecipSelectionsBy.SelectionChanged
+    Private Sub cboGroupRecipSelectionsBy_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboGroupRecipSelectionsBy.SelectionChanged
         Try
             ' Grouping is skipped when the list is empty, but focus is still moved to the list.
             If lstvSourceSelectionsLV.Items.Count > 0 Then

@@ -378,7 +378,7 @@ Public Class WizardTargetMatchingTests
         Using f = Matching("Alice Able", "Bob Baker"), close As New DialogAnswerer("Close")
             Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
             SelectRows(ListView(f, "lstvMatchedRecipientsLV"), "Alice Able")
-            Invoke(f, "butUnmatchSelected_Click", Nothing, EventArgs.Empty)
+            Invoke(f, "btnUnmatchSelected_Click", Nothing, EventArgs.Empty)
             Assert.Null(TargetOf(f, "alice"))
             Assert.NotNull(TargetOf(f, "bob"))
         End Using
@@ -390,7 +390,7 @@ Public Class WizardTargetMatchingTests
         Using f = Matching("Carol Cole"), close As New DialogAnswerer("Close")
             Invoke(f, "btnAutoMatch_Click", Nothing, EventArgs.Empty)
             SelectRows(ListView(f, "lstvMatchedRecipientsLV"), "Carol Cole")
-            Invoke(f, "butUnmatchSelected_Click", Nothing, EventArgs.Empty)
+            Invoke(f, "btnUnmatchSelected_Click", Nothing, EventArgs.Empty)
             Using fd = OnFileDialog(tab)
                 Invoke(f, "butExportUnmatched_Click", Nothing, EventArgs.Empty)
             End Using
