@@ -165,8 +165,7 @@ Partial Public Class FormMigration
             butReportSourceObjects.Enabled = False
         End If
 
-        Dim count As Integer = lstvSourceSelectionsLV.Items.Count
-        lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, count)
+        lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, lstvSourceSelectionsLV.Items.Count)
     End Sub
 
     '************************************************************************************************
