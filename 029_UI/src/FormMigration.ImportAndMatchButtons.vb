@@ -474,13 +474,13 @@ Partial Public Class FormMigration
                         End Try
                         Return
                     End If
-                    Dim thing As MigrationSelection = DirectCast(unmatchedItem.Tag, MigrationSelection)
+                    Dim unmatchedSelection As MigrationSelection = DirectCast(unmatchedItem.Tag, MigrationSelection)
                     ' The two calls differ only in the fifth argument, which is True only for the
                     ' Exchange 2007 source version.
                     If migrationPack.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Exchange2007 Then
-                        EllerixADHelperClass.EllerixADHelper.MatchUser(migrationPack.IsOffice365BasedTarget, migrationPack.SourceEnvironment, migrationPack.TargetEnvironment, thing, True, objTarget, "", Nothing, False)
+                        EllerixADHelperClass.EllerixADHelper.MatchUser(migrationPack.IsOffice365BasedTarget, migrationPack.SourceEnvironment, migrationPack.TargetEnvironment, unmatchedSelection, True, objTarget, "", Nothing, False)
                     Else
-                        EllerixADHelperClass.EllerixADHelper.MatchUser(migrationPack.IsOffice365BasedTarget, migrationPack.SourceEnvironment, migrationPack.TargetEnvironment, thing, False, objTarget, "", Nothing, False)
+                        EllerixADHelperClass.EllerixADHelper.MatchUser(migrationPack.IsOffice365BasedTarget, migrationPack.SourceEnvironment, migrationPack.TargetEnvironment, unmatchedSelection, False, objTarget, "", Nothing, False)
                     End If
                 End Using
             End If
