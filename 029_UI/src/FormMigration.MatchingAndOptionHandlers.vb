@@ -407,7 +407,7 @@ Partial Public Class FormMigration
         End If
     End Sub
 
-    Private Sub butSaveMigrationPackage_Click(sender As Object, e As EventArgs) Handles btnSaveMigrationPackage.Click
+    Private Sub btnSaveMigrationPackage_Click(sender As Object, e As EventArgs) Handles btnSaveMigrationPackage.Click
 
         ' A package cannot be saved in dry run mode; the method returns before any dialog is
         ' shown.

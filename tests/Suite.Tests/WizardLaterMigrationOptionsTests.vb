@@ -10,7 +10,7 @@ Public Class WizardLaterMigrationOptionsTests
         Using f = AtPage("pageMigrationOptions"), save = OnFileDialog(file)
             Field(Of UltraCheckEditor)(f, "_chkAutoStartStageTwo").Checked = True
             Field(Of UltraNumericEditor)(f, "_txtMessageDays").Value = 45
-            Invoke(f, "butSaveMigrationPackage_Click", Nothing, EventArgs.Empty)
+            Invoke(f, "btnSaveMigrationPackage_Click", Nothing, EventArgs.Empty)
         End Using
         Using f = AtPage("pageWelcome"), open = OnFileDialog(file)
             Field(Of CheckBox)(f, "_chkUseSettingsFile").Checked = True
