@@ -363,10 +363,9 @@ Partial Public Class FormMigration
     'to enalbe / disable relevant options based on choice made
     Private Sub rdoMigStartTime_ValueChanged(sender As Object, e As EventArgs) _
         Handles rdoMigStartTime.ValueChanged
-        Dim sitem As Object = rdoMigStartTime.CheckedItem.DataValue
         ' The data values must match these texts exactly; any other value leaves both date and
         ' time boxes as they were.
-        Select Case sitem
+        Select Case rdoMigStartTime.CheckedItem.DataValue
             Case "Begin now"
                 cboMigStartDate.Enabled = False
                 cboMigStarttime.Enabled = False
