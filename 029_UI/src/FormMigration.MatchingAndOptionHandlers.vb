@@ -65,7 +65,7 @@ Partial Public Class FormMigration
 
     Private Sub butTestScript_Click(sender As Object, e As EventArgs)
         'to test if the script changes are forwarded
-        Dim strExecutablePaths As String = String.Empty
+        Dim selectionParameterValues As String = String.Empty
         Dim strExecutableParamaters As String = txtPreScriptFile.OptionValue
         Dim strExecutablePreEngine As String = txtPreScriptEngine.OptionValue
         Dim ps As New Process
@@ -76,11 +76,11 @@ Partial Public Class FormMigration
         If Not preScriptCollection Is Nothing Then
             For Each mMig As MigrationSelection In migrationPack.MigrationSelections
                 strExecutableParamaters = txtPreScriptFile.OptionValue
-                strExecutablePaths = mMig.GetParameterValues(preScriptCollection)
+                selectionParameterValues = mMig.GetParameterValues(preScriptCollection)
 
                 ' The arguments are the pre-script file value followed directly by that
                 ' selection's parameter values, with no separator added.
-                strExecutableParamaters = strExecutableParamaters & strExecutablePaths
+                strExecutableParamaters = strExecutableParamaters & selectionParameterValues
 
                 psi = New ProcessStartInfo(strExecutablePreEngine, strExecutableParamaters)
                 ps.StartInfo = psi
