@@ -45,27 +45,27 @@ Partial Public Class FormMigration
 
 
     Public Function CheckStorageSettings() As Boolean
-        Dim i As Integer
-        Dim j As Integer
-        Dim k As Integer
+        Dim warningKB As Integer
+        Dim prohibitSendKB As Integer
+        Dim prohibitSendReceiveKB As Integer
         ' Only the custom option (index 2) is validated. Any other storage-limit choice always
         ' passes.
         If ExchangeStorageLimits.CheckedIndex = 2 Then
             'Check that custom values validate
-            i = 0
-            j = 0
-            k = 0
+            warningKB = 0
+            prohibitSendKB = 0
+            prohibitSendReceiveKB = 0
 
             If chkIssueWarningatKB.Checked = True Then
                 If (txtIssueWarningAtKB.Value Is Nothing) = False Then
 
-                    i = txtIssueWarningAtKB.Value
+                    warningKB = txtIssueWarningAtKB.Value
 
                 Else
                     ' A checked limit left blank is written back as 0 KB and compared as 0. For
                     ' example, a warning of 100 with a blank Prohibit Send becomes 100 > 0 and is
                     ' rejected.
-                    txtIssueWarningAtKB.Value = i
+                    txtIssueWarningAtKB.Value = warningKB
 
                 End If
 
@@ -73,10 +73,10 @@ Partial Public Class FormMigration
             If chkProhibitSendAtKB.Checked = True Then
                 If (txtProhibitSendAtKB.Value Is Nothing) = False Then
 
-                    j = txtProhibitSendAtKB.Value
+                    prohibitSendKB = txtProhibitSendAtKB.Value
 
                 Else
-                    txtProhibitSendAtKB.Value = j
+                    txtProhibitSendAtKB.Value = prohibitSendKB
 
                 End If
 
@@ -84,10 +84,10 @@ Partial Public Class FormMigration
             If chkProhibitSendnRreceiveAtKB.Checked = True Then
                 If (txtProhibitSendnRreceiveAtKB.Value Is Nothing) = False Then
 
-                    k = txtProhibitSendnRreceiveAtKB.Value
+                    prohibitSendReceiveKB = txtProhibitSendnRreceiveAtKB.Value
 
                 Else
-                    txtProhibitSendnRreceiveAtKB.Value = k
+                    txtProhibitSendnRreceiveAtKB.Value = prohibitSendReceiveKB
 
                 End If
 
@@ -100,27 +100,27 @@ Partial Public Class FormMigration
             If chkIssueWarningatKB.Checked = True Then
                 If chkProhibitSendAtKB.Checked = True Then
                     If chkProhibitSendnRreceiveAtKB.Checked = True Then
-                        If i > j Then
+                        If warningKB > prohibitSendKB Then
                             MsgBox("The value of Issue warning must be less than or equal to the value of Prohibit Send", MsgBoxStyle.Exclamation, "Error")
                             Return False
                         End If
-                        If i > k Then
+                        If warningKB > prohibitSendReceiveKB Then
                             MsgBox("The value of Issue warning must be less than or equal to the value of Prohibit Send & Receive", MsgBoxStyle.Exclamation, "Error")
                             Return False
                         End If
-                        If j > k Then
+                        If prohibitSendKB > prohibitSendReceiveKB Then
                             MsgBox("The value of Prohibit Send must be less than or equal to the value of Prohibit Send & Receive", MsgBoxStyle.Exclamation, "Error")
                             Return False
                         End If
                     Else
-                        If i > j Then
+                        If warningKB > prohibitSendKB Then
                             MsgBox("The value of Issue warning must be less than or equal to the value of Prohibit Send", MsgBoxStyle.Exclamation, "Error")
                             Return False
                         End If
                     End If
                 Else
                     If chkProhibitSendnRreceiveAtKB.Checked = True Then
-                        If i > k Then
+                        If warningKB > prohibitSendReceiveKB Then
                             MsgBox("The value of Issue warning must be less than or equal to the value of Prohibit Send & Receive", MsgBoxStyle.Exclamation, "Error")
                             Return False
                         End If
@@ -129,7 +129,7 @@ Partial Public Class FormMigration
             Else
                 If chkProhibitSendAtKB.Checked = True Then
                     If chkProhibitSendnRreceiveAtKB.Checked = True Then
-                        If j > k Then
+                        If prohibitSendKB > prohibitSendReceiveKB Then
                             MsgBox("The value of Prohibit Send must be less than or equal to the value of Prohibit Send & Receive", MsgBoxStyle.Exclamation, "Error")
                             Return False
                         End If
