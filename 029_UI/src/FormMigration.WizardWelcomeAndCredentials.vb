@@ -176,7 +176,7 @@ Partial Public Class FormMigration
                 Try
                     ' The flag is reset to 0 before the counters are rebuilt, so a rebuild is
                     ' requested once only, even if creation then fails.
-                    If HelperClass.ObtainAppSetting("RecreatePerfCounters", 0, "Control", False) = 1 Then
+                    If HelperClass.ObtainAppSetting("RecreatePerfCounters", HelperClass.AppSettingType.Control, "Control", False) = 1 Then
                         bolRecreatePerformanceCounters = True
                         ' reset back
                         HelperClass.PersistAppSetting("RecreatePerfCounters", 0)
@@ -419,7 +419,7 @@ Partial Public Class FormMigration
 
             ' Exception details are shown only when the ShowExceptionDetail setting is set.
             ' Otherwise the step stops without a message.
-            If HelperClass.ObtainAppSetting("ShowExceptionDetail", 0, "Control", False) Then
+            If HelperClass.ObtainAppSetting("ShowExceptionDetail", HelperClass.AppSettingType.Control, "Control", False) Then
                 MsgBox("Error connecting to source domain controller. The error was: " & ex.ToString(), MsgBoxStyle.Critical, "Error")
             End If
             shouldReturn = True
