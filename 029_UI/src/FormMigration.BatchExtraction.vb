@@ -216,8 +216,7 @@ Partial Public Class FormMigration
             IO.File.Copy(sdfFile, BatchPath & "\" & IO.Path.ChangeExtension(ScriptPickerControl.PersistedStorageFilename, "sdf"))
         Catch ex As Exception
 
-            Dim Msg As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-            IO.File.AppendAllText(Msg, Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: FormMigration.DoExtraction" & vbCrLf & vbTab & ex.Message & vbCrLf & vbCrLf & vbCrLf)
+            IO.File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: FormMigration.DoExtraction" & vbCrLf & vbTab & ex.Message & vbCrLf & vbCrLf & vbCrLf)
         End Try
 
         If MakeDir Then
@@ -453,8 +452,7 @@ Partial Public Class FormMigration
                     End If
                     EllerixADHelperClass.SaveSynchTable(MTBLSynch, SaveToPath & "\MatchUserData\" & migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID & ".xml")
                 Catch ex As Exception
-                    Dim Msg As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-                    IO.File.AppendAllText(Msg, Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: DoExtraction" & vbCrLf & vbTab & ex.Message & vbCrLf & Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text) & vbCrLf & vbCrLf)
+                    IO.File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: DoExtraction" & vbCrLf & vbTab & ex.Message & vbCrLf & Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text) & vbCrLf & vbCrLf)
                 End Try
 
             End If
