@@ -142,7 +142,7 @@ Partial Public Class FormMigration
         End If
 
         If HelperClass.ObtainAppSetting("UpdateMetricsToCloud", HelperClass.AppSettingType.Control) Then
-            Dim ArrowCursor = Cursor.Current
+            Dim previousCursor = Cursor.Current
             Try
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
@@ -166,7 +166,7 @@ Partial Public Class FormMigration
                 End If
             Finally
                 ' The cursor is restored whether or not the cloud step fails.
-                Me.Cursor = ArrowCursor
+                Me.Cursor = previousCursor
             End Try
         End If
 
@@ -403,15 +403,15 @@ Partial Public Class FormMigration
                         Next
                         ' Rows.Add with no values adds a row with column defaults and returns it
                         ' for filling.
-                        Dim Rx As DataRow = MTBLSynch.Tables(MatchUsersDataSetName).Rows.Add
-                        Rx("SourceGUID") = ms.SourceRecipient.AdditionalProperties("GUID")
-                        Rx("TargetGUID") = ms.TargetRecipient.AdditionalProperties("GUID")
-                        Rx("SourceOrgGUID") = migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID
-                        Rx("TargetORGGUID") = migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID
-                        Rx("DisplayName") = cuser.DisplayName
-                        Rx("SourceDistinguishedName") = cuser.DN
-                        Rx("TargetDistinguishedName") = ms.TargetRecipient.TargetDN
-                        Rx("LastUpdated") = DateTime.Now
+                        Dim matchRow As DataRow = MTBLSynch.Tables(MatchUsersDataSetName).Rows.Add
+                        matchRow("SourceGUID") = ms.SourceRecipient.AdditionalProperties("GUID")
+                        matchRow("TargetGUID") = ms.TargetRecipient.AdditionalProperties("GUID")
+                        matchRow("SourceOrgGUID") = migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID
+                        matchRow("TargetORGGUID") = migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID
+                        matchRow("DisplayName") = cuser.DisplayName
+                        matchRow("SourceDistinguishedName") = cuser.DN
+                        matchRow("TargetDistinguishedName") = ms.TargetRecipient.TargetDN
+                        matchRow("LastUpdated") = DateTime.Now
                     End If
 
                 End If
