@@ -213,7 +213,6 @@ Partial Public Class FormMigration
         strFilePath = String.Empty
         Dim objOpenDialog As OpenFileDialog = New OpenFileDialog()
         Dim strOpenFileFilter As String
-        Dim strErrorMessage As String
         strOpenFileFilter = STR_ScriptDialogFilter
         ' Together with DefaultExt, this adds ".vbs" to a typed name that has no extension. For
         ' example, "logon" becomes "logon.vbs".
@@ -224,7 +223,6 @@ Partial Public Class FormMigration
         ' STR_ScriptDialogFilter. Reordering or shortening that filter string changes which pair
         ' is selected by default.
         objOpenDialog.FilterIndex = 11
-        strErrorMessage = String.Empty
         ' Every result other than OK yields an empty string, so callers must treat an empty string
         ' as "no file chosen".
         Select Case objOpenDialog.ShowDialog()
