@@ -98,7 +98,7 @@ Partial Public Class FormMigration
                     Catch ex As UnauthorizedAccessException
                         MessageBox.Show(ex.Message, "Access denied", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Catch ex As Exception
-                        MessageBox.Show(CStr(InvalidPmsmFile), "Invalid PMSM file", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(InvalidPmsmFile, "Invalid PMSM file", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         selectionsStream.Close()
                         Exit Sub
                     End Try
