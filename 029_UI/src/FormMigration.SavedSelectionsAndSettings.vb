@@ -87,7 +87,6 @@ Partial Public Class FormMigration
             openDialog.FilterIndex = 1
             openDialog.RestoreDirectory = True
             Try
-                Dim selectedCount As Integer
                 If openDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Dim selectionsStream As Stream = openDialog.OpenFile()
                     Dim formatter As New BinaryFormatter
@@ -161,8 +160,7 @@ Partial Public Class FormMigration
                     btnNext.Enabled = False
                     butReportSourceObjects.Enabled = False
                 End If
-                selectedCount = lstvSourceSelectionsLV.Items.Count
-                lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, selectedCount)
+                lblRecipisSelectedforMig.Text = String.Format(RecipientSelectedForMigration, lstvSourceSelectionsLV.Items.Count)
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
                 lstvSourceSelectionsLV.EndUpdate()
