@@ -438,7 +438,6 @@ Partial Public Class FormMigration
     Private Function ShowTreeView(ByVal allowedObject As AdBrowser.AllowedObjectTypes, ByVal oDomainCredentials As ADEnvironment, ByVal allowedContainerSelection As Boolean, ByVal selectedObject As String, ByVal allowMultiSelection As Boolean, Optional ByVal DialogTitle As String = "Select an object") As String
 
         Dim ouBrowser As New FormBrowseAD
-        Dim objectDN As String = String.Empty
         Dim pack As New Ellerix.TORRADORAdBrowser.ADBrowserAuthPackage
         Dim retDN As String = String.Empty
         ouBrowser.AllowContainerSelection = allowedContainerSelection
