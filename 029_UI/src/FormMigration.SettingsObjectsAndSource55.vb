@@ -29,7 +29,7 @@ Partial Public Class FormMigration
         chkAssignWindowAccountRights.Checked = migrationPack.UISettings.UIMigrationOptions.AssignSourceWindowsAccountRighttoTarget
         ChkCreateAssociatedExternalAccount.Checked = migrationPack.UISettings.UIMigrationOptions.CreateAssociatedMailboxes
         ChkCreateLinkEdMailboxesEx2007.Checked = migrationPack.UISettings.UIMigrationOptions.CreateLinkedMailboxes
-        ChkUseExistingAssocAccount.Checked = CBool(migrationPack.UISettings.UIMigrationOptions.UseExistingAssociatedExternalAccount)
+        ChkUseExistingAssocAccount.Checked = migrationPack.UISettings.UIMigrationOptions.UseExistingAssociatedExternalAccount
         chkPreserveExistingPrimaryAddresses.Checked = migrationPack.UISettings.UIMigrationOptions.PreserveTargetPrimaryEmailAddress
 
         chkRunPreScript.Checked = migrationPack.UISettings.UIMigrationOptions.PreMailboxScript.RunScript
