@@ -340,10 +340,9 @@ Partial Public Class FormMigration
 
             Try
 
-                Dim pDomainController As EllerixDomainController = Nothing
                 ' The source environment is only filled in after the user has confirmed the
                 ' organization.
-                pDomainController = New EllerixDomainController(credsSourceAD.Server, credsSourceAD.Port.ToString, credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password, False, True, False)
+                Dim pDomainController As EllerixDomainController = New EllerixDomainController(credsSourceAD.Server, credsSourceAD.Port.ToString, credsSourceAD.Username, credsSourceAD.Domain, credsSourceAD.Password, False, True, False)
                 migrationPack.SourceEnvironment.DomainController = pDomainController
                 migrationPack.SourceEnvironment.ExchangeOrgInfo = New EllerixADHelperClass.EllerixADHelper.EXOrgInfo()
                 migrationPack.SourceEnvironment.ExchangeOrgInfo.ExchangeVersionCode = "5.5"
