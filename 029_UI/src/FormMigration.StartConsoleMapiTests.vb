@@ -144,8 +144,7 @@ Partial Public Class FormMigration
         Catch ex As Exception
             ' A failure in the source tests is logged and shown, and then the Office 365 and
             ' target steps still run. needToCancel keeps the migration from starting.
-            Dim ErrorLogPath As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-            File.AppendAllText(ErrorLogPath, String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
+            File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
             MsgBox(String.Concat(ex.Message, vbCrLf, vbCrLf, ex.StackTrace), MsgBoxStyle.Critical, "Error while testing source connections:")
             needToCancel = True
         End Try
@@ -183,8 +182,7 @@ Partial Public Class FormMigration
                     Ellerix365Proxy.AppendDistributionGroupMembership(Me.migrationPack.TargetOffice365Info.Office365UserName, Me.migrationPack.TargetOffice365Info.Office365Password, Me.migrationPack.TargetOffice365Info.Office365SecurityGroup.Group.Guid.ToString, Me.migrationPack.TargetOffice365Info.GetListOFServiceAccountForGroupMembership)
                     Me._Office365ServiceAccountsAddedToSecurityGroupOnce = True
                 Catch ex As Exception
-                    Dim ErrorLogPath As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-                    File.AppendAllText(ErrorLogPath, String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
+                    File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
 
                     MsgBox(String.Concat(ex.Message, vbCrLf, vbCrLf, ex.StackTrace), MsgBoxStyle.Critical, "Error while updating the Ellerix Office 365 Security Group.")
                     needToCancel = True
@@ -203,8 +201,7 @@ Partial Public Class FormMigration
                     Ellerix365Proxy.AddFullAccessMailboxPermission(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, Me.migrationPack.TargetOffice365Info.JumpMailbox.JumpMailbox.ID, Me.migrationPack.TargetOffice365Info.Office365SecurityGroup.Group.Guid.ToString)
                     Me._Office365SecurityGroupAddedToJumpMailboxOnce = True
                 Catch ex As Exception
-                    Dim ErrorLogPath As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-                    File.AppendAllText(ErrorLogPath, String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
+                    File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
 
                     MsgBox(String.Concat(ex.Message, vbCrLf, vbCrLf, ex.StackTrace), MsgBoxStyle.Critical, "Error while updating the Ellerix Office 365 Service Mailbox.")
                     needToCancel = True
@@ -222,8 +219,7 @@ Partial Public Class FormMigration
                 Me.Invoke(Sub() Me.lblCurrentTask_Text = "Setting password for Office 365 service account.." & Me.migrationPack.TargetOffice365Info.ServiceAccounts.Item(0).DispalyName)
                 Ellerix365Proxy.SetMsolUserPassword(Me.migrationPack.TargetOffice365Info.Office365UserName, Me.migrationPack.TargetOffice365Info.Office365Password, Me.migrationPack.TargetOffice365Info.ServiceAccounts.Item(0).Guid, PowershellProxyInstance.Office365CalculatedPassword(New Guid(Me.migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID)), False)
             Catch ex As Exception
-                Dim ErrorLogPath As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-                File.AppendAllText(ErrorLogPath, String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
+                File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
 
                 MsgBox(String.Concat(ex.Message, vbCrLf, vbCrLf, ex.StackTrace), MsgBoxStyle.Critical, "Error while setting password on the Ellerix Office 365 Service account.")
                 needToCancel = True
@@ -335,8 +331,7 @@ Partial Public Class FormMigration
             End If
 
         Catch ex As Exception
-            Dim ErrorLogPath As String = My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt"
-            File.AppendAllText(ErrorLogPath, String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
+            File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", String.Concat(Now.ToString("s"), ":: ", Process.GetCurrentProcess().ProcessName, " - Current Method: FormMigration.DoWizardStartMigrationConsole", vbCrLf, vbTab, ex.Message, vbCrLf, Replace(ex.StackTrace, "Ellerix", "Application", 1, -1, CompareMethod.Text), vbCrLf, vbCrLf))
             MsgBox(String.Concat(ex.Message, vbCrLf, vbCrLf, ex.StackTrace), MsgBoxStyle.Critical, "Error while testing target connections:")
             needToCancel = True
         End Try
