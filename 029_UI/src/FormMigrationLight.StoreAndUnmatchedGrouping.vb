@@ -73,9 +73,9 @@ Partial Public Class FormMigrationLight
                             ' Keys are compared in lower case, so "Sales" and "sales" fall into
                             ' one group. That group keeps the casing of the first item that
                             ' created it.
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.SourceRecipient.DisplayName.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = CurrentSelection.SourceRecipient.DisplayName.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                         Case "Target Server Name"
                             ' Mailboxes whose state is TargetAlreadyExists or
@@ -85,87 +85,87 @@ Partial Public Class FormMigrationLight
                             ' agree on the key.
                             If (CurrentSelection.MailboxMergeState = MailboxState.TargetAlreadyExists) Or _
                             (CurrentSelection.MailboxMergeState = MailboxState.TargetMailboxPickedBySystem) Then
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionServerName.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionServerName.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Else
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetServerName.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetServerName.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             End If
                         Case "Target Mail Store"
                             If (CurrentSelection.MailboxMergeState = MailboxState.TargetAlreadyExists) Or _
                             (CurrentSelection.MailboxMergeState = MailboxState.TargetMailboxPickedBySystem) Then
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionMailStore.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionMailStore.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Else
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetMailStore.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetMailStore.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             End If
                         Case "Target Mail Store DN"
                             If (CurrentSelection.MailboxMergeState = MailboxState.TargetAlreadyExists) Or _
                             (CurrentSelection.MailboxMergeState = MailboxState.TargetMailboxPickedBySystem) Then
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionMailStoreDN.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionMailStoreDN.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Else
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetMailStoreDN.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetMailStoreDN.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             End If
                         Case "Source Server"
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.SourceRecipient.SourceServerName.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = CurrentSelection.SourceRecipient.SourceServerName.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                         Case "Department"
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.SourceRecipient.Department.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = CurrentSelection.SourceRecipient.Department.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                         Case "Manager"
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = LI.Tag.SourceRecipient.ManagerDisplayName.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = LI.Tag.SourceRecipient.ManagerDisplayName.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                         Case "Office"
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.SourceRecipient.Office.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = CurrentSelection.SourceRecipient.Office.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                         Case "Source DN"
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.SourceRecipient.DN.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = CurrentSelection.SourceRecipient.DN.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                         Case "Target Storage Group"
                             If (CurrentSelection.MailboxMergeState = MailboxState.TargetAlreadyExists) Or _
                             (CurrentSelection.MailboxMergeState = MailboxState.TargetMailboxPickedBySystem) Then
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionStorageGroup.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetReprovisionStorageGroup.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Else
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = CurrentSelection.TargetRecipient.TargetStorageGroup.ToLower Then
+                                If myGroups.Item(i).Key.ToLower = CurrentSelection.TargetRecipient.TargetStorageGroup.ToLower Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             End If
                         Case "State"
                             ' The group key is the enum member name, e.g. a selection in state
                             ' TargetAlreadyExists goes under "TargetAlreadyExists".
                             state = System.Enum.GetName(GetType(MailboxState), CurrentSelection.MailboxMergeState)
-                            If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key.ToLower = state.ToLower Then
+                            If myGroups.Item(i).Key.ToLower = state.ToLower Then
                                 found = True
-                                CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                CurrentGroup = myGroups.Item(i)
                             End If
                     End Select
                 Next i
@@ -231,8 +231,8 @@ Partial Public Class FormMigrationLight
             ' lookup puts all empty values into one group, so the loop stops at the first empty
             ' key it finds.
             For i = 0 To myGroups.Count - 1
-                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = String.Empty Then
-                    CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = "No value for " & selectedItem
+                If myGroups.Item(i).Key = String.Empty Then
+                    myGroups.Item(i).Key = "No value for " & selectedItem
                     Exit For
                 End If
             Next
@@ -296,48 +296,48 @@ Partial Public Class FormMigrationLight
                             Case "Department"
                                 ' Unlike the assignment screen, keys here are compared with case,
                                 ' so "Sales" and "sales" become two separate groups.
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = CurrentSelection.SourceRecipient.Department Then
+                                If myGroups.Item(i).Key = CurrentSelection.SourceRecipient.Department Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "First Name"
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = CurrentSelection.SourceRecipient.FirstName Then
+                                If myGroups.Item(i).Key = CurrentSelection.SourceRecipient.FirstName Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "Last Name"
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = CurrentSelection.SourceRecipient.LastName Then
+                                If myGroups.Item(i).Key = CurrentSelection.SourceRecipient.LastName Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "Display Name"
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = CurrentSelection.SourceRecipient.DisplayName Then
+                                If myGroups.Item(i).Key = CurrentSelection.SourceRecipient.DisplayName Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "Manager"
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = managerDN Then
+                                If myGroups.Item(i).Key = managerDN Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "Office"
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = CurrentSelection.SourceRecipient.Office Then
+                                If myGroups.Item(i).Key = CurrentSelection.SourceRecipient.Office Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "Home Server"
-                                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = CurrentSelection.SourceRecipient.SourceServerName Then
+                                If myGroups.Item(i).Key = CurrentSelection.SourceRecipient.SourceServerName Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                             Case "Has delegates"
                                 ' The key is converted back to a Boolean, which works because
                                 ' these groups are only ever created from CStr(HasDelegates), as
                                 ' "True" or "False". The "No value for" rename runs after this
                                 ' loop, so no group key here can fail that conversion.
-                                If CType(CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key, Boolean) = CurrentSelection.SourceRecipient.HasDelegates Then
+                                If CType(myGroups.Item(i).Key, Boolean) = CurrentSelection.SourceRecipient.HasDelegates Then
                                     found = True
-                                    CurrentGroup = CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup)
+                                    CurrentGroup = myGroups.Item(i)
                                 End If
                         End Select
                     Next i
@@ -375,8 +375,8 @@ Partial Public Class FormMigrationLight
             ' As on the assignment screen, the first empty key is renamed to "No value for " plus
             ' the attribute, once grouping is complete.
             For i = 0 To myGroups.Count - 1
-                If CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = String.Empty Then
-                    CType(myGroups.Item(i), Infragistics.Win.UltraWinListView.UltraListViewGroup).Key = "No value for " & selectedItem
+                If myGroups.Item(i).Key = String.Empty Then
+                    myGroups.Item(i).Key = "No value for " & selectedItem
                     Exit For
                 End If
             Next
