@@ -206,7 +206,7 @@ Partial Public Class frmCASSelector
             ' then dropped.
             If Not _currentExclusions.ContainsKey(exc.Name) Then
                 If TypeOf exc Is SelectableNode Then
-                    With DirectCast(exc, SelectableNode)
+                    With exc
                         If .AdditionalStrings.ContainsKey("site") Then
                             exclusion.Site = .AdditionalStrings("site")
                         End If
@@ -285,7 +285,7 @@ Partial Public Class frmCASSelector
             Dim exclusion As New Exclusion(exc.Name, "", DateTime.Now, My.Computer.Name, "")
             If Not _currentExclusions.ContainsKey(exc.Name) Then
                 If TypeOf exc Is SelectableNode Then
-                    With DirectCast(exc, SelectableNode)
+                    With exc
                         If .AdditionalStrings.ContainsKey("site") Then
                             exclusion.Site = .AdditionalStrings("site")
                         Else
