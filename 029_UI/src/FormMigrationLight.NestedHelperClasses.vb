@@ -143,7 +143,7 @@ Partial Public Class FormMigrationLight
             cryptStream.FlushFinalBlock()
             memStream.Position = 0
             Dim result(CInt(memStream.Length - 1)) As Byte
-            memStream.Read(result, 0, CInt(result.Length))
+            memStream.Read(result, 0, result.Length)
             memStream.Close()
             cryptStream.Close()
             Return result

@@ -114,7 +114,7 @@ Public Class frmPasswordFileConfig
             ' Read the memory stream and convert it back into a byte array
             memStream.Position = 0
             Dim result((CInt(memStream.Length) - 1)) As Byte
-            memStream.Read(result, 0, CInt(result.Length))
+            memStream.Read(result, 0, result.Length)
             ' close and release the streams
             memStream.Close()
             cryptStream.Close()
