@@ -319,7 +319,7 @@ Partial Public Class FormMigrationLight
             Dim ldapcreds As System.Net.NetworkCredential = newdc.Credentials
             Dim ssltls As Boolean = True
             Dim ldapport As Integer = newdc.LdapPort
-            Dim authtype As Integer = CType(AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind, AuthenticationTypes)
+            Dim authtype As Integer = AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind
             Dim gcError As String = Nothing
 
             ' Example: computer WS01 gives (&(objectClass=Computer)(cn=WS01)).
