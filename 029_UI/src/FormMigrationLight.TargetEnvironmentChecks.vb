@@ -270,9 +270,9 @@ Partial Public Class FormMigrationLight
 
         End If
 
-        ' The org comparison runs only when every condition holds: the source version is not 4,
+        ' The org comparison runs only when every condition holds: the source version is not Exchange55,
         ' source LDAP is not turned off, the migration is not intra-org, and ForceIntraOrg is off.
-        If migrationPack.MigrationType.SourceExchangeVersion <> CType(4, DomainObjects.MigrationType.ExchangeVersion) Then
+        If migrationPack.MigrationType.SourceExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange55 Then
 
             If chkNoLDAP_Source.Checked = False Then
                 If Not migrationPack.MigrationType.IntraOrgMigration Then
@@ -471,7 +471,7 @@ Partial Public Class FormMigrationLight
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
-                migrationPack.MigrationType.TargetExchangeVersion = CType(1, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2000
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2003" Then
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2003)
                 Dim ex2kres = exCollect.ShowDialog(Me)
@@ -479,7 +479,7 @@ Partial Public Class FormMigrationLight
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
-                migrationPack.MigrationType.TargetExchangeVersion = CType(2, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2003
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2007" Then
                 Dim exCollect As New frmTargetServerListVerify(_TargetExchServers, ExchangeVersions.Ex2007)
                 Dim ex2kres = exCollect.ShowDialog(Me)
@@ -487,7 +487,7 @@ Partial Public Class FormMigrationLight
                 If ex2kres = Windows.Forms.DialogResult.Cancel Then
                     Return False
                 End If
-                migrationPack.MigrationType.TargetExchangeVersion = CType(3, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2007
 
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2010" Then
 
@@ -499,7 +499,7 @@ Partial Public Class FormMigrationLight
                     Return False
                 End If
 
-                migrationPack.MigrationType.TargetExchangeVersion = CType(5, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2010
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2013" Then
 
                 'Populate the exchange servers in the domain
@@ -510,7 +510,7 @@ Partial Public Class FormMigrationLight
                     Return False
                 End If
 
-                migrationPack.MigrationType.TargetExchangeVersion = CType(15, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2013
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2016" Then
 
                 'Populate the exchange servers in the domain
@@ -521,7 +521,7 @@ Partial Public Class FormMigrationLight
                     Return False
                 End If
 
-                migrationPack.MigrationType.TargetExchangeVersion = CType(17, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2016
 
             ElseIf cbotargetExchangeVersion.Text = "Microsoft Exchange 2019" Then
                 ' get 2019 servers
@@ -533,7 +533,7 @@ Partial Public Class FormMigrationLight
                     Return False
                 End If
 
-                migrationPack.MigrationType.TargetExchangeVersion = CType(18, DomainObjects.MigrationType.ExchangeVersion)
+                migrationPack.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.Exchange2019
             End If
 
         End If
