@@ -277,7 +277,7 @@ Partial Public Class FormMigrationLight
             If chkNoLDAP_Source.Checked = False Then
                 If Not migrationPack.MigrationType.IntraOrgMigration Then
 
-                    If HelperClass.ObtainAppSetting("ForceIntraOrg", CType(1, HelperClass.AppSettingType), "Control", False, "") = False Then
+                    If HelperClass.ObtainAppSetting("ForceIntraOrg", HelperClass.AppSettingType.TypeBoolean, "Control", False, "") = False Then
 
                         ' A GUID that is empty or Nothing on either side skips the comparison,
                         ' because Visual Basic's = treats Nothing as "". The match ignores case,
@@ -313,7 +313,7 @@ Partial Public Class FormMigrationLight
         migrationPack.TargetEnvironment.ExchangeOrgInfo = TargetOrg
 
         'Now we update this computers object so that we can push down application settings to these types of machines
-        If HelperClass.ObtainAppSetting("DontUpdateComputerObject", CType(1, HelperClass.AppSettingType), "Control", False, "") = False AndAlso Not migrationPack.IsOffice365BasedTarget Then
+        If HelperClass.ObtainAppSetting("DontUpdateComputerObject", HelperClass.AppSettingType.TypeBoolean, "Control", False, "") = False AndAlso Not migrationPack.IsOffice365BasedTarget Then
             Dim nosearchGC As Boolean = False
             Dim ldpserver As String = newdc.DomainControllerName
             Dim ldapcreds As System.Net.NetworkCredential = newdc.Credentials
