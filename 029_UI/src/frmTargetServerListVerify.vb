@@ -19,7 +19,7 @@ Public Class frmTargetServerListVerify
             newItem = lvExchangeServers.Items.Add(exchServer.LDAPPath)
             If Not String.IsNullOrEmpty(exchServer.VersionInformation) Then
                 If exchServer.ServerIs2000() Then
-                    If TargetExchangeVersion = 0 Then
+                    If TargetExchangeVersion = ExchangeVersions.Ex2000 Then
                         newItem.Value = String.Format("{0} ({1})", exchServer.ServerName, exchServer.VersionInformation)
                         newItem.Appearance.ForeColor = Color.DarkGreen
                         newItem.Appearance.FontData.Bold = Infragistics.Win.DefaultableBoolean.True
