@@ -441,9 +441,7 @@ Partial Public Class FormMigrationLight
                                         ' A down-level "DOMAIN\name" value keeps only the part
                                         ' after the first backslash.
                                         .SamAccountName = NZ(row("samaccountname"), GetType(String))
-                                        ' 20181204 
                                         If .SamAccountName.Contains("\") Then .SamAccountName = .SamAccountName.Split("\")(1)
-                                        ' End 20181204 
                                         .PrimarySmtp(False) = NZ(row("mail"), GetType(String))
                                         .SourcePath = NZ(row("adspath"), GetType(String))
                                         .SourceMailStoreDN = NZ(row("homemdb"), GetType(String))
@@ -491,7 +489,6 @@ Partial Public Class FormMigrationLight
                                         ' A DN without ",cn=" makes IndexOf return -1, so
                                         ' Substring throws and the row is reported as failed.
                                         .SourceMailStore = .SourceMailStoreDN.Substring(0, .SourceMailStoreDN.ToLower.IndexOf(",cn="))
-                                        ' Added on 20181204 
                                         Dim tmpobj2 = NZ(row("publicdelegates"), GetType(String))
                                         .HasDelegates = (Not tmpobj2 Is Nothing)
                                         If TypeOf tmpobj2 Is Array Then
