@@ -175,8 +175,7 @@ Public Class FormImportUserBar
                 Dim wf As TabImport.TabEntry = CType(_FileEntrys(i), TabImport.TabEntry)
                 Dim UserPrincipalName As String = String.Empty
                 Dim DisplayName As String = wf.DisplayName
-                Dim szDN As String = String.Empty
-                szDN = wf.DN.Trim()
+                Dim szDN As String = wf.DN.Trim()
 
                 ' Exchange-style paths are turned into LDAP order. For example,
                 ' /o=Org/ou=Site/cn=Recipients/cn=ann becomes cn=ann,cn=Recipients,ou=Site,o=Org.
@@ -190,9 +189,8 @@ Public Class FormImportUserBar
 
                 ' An empty DN is counted as a failure without a directory lookup.
                 If szDN <> String.Empty Then
-                    Dim oSADEntry As DirectoryServices.DirectoryEntry = Nothing
                     'Here we will look up by DN
-                    oSADEntry = Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper.GetAdObject("LDAP://" & oMigrationPack.SourceEnvironment.DomainController.DomainControllerName & ":" & _
+                    Dim oSADEntry As DirectoryServices.DirectoryEntry = Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper.GetAdObject("LDAP://" & oMigrationPack.SourceEnvironment.DomainController.DomainControllerName & ":" & _
                                                                 oMigrationPack.SourceEnvironment.DomainController.LdapPort & "/" & szDN, _
                                                                 oMigrationPack.SourceEnvironment.DomainController.Domain, _
                                                                 oMigrationPack.SourceEnvironment.DomainController.UserName, _

@@ -139,10 +139,9 @@ Partial Public Class FormMigrationLight
             End If
         Next
 
-        Dim CheckedCount As Integer = 0
         ' Next is enabled only when every item in the list is assigned, not just the selected
         ' ones.
-        CheckedCount = GetMBXAssignedCount()
+        Dim CheckedCount As Integer = GetMBXAssignedCount()
 
         lblAssignedRecipientsCount.Text = String.Format(Ellerix.TORRADORCommon.EnumAndConstant.RecipientsAssigned, CheckedCount)
 
@@ -434,9 +433,8 @@ Partial Public Class FormMigrationLight
     ''' Run is ticked only when that engine path is valid.
     ''' </summary>
     Private Sub butprebatchscriptfile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butprebatchscriptfile.Click
-        Dim FileName As String = String.Empty
+        Dim FileName As String = GetFileNameFromOpenFileDialog()
         Dim ScriptOrExecuteableFileEngine As String
-        FileName = GetFileNameFromOpenFileDialog()
 
         If FileName IsNot Nothing AndAlso FileName <> String.Empty Then
             ' The extension is everything from the last dot onward.

@@ -30,8 +30,7 @@ Partial Public Class FormMigrationLight
 #Region "Script file chooser Events"
     Private Sub butPreScriptBrowseFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butPreScriptBrowseFile.Click
         'open file dialog box  - open
-        Dim Path As String = String.Empty
-        Path = GetFileNameFromOpenFileDialog()
+        Dim Path As String = GetFileNameFromOpenFileDialog()
         If Not Path Is Nothing Then
             If Path <> String.Empty Then
                 Dim vstr As String = IO.Path.GetExtension(Path)
@@ -80,8 +79,7 @@ Partial Public Class FormMigrationLight
 
     Private Sub butBrowsePostScriptFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butBrowsePostScriptFile.Click
         'open file dialog box  - open
-        Dim Path As String = String.Empty
-        Path = GetFileNameFromOpenFileDialog()
+        Dim Path As String = GetFileNameFromOpenFileDialog()
         If Not Path Is Nothing Then
             If Path <> String.Empty Then
                 txtPostScriptFile.OptionValue = Path
@@ -109,8 +107,7 @@ Partial Public Class FormMigrationLight
 
     Private Sub butBrowseFinalizeScriptFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butBrowseFinalizeScriptFile.Click
         'open file dialog box  - open
-        Dim Path As String = String.Empty
-        Path = GetFileNameFromOpenFileDialog()
+        Dim Path As String = GetFileNameFromOpenFileDialog()
         If Not Path Is Nothing Then
             If Path <> String.Empty Then
                 txtFinalizeScriptFile.OptionValue = Path

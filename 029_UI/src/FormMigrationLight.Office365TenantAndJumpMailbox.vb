@@ -129,9 +129,7 @@ Partial Public Class FormMigrationLight
 
 
         'At this point, there was no entry..
-        Dim m As Office365ExchangeGroup = Nothing
-
-        m = Ellerix365Proxy.NewDistributionGroup(UserName, Password, EnumAndConstant.Office365ServiceAccountGroupDisplayName, EnumAndConstant.Office365ServiceAccountGroupUserName, EnumAndConstant.Office365ServiceAccountGroupDisplayName, NewGroupType.Security)
+        Dim m As Office365ExchangeGroup = Ellerix365Proxy.NewDistributionGroup(UserName, Password, EnumAndConstant.Office365ServiceAccountGroupDisplayName, EnumAndConstant.Office365ServiceAccountGroupUserName, EnumAndConstant.Office365ServiceAccountGroupDisplayName, NewGroupType.Security)
         ' Waits one second after creating the group before the next call changes it.
         Threading.Thread.Sleep(1000)
         Dim rr As New Dictionary(Of String, Object)
@@ -168,9 +166,7 @@ Partial Public Class FormMigrationLight
         End If
 
         'At this point, there was no entry..
-        Dim m As Office365ExchangeGroup = Nothing
-
-        m = Ellerix365Proxy.NewDistributionGroup(UserName, Password, EnumAndConstant.Office365ServiceAccountGroupDisplayName, EnumAndConstant.Office365ServiceAccountGroupUserName, EnumAndConstant.Office365ServiceAccountGroupDisplayName, NewGroupType.Security)
+        Dim m As Office365ExchangeGroup = Ellerix365Proxy.NewDistributionGroup(UserName, Password, EnumAndConstant.Office365ServiceAccountGroupDisplayName, EnumAndConstant.Office365ServiceAccountGroupUserName, EnumAndConstant.Office365ServiceAccountGroupDisplayName, NewGroupType.Security)
         Threading.Thread.Sleep(1000)
         Dim rr As New Dictionary(Of String, Object)
         rr.Add("HiddenFromAddressListsEnabled", True)

@@ -410,11 +410,9 @@ Partial Public Class FormMigrationLight
         'Check disk space to ensure we aren't going to have any problems attempting to migrate more objects then we have disk space to track...
         Dim noDiskSpace_TotalBytesCalculated As Long = CLng(15 * 1024) * migrationPack.MigrationSelections.Count
         Dim noDiskSpace_Drive As IO.DriveInfo = Nothing
-        Dim isOK As Boolean = False
-
         ' Requires 15 * 1024 = 15,360 bytes per selection, so 1,000 selections need 15,360,000
         ' bytes free.
-        isOK = HelperClass.DoesMigrationServerHaveFreeDiskSpace(noDiskSpace_Drive, noDiskSpace_TotalBytesCalculated) 'Check if we are good on tracking log. A freespace of 15 KB per object is required.
+        Dim isOK As Boolean = HelperClass.DoesMigrationServerHaveFreeDiskSpace(noDiskSpace_Drive, noDiskSpace_TotalBytesCalculated) 'Check if we are good on tracking log. A freespace of 15 KB per object is required.
 
         ' If the check fails without returning a drive, no message is shown and the wizard
         ' continues.
@@ -466,8 +464,7 @@ Partial Public Class FormMigrationLight
 
         DoExch2010CASServerResolve(warningList)
 
-        Dim hasFoundUnavailableDatabases As Boolean = False
-        hasFoundUnavailableDatabases = DoExch2010DatabaseChecks(warningList)
+        Dim hasFoundUnavailableDatabases As Boolean = DoExch2010DatabaseChecks(warningList)
 
         Cursor.Current = lastCursor
 

@@ -1078,8 +1078,7 @@ Public Class FormProgressBar
 
                     Try
                         If Not IsOffice365 Then
-                            Dim targetEntry As DirectoryEntry = Nothing
-                            targetEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject("LDAP://" & Me.TargetEnvironment.DomainController.DomainControllerName & ":" & Me.TargetEnvironment.DomainController.LdapPort & "/" & fakeUser.Dn, Me.TargetEnvironment.DomainController.Domain, Me.TargetEnvironment.DomainController.UserName, Me.TargetEnvironment.DomainController.Password, False, False, Nothing)
+                            Dim targetEntry As DirectoryEntry = EllerixADHelperClass.EllerixADHelper.GetAdObject("LDAP://" & Me.TargetEnvironment.DomainController.DomainControllerName & ":" & Me.TargetEnvironment.DomainController.LdapPort & "/" & fakeUser.Dn, Me.TargetEnvironment.DomainController.Domain, Me.TargetEnvironment.DomainController.UserName, Me.TargetEnvironment.DomainController.Password, False, False, Nothing)
                             If Not targetEntry Is Nothing Then
                                 Dim parent As DirectoryEntry = targetEntry.Parent()
                                 parent.Children.Remove(targetEntry)

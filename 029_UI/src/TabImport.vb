@@ -162,8 +162,7 @@ Public Class TabImport
         ''' </summary>
         Public Property DisplayName() As String
             Get
-                Dim RV As String = String.Empty
-                RV = _DisplayName
+                Dim RV As String = _DisplayName
 
                 If RV <> String.Empty Then
                     If RV.StartsWith(Chr(34)) Then
@@ -182,8 +181,7 @@ Public Class TabImport
         End Property
         Public Property DN() As String
             Get
-                Dim RV As String = String.Empty
-                RV = _DN
+                Dim RV As String = _DN
 
                 If RV <> String.Empty Then
                     If RV.StartsWith(Chr(34)) Then
