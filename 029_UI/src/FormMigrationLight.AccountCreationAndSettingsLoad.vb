@@ -250,8 +250,6 @@ Partial Class FormMigrationLight
         'The above line 11 is for All Files.
         'used by MSF "activescriptengine.version.filename.ext.ext <-- no spaces
 
-        Dim initialDirectory As String = String.Empty
-
         oResult = oFileDialog.ShowDialog
         Select Case oResult
             Case Windows.Forms.DialogResult.OK

@@ -301,7 +301,6 @@ Partial Public Class FormMigrationLight
             myOpenFileDialog.Filter = "PMSM files (*.PMSM)|*.PMSM"
             myOpenFileDialog.FilterIndex = 1
             myOpenFileDialog.RestoreDirectory = True
-            Dim errStr As String = String.Empty
             Try
                 If myOpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Dim myStream As Stream = myOpenFileDialog.OpenFile()

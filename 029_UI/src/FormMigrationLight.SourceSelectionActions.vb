@@ -39,7 +39,6 @@ Partial Public Class FormMigrationLight
         Dim rec As ADHelper.iObject
         Dim mg As MigrationSelection
         Dim FailedSelections As New ArrayList
-        Dim ResultCode As String = String.Empty
 
         Try
             frm.AllowContainerSelection = False
