@@ -431,9 +431,7 @@ ToReturnNull:
             AppendMSOLUserBasedOnVariableName(TmpName)
             value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, $"${TmpName}", True)
             If value.Code = Net.HttpStatusCode.OK Then
-                valueObject = New MsolUser
-                Dim ret As MsolUser = value.Value
-                valueObject = ret
+                valueObject = value.Value
                 value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, $"Remove-Variable {TmpName}", False)
             Else
                 If TypeOf value.Value.Value Is Exception Then
@@ -498,9 +496,7 @@ ToReturnNull:
                 value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, "$" & TmpName, graphProps.Split(",").Concat({"AccountSkus"}).ToArray)
             End If
             If value.Code = Net.HttpStatusCode.OK Then
-                valueObject = New MsolUser
-                Dim ret As MsolUser = value.Value
-                valueObject = ret
+                valueObject = value.Value
                 If DontUpdateCache = False Then
                     value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, "Remove-Variable " & TmpName, False)
                 End If
@@ -547,8 +543,7 @@ ToReturnNull:
         value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, $"Get-MgUser -UserId '{ObjectID.EscapePSSingleQuotes()}' -Property {graphProps}", graphProps.Split(",").Concat({"AccountSkus"}).ToArray)
         ' Exactly one result is required, otherwise Nothing is returned.
         If value.Code = Net.HttpStatusCode.OK AndAlso value.ValueCount = 1 Then
-            Dim ret As MsolUser = value.Value
-            valueObject = ret
+            valueObject = value.Value
             Return valueObject
         Else
             Return Nothing
@@ -592,9 +587,7 @@ ToReturnNull:
         Dim value As [Return]
         value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, "$" & _MsolVarName & "[[guid]'" & ObjectID.EscapePSSingleQuotes() & "']", True)
         If value.Code = Net.HttpStatusCode.OK AndAlso value.ValueCount = 1 Then
-            valueObject = New MsolUser
-            Dim ret As MsolUser = value.Value
-            valueObject = ret
+            valueObject = value.Value
             Return valueObject
         Else
             Return Nothing
