@@ -647,12 +647,11 @@ ToReturnNull:
         If _TenantCollectionDone = False Then Throw New Exception("You must collect Tenant data first by calling DoTenantCollection before you can call this method")
         Dim valueObject As Office365Mailbox
         Dim value As [Return]
-        Dim CMD = String.Empty
         Dim PrimaryAddress As String = EscapeForDoubleQuotedFilter(Address)
         ' Matches on UPN, on any smtp address starting with the text, or on the primary SMTP
         ' address. More than one hit throws with the display names listed, since no single mailbox
         ' can be chosen.
-        CMD = "Get-Mailbox -Filter ""UserPrincipalName -eq '" & PrimaryAddress & "' -or EmailAddresses -like 'smtp:" & PrimaryAddress & "*' -or PrimarySmtpAddress -eq '" & PrimaryAddress & "'"""
+        Dim CMD = "Get-Mailbox -Filter ""UserPrincipalName -eq '" & PrimaryAddress & "' -or EmailAddresses -like 'smtp:" & PrimaryAddress & "*' -or PrimarySmtpAddress -eq '" & PrimaryAddress & "'"""
         value = _ExchClient.CallExchangePowershellScript(_ExchSessionGuid, CMD, True)
         If value.Code = Net.HttpStatusCode.OK AndAlso value.ValueCount = 1 Then
             valueObject = value.Value
