@@ -356,11 +356,11 @@ Partial Public Class FormMigrationLight
         Try
             lstvSourceSelectionsLV.BeginUpdate()
             Dim Items As New ArrayList
-            Dim b As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvSourceSelectionsLV.Items.GetEnumerator
-            Do While b.MoveNext
-                Dim item2 As UltraListViewItem = b.Current
+            Dim itemEnumerator As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvSourceSelectionsLV.Items.GetEnumerator
+            Do While itemEnumerator.MoveNext
+                Dim listItem As UltraListViewItem = itemEnumerator.Current
 
-                Items.Add(item2)
+                Items.Add(listItem)
             Loop
             ' AddRange needs a typed array, so the ArrayList is converted to UltraListViewItem().
             Me.lstvSourceSelectionsLV.SelectedItems.AddRange(Items.ToArray(GetType(UltraListViewItem)))
@@ -408,11 +408,11 @@ Partial Public Class FormMigrationLight
         Try
             lstvMatchedRecipientsLV.BeginUpdate()
             Dim Items As New ArrayList
-            Dim b As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvMatchedRecipientsLV.Items.GetEnumerator
-            Do While b.MoveNext
-                Dim item2 As UltraListViewItem = b.Current
+            Dim itemEnumerator As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvMatchedRecipientsLV.Items.GetEnumerator
+            Do While itemEnumerator.MoveNext
+                Dim listItem As UltraListViewItem = itemEnumerator.Current
 
-                Items.Add(item2)
+                Items.Add(listItem)
 
             Loop
 
@@ -445,11 +445,11 @@ Partial Public Class FormMigrationLight
         Try
             lstvUnmatchedRecipients.BeginUpdate()
             Dim Items As New ArrayList
-            Dim b As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvUnmatchedRecipients.Items.GetEnumerator
-            Do While b.MoveNext
-                Dim item2 As UltraListViewItem = b.Current
+            Dim itemEnumerator As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvUnmatchedRecipients.Items.GetEnumerator
+            Do While itemEnumerator.MoveNext
+                Dim listItem As UltraListViewItem = itemEnumerator.Current
 
-                Items.Add(item2)
+                Items.Add(listItem)
 
             Loop
 
@@ -493,23 +493,23 @@ Partial Public Class FormMigrationLight
             Dim tomergeselected As Integer
             Dim reprovsionedSelected As Integer
 
-            Dim b As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvMailStoreAssigments.Items.GetEnumerator
-            Do While b.MoveNext
-                Dim item2 As UltraListViewItem = b.Current
+            Dim itemEnumerator As UltraListViewItemsCollection.UltraListViewItemEnumerator = Me.lstvMailStoreAssigments.Items.GetEnumerator
+            Do While itemEnumerator.MoveNext
+                Dim listItem As UltraListViewItem = itemEnumerator.Current
                 'Check type
-                If item2.SubItems("State").Value = "Merge" Then
-                    toMergeMailboxList.Add(item2)
+                If listItem.SubItems("State").Value = "Merge" Then
+                    toMergeMailboxList.Add(listItem)
                     ' Each flag is 1 if at least one item of that type is present, so the sum
                     ' below counts the distinct types found.
                     tomergeselected = 1
-                ElseIf item2.SubItems("State").Value = "Reprovision" Then
-                    reprovisionedList.Add(item2)
+                ElseIf listItem.SubItems("State").Value = "Reprovision" Then
+                    reprovisionedList.Add(listItem)
                     reprovsionedSelected = 1
-                ElseIf item2.SubItems("State").Value = "Assigned" Then
-                    assignedMailboxList.Add(item2)
+                ElseIf listItem.SubItems("State").Value = "Assigned" Then
+                    assignedMailboxList.Add(listItem)
                     assignedSerected = 1
-                ElseIf item2.SubItems("State").Value = "Unassigned" Then
-                    unAssignedMailboxList.Add(item2)
+                ElseIf listItem.SubItems("State").Value = "Unassigned" Then
+                    unAssignedMailboxList.Add(listItem)
                     unassignedSelected = 1
                 End If
 
