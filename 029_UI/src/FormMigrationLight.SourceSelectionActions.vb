@@ -245,12 +245,12 @@ Partial Public Class FormMigrationLight
 
         result = EllerixADHelper.ExtractDN(path, err, err1, err2)
 
-        Dim W1 As New DistinguishedName(env.DomainController.DomainNamingContext)
-        Dim W2 As New DistinguishedName(result)
+        Dim domainNamingContextDn As New DistinguishedName(env.DomainController.DomainNamingContext)
+        Dim pathDn As New DistinguishedName(result)
 
         ' The path must lie inside the domain naming context of env. Only then is write access
         ' probed, so no write test is run against a container outside the domain.
-        If Not W1.ContainsChild(W2) Then
+        If Not domainNamingContextDn.ContainsChild(pathDn) Then
             Exit Function
         End If
 
