@@ -238,12 +238,12 @@ Partial Public Class FormMigrationLight
         ' An empty path returns False without any directory call.
         If path = String.Empty Then Exit Function
 
-        Dim err As String = Nothing
-        Dim err1 As String = Nothing
-        Dim err2 As String = Nothing
+        Dim objectName As String = Nothing
+        Dim objectClass As String = Nothing
+        Dim serverName As String = Nothing
         Dim result As String
 
-        result = EllerixADHelper.ExtractDN(path, err, err1, err2)
+        result = EllerixADHelper.ExtractDN(path, objectName, objectClass, serverName)
 
         Dim domainNamingContextDn As New DistinguishedName(env.DomainController.DomainNamingContext)
         Dim pathDn As New DistinguishedName(result)
