@@ -106,10 +106,10 @@ Partial Public Class FormMigrationLight
             End While
 
 
-            Dim maxAttempts2 As Integer = 2
-            Dim currentAttempt2 As Integer = 0
+            Dim maxCompanyInfoRetries As Integer = 2
+            Dim companyInfoRetries As Integer = 0
 
-            ' Up to three calls are tried: currentAttempt2 goes 0→1→2 in the Catch, and the third
+            ' Up to three calls are tried: companyInfoRetries goes 0→1→2 in the Catch, and the third
             ' failure shows the error. A "No" from the user returns at once without a retry.
             While True
                 Dim CompInfo As List(Of MSOL.MSOLCompanyInfo)
@@ -128,8 +128,8 @@ Partial Public Class FormMigrationLight
                     End If
                     Exit While
                 Catch ex As Exception
-                    If currentAttempt2 < maxAttempts2 Then
-                        currentAttempt2 += 1
+                    If companyInfoRetries < maxCompanyInfoRetries Then
+                        companyInfoRetries += 1
                         Continue While
                     Else
                         MsgBox("Error connecting to Office 365 subscription. The error was: " & ex.Message, MsgBoxStyle.Critical, "Error connecting")

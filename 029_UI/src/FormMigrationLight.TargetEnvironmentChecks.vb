@@ -143,7 +143,7 @@ Partial Public Class FormMigrationLight
             Loop
 
             Const MAX_CONNECTION_RETRY_COUNT As Integer = 2
-            Dim mscount2 As Integer = 0
+            Dim companyInfoRetries As Integer = 0
 
             ' Try to get basic company info as this uses the offline cached credentials for Office 365 and verifies that the passed credentials can get a hold of Office 365
             Do
@@ -166,11 +166,11 @@ Partial Public Class FormMigrationLight
 
                     Exit Do
                 Catch ex As Exception
-                    If mscount2 >= MAX_CONNECTION_RETRY_COUNT Then
+                    If companyInfoRetries >= MAX_CONNECTION_RETRY_COUNT Then
                         MsgBox("Error connecting to Office 365 subscription. The error was: " & ex.Message, MsgBoxStyle.Critical, "Error connecting")
                         Return False
                     Else
-                        mscount2 += 1
+                        companyInfoRetries += 1
                         Continue Do
                     End If
                 End Try
