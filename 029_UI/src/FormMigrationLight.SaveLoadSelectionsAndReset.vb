@@ -435,8 +435,8 @@ Partial Public Class FormMigrationLight
 
         Dim packageElement As XmlElement = xmlDoc.CreateElement("MigrationPackage")
         packageElement.InnerXml = xmlBlock
-        Dim hop As XmlNode = xmlDoc.DocumentElement.AppendChild(packageElement)
-        xmlDoc.DocumentElement.AppendChild(hop)
+        Dim appendedPackageNode As XmlNode = xmlDoc.DocumentElement.AppendChild(packageElement)
+        xmlDoc.DocumentElement.AppendChild(appendedPackageNode)
 
         xmlDoc.Save(controlFilePath)
     End Sub
