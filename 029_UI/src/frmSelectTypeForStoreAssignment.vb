@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class frmSelectTypeForStoreAssignment
 
-    Private Sub KryptonCheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkReprovisioned.CheckedChanged, chkAssigned.CheckedChanged
+    Private Sub chkStoreType_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkReprovisioned.CheckedChanged, chkAssigned.CheckedChanged
 
     End Sub
 End Class
