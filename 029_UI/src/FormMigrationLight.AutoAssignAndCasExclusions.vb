@@ -399,7 +399,7 @@ Partial Public Class FormMigrationLight
     ''' Clears the post-mailbox script settings. Unchecking Run as well keeps the cleared settings
     ''' from being used.
     ''' </summary>
-    Private Sub LinkLabel4_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblClearPostMailboxScriptValues.LinkClicked
+    Private Sub lblClearPostMailboxScriptValues_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblClearPostMailboxScriptValues.LinkClicked
         txtPostScriptEngine.OptionValue = String.Empty
         txtPostScriptFile.OptionValue = String.Empty
         txtPostScriptParameters.OptionValue = String.Empty
@@ -410,7 +410,7 @@ Partial Public Class FormMigrationLight
     ''' <summary>
     ''' Same as the post-mailbox clear, for the pre-mailbox script.
     ''' </summary>
-    Private Sub LinkLabel5_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblClearPreMailboxScriptValues.LinkClicked
+    Private Sub lblClearPreMailboxScriptValues_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblClearPreMailboxScriptValues.LinkClicked
         txtPreScriptEngine.OptionValue = String.Empty
         txtPreScriptFile.OptionValue = String.Empty
         txtPreScriptParameters.OptionValue = String.Empty

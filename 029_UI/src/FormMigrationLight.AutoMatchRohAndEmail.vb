@@ -52,7 +52,7 @@ Partial Public Class FormMigrationLight
   ''' <summary>
   ''' Unlike the button click, this path also refuses Office 365 based targets.
   ''' </summary>
-  Private Sub CmdAutoMatchDDB_ClosedUp(sender As Object, e As EventArgs) Handles btnAutoMatch.ClosedUp
+  Private Sub btnAutoMatch_ClosedUp(sender As Object, e As EventArgs) Handles btnAutoMatch.ClosedUp
     If migrationPack.IsDryRunMode Then
       If Not SupressAllDryRunWarnings Then
         MsgBox("You cannot use this feature in Dry Run Mode. You must use the create accounts button.", MsgBoxStyle.Information)

@@ -100,7 +100,7 @@ Partial Public Class FormMigrationLight
         Cursor = Cursors.Default
     End Sub
 
-    Private Sub GroupSelectionBy_Click(sender As Object, e As EventArgs) Handles cboGroupRecipSelectionsBy.SelectionChanged
+    Private Sub cboGroupRecipSelectionsBy_SelectionChanged(sender As Object, e As EventArgs) Handles cboGroupRecipSelectionsBy.SelectionChanged
         Try
             ' Grouping is skipped on an empty list. Focus is returned either way.
             If lstvSourceSelectionsLV.Items.Count > 0 Then

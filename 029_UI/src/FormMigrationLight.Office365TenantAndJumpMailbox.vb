@@ -294,7 +294,7 @@ Partial Public Class FormMigrationLight
     ''' <summary>
     ''' Opening the portal is best effort. Any failure to start it is swallowed.
     ''' </summary>
-    Private Sub LinkLabel4_LinkClicked_2(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel4.LinkClicked, lnkSourceHelpSignIn.LinkClicked
+    Private Sub OpenOffice365Portal_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel4.LinkClicked, lnkSourceHelpSignIn.LinkClicked
         Try
             Process.Start("https://portal.office.com")
         Catch ex As Exception
