@@ -1,7 +1,7 @@
 ' FormMigrationLight: the Review page's MAPI connection tests (see MapiConnectionTests).
 Partial Public Class FormMigrationLight
 
-    Private Delegate Sub EmtpyDelegate()
+    Private Delegate Sub EmptyDelegate()
 
     Private Function CheckSourceMapiConnections() As MapiConnectionResults
         Return CheckMapiConnections(True)

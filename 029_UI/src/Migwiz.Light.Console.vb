@@ -35,7 +35,7 @@ Partial Public Class FormMigrationLight
             Try
                 ' The start button is hidden before testing; only a site with some, but not all,
                 ' servers failed shows it again.
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
                                                 btnStartMigration.Hide()
                                             End Sub))
 
@@ -51,11 +51,11 @@ Partial Public Class FormMigrationLight
                 For Each Server In result.ServerList
                     Dim server_map As MapiConnectionResults.Info = Server
                     If server_map.Success = True Then
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     Else
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     End If
@@ -68,11 +68,11 @@ Partial Public Class FormMigrationLight
                 For Each Database In result.DBList
                     Dim db_map As MapiConnectionResults.Info = Database
                     If db_map.Success = True Then
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     Else
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     End If
@@ -86,7 +86,7 @@ Partial Public Class FormMigrationLight
                 ' row is added under a fresh GUID key.
                 If result.ServerList.Count = 0 Then
                     hasErrors = True
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
 
                                                     Dim item = lvServerConnectionTestResults.Items.Add(Guid.NewGuid.ToString)
                                                     item.SubItems.Item("success").Value = My.Resources.NotOK16
@@ -104,7 +104,7 @@ Partial Public Class FormMigrationLight
 
                         hasErrors = True
 
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
                                                         'All migration candidate servers have failed.
                                                         lblFailedServers.Show()
                                                         lblFailedServersWarning.Hide()
@@ -125,7 +125,7 @@ Partial Public Class FormMigrationLight
                             End If
                             If (Aggregate sr In r Into All(sr.Success = False)) Then
                                 hasErrors = True
-                                Me.Invoke(New EmtpyDelegate(Sub()
+                                Me.Invoke(New EmptyDelegate(Sub()
                                                                 'All servers of a site have failed
                                                                 btnStartMigration.Hide()
                                                                 lblFailedServers.Show()
@@ -137,7 +137,7 @@ Partial Public Class FormMigrationLight
 
                             Else
                                 hasErrors = True
-                                Me.Invoke(New EmtpyDelegate(Sub()
+                                Me.Invoke(New EmptyDelegate(Sub()
                                                                 'One or more servers of a site have failed.
 
                                                                 btnStartMigration.Show()
@@ -158,7 +158,7 @@ Partial Public Class FormMigrationLight
                     hasErrors = True
                     sourceDatabaseFailed = True
 
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
                                                     'One Database failed and therefore all values whould be disabled to go to the next step.
 
                                                     btnStartMigration.Hide()
@@ -183,7 +183,7 @@ Partial Public Class FormMigrationLight
             Try
                 ' Office 365 source: the service accounts are prepared first, and the connection
                 ' tests run afterwards in this same Try.
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
                                                 btnStartMigration.Hide()
                                             End Sub))
 
@@ -218,7 +218,7 @@ Partial Public Class FormMigrationLight
                 If _Office365SourceServiceAccountsAddedToSecurityGroupOnce = False Then
 
                     Try
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
                                                         lblCurrentTask_Text = "Adding all Source service accounts to the Ellerix Office 365 Security Group"
 
                                                     End Sub))
@@ -247,7 +247,7 @@ Partial Public Class FormMigrationLight
                     ' single accounts, so the service accounts reach the jump mailbox through the
                     ' membership added above.
                     Try
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
                                                         lblCurrentTask_Text = "Granting FullAccess to the Source Ellerix Office 365 Security Group.."
 
                                                     End Sub))
@@ -270,7 +270,7 @@ Partial Public Class FormMigrationLight
 
                 'Set password for Source Office 365 service account.
                 Try
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
                                                     lblCurrentTask_Text = "Setting password for Source Office 365 service account.." & migrationPack.SourceOffice365Info.ServiceAccounts.Item(0).DispalyName
 
                                                 End Sub))
@@ -305,11 +305,11 @@ Partial Public Class FormMigrationLight
                 For Each Server In result.ServerList
                     Dim server_map As MapiConnectionResults.Info = Server
                     If server_map.Success = True Then
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     Else
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     End If
@@ -322,11 +322,11 @@ Partial Public Class FormMigrationLight
                 For Each Database In result.DBList
                     Dim db_map As MapiConnectionResults.Info = Database
                     If db_map.Success = True Then
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     Else
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     End If
@@ -340,7 +340,7 @@ Partial Public Class FormMigrationLight
                 ' added.
                 If result.ServerList.Count = 0 Then
                     hasErrors = True
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
 
                                                     Dim item = lvServerConnectionTestResults.Items.Add(Guid.NewGuid.ToString)
                                                     item.SubItems.Item("success").Value = My.Resources.NotOK16
@@ -356,7 +356,7 @@ Partial Public Class FormMigrationLight
 
                         hasErrors = True
 
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
                                                         'All migration candidate servers have failed.
                                                         lblFailedServers.Show()
                                                         lblFailedServersWarning.Hide()
@@ -373,7 +373,7 @@ Partial Public Class FormMigrationLight
                             End If
                             If (Aggregate sr In r Into All(sr.Success = False)) Then
                                 hasErrors = True
-                                Me.Invoke(New EmtpyDelegate(Sub()
+                                Me.Invoke(New EmptyDelegate(Sub()
                                                                 'All servers of a site have failed
                                                                 btnStartMigration.Hide()
                                                                 lblFailedServers.Show()
@@ -385,7 +385,7 @@ Partial Public Class FormMigrationLight
 
                             Else
                                 hasErrors = True
-                                Me.Invoke(New EmtpyDelegate(Sub()
+                                Me.Invoke(New EmptyDelegate(Sub()
                                                                 'One or more servers of a site have failed.
 
                                                                 btnStartMigration.Show()
@@ -405,7 +405,7 @@ Partial Public Class FormMigrationLight
                     hasErrors = True
                     sourceDatabaseFailed = True
 
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
                                                     'One Database failed and therefore all values whould be disabled to go to the next step.
 
                                                     btnStartMigration.Hide()
@@ -460,7 +460,7 @@ Partial Public Class FormMigrationLight
             ' are tracked independently.
             If _Office365ServiceAccountsAddedToSecurityGroupOnce = False Then
                 Try
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
                                                     lblCurrentTask_Text = "Adding all Target service accounts to the Ellerix Office 365 Security Group"
                                                 End Sub))
 
@@ -484,7 +484,7 @@ Partial Public Class FormMigrationLight
             'Give Ellerix Office 365 Service mailbox isFullAccess Permission for target Office 365 security group
             If _Office365SecurityGroupAddedToJumpMailboxOnce = False Then
                 Try
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
                                                     lblCurrentTask_Text = "Granting FullAccess to the Target Ellerix Office 365 Security Group.."
 
                                                 End Sub))
@@ -509,7 +509,7 @@ Partial Public Class FormMigrationLight
             Try
                 ' As on the source side, the password is set on every run and only for the first
                 ' target service account. It is derived from the target org GUID.
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
                                                 lblCurrentTask_Text = "Setting password for Target Office 365 service account.." & migrationPack.TargetOffice365Info.ServiceAccounts.Item(0).DispalyName
 
                                             End Sub))
@@ -552,11 +552,11 @@ Partial Public Class FormMigrationLight
                         GoTo leave
                     End If
                     If server_map.Success = True Then
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     Else
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     End If
@@ -575,11 +575,11 @@ Partial Public Class FormMigrationLight
 
                 Else
                     If db_map.Success = True Then
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     Else
-                        Me.Invoke(New EmtpyDelegate(Sub()
+                        Me.Invoke(New EmptyDelegate(Sub()
 
                                                     End Sub))
                     End If
@@ -590,7 +590,7 @@ Partial Public Class FormMigrationLight
             ' Same synthetic row as on the source side when no target servers are left to test.
             If result.ServerList.Count = 0 Then
                 hasErrors = True
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
 
                                                 Dim item = lvServerConnectionTestResults.Items.Add(Guid.NewGuid.ToString)
                                                 item.SubItems.Item("success").Value = My.Resources.NotOK16
@@ -607,7 +607,7 @@ Partial Public Class FormMigrationLight
 
                     hasErrors = True
 
-                    Me.Invoke(New EmtpyDelegate(Sub()
+                    Me.Invoke(New EmptyDelegate(Sub()
                                                     'All migration candidate servers have failed.
                                                     lblFailedServers.Show()
                                                     lblFailedServersWarning.Hide()
@@ -623,7 +623,7 @@ Partial Public Class FormMigrationLight
                         End If
                         If (Aggregate sr In r Into All(sr.Success = False)) Then
                             hasErrors = True
-                            Me.Invoke(New EmtpyDelegate(Sub()
+                            Me.Invoke(New EmptyDelegate(Sub()
                                                             'All servers of a site have failed
                                                             btnStartMigration.Hide()
                                                             lblFailedServers.Show()
@@ -635,7 +635,7 @@ Partial Public Class FormMigrationLight
 
                         Else
                             hasErrors = True
-                            Me.Invoke(New EmtpyDelegate(Sub()
+                            Me.Invoke(New EmptyDelegate(Sub()
                                                             'One or more servers of a site have failed.
 
                                                             If Not sourceDatabaseFailed Then
@@ -657,7 +657,7 @@ Partial Public Class FormMigrationLight
 
                 hasErrors = True
 
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
                                                 'One Database failed and therefore all values whould be disabled to go to the next step.
 
                                                 btnStartMigration.Hide()
@@ -677,7 +677,7 @@ Partial Public Class FormMigrationLight
 ' Every exit path ends here: normal completion, cancellation, and a missing Office 365
 ' prerequisite.
 leave:
-        Me.Invoke(New EmtpyDelegate(Sub()
+        Me.Invoke(New EmptyDelegate(Sub()
                                         lblcurrentTask.Text = ""
 
                                     End Sub))
@@ -685,7 +685,7 @@ leave:
         ' the results tab is shown and no cancel confirmation appears.
         If hasErrors = True Then
 
-            Me.Invoke(New EmtpyDelegate(Sub()
+            Me.Invoke(New EmptyDelegate(Sub()
                                             butBack.Enabled = True
                                             ' Back and Next are enabled again so the user can
                                             ' change settings and run the tests again.
@@ -713,7 +713,7 @@ leave:
             ' A cancellation with no recorded errors resets the same controls, leaves the selected
             ' tab as it is, and confirms with a message box.
             If cancelMapiTests = True Then
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
                                                 butBack.Enabled = True
                                                 btnNext.Enabled = True
 
@@ -734,7 +734,7 @@ leave:
                 ' Reached only when no check failed and nothing was cancelled. Because Invoke is
                 ' synchronous, this worker waits until StartMigrationConsole returns on the UI
                 ' thread.
-                Me.Invoke(New EmtpyDelegate(Sub()
+                Me.Invoke(New EmptyDelegate(Sub()
                                                 StartMigrationConsole(False)
 
                                             End Sub))
