@@ -33,9 +33,9 @@ Public Class FrmPurgeDryRun
             Me.Close()
         End If
 
-        Dim FoundFromThisRUnon = 0
-        Dim FoundFromRunOnOther = 0
-        Dim NaFromRunOn = 0
+        Dim createdByThisHost = 0
+        Dim createdByOtherHosts = 0
+        Dim createdByUnknownHost = 0
 
         For Each DryRunUser As EllerixADHelper.DryRunUser In DryRunUsers
 
@@ -44,25 +44,25 @@ Public Class FrmPurgeDryRun
             If Not DryRunUser.HostName = String.Empty Then
                 ' Host names are compared without regard to case.
                 If DryRunUser.HostName.ToLower = My.Computer.Name.ToLower Then
-                    FoundFromThisRUnon += 1
+                    createdByThisHost += 1
                 Else
-                    FoundFromRunOnOther += 1
+                    createdByOtherHosts += 1
                 End If
             Else
-                NaFromRunOn += 1
+                createdByUnknownHost += 1
             End If
         Next
 
 
         Me.lblmessage.Text = "You have a total of " & DryRunUsers.Count.ToString & " existing dry run user(s) found in the target domain." & vbNewLine & vbNewLine
         Me.lblmessage.Text &= "Of the total " & DryRunUsers.Count.ToString & " user(s):" & vbNewLine & vbNewLine
-        Me.lblmessage.Text &= FoundFromThisRUnon.ToString & " were created by this host" & vbNewLine
-        Me.lblmessage.Text &= FoundFromRunOnOther.ToString & " were not created by this host" & vbNewLine
-        Me.lblmessage.Text &= NaFromRunOn.ToString & " have an unknown created by host." & vbNewLine & vbNewLine
+        Me.lblmessage.Text &= createdByThisHost.ToString & " were created by this host" & vbNewLine
+        Me.lblmessage.Text &= createdByOtherHosts.ToString & " were not created by this host" & vbNewLine
+        Me.lblmessage.Text &= createdByUnknownHost.ToString & " have an unknown created by host." & vbNewLine & vbNewLine
         Me.lblmessage.Text &= "It's recommended you only purge dry run objects created by this host if others in the environment are also doing dry runs from other migration consoles. Please select the purge option below:"
 
         ' Disabling it keeps ThisHostOnly unreachable when no user came from this host.
-        If FoundFromThisRUnon = 0 Then
+        If createdByThisHost = 0 Then
             Me.Button1.Enabled = False
         End If
     End Sub
