@@ -711,13 +711,13 @@ Public Class FormProgressBar
         Dim sa As MigrationSelection = Nothing
         Dim sourceADObject As DirectoryEntry = Nothing
         Dim errMsg As String
-        Dim sshflag As Boolean = False
+        Dim logFileWritable As Boolean = False
 
 
         Try
             IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - User creation started." & vbNewLine))
             If IsOffice365 Then If Not IO.File.Exists(O365UserCreateLogFilePath) Then IO.File.AppendAllText(O365UserCreateLogFilePath, "DATE_TIME" & vbTab & "UPN" & vbTab & "PASSWORD" & vbTab & "AUTO_GENERATED" & vbNewLine)
-            sshflag = True
+            logFileWritable = True
         Catch ex As Exception
 
 
@@ -735,7 +735,7 @@ Public Class FormProgressBar
                 Try
                     While i <> UnmatchedRecipients.Count And Not bgWorker.CancellationPending
                         sa = CType(Me.UnmatchedRecipients.Item(i).Tag, MigrationSelection)
-                        If sshflag Then
+                        If logFileWritable Then
                             IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Creating new target Windows account for source user: ", CType(sa.SourceRecipient, Recipient).DN, vbNewLine))
                         End If
 
@@ -769,7 +769,7 @@ Public Class FormProgressBar
 
 
                                     End Using
-                                    If sshflag Then
+                                    If logFileWritable Then
                                         IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Successfully created new target Windows account for source user: ", CType(sa.SourceRecipient, Recipient).DN, vbNewLine))
                                     End If
 
@@ -784,7 +784,7 @@ Public Class FormProgressBar
                                 bgWorker.ReportProgress(successCount, objUserState)
                             Catch torradorE As TorradorException
                                 errMsg = "[" & DateTime.Now & "] " & torradorE.ToString & vbNewLine
-                                If sshflag Then
+                                If logFileWritable Then
 
                                     IO.File.AppendAllText(logFilePath, String.Concat(errMsg, vbNewLine))
                                 End If
@@ -815,7 +815,7 @@ Public Class FormProgressBar
 
                         Else
                             ' Log Error for this user
-                            If sshflag Then
+                            If logFileWritable Then
                                 IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Unknown error Creating new target Windows account for source user: ", CType(sa.SourceRecipient, Recipient).DN, vbNewLine))
                             End If
                             failureCount += 1
@@ -832,7 +832,7 @@ Public Class FormProgressBar
             Else
                 While i <> UnmatchedRecipients.Count And Not bgWorker.CancellationPending
                     sa = CType(Me.UnmatchedRecipients.Item(i).Tag, MigrationSelection)
-                    If sshflag Then
+                    If logFileWritable Then
                         IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Creating new target Office 365 account for source user: ", CType(sa.SourceRecipient, Recipient).DN, vbNewLine))
                     End If
 
@@ -847,18 +847,18 @@ Public Class FormProgressBar
                     End If
 
                     If sourceADObject IsNot Nothing Then
-                        Dim targetRecipaltion As String = String.Empty
+                        Dim targetUpnPrefix As String = String.Empty
                         Dim SourceSamAccount As String = EllerixADHelperClass.GetStringProp(sourceADObject, "mail", vbCr)
                         If SourceSamAccount <> String.Empty AndAlso SourceSamAccount.Contains("@") Then
-                            targetRecipaltion = SourceSamAccount.Split("@"c)(0).Trim.Replace(" ", "")
+                            targetUpnPrefix = SourceSamAccount.Split("@"c)(0).Trim.Replace(" ", "")
                         End If
 
-                        If targetRecipaltion = String.Empty Then
-                            targetRecipaltion = EllerixADHelperClass.GetStringProp(sourceADObject, "sAMAccountName", vbCr)
+                        If targetUpnPrefix = String.Empty Then
+                            targetUpnPrefix = EllerixADHelperClass.GetStringProp(sourceADObject, "sAMAccountName", vbCr)
                         End If
 
                         If SetDryRunState Then
-                            targetRecipaltion = String.Concat("DRU_", targetRecipaltion)
+                            targetUpnPrefix = String.Concat("DRU_", targetUpnPrefix)
                         End If
 
                         Try
@@ -876,7 +876,7 @@ Public Class FormProgressBar
                                 targetDisplayName = String.Concat("DRU_", targetDisplayName, " {", _WorkstationGUID.ToString, "}")
                             End If
 
-                            Dim newUser As MsolUser = _Office365Helper.NewMsolUser(String.Concat(targetRecipaltion, "@", _office365UserCreateOptions.Office365SelectedUPNDomain), targetDisplayName, _office365UserCreateOptions.GetCountryCode, alternateEmailAddresses.ToArray, _office365UserCreateOptions.MakeUserChangePassword, IIf(_office365UserCreateOptions.MakeUserChangePassword, False, True), _office365UserCreateOptions.NewPassword, False)
+                            Dim newUser As MsolUser = _Office365Helper.NewMsolUser(String.Concat(targetUpnPrefix, "@", _office365UserCreateOptions.Office365SelectedUPNDomain), targetDisplayName, _office365UserCreateOptions.GetCountryCode, alternateEmailAddresses.ToArray, _office365UserCreateOptions.MakeUserChangePassword, IIf(_office365UserCreateOptions.MakeUserChangePassword, False, True), _office365UserCreateOptions.NewPassword, False)
 
                             If newUser IsNot Nothing Then
                                 sa.Matched = True
@@ -917,20 +917,20 @@ Public Class FormProgressBar
 
                             If Not SetDryRunState Then
                                 If _office365UserCreateOptions.UseAutoPassword Then
-                                    If sshflag Then
+                                    If logFileWritable Then
                                         IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Successfully created new target Windows account for source user: ", CType(sa.SourceRecipient, Recipient).DN, ". The new user ", newUser.UserPrincipalName, " has been set with a new auto-password.", vbNewLine))
                                     End If
-                                    If sshflag Then IO.File.AppendAllText(O365UserCreateLogFilePath, String.Concat(Date.Now.ToString, vbTab, newUser.UserPrincipalName, vbTab, newUser.Password, vbTab, "TRUE", vbNewLine))
+                                    If logFileWritable Then IO.File.AppendAllText(O365UserCreateLogFilePath, String.Concat(Date.Now.ToString, vbTab, newUser.UserPrincipalName, vbTab, newUser.Password, vbTab, "TRUE", vbNewLine))
                                 Else
-                                    If sshflag Then
+                                    If logFileWritable Then
                                         IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Successfully created new target Windows account for source user: ", CType(sa.SourceRecipient, Recipient).DN, ". The new user ", newUser.UserPrincipalName, " has been set with a user defined password.", vbNewLine))
                                     End If
-                                    If sshflag Then IO.File.AppendAllText(O365UserCreateLogFilePath, String.Concat(Date.Now.ToString, vbTab, newUser.UserPrincipalName, vbTab, newUser.Password, vbTab, "FALSE", vbNewLine))
+                                    If logFileWritable Then IO.File.AppendAllText(O365UserCreateLogFilePath, String.Concat(Date.Now.ToString, vbTab, newUser.UserPrincipalName, vbTab, newUser.Password, vbTab, "FALSE", vbNewLine))
                                 End If
                             End If
                         Catch ex As Exception
                             errMsg = "[" & DateTime.Now & "] " & ex.ToString & vbNewLine
-                            If sshflag Then
+                            If logFileWritable Then
                                 IO.File.AppendAllText(logFilePath, String.Concat(errMsg, vbNewLine))
                             End If
                             failureCount += 1
@@ -953,7 +953,7 @@ Public Class FormProgressBar
 
                     Else
                         ' Log Error for this user
-                        If sshflag Then
+                        If logFileWritable Then
                             IO.File.AppendAllText(logFilePath, String.Concat(Date.Now.ToString, " - Unknown error Creating new target Windows account for source user: ", CType(sa.SourceRecipient, Recipient).DN, vbNewLine))
 
                         End If
