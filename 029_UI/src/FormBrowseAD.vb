@@ -285,14 +285,14 @@ Public Class FormBrowseAD
             'Transfer the selection to the property SelectedRecipients
             SelectedRecipients = AdBrowser1.MultiSelection
 
-            Dim TestObjekt As New Ellerix.TORRADORAdBrowser.ADHelper.iObject
+            Dim selectedObject As New Ellerix.TORRADORAdBrowser.ADHelper.iObject
             Dim i As Integer = 0
 
             ' Entries that are Nothing are skipped rather than rejected.
             For i = 0 To SelectedRecipients.Count - 1
-                TestObjekt = SelectedRecipients(i)
-                If Not IsNothing(TestObjekt) Then
-                    Select Case TestObjekt.ObjectClass
+                selectedObject = SelectedRecipients(i)
+                If Not IsNothing(selectedObject) Then
+                    Select Case selectedObject.ObjectClass
                         Case "organizationalUnit"
                             If AllowContainerSelection = False Then
                                 Beep()
@@ -313,7 +313,7 @@ Public Class FormBrowseAD
             Next
             ' In multiselection mode, SelectedObjectDN and DN come from the last item in the list;
             ' the full selection is only in SelectedRecipients.
-            ReturnSelected(TestObjekt)
+            ReturnSelected(selectedObject)
         End If
 
         ' This is only reached after every check passed; it closes the dialog with OK.
