@@ -759,7 +759,7 @@ ToReturnNull:
 
             RaiseEvent DataCollectionStatus("Indexing MSOL User Data...")
 
-            Dim X = <script>
+            Dim indexScript = <script>
 [system.reflection.assembly]::LoadWithPartialName("System.Collections.Generic");
 $<%= MSOLUsersOnObjectID %> = @{};
 $<%= MSOLUsersOnAddress %> = @{};
@@ -794,7 +794,7 @@ $<%= MSOLTempName %> | foreach {
 }
 
                          </script>
-            value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, X.Value, False)
+            value = _MSOLClient.CallMSOLPowershellScript(_MSOLSessionGuid, indexScript.Value, False)
             If value.Code <> Net.HttpStatusCode.OK Then
                 If TypeOf value.Value.Value Is Exception Then
                     Throw CType(value.Value.Value, Exception)
