@@ -439,11 +439,11 @@ Partial Public Class FormMigrationLight
 
             Dim mScope As String = String.Empty
             ' A Boolean set to Nothing starts as False. The database result is returned only when
-            ' the call sets retU to True; otherwise DbResults is ignored and the step carries on.
-            Dim retU As Boolean = Nothing
+            ' the call sets shouldReturn to True; otherwise DbResults is ignored and the step carries on.
+            Dim shouldReturn As Boolean = Nothing
 
-            Dim DbResults As Boolean = DoGetExchange2010DataBases(mScope, retU)
-            If retU = True Then
+            Dim DbResults As Boolean = DoGetExchange2010DataBases(mScope, shouldReturn)
+            If shouldReturn = True Then
                 Return DbResults
             End If
 
