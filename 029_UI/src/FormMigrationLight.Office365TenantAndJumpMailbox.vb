@@ -48,11 +48,11 @@ Partial Public Class FormMigrationLight
             Dim JumpMbx As MsolUser = Nothing
             ' The search may return partial matches, so the loop below keeps only an exact display
             ' name match. Nothing is treated as an empty list.
-            Dim x As List(Of MsolUser) = _Office365Helper_Target.FindUserBasedOnDisplayName(EnumAndConstant.Office365JumpMailboxDisplayName)
-            If x Is Nothing Then
-                x = New List(Of MsolUser)
+            Dim jumpMailboxMatches As List(Of MsolUser) = _Office365Helper_Target.FindUserBasedOnDisplayName(EnumAndConstant.Office365JumpMailboxDisplayName)
+            If jumpMailboxMatches Is Nothing Then
+                jumpMailboxMatches = New List(Of MsolUser)
             End If
-            For Each p As MsolUser In x
+            For Each p As MsolUser In jumpMailboxMatches
                 If p.DisplayName = EnumAndConstant.Office365JumpMailboxDisplayName Then
                     JumpMbx = p
                     ' An existing jump mailbox gets the same calculated password and settings
@@ -211,18 +211,18 @@ Partial Public Class FormMigrationLight
             DryRunUsers.Clear()
         End If
 
-        For Each y As MsolUser In _Office365Helper_Target.FindDryRunUsers
-            If y.DisplayName.StartsWith("DRU_") AndAlso y.UserPrincipalName.StartsWith("DRU_") Then
+        For Each cloudUser As MsolUser In _Office365Helper_Target.FindDryRunUsers
+            If cloudUser.DisplayName.StartsWith("DRU_") AndAlso cloudUser.UserPrincipalName.StartsWith("DRU_") Then
                 'It is unlikely that the users will be on the same machine, let's check now
                 Dim p As New EllerixADHelper.DryRunUser
-                p.Dn = y.ID
+                p.Dn = cloudUser.ID
                 ' HostName is filled only when the display name carries this workstation's GUID.
                 ' Users made elsewhere get an empty host name.
-                p.HostName = IIf(y.DisplayName.Contains(migrationPack.WorkstationGuid.ToString), My.Computer.Name, String.Empty)
-                p.Name = y.DisplayName
-                p.Tag = y
+                p.HostName = IIf(cloudUser.DisplayName.Contains(migrationPack.WorkstationGuid.ToString), My.Computer.Name, String.Empty)
+                p.Name = cloudUser.DisplayName
+                p.Tag = cloudUser
                 ' Dn holds the cloud object ID as well.
-                p.O365UserID = y.ID
+                p.O365UserID = cloudUser.ID
                 DryRunUsers.Add(p)
             End If
         Next
