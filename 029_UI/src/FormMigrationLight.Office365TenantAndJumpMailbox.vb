@@ -438,11 +438,11 @@ Partial Public Class FormMigrationLight
             Dim Domains As List(Of MSOLDomain) = Ellerix365Proxy.GetMSOLDomains(credsSourceOffice365.Account, credsSourceOffice365.Password)
             Dim DefaultDomain As String = String.Empty
             If Domains IsNot Nothing Then
-                For Each z As MSOLDomain In Domains
+                For Each msolDomain As MSOLDomain In Domains
                     ' There is no Exit For, so if several domains are marked initial, the last one
                     ' wins.
-                    If z.IsInitial = True Then
-                        DefaultDomain = z.Name
+                    If msolDomain.IsInitial = True Then
+                        DefaultDomain = msolDomain.Name
                     End If
                 Next
             End If
