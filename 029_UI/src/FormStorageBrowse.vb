@@ -165,9 +165,9 @@ Public Class FormStorageBrowse
 
         If FormInitialized = False Then
 
-            Dim Hourclass As Cursor
+            Dim previousCursor As Cursor
             ' Keeps the previous cursor so Finally can restore it even if initialization throws.
-            Hourclass = Cursor.Current
+            previousCursor = Cursor.Current
             Try
                 Me.Cursor = Cursors.WaitCursor
 
@@ -181,7 +181,7 @@ Public Class FormStorageBrowse
                 Me.DialogResult = DialogResult.Cancel
 
             Finally
-                Me.Cursor = Hourclass
+                Me.Cursor = previousCursor
             End Try
             ' Set even after a failure, so the browser is not initialized again.
             FormInitialized = True
