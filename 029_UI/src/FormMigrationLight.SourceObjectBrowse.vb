@@ -319,15 +319,15 @@ Partial Public Class FormMigrationLight
                                         Try
                                             If TypeOf tmpobj Is Array Then
                                                 For Each o As Byte() In tmpobj
-                                                    Dim test As New StringBuilder(System.Text.Encoding.Default.GetString(o))
-                                                    If test.ToString.StartsWith("4D61696C626F7853697A65") Then
+                                                    Dim extensionValueHex As New StringBuilder(System.Text.Encoding.Default.GetString(o))
+                                                    If extensionValueHex.ToString.StartsWith("4D61696C626F7853697A65") Then
                                                         ' The 16 hex digits at positions 24 to 39 are read
                                                         ' as eight two-digit pairs in reverse order, so the
                                                         ' lowest-addressed pair becomes the least
                                                         ' significant byte. For example, if positions 24 to
                                                         ' 39 hold "0010000000000000", the pairs join as
                                                         ' "0000000000001000" and the result is 4096.
-                                                        .MailboxSize = Long.Parse(test.ToString(38, 2) & test.ToString(36, 2) & test.ToString(34, 2) & test.ToString(32, 2) & test.ToString(30, 2) & test.ToString(28, 2) & test.ToString(26, 2) & test.ToString(24, 2), NumberStyles.HexNumber)
+                                                        .MailboxSize = Long.Parse(extensionValueHex.ToString(38, 2) & extensionValueHex.ToString(36, 2) & extensionValueHex.ToString(34, 2) & extensionValueHex.ToString(32, 2) & extensionValueHex.ToString(30, 2) & extensionValueHex.ToString(28, 2) & extensionValueHex.ToString(26, 2) & extensionValueHex.ToString(24, 2), NumberStyles.HexNumber)
                                                         Exit For
                                                     End If
                                                 Next
