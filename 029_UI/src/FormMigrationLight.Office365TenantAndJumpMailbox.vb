@@ -111,8 +111,7 @@ Partial Public Class FormMigrationLight
     ''' </summary>
     Private Sub DoOffice365SecurityGroup(ByVal bgw As BackgroundWorker, ByVal UserName As String, ByVal Password As String)
         Dim found As Boolean = False
-        Dim GroupList As List(Of Office365ExchangeGroup) = Nothing
-        GroupList = Ellerix365Proxy.GetExchangeGroup(UserName, Password, "", EnumAndConstant.Office365ServiceAccountGroupDisplayName, True)
+        Dim GroupList As List(Of Office365ExchangeGroup) = Ellerix365Proxy.GetExchangeGroup(UserName, Password, "", EnumAndConstant.Office365ServiceAccountGroupDisplayName, True)
         If GroupList IsNot Nothing Then
             For Each d As Office365ExchangeGroup In GroupList
                 If d.DisplayName = EnumAndConstant.Office365ServiceAccountGroupDisplayName Then
@@ -149,8 +148,7 @@ Partial Public Class FormMigrationLight
     ''' </summary>
     Private Sub DoSourceOffice365SecurityGroup(ByVal UserName As String, ByVal Password As String)
         Dim found As Boolean = False
-        Dim GroupList As List(Of Office365ExchangeGroup) = Nothing
-        GroupList = Ellerix365Proxy.GetExchangeGroup(UserName, Password, "", EnumAndConstant.Office365ServiceAccountGroupDisplayName, True)
+        Dim GroupList As List(Of Office365ExchangeGroup) = Ellerix365Proxy.GetExchangeGroup(UserName, Password, "", EnumAndConstant.Office365ServiceAccountGroupDisplayName, True)
         If GroupList IsNot Nothing Then
             For Each d As Office365ExchangeGroup In GroupList
                 If d.DisplayName = EnumAndConstant.Office365ServiceAccountGroupDisplayName Then

@@ -223,8 +223,7 @@ Public Class FrmBrowseForMatch_o365
     End Sub
 
     Private Sub DoBrowseForMailbox()
-        Dim listMailBoxes As List(Of Ellerix.MSOL.Office365Mailbox) = Nothing
-        listMailBoxes = Me.Office365Helper.DoLiveMailboxSearch(Me.SSearchString.Text, Convert.ToInt32(Me.SMaxResults.Value))
+        Dim listMailBoxes As List(Of Ellerix.MSOL.Office365Mailbox) = Me.Office365Helper.DoLiveMailboxSearch(Me.SSearchString.Text, Convert.ToInt32(Me.SMaxResults.Value))
         If Not listMailBoxes Is Nothing Then
             Dim lvItems As New List(Of ListViewItem)
             For Each mbx As Ellerix.MSOL.Office365Mailbox In listMailBoxes
