@@ -126,7 +126,7 @@ Partial Public Class FormMigrationLight
     ''' collapses every other expanded group in the same bar. The UpdatingExplorerbarUI flag makes
     ''' any nested call return without work while that loop runs.
     ''' </summary>
-    Private Sub exbrADOptions_GroupExpanding1(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.CancelableGroupEventArgs) Handles exbrADOptions.GroupExpanding, UltraExplorerBar2.GroupExpanding, UltraExplorerBar3.GroupExpanding, UltraExplorerBar4.GroupExpanding
+    Private Sub ExplorerBars_GroupExpanding(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinExplorerBar.CancelableGroupEventArgs) Handles exbrADOptions.GroupExpanding, UltraExplorerBar2.GroupExpanding, UltraExplorerBar3.GroupExpanding, UltraExplorerBar4.GroupExpanding
 
         'NOTE: This sub handles events from all of the Explorerbars used on this form
 
