@@ -267,7 +267,7 @@ Public Class EllerixADStorageGroupBrowser
 
     Private _ExServerInfo As EXServerInfo = Nothing
 
-#Region " Lazy Loading Public Folders and Public Folder Structures using Infragistic's TreeView routines"
+#Region " Lazy Loading Storage Groups and Mailbox Stores using Infragistic's TreeView routines"
     
     Private DummyNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
     ''' <summary>

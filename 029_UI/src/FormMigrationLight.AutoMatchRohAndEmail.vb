@@ -219,7 +219,7 @@ Partial Public Class FormMigrationLight
 
 #End Region
 
-#Region "Station Identifier Cancel/Goo"
+#Region "Start Time Cancel/Go Now"
 
   ''' <summary>
   ''' These handlers only set flags; nothing is stopped or started here.

@@ -25,7 +25,7 @@ Public Class FormStorageBrowse
 
 #Region "Object Methods"
 
-#Region "Functionality for the Execution of Commands by AssesmentMode"
+#Region "Properties and Browser Events"
 
     ''' <summary>
     ''' Makes Load initialize the browser only once per form instance.
