@@ -352,7 +352,7 @@ Partial Public Class FormMigrationLight
 
         Try
 
-            Dim UserPrincipleName As String = EnumAndConstant.Office365JumpMailboxUserName & "@" & GetDefaultOffice365Domain()
+            Dim UserPrincipalName As String = EnumAndConstant.Office365JumpMailboxUserName & "@" & GetDefaultOffice365Domain()
             Dim DisplayName As String = EnumAndConstant.Office365JumpMailboxDisplayName
             Dim Password As String = "PASSWORD_PREFIX"
             ' Only the first 8 GUID bytes are used, each pushed into the printable range first:
@@ -391,7 +391,7 @@ Partial Public Class FormMigrationLight
                     End If
                 End If
             End Using
-            NewUser = _Office365Helper_Target.NewMsolUser(UserPrincipleName, DisplayName, "US", Nothing, False, True, Random8CharPart, False)
+            NewUser = _Office365Helper_Target.NewMsolUser(UserPrincipalName, DisplayName, "US", Nothing, False, True, Random8CharPart, False)
             ' Waits five seconds before the next call works on the user just created.
             Threading.Thread.Sleep(5000)
 
@@ -403,7 +403,7 @@ Partial Public Class FormMigrationLight
             rr.Add("AccountEnabled:$true", Nothing)
             ' NewUser is replaced with the object returned here. The later steps use its ID and
             ' UPN.
-            NewUser = Ellerix365Proxy.SetMsolUser(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, UserPrincipleName, rr, True)
+            NewUser = Ellerix365Proxy.SetMsolUser(migrationPack.TargetOffice365Info.Office365UserName, migrationPack.TargetOffice365Info.Office365Password, UserPrincipalName, rr, True)
 
             ' This replaces the initial password with the value calculated from the target org
             ' GUID, the same value the existing-mailbox path sets.
@@ -448,7 +448,7 @@ Partial Public Class FormMigrationLight
                 Throw New Exception("Could not retrieve the list of domains from the source environment. Please check your permissions and try again.")
             End If
 
-            Dim UserPrincipleName As String = EnumAndConstant.Office365JumpMailboxUserName & "@" & DefaultDomain
+            Dim UserPrincipalName As String = EnumAndConstant.Office365JumpMailboxUserName & "@" & DefaultDomain
             Dim DisplayName As String = EnumAndConstant.Office365JumpMailboxDisplayName
             Dim Password As String = "PASSWORD_PREFIX"
             Dim Random8CharPart As String = Password & System.Text.Encoding.Default.GetString(New Guid(migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID).ToByteArray.Select(Function(__) CByte(If(__ < 33, __ + 33, If(__ > 127, __ \ 2, __)))).ToArray(), 0, 8).Replace(vbNullChar, "!").Replace(Chr(127), "?").Replace("'", "&").Replace(ControlChars.Quote, "#").Replace("`", "T")
@@ -478,7 +478,7 @@ Partial Public Class FormMigrationLight
                     End If
                 End If
             End Using
-            NewUser = _Office365Helper_Source.NewMsolUser(UserPrincipleName, DisplayName, "US", Nothing, False, True, Random8CharPart, True)
+            NewUser = _Office365Helper_Source.NewMsolUser(UserPrincipalName, DisplayName, "US", Nothing, False, True, Random8CharPart, True)
             Threading.Thread.Sleep(5000)
 
             Dim rr As New Dictionary(Of String, Object)
@@ -487,7 +487,7 @@ Partial Public Class FormMigrationLight
             rr.Add("PasswordPolicies", "DisablePasswordExpiration")
 
             rr.Add("AccountEnabled:$true", Nothing)
-            NewUser = Ellerix365Proxy.SetMsolUser(credsSourceOffice365.Account, credsSourceOffice365.Password, UserPrincipleName, rr, True)
+            NewUser = Ellerix365Proxy.SetMsolUser(credsSourceOffice365.Account, credsSourceOffice365.Password, UserPrincipalName, rr, True)
 
 
             Ellerix365Proxy.SetMsolUserPassword(credsSourceOffice365.Account, credsSourceOffice365.Password, NewUser.ID, PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID)), False)

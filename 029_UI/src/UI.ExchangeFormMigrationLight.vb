@@ -549,11 +549,11 @@ Partial Public Class FormMigrationLight
                             For Each mailuser As ComplexType In CType(upnResult.Value, ComplexList)
                                 Dim MailBoxID As CoreType = mailuser.Property("ID")
                                 Dim sampleDN As CoreType = mailuser.Property("DisplayName")
-                                Dim UserPrincipleName As CoreType = mailuser.Property("UserPrincipalName")
+                                Dim UserPrincipalName As CoreType = mailuser.Property("UserPrincipalName")
                                 Dim GuidID As CoreType = mailuser.Property("ExternalDirectoryObjectID")
                                 ' Every account gets the same calculated password, derived from
                                 ' the target organization GUID.
-                                migrationPack.TargetOffice365Info.ServiceAccounts.Add(New EllerixOffice365ServiceAccount(CStr(MailBoxID.Value), CStr(sampleDN.Value), CStr(UserPrincipleName.Value), CStr(GuidID.Value), Ellerix.MSOL.PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID))))
+                                migrationPack.TargetOffice365Info.ServiceAccounts.Add(New EllerixOffice365ServiceAccount(CStr(MailBoxID.Value), CStr(sampleDN.Value), CStr(UserPrincipalName.Value), CStr(GuidID.Value), Ellerix.MSOL.PowershellProxyInstance.Office365CalculatedPassword(New Guid(migrationPack.TargetEnvironment.ExchangeOrgInfo.OrgGUID))))
                             Next
                         End If
 
@@ -582,10 +582,10 @@ Partial Public Class FormMigrationLight
                             For Each mailuser As ComplexType In CType(upnResult.Value, ComplexList)
                                 Dim MailBoxID As CoreType = mailuser.Property("ID")
                                 Dim sampleDN As CoreType = mailuser.Property("DisplayName")
-                                Dim UserPrincipleName As CoreType = mailuser.Property("UserPrincipalName")
+                                Dim UserPrincipalName As CoreType = mailuser.Property("UserPrincipalName")
                                 Dim GuidID As CoreType = mailuser.Property("ExternalDirectoryObjectID")
                                 migrationPack.SourceOffice365Info.ServiceAccounts.Add(
-                                    New EllerixOffice365ServiceAccount(CStr(MailBoxID.Value), CStr(sampleDN.Value), CStr(UserPrincipleName.Value), CStr(GuidID.Value),
+                                    New EllerixOffice365ServiceAccount(CStr(MailBoxID.Value), CStr(sampleDN.Value), CStr(UserPrincipalName.Value), CStr(GuidID.Value),
                                                                         Ellerix.MSOL.PowershellProxyInstance.Office365CalculatedPassword(
                                                                             New Guid(migrationPack.SourceEnvironment.ExchangeOrgInfo.OrgGUID))))
                             Next
