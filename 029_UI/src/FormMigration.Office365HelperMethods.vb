@@ -496,7 +496,7 @@ Partial Public Class FormMigration
         End Using
     End Sub
 
-    Private Sub LinkLabel4_LinkClicked_2(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel4.LinkClicked
+    Private Sub OpenOffice365Portal_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel4.LinkClicked
         Try
             ' A failure to open the browser is ignored.
             System.Diagnostics.Process.Start("https://portal.office.com")
