@@ -507,7 +507,7 @@ Partial Public Class FormMigrationLight
         End Try
     End Sub
 
-    Private Sub butUnmatchSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnmatchSelected.Click
+    Private Sub btnUnmatchSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnmatchSelected.Click
         ' Unmatching is blocked in dry run and intra-org migrations. Those paths must use account
         ' creation instead.
         If migrationPack.IsDryRunMode = True Then
