@@ -47,13 +47,13 @@ Public Class pageTargetOffice365EnvironmentCredentials
             End If
 
             '  Connect to MSOnline
-            Dim via As Proxies.Powershell.Return
+            Dim result As Proxies.Powershell.Return
             ' If a session already exists for this account, it is reused only when the page was
             ' validated before. Otherwise it is closed: a successful close goes on to connect, and a
             ' failed close cancels the validation.
             '  ... check if already connected
-            via = _proxy.MSOLSessionExists(credsOffice365.Account)
-            If via.Code = HttpStatusCode.OK AndAlso CType(via.Value, Proxies.CoreType).Value = True Then
+            result = _proxy.MSOLSessionExists(credsOffice365.Account)
+            If result.Code = HttpStatusCode.OK AndAlso CType(result.Value, Proxies.CoreType).Value = True Then
                 ' Connection already exists, check if the page was already validated
                 If PageValidated Then
                     ' Page already validated, reuse the proxy
@@ -63,8 +63,8 @@ Public Class pageTargetOffice365EnvironmentCredentials
                     Exit Sub
                 Else
                     ' Connection exists but the page is not validated, close the connection
-                    via = _proxy.CloseMSOLPowershellSession(Me.credsOffice365.Account)
-                    If via.Code <> HttpStatusCode.OK Then
+                    result = _proxy.CloseMSOLPowershellSession(Me.credsOffice365.Account)
+                    If result.Code <> HttpStatusCode.OK Then
                         Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, "The existing MSOnline session could not be closed.", "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
                         e.Cancel = True
                         Exit Sub
@@ -73,37 +73,37 @@ Public Class pageTargetOffice365EnvironmentCredentials
             End If
 
             '  ... connect to MSOnline (make MSOL session)
-            via = _proxy.ConnectToMSOLPowershell(credsOffice365.Account, credsOffice365.Password)
-            If via.Code = HttpStatusCode.OK Then
-                _msolSessionID = via.SessionID
+            result = _proxy.ConnectToMSOLPowershell(credsOffice365.Account, credsOffice365.Password)
+            If result.Code = HttpStatusCode.OK Then
+                _msolSessionID = result.SessionID
                 PageData("TargetPowershellSessionID") = _msolSessionID
 
                 '   ... connect to Office365 Exchange (make Exchange session)
-                via = _proxy.ConnectToOffice365ExchangePowershell(credsOffice365.Account, credsOffice365.Password, "ps.outlook.com")
+                result = _proxy.ConnectToOffice365ExchangePowershell(credsOffice365.Account, credsOffice365.Password, "ps.outlook.com")
                 ' A failed Exchange connection does not cancel the page, and _exchSessionID keeps
                 ' its earlier value.
-                If via.Code = HttpStatusCode.OK Then
-                    _exchSessionID = via.SessionID
+                If result.Code = HttpStatusCode.OK Then
+                    _exchSessionID = result.SessionID
                     PageData("TargetExchangeSessionID") = _exchSessionID
                 End If
 
                 '   ...Query the tenant information
-                via = _proxy.CallMSOLPowershellScript(_msolSessionID, "Get-MgOrganization", {"DisplayName", "City", "State", "PostalCode"})
-                If via.Code = HttpStatusCode.OK Then
-                    Dim pso = CType(via.Value, Proxies.ComplexType)
+                result = _proxy.CallMSOLPowershellScript(_msolSessionID, "Get-MgOrganization", {"DisplayName", "City", "State", "PostalCode"})
+                If result.Code = HttpStatusCode.OK Then
+                    Dim tenantInfo = CType(result.Value, Proxies.ComplexType)
 
                     Dim tdTenant As ComponentFactory.Krypton.Toolkit.KryptonTaskDialog = New ComponentFactory.Krypton.Toolkit.KryptonTaskDialog()
                     tdTenant.WindowTitle = "Confirm Tenant Info"
                     tdTenant.MainInstruction = "Tenant Details:"
                     ' A missing property comes back as Nothing and is shown as an empty string.
-                    Dim n As String = If(pso.PropValue("DisplayName"), "").ToString
-                    Dim c As String = If(pso.PropValue("City"), "").ToString
-                    Dim s As String = If(pso.PropValue("State"), "").ToString
-                    Dim p As String = If(pso.PropValue("PostalCode"), "").ToString
-                    tdTenant.Content = "Name: " & n & vbNewLine & _
-                                        "City: " & c & vbNewLine & _
-                                        "State: " & s & vbNewLine & _
-                                        "Post Code: " & p
+                    Dim displayName As String = If(tenantInfo.PropValue("DisplayName"), "").ToString
+                    Dim city As String = If(tenantInfo.PropValue("City"), "").ToString
+                    Dim state As String = If(tenantInfo.PropValue("State"), "").ToString
+                    Dim postalCode As String = If(tenantInfo.PropValue("PostalCode"), "").ToString
+                    tdTenant.Content = "Name: " & displayName & vbNewLine & _
+                                        "City: " & city & vbNewLine & _
+                                        "State: " & state & vbNewLine & _
+                                        "Post Code: " & postalCode
                     tdTenant.Icon = MessageBoxIcon.Information
                     tdTenant.CommonButtons = ComponentFactory.Krypton.Toolkit.TaskDialogButtons.OK Or ComponentFactory.Krypton.Toolkit.TaskDialogButtons.Cancel
                     tdTenant.FooterText = "Please confirm that the tenant details are correct."
@@ -117,7 +117,7 @@ Public Class pageTargetOffice365EnvironmentCredentials
                     End If
                     ' Later setup steps read these keys, so the session, sign-in and tenant name
                     ' are stored only after the user confirms.
-                    PageData("TargetO365TenantName") = pso.PropValue("DisplayName")
+                    PageData("TargetO365TenantName") = tenantInfo.PropValue("DisplayName")
                     PageData("TargetPowershellProxy") = _proxy
                     PageData("TargetPowershellUsername") = Me.credsOffice365.Account
                     PageData("TargetPowershellPassword") = Me.credsOffice365.Password
@@ -128,10 +128,10 @@ Public Class pageTargetOffice365EnvironmentCredentials
                 Else
                     ' Exception values show their simplified message; any other value is shown as
                     ' text.
-                    If via.ValueType = GetType(Exception) Then
-                        Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, via.Value.ToSimplifiedException.Message, "Error retrieving company information from Office365", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                    If result.ValueType = GetType(Exception) Then
+                        Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, result.Value.ToSimplifiedException.Message, "Error retrieving company information from Office365", MessageBoxButtons.OK, MessageBoxIcon.Error))
                     Else
-                        Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, via.Value.ToString, "Error retrieving company information from Office365", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                        Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, result.Value.ToString, "Error retrieving company information from Office365", MessageBoxButtons.OK, MessageBoxIcon.Error))
                     End If
                     Me.PageValidated = False
                     e.Cancel = True
@@ -140,10 +140,10 @@ Public Class pageTargetOffice365EnvironmentCredentials
 
             Else
                 '   Handle MSOnline connection error
-                If via.ValueType = GetType(Exception) Then
-                    Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, via.Value.ToSimplifiedException.Message, "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                If result.ValueType = GetType(Exception) Then
+                    Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, result.Value.ToSimplifiedException.Message, "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
                 Else
-                    Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, via.Value.ToString, "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
+                    Me.Invoke(Sub() ComponentFactory.Krypton.Toolkit.KryptonMessageBox.Show(Me, result.Value.ToString, "Error connecting to MSOnline.", MessageBoxButtons.OK, MessageBoxIcon.Error))
                 End If
                 Me.PageValidated = False
                 e.Cancel = True
