@@ -102,19 +102,19 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                 Dim newUserUserName As String = "Ellerix-GA"
                 Dim newUserLoginEmail As String = newUserUserName & "@" & frmSetupAndConfig.GetInitialOffice365Domain(sourceProxy, psSessionID)
                 Dim newUserPassword As String = "PASSWORD_PREFIX_PLACEHOLDER"
-                Dim x = sourceProxy.CallExchangePowershellScript(exSessionId, "get-OrganizationConfig | select -expandproperty Guid", True)
-                Dim oid As Guid
-                If x.Code = Net.HttpStatusCode.OK Then
-                    If TypeOf x.Value Is Proxies.CoreType Then
-                        If CType(x.Value.ToCoreType, Proxies.CoreType).BaseType Is GetType(String) Then
-                            oid = New Guid(x.Value.ToCoreType.ToString)
-                        ElseIf CType(x.Value.ToCoreType, Proxies.CoreType).BaseType Is GetType(Guid) Then
-                            oid = CType(x.Value.ToCoreType, Proxies.CoreType).Value
+                Dim orgConfigResult = sourceProxy.CallExchangePowershellScript(exSessionId, "get-OrganizationConfig | select -expandproperty Guid", True)
+                Dim orgGuid As Guid
+                If orgConfigResult.Code = Net.HttpStatusCode.OK Then
+                    If TypeOf orgConfigResult.Value Is Proxies.CoreType Then
+                        If CType(orgConfigResult.Value.ToCoreType, Proxies.CoreType).BaseType Is GetType(String) Then
+                            orgGuid = New Guid(orgConfigResult.Value.ToCoreType.ToString)
+                        ElseIf CType(orgConfigResult.Value.ToCoreType, Proxies.CoreType).BaseType Is GetType(Guid) Then
+                            orgGuid = CType(orgConfigResult.Value.ToCoreType, Proxies.CoreType).Value
                         End If
                     End If
                 End If
 
-                newUserPassword = newUserPassword & System.Text.Encoding.Default.GetString(oid.ToByteArray.Select(Function(__) As Byte
+                newUserPassword = newUserPassword & System.Text.Encoding.Default.GetString(orgGuid.ToByteArray.Select(Function(__) As Byte
                                                                                                                  If __ < 33 Then
                                                                                                                      Return CByte(__ + 33)
                                                                                                                  ElseIf __ > 127 Then
@@ -127,25 +127,25 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                     If AdvancedKey IsNot Nothing AndAlso
                             CBool(AdvancedKey.GetValue("UseAlternateO365CalculatedPassword", False)) Then
 
-                        Dim MessageBuilder As New System.Text.StringBuilder(newUserPassword)
+                        Dim passwordBuilder As New System.Text.StringBuilder(newUserPassword)
 
                         For Index As Integer = newUserPassword.Length - 1 To 0 Step -1
 
-                            Dim c As Char = MessageBuilder.Chars(Index)
+                            Dim c As Char = passwordBuilder.Chars(Index)
                             Select Case c
                                 Case "%"c, "/"c, "<"c, "\"c, ">"c, "["c, "]"c, "{"c, "}"c
-                                    Dim i As Integer = Asc(MessageBuilder.Chars(Index)) Mod 62
+                                    Dim i As Integer = Asc(passwordBuilder.Chars(Index)) Mod 62
                                     If i < 26 Then
-                                        MessageBuilder.Chars(Index) = Chr(65 + i)
+                                        passwordBuilder.Chars(Index) = Chr(65 + i)
                                     ElseIf i >= 36 Then
-                                        MessageBuilder.Chars(Index) = Chr(97 + (i - 36))
+                                        passwordBuilder.Chars(Index) = Chr(97 + (i - 36))
                                     Else
-                                        MessageBuilder.Chars(Index) = Chr(48 + (i - 26))
+                                        passwordBuilder.Chars(Index) = Chr(48 + (i - 26))
                                     End If
 
                             End Select
                         Next
-                        newUserPassword = MessageBuilder.ToString
+                        newUserPassword = passwordBuilder.ToString
                     End If
                 End Using
 
