@@ -106,10 +106,10 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                 Dim orgGuid As Guid
                 If orgConfigResult.Code = Net.HttpStatusCode.OK Then
                     If TypeOf orgConfigResult.Value Is Proxies.CoreType Then
-                        If CType(orgConfigResult.Value.ToCoreType, Proxies.CoreType).BaseType Is GetType(String) Then
+                        If orgConfigResult.Value.ToCoreType.BaseType Is GetType(String) Then
                             orgGuid = New Guid(orgConfigResult.Value.ToCoreType.ToString)
-                        ElseIf CType(orgConfigResult.Value.ToCoreType, Proxies.CoreType).BaseType Is GetType(Guid) Then
-                            orgGuid = CType(orgConfigResult.Value.ToCoreType, Proxies.CoreType).Value
+                        ElseIf orgConfigResult.Value.ToCoreType.BaseType Is GetType(Guid) Then
+                            orgGuid = orgConfigResult.Value.ToCoreType.Value
                         End If
                     End If
                 End If
