@@ -80,7 +80,7 @@ Public Class pageSourceOffice365_03_CreateGlobalAdmin
                     Invoke(Sub() lblAddingOrgMgmt.Image = My.Resources.GreenCheck)
                     Invoke(Sub() lblSettingExpire.Image = My.Resources.loadinfo)
 
-                    res = sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -UserID '{oid.EscapePSSingleQuotes}' -AccountEnabled:$true -PasswordPolicies 'DisablePasswordExpiration'", False)
+                    sourceProxy.CallMSOLPowershellScript(psSessionID, $"update-MgUser -UserID '{oid.EscapePSSingleQuotes}' -AccountEnabled:$true -PasswordPolicies 'DisablePasswordExpiration'", False)
 
                     res = sourceProxy.CallMSOLPowershellScript(psSessionID, "get-MgUser -UserID '" & oid.ToString.EscapePSSingleQuotes & "' -property id, AccountEnabled, PasswordPolicies|select -property Id, AccountEnabled, PasswordPolicies", {"id",
                                                                                                                                                                                       "accountEnabled",
