@@ -29,8 +29,6 @@ Public Class frmLicenseChooser
 
     Private Shared Sub GetLicenseUsage(proxy As ProxyClient, frm As frmLicenseChooser)
         Dim licsRtrn = proxy.CallMSOLPowershellScript(frm._msolID, "Get-MgSubscribedSku", True)
-        Dim errorString As String = String.Empty
-        Dim objList As New List(Of Object())
         ' Rows are cleared before the result is checked, so a non-OK response leaves the grid
         ' empty and drops any selection.
         frm.gridLicenses.Rows.Clear()
