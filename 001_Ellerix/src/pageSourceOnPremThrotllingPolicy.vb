@@ -28,10 +28,10 @@ Public Class pageSourceOnPremThrotllingPolicy
         lblUpdating.Image = My.Resources.question
         ' IsBackground lets the process exit while a directory call is still pending. A foreground
         ' thread would keep the application alive after the wizard closes.
-        Dim T As New System.Threading.Thread(Sub() DoThrottlingPolicy()) With {
+        Dim worker As New System.Threading.Thread(Sub() DoThrottlingPolicy()) With {
             .Name = "DoThrottlingPolicy",
             .IsBackground = True}
-        T.Start()
+        worker.Start()
     End Sub
 
     ''' <summary>
@@ -44,7 +44,7 @@ Public Class pageSourceOnPremThrotllingPolicy
         Dim SourceLdapUserAccount As DirectoryEntry = Nothing
         Dim SourceMapiUserAccount As DirectoryEntry = Nothing
         Dim OrgDirEntry As DirectoryEntry = Nothing
-        Dim ConfigSearch As DirectoryEntry = Nothing
+        Dim globalSettings As DirectoryEntry = Nothing
         Dim policy2010 As DirectoryEntry = Nothing
         Dim policy2013 As DirectoryEntry = Nothing
         Dim policy2016 As DirectoryEntry = Nothing
@@ -67,10 +67,10 @@ Public Class pageSourceOnPremThrotllingPolicy
                           End Sub)
                 ' The policies are searched for and created as direct children of this container.
                 ' Moving them elsewhere would need matching changes to every Find and Add below.
-                ConfigSearch = OrgDirEntry.Children.Find("cn=Global Settings")
+                globalSettings = OrgDirEntry.Children.Find("cn=Global Settings")
                 ' Both a missing container and an exception from Find end the run here, before any
                 ' policy is read or written.
-                If ConfigSearch Is Nothing Then
+                If globalSettings Is Nothing Then
                     Me.Invoke(Sub()
                                   ValidatorError.SetError(lblGlobalSettings, "Unable to bind to the 'Global Settings' container in the Configuration partition of AD.")
                                   lblGlobalSettings.Image = My.Resources.warning
@@ -101,7 +101,7 @@ Public Class pageSourceOnPremThrotllingPolicy
                 If SourceExchangeVersions.Contains(2010) Then
                     ' When Find reports a missing object, the variable stays Nothing, and that is
                     ' what triggers creation further down.
-                    policy2010 = ConfigSearch.Children.Find("cn=MigrationPolicy_NoLimits_2010")
+                    policy2010 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2010")
                 End If
             Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
                 'Do Nothing, this mean the object doesn't exist
@@ -119,7 +119,7 @@ Public Class pageSourceOnPremThrotllingPolicy
             ' as a signed 32-bit value. The filter accepts either form.
             Try
                 If SourceExchangeVersions.Contains(2013) Then
-                    policy2013 = ConfigSearch.Children.Find("cn=MigrationPolicy_NoLimits_2013")
+                    policy2013 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2013")
                 End If
             Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
                 'Do Nothing, this mean the object doesn't exist
@@ -134,7 +134,7 @@ Public Class pageSourceOnPremThrotllingPolicy
 
             Try
                 If SourceExchangeVersions.Contains(2016) Then
-                    policy2016 = ConfigSearch.Children.Find("cn=MigrationPolicy_NoLimits_2016")
+                    policy2016 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2016")
                 End If
             Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
                 'Do Nothing, this mean the object doesn't exist
@@ -149,7 +149,7 @@ Public Class pageSourceOnPremThrotllingPolicy
 
             Try
                 If SourceExchangeVersions.Contains(2019) Then
-                    policy2019 = ConfigSearch.Children.Find("cn=MigrationPolicy_NoLimits_2019")
+                    policy2019 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2019")
                 End If
             Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
                 'Do Nothing, this mean the object doesn't exist
@@ -179,7 +179,7 @@ Public Class pageSourceOnPremThrotllingPolicy
                         ' The object is written to the directory only at CommitChanges. The
                         ' attributes below are set on the committed object, so creation must come
                         ' before the update step.
-                        policy2010 = ConfigSearch.Children.Add("cn=MigrationPolicy_NoLimits_2010", "msExchThrottlingPolicy")
+                        policy2010 = globalSettings.Children.Add("cn=MigrationPolicy_NoLimits_2010", "msExchThrottlingPolicy")
                         policy2010.CommitChanges()
                     Catch ex As Exception
                         Me.Invoke(Sub()
@@ -201,7 +201,7 @@ Public Class pageSourceOnPremThrotllingPolicy
             If SourceExchangeVersions.Contains(2013) Then
                 If policy2013 Is Nothing Then
                     Try
-                        policy2013 = ConfigSearch.Children.Add("cn=MigrationPolicy_NoLimits_2013", "msExchThrottlingPolicy")
+                        policy2013 = globalSettings.Children.Add("cn=MigrationPolicy_NoLimits_2013", "msExchThrottlingPolicy")
                         policy2013.CommitChanges()
                     Catch ex As Exception
                         Me.Invoke(Sub()
@@ -219,7 +219,7 @@ Public Class pageSourceOnPremThrotllingPolicy
             If SourceExchangeVersions.Contains(2016) Then
                 If policy2016 Is Nothing Then
                     Try
-                        policy2016 = ConfigSearch.Children.Add("cn=MigrationPolicy_NoLimits_2016", "msExchThrottlingPolicy")
+                        policy2016 = globalSettings.Children.Add("cn=MigrationPolicy_NoLimits_2016", "msExchThrottlingPolicy")
                         policy2016.CommitChanges()
                     Catch ex As Exception
                         Me.Invoke(Sub()
@@ -237,7 +237,7 @@ Public Class pageSourceOnPremThrotllingPolicy
             If SourceExchangeVersions.Contains(2019) Then
                 If policy2019 Is Nothing Then
                     Try
-                        policy2019 = ConfigSearch.Children.Add("cn=MigrationPolicy_NoLimits_2019", "msExchThrottlingPolicy")
+                        policy2019 = globalSettings.Children.Add("cn=MigrationPolicy_NoLimits_2019", "msExchThrottlingPolicy")
                         policy2019.CommitChanges()
                     Catch ex As Exception
                         Me.Invoke(Sub()
@@ -546,7 +546,7 @@ Public Class pageSourceOnPremThrotllingPolicy
                               btnCreateUpdateThrottlingPolicy.Enabled = True
                           End Sub)
             End If
-            DisposeEntries(SourceLdapUserAccount, SourceMapiUserAccount, OrgDirEntry, ConfigSearch, policy2010, policy2013, policy2016, policy2019)
+            DisposeEntries(SourceLdapUserAccount, SourceMapiUserAccount, OrgDirEntry, globalSettings, policy2010, policy2013, policy2016, policy2019)
             ' Runs after every Exit Sub above as well as after normal completion, so the busy
             ' state set in the click handler is always released.
             OnPageFree(Me)
