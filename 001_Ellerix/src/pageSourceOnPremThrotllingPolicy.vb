@@ -103,7 +103,7 @@ Public Class pageSourceOnPremThrotllingPolicy
                     ' what triggers creation further down.
                     policy2010 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2010")
                 End If
-            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
+            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = CommonClasses.LDAP.Utilities.ErrorCode.NoSuchObjectOnServer
                 'Do Nothing, this mean the object doesn't exist
             Catch ex As Exception
                 Me.Invoke(Sub()
@@ -115,13 +115,13 @@ Public Class pageSourceOnPremThrotllingPolicy
             End Try
 
 
-            ' 8240 is 0x2030. -2147016656 is the same code wrapped as an HRESULT: 0x80072030 read
+            ' 8240 is 0x2030. NoSuchObjectOnServer (-2147016656) is the same code wrapped as an HRESULT: 0x80072030 read
             ' as a signed 32-bit value. The filter accepts either form.
             Try
                 If SourceExchangeVersions.Contains(2013) Then
                     policy2013 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2013")
                 End If
-            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
+            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = CommonClasses.LDAP.Utilities.ErrorCode.NoSuchObjectOnServer
                 'Do Nothing, this mean the object doesn't exist
             Catch ex As Exception
                 Me.Invoke(Sub()
@@ -136,7 +136,7 @@ Public Class pageSourceOnPremThrotllingPolicy
                 If SourceExchangeVersions.Contains(2016) Then
                     policy2016 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2016")
                 End If
-            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
+            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = CommonClasses.LDAP.Utilities.ErrorCode.NoSuchObjectOnServer
                 'Do Nothing, this mean the object doesn't exist
             Catch ex As Exception
                 Me.Invoke(Sub()
@@ -151,7 +151,7 @@ Public Class pageSourceOnPremThrotllingPolicy
                 If SourceExchangeVersions.Contains(2019) Then
                     policy2019 = globalSettings.Children.Find("cn=MigrationPolicy_NoLimits_2019")
                 End If
-            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = -2147016656
+            Catch ex As System.DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = 8240 OrElse ex.ErrorCode = CommonClasses.LDAP.Utilities.ErrorCode.NoSuchObjectOnServer
                 'Do Nothing, this mean the object doesn't exist
             Catch ex As Exception
                 Me.Invoke(Sub()
