@@ -9,35 +9,35 @@ Public Class pageTargetOnPremCacheLDAPAccount
         ' Cleared first because activation can repeat; otherwise each revisit would append the
         ' same controllers again.
         gridDCs.Rows.Clear()
-        For Each _DC As DomainControllerInfo In CType(PageData("TargetDomainControllerInfo"), DomainControllerInfo())
-            Dim _row As DataGridViewRow = gridDCs.Rows(gridDCs.Rows.Add())
-            _row.Cells(1).Value = _DC.FQDN
-            _row.Cells(2).Value = _DC.SiteName
-            _row.Cells(3).Value = _DC.IsGlobalCatalog
-            _row.Cells(4).Value = _DC.IsReadOnlyDC
-            _row.Cells(5).Value = _DC.OSVersion
+        For Each dc As DomainControllerInfo In CType(PageData("TargetDomainControllerInfo"), DomainControllerInfo())
+            Dim row As DataGridViewRow = gridDCs.Rows(gridDCs.Rows.Add())
+            row.Cells(1).Value = dc.FQDN
+            row.Cells(2).Value = dc.SiteName
+            row.Cells(3).Value = dc.IsGlobalCatalog
+            row.Cells(4).Value = dc.IsReadOnlyDC
+            row.Cells(5).Value = dc.OSVersion
             ' Validating reads the NetBIOS domain back from this tag.
-            _row.Tag = _DC
+            row.Tag = dc
         Next
         MyBase.OnPageActivated()
     End Sub
 
     Private Sub pageTargetOnPremCacheLDAPAccount_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
-        Dim _AddedCredentials As Integer = 0
-        Dim _CredentialsSet As clsCredentials = clsCredentials.Load()
-        Dim _TargetLogonUser = PageData("TargetLDAPUserName")
-        Dim _TargetLogonUserPassword = PageData("TargetLDAPUserPassword")
+        Dim addedCount As Integer = 0
+        Dim credentials As clsCredentials = clsCredentials.Load()
+        Dim userName = PageData("TargetLDAPUserName")
+        Dim userPassword = PageData("TargetLDAPUserPassword")
 
-        For Each _row As DataGridViewRow In gridDCs.Rows
+        For Each row As DataGridViewRow In gridDCs.Rows
             ' EditedFormattedValue also counts a tick still being edited and not yet committed.
-            If _row.Cells(0).EditedFormattedValue Then
-                _AddedCredentials += 1
-                _CredentialsSet.AddCredential(CStr(DirectCast(_row.Tag, DomainControllerInfo).NetBiosDomain & "\" & _TargetLogonUser), CStr(_TargetLogonUserPassword), _row.Cells(1).Value.ToString())
+            If row.Cells(0).EditedFormattedValue Then
+                addedCount += 1
+                credentials.AddCredential(CStr(DirectCast(row.Tag, DomainControllerInfo).NetBiosDomain & "\" & userName), CStr(userPassword), row.Cells(1).Value.ToString())
             End If
         Next
 
         ' With nothing ticked the page stays open and nothing is saved.
-        If _AddedCredentials = 0 Then
+        If addedCount = 0 Then
             'the error
             e.Cancel = True
             Me.ValidatorError.SetError(gridDCs, "At least one DC must be selected by " + vbCrLf +
@@ -45,7 +45,7 @@ Public Class pageTargetOnPremCacheLDAPAccount
             "of the list to the left.")
         Else
             'Save changes to an encrypted file.
-            _CredentialsSet.Save()
+            credentials.Save()
         End If
     End Sub
 End Class
