@@ -2,7 +2,6 @@
 ''' Header, welcome text and next page (pageSetupType) are all set in InitializeComponent.
 ''' </summary>
 Public Class pageWelcome
-    Dim _nextPage As ctlPageTemplate
 
 
 End Class
