@@ -14,13 +14,13 @@ Public Class LogEntry
         End Set
     End Property
 
-    Private _LogEntry As String
+    Private _logText As String
     Public Property LogText As String
         Get
-            Return _LogEntry
+            Return _logText
         End Get
         Set(value As String)
-            _LogEntry = value
+            _logText = value
         End Set
     End Property
     ''' <summary>
