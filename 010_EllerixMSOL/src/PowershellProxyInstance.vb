@@ -408,7 +408,7 @@ CleanUp:
         ' re-added with its disabled plans kept disabled, except that SKU's Exchange mailbox plan,
         ' which is left enabled. With none, the requested SKU is added. With more than one, it
         ' throws.
-        Dim TestScript = $"
+        Dim script = $"
 $user = get-MgUser -userID '{UPN.EscapePSSingleQuotes()}'
 if($user){{ update-MgUser -UserID $user.UserPrincipalName -UsageLocation '{UsageLocation.EscapePSSingleQuotes()}' }}
 $EmsSku = Get-MgSubscribedSku -All | Where{{$_.SkuPartNumber -eq '{License.EscapePSSingleQuotes()}'}}
@@ -447,7 +447,7 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
 }}
 "
 
-        CheckReturnForErrors(_proxy.CallMSOLPowershellScript(_msolSessionID, TestScript, False), TestScript)
+        CheckReturnForErrors(_proxy.CallMSOLPowershellScript(_msolSessionID, script, False), script)
     End Sub
 
     ''' <summary>
@@ -461,9 +461,9 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
         End If
         ' The display name is matched by prefix. ConsistencyLevel eventual and a count variable
         ' are the Graph options for advanced directory queries.
-        Dim TestScript = $" get-mguser -filter 'startswith(displayname, ''{SearchString.Replace("'", "''").EscapePSSingleQuotes()}'')' -ConsistencyLevel eventual -CountVariable $count -property {mgUserProps}"
-        Dim ret = _proxy.CallMSOLPowershellScript(_msolSessionID, TestScript, mgUserProps.Split(","c))
-        CheckReturnForErrors(ret, TestScript)
+        Dim script = $" get-mguser -filter 'startswith(displayname, ''{SearchString.Replace("'", "''").EscapePSSingleQuotes()}'')' -ConsistencyLevel eventual -CountVariable $count -property {mgUserProps}"
+        Dim ret = _proxy.CallMSOLPowershellScript(_msolSessionID, script, mgUserProps.Split(","c))
+        CheckReturnForErrors(ret, script)
         ' A single result may come back either as one complex object or as a one-item collection;
         ' both are handled.
         If ret.ValueCount = 1 Then
@@ -563,8 +563,8 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
         ' The password is turned into a SecureString inside the Exchange session. The returned
         ' object is then passed as the Password argument, since new-MailUser takes a SecureString
         ' rather than text.
-        Dim sStr = _proxy.CallExchangePowershellScript(_exchSessionID, $"ConvertTo-SecureString '{If(MailUserPassword, String.Empty).Replace("'", "''").Replace("‘", "‘‘").Replace("’", "’’")}' -AsPlainText -Force", True)
-        CheckReturnForErrors(sStr, "ConvertTo-SecureString")
+        Dim securePassword = _proxy.CallExchangePowershellScript(_exchSessionID, $"ConvertTo-SecureString '{If(MailUserPassword, String.Empty).Replace("'", "''").Replace("‘", "‘‘").Replace("’", "’’")}' -AsPlainText -Force", True)
+        CheckReturnForErrors(securePassword, "ConvertTo-SecureString")
         Dim cmdlet As New Proxies.Powershell.CmdLet("new-MailUser")
         ' Caller parameters with a Nothing value are dropped. The named arguments below are
         ' applied after them.
@@ -581,7 +581,7 @@ if (!(get-mguserlicensedetail -userId $user.UserPrincipalName)){{
         cmdlet.Argument("Alias") = UserAlias
         cmdlet.Argument("ExternalEmailAddress") = ExternalEmailAddress
         cmdlet.Argument("RemotePowershellEnabled") = RemotePowerShellEnabled
-        cmdlet.Argument("Password") = sStr.Value.Value
+        cmdlet.Argument("Password") = securePassword.Value.Value
 
         Dim script = cmdlet.ToScript
 
