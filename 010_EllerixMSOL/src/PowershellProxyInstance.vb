@@ -70,7 +70,6 @@ Partial Public Class PowershellProxyInstance
     ''' return. Both uses read this one field, so add or remove names here only.
     ''' </summary>
     Dim mgUserProps As String = "displayName,proxyAddresses,otherMails,accountEnabled,userPrincipalName,id,country,city,department,surname,onPremisesImmutableId,businessphone,mobilephone,passwordpolicies,preferredlanguage,postalcode,streetAddress,state,usageLocation,jobTitle,createdDateTime,givenName,assignedLicenses,OnPremisesLastSyncDateTime,onPremisesSyncEnabled,LastPasswordChangeDateTime,officeLocation,DeletedDateTime"
-    Dim graphProps As String = "assignedLicenses,assignedPlans,displayName,proxyAddresses,otherMails,accountEnabled,userPrincipalName,id,counter,city,department,givenname,surname,onPremisesImmutableId,office,phone,businessphone,mobilephone,passwordpolicies,preferredlanguage,postalcode,streetAddress,state,usageLocation,jobTitle,createdDateTime"
 
     ''' <summary>
     ''' Creating the instance connects to the local proxy at once and throws unless the proxy
