@@ -344,11 +344,11 @@ Partial Public Class PowershellProxyInstance
         ' The tick count makes the variable name unique per call, so repeated calls on the same
         ' session do not share a list.
         Dim collName = $"newMembers_{DateTime.Now.Ticks}"
-        Dim ret = _proxy.SetVariable(_exchSessionID, collName, Members)
+        _proxy.SetVariable(_exchSessionID, collName, Members)
         ' Members are piped one at a time, so a single bad member fails only its own add. A null
         ' ObjectId becomes an empty identity.
         Dim script = "$" & collName & " | foreach {add-DistributionGroupMember -BypassSecurityGroupManagerCheck -Identity '" & If(ObjectId, String.Empty).EscapePSSingleQuotes() & "' -Member $_}"
-        ret = _proxy.CallExchangePowershellScript(_exchSessionID, script, True)
+        Dim ret = _proxy.CallExchangePowershellScript(_exchSessionID, script, True)
         ' "AlreadyExists" failures are ignored, so appending a member who is already in the group
         ' is not an error. The text is matched in either the PowerShell reason or the message.
         If ret.Code <> HttpStatusCode.OK Then
@@ -383,7 +383,7 @@ Partial Public Class PowershellProxyInstance
             End If
         End If
 CleanUp:
-        ret = _proxy.RemoveVariable(_exchSessionID, collName)
+        _proxy.RemoveVariable(_exchSessionID, collName)
     End Sub
     Public Sub CloseDownProxy() Implements ImsOnLineProxy.CloseDownProxy
         _proxy.DisconnectFromProxy()
