@@ -200,29 +200,29 @@ Public MustInherit Class Properties
             Return _rk.GetValue(name, Nothing)
         Else
             'get casted value
-            Dim vk As Object = _rk.GetValue(regName, Nothing)
-            If vk Is Nothing Then Return Nothing
+            Dim storedValue As Object = _rk.GetValue(regName, Nothing)
+            If storedValue Is Nothing Then Return Nothing
 
             ' Everything after the first colon is the type name written by SetValue.
-            Dim vt$ = regName.Substring(regName.IndexOf(":") + 1)
-            Select Case vt
-                Case GetType(Boolean).FullName : Return CBool(vk)
-                Case GetType(UInt16).FullName : Return CUShort(vk)
-                Case GetType(Byte).FullName : Return CByte(vk)
-                Case GetType(Integer).FullName : Return CInt(vk)
-                Case GetType(SByte).FullName : Return CSByte(vk)
-                Case GetType(UInteger).FullName : Return CUInt(vk)
-                Case GetType(Long).FullName : Return CLng(vk)
-                Case GetType(ULong).FullName : Return BitConverter.ToUInt64(DirectCast(vk, Byte()), 0)
-                Case GetType(DateTime).FullName : Return DateTime.Parse(CStr(vk))
-                Case GetType(Single).FullName : Return BitConverter.ToSingle(DirectCast(vk, Byte()), 0)
-                Case GetType(Double).FullName : Return BitConverter.ToDouble(DirectCast(vk, Byte()), 0)
-                Case GetType(Decimal).FullName : Return CType(DirectCast(vk, Byte()), DecimalConverter).DecimalValue
-                Case GetType(Guid).FullName : Return New Guid(CStr(vk))
-                Case GetType(TimeSpan).FullName : Return TimeSpan.Parse(CStr(vk))
+            Dim valueTypeName$ = regName.Substring(regName.IndexOf(":") + 1)
+            Select Case valueTypeName
+                Case GetType(Boolean).FullName : Return CBool(storedValue)
+                Case GetType(UInt16).FullName : Return CUShort(storedValue)
+                Case GetType(Byte).FullName : Return CByte(storedValue)
+                Case GetType(Integer).FullName : Return CInt(storedValue)
+                Case GetType(SByte).FullName : Return CSByte(storedValue)
+                Case GetType(UInteger).FullName : Return CUInt(storedValue)
+                Case GetType(Long).FullName : Return CLng(storedValue)
+                Case GetType(ULong).FullName : Return BitConverter.ToUInt64(DirectCast(storedValue, Byte()), 0)
+                Case GetType(DateTime).FullName : Return DateTime.Parse(CStr(storedValue))
+                Case GetType(Single).FullName : Return BitConverter.ToSingle(DirectCast(storedValue, Byte()), 0)
+                Case GetType(Double).FullName : Return BitConverter.ToDouble(DirectCast(storedValue, Byte()), 0)
+                Case GetType(Decimal).FullName : Return CType(DirectCast(storedValue, Byte()), DecimalConverter).DecimalValue
+                Case GetType(Guid).FullName : Return New Guid(CStr(storedValue))
+                Case GetType(TimeSpan).FullName : Return TimeSpan.Parse(CStr(storedValue))
                 Case GetType(UInt16()).FullName
                     Dim returnValue As New Generic.List(Of UInt16)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As UInt16
                         ' Entries that fail to parse are dropped silently, so the returned array
                         ' can be shorter than the stored list.
@@ -231,66 +231,66 @@ Public MustInherit Class Properties
                     Return returnValue.ToArray
                 Case GetType(UInt32()).FullName
                     Dim returnValue As New Generic.List(Of UInt32)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As UInt32
                         If UInt32.TryParse(s, v) Then returnValue.Add(v)
                     Next
                     Return returnValue.ToArray
                 Case GetType(UInt64()).FullName
                     Dim returnValue As New Generic.List(Of UInt64)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As UInt64
                         If UInt64.TryParse(s, v) Then returnValue.Add(v)
                     Next
                     Return returnValue.ToArray
                 Case GetType(Int16()).FullName
                     Dim returnValue As New Generic.List(Of Int16)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As Int16
                         If Int16.TryParse(s, v) Then returnValue.Add(v)
                     Next
                     Return returnValue.ToArray
                 Case GetType(Int32()).FullName
                     Dim returnValue As New Generic.List(Of Int32)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As Int32
                         If Int32.TryParse(s, v) Then returnValue.Add(v)
                     Next
                     Return returnValue.ToArray
                 Case GetType(Int64()).FullName
                     Dim returnValue As New Generic.List(Of Int64)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As Int64
                         If Int64.TryParse(s, v) Then returnValue.Add(v)
                     Next
                     Return returnValue.ToArray
                 Case GetType(IPAddress()).FullName
                     Dim returnValue As New Generic.List(Of IPAddress)
-                    For Each s In CType(vk, String())
+                    For Each s In CType(storedValue, String())
                         Dim v As IPAddress
                         If IPAddress.TryParse(s, v) Then returnValue.Add(v)
                     Next
                     Return returnValue.ToArray
                 Case Else
                     'First try a CustomSettings typeConverter
-                    Dim valueType As Type = Type.GetType(vt)
+                    Dim valueType As Type = Type.GetType(valueTypeName)
                     If valueType Is Nothing Then
                         For Each a In AppDomain.CurrentDomain.GetAssemblies
-                            valueType = a.GetType(vt)
+                            valueType = a.GetType(valueTypeName)
                             If valueType IsNot Nothing Then
                                 If TypeConverters.ContainsKey(valueType) Then
                                     'Call the settings's Typeconverter's ConvertFrom/ConvertTo routine
-                                    Return TypeConverters.Item(valueType).ConvertFrom(vk)
+                                    Return TypeConverters.Item(valueType).ConvertFrom(storedValue)
                                 End If
                             End If
                         Next
                     End If
                     If valueType IsNot Nothing AndAlso TypeConverters.ContainsKey(valueType) Then
                         'Call the settings's Typeconverter's ConvertFrom/ConvertTo routine
-                        Return TypeConverters.Item(valueType).ConvertFrom(vk)
+                        Return TypeConverters.Item(valueType).ConvertFrom(storedValue)
                     Else
                         'Otherwise restore it from its serialized form
-                        Return FZ.Thaw(vk)
+                        Return FZ.Thaw(storedValue)
                     End If
             End Select
         End If
