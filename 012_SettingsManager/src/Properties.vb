@@ -408,8 +408,8 @@ Public MustInherit Class Properties
         ' 0, so 0 means there is no serial.
         If settings.Length < 12 Then Return Nothing
         Using br As New BinaryReader(New MemoryStream(settings))
-            Dim c$ = br.ReadString
-            If c <> "USN" Then Return Nothing
+            Dim header$ = br.ReadString
+            If header <> "USN" Then Return Nothing
             Return br.ReadInt64
         End Using
     End Function
@@ -507,9 +507,9 @@ Public MustInherit Class Properties
     End Sub
 
     Public Function SaveSettings(Optional IncludeChildSettings As Boolean = True, Optional SettingsToIgnore() As String = Nothing) As Byte()
-        Using tmp As New BinaryWriter(New MemoryStream)
-            SaveKey(_rk, "", tmp, IncludeChildSettings, SettingsToIgnore)
-            Return DirectCast(tmp.BaseStream, MemoryStream).ToArray
+        Using writer As New BinaryWriter(New MemoryStream)
+            SaveKey(_rk, "", writer, IncludeChildSettings, SettingsToIgnore)
+            Return DirectCast(writer.BaseStream, MemoryStream).ToArray
         End Using
     End Function
     Private Sub SaveKey(RK As RegistryKey, path As String, toStream As BinaryWriter, recurse As Boolean, settingsToIgnore() As String)
