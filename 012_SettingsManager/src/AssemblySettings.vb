@@ -51,8 +51,7 @@ Public Class UserAssemblyProductSettings : Inherits Properties
         Loop
         ' Takes frame i, the first one outside this library.
         Dim frm = stacktrace.GetFrame(i)
-        Dim assm = frm.GetMethod.DeclaringType.Assembly
-        Return assm
+        Return frm.GetMethod.DeclaringType.Assembly
     End Function
 
     Public Sub New(parentSettings As Properties)
@@ -171,8 +170,7 @@ Public Class AssemblyProductSettings : Inherits Properties
             i += 1
         Loop
         Dim frm = stacktrace.GetFrame(i)
-        Dim assm = frm.GetMethod.DeclaringType.Assembly
-        Return assm
+        Return frm.GetMethod.DeclaringType.Assembly
     End Function
 
     Public Sub New(parentSettings As Properties)
@@ -292,8 +290,7 @@ Public Class UserAssemblySettings : Inherits Properties
             i += 1
         Loop
         Dim frm = stacktrace.GetFrame(i)
-        Dim assm = frm.GetMethod.DeclaringType.Assembly
-        Return assm
+        Return frm.GetMethod.DeclaringType.Assembly
     End Function
 
     Public Sub New(parentSettings As Properties)
@@ -411,8 +408,7 @@ Public Class AssemblySettings : Inherits Properties
             i += 1
         Loop
         Dim frm = stacktrace.GetFrame(i)
-        Dim assm = frm.GetMethod.DeclaringType.Assembly
-        Return assm
+        Return frm.GetMethod.DeclaringType.Assembly
     End Function
 
     Public Sub New(parentSettings As Properties)
