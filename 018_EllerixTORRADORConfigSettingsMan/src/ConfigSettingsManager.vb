@@ -401,17 +401,17 @@ Public Class ConfigSettingsManager
         ElseIf extendee Is _rootControl Then
             Return True
         Else
-            Dim oP As Object = Nothing
+            Dim ancestor As Object = Nothing
             Try
-                oP = extendee.parent
+                ancestor = extendee.parent
             Catch ex As Exception
 
             End Try
-            While oP IsNot Nothing
-                If _rootControl Is oP Then
+            While ancestor IsNot Nothing
+                If _rootControl Is ancestor Then
                     Return True
                 End If
-                oP = oP.parent
+                ancestor = ancestor.parent
             End While
         End If
     End Function
@@ -636,19 +636,19 @@ Public Class ConfigSettingsManager
 
     Public Function SaveConfig() As MemoryStream
         Try
-            Dim O As New ArrayList()
+            Dim settingValues As New ArrayList()
 
             For Each C In _controls.Keys
                 Dim Properties() As String = _controls.Item(C).PropertyNames
                 For Each propName As String In Properties
                     Dim varValue As Object = GetValue(C, propName)
                     If Not varValue Is Nothing Then
-                        O.Add(New SettingValue(varValue, C.name, propName, _controls.Item(C).ControlGroup, _controls.Item(C).Key))
+                        settingValues.Add(New SettingValue(varValue, C.name, propName, _controls.Item(C).ControlGroup, _controls.Item(C).Key))
                     End If
                 Next propName
             Next C
 
-            Return SerializeIt(O, _otherValues, _additionalConfigs)
+            Return SerializeIt(settingValues, _otherValues, _additionalConfigs)
         Catch e As Exception
             Return Nothing
         End Try
@@ -742,12 +742,12 @@ Public Class ConfigSettingsManager
     End Sub
 
     Public Sub RestoreValues()
-        Dim O As ArrayList = _configFileInfo.Item("")
+        Dim settingValues As ArrayList = _configFileInfo.Item("")
         For Each C In _controls.Keys
             If Not _controls.Item(C).DoNotRestoreValue Then
                 Dim Properties() As String = _controls.Item(C).PropertyNames
                 For Each propName As String In Properties
-                    For Each Setting As SettingValue In O
+                    For Each Setting As SettingValue In settingValues
                         If String.Compare(Setting.ControlName, C.name, True) = 0 AndAlso String.Compare(Setting.PropertyName, propName, True) = 0 Then
                             Dim blnCancel As Boolean = False
                             If _controls.Item(C).NotifyBeforeRestore Then
@@ -809,8 +809,8 @@ Public Class ConfigSettingsManager
         End Try
     End Function
 
-    Private Function SerializeIt(ByVal O As Object, ByVal OtherValues As Object, ByVal AdditinalConfigs As ConfigStreamCollection) As Stream
-        _configFileInfo = New ConfigFile(_configFile, O, OtherValues, AdditinalConfigs)
+    Private Function SerializeIt(ByVal values As Object, ByVal OtherValues As Object, ByVal additionalConfigs As ConfigStreamCollection) As Stream
+        _configFileInfo = New ConfigFile(_configFile, values, OtherValues, additionalConfigs)
         _configFileInfo.CompanyName = _companyName
         _configFileInfo.ProductName = _productName
         _configFileInfo.ProductVersion = _productVersion
