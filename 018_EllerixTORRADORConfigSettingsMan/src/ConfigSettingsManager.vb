@@ -345,48 +345,48 @@ Public Class ConfigSettingsManager
         'New nested class to strongly type for ItemClass object in Current
         Public Class SettingItemsEnumerator
             Implements IDictionaryEnumerator
-            Private iDiBaseEnumerator As IDictionaryEnumerator
+            Private _baseEnumerator As IDictionaryEnumerator
 
             Public Sub New(ByVal setMappings As SettingItems)
                 MyBase.New()
-                iDiBaseEnumerator = CType(setMappings, IDictionary).GetEnumerator()
+                _baseEnumerator = CType(setMappings, IDictionary).GetEnumerator()
             End Sub
             Public ReadOnly Property Key() As Object Implements IDictionaryEnumerator.Key
                 Get
-                    Return iDiBaseEnumerator.Key
+                    Return _baseEnumerator.Key
                 End Get
             End Property
             Public ReadOnly Property Value() As Object Implements IDictionaryEnumerator.Value
                 Get
-                    Return iDiBaseEnumerator.Value
+                    Return _baseEnumerator.Value
                 End Get
             End Property
             Public ReadOnly Property Entry() As DictionaryEntry Implements IDictionaryEnumerator.Entry
                 Get
-                    Return iDiBaseEnumerator.Entry
+                    Return _baseEnumerator.Entry
                 End Get
             End Property
             Public ReadOnly Property Current() As Setting
                 Get
-                    Return CType(iDiBaseEnumerator.Value, Setting)
+                    Return CType(_baseEnumerator.Value, Setting)
                 End Get
             End Property
             Private ReadOnly Property IEnumerator_Current() As Object Implements IEnumerator.Current
                 Get
-                    Return iDiBaseEnumerator.Current
+                    Return _baseEnumerator.Current
                 End Get
             End Property
             Public Function MoveNext() As Boolean
-                Return iDiBaseEnumerator.MoveNext()
+                Return _baseEnumerator.MoveNext()
             End Function
             Public Function IEnumerator_MoveNext() As Boolean Implements IEnumerator.MoveNext
-                Return iDiBaseEnumerator.MoveNext()
+                Return _baseEnumerator.MoveNext()
             End Function
             Public Sub Reset()
-                iDiBaseEnumerator.Reset()
+                _baseEnumerator.Reset()
             End Sub
             Public Sub IEnumerator_Reset() Implements IEnumerator.Reset
-                iDiBaseEnumerator.Reset()
+                _baseEnumerator.Reset()
             End Sub
 
         End Class 'Items ItemCollectionEnumerator Class
