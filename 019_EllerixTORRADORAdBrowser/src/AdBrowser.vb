@@ -367,16 +367,16 @@ Public Class AdBrowser
 
         Dim items As IDictionaryEnumerator = adh.Children.GetEnumerator
         Dim newNode As Infragistics.Win.UltraWinTree.UltraTreeNode
-        Dim IO As ADHelper.iObject
+        Dim adObject As ADHelper.iObject
         Dim ArrayOfNodes As ArrayList = New ArrayList
         While items.MoveNext
             newNode = New Infragistics.Win.UltraWinTree.UltraTreeNode(CStr(items.Key))
-            IO = CType(items.Value, ADHelper.iObject)
+            adObject = CType(items.Value, ADHelper.iObject)
             ' Entries named SYSTEM are dropped in any letter case and whatever their class.
-            If Not IO.ObjectName.ToUpper().Equals("SYSTEM") Then
-                newNode.Text = IO.ObjectName
+            If Not adObject.ObjectName.ToUpper().Equals("SYSTEM") Then
+                newNode.Text = adObject.ObjectName
                 newNode.Tag = items.Value
-                Select Case IO.ObjectClass
+                Select Case adObject.ObjectClass
                     Case Is = "builtinDomain"
                         newNode.LeftImages.Add(Images("CONT"))
                         ' Container classes get a placeholder child so the expand indicator shows
@@ -560,40 +560,40 @@ Public Class AdBrowser
         End Try
     End Sub
 
-    Private Sub FillSelection(ByVal IO As ADHelper.iObject)
+    Private Sub FillSelection(ByVal adObject As ADHelper.iObject)
 
         Dim selected As System.DirectoryServices.DirectoryEntry = Nothing
 
-        If IO.ObjectClass = "user" Then
+        If adObject.ObjectClass = "user" Then
 
 
 
 
-            selected = Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper.GetAdObject(IO.ObjectPath, _Authpackage.Domain, _Authpackage.UserName, _Authpackage.Password, False, False, Nothing)
+            selected = Ellerix.TORRADORCommon.EllerixADHelperClass.EllerixADHelper.GetAdObject(adObject.ObjectPath, _Authpackage.Domain, _Authpackage.UserName, _Authpackage.Password, False, False, Nothing)
             ' Leaves HasFilled False, so DoFill excludes this user.
             If selected Is Nothing Then Exit Sub
-            IO.FirstName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "givenName", vbCr)
-            IO.LastName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "sn", vbCr)
-            IO.Office = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "physicalDeliveryOfficeName", vbCr)
-            IO.Description = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "description", vbCr)
-            IO.WebPage = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "wWWHomePage", vbCr)
+            adObject.FirstName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "givenName", vbCr)
+            adObject.LastName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "sn", vbCr)
+            adObject.Office = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "physicalDeliveryOfficeName", vbCr)
+            adObject.Description = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "description", vbCr)
+            adObject.WebPage = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "wWWHomePage", vbCr)
 
-            IO.Street = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "streetAddress", vbCr)
-            IO.POBox = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "postOfficeBox", vbCr)
-            IO.City = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "l", vbCr)
-            IO.State = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "st", vbCr)
-            IO.ZipCode = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "postalCode", vbCr)
-            IO.Country = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "co", vbCr)
+            adObject.Street = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "streetAddress", vbCr)
+            adObject.POBox = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "postOfficeBox", vbCr)
+            adObject.City = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "l", vbCr)
+            adObject.State = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "st", vbCr)
+            adObject.ZipCode = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "postalCode", vbCr)
+            adObject.Country = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "co", vbCr)
 
             ' A missing value converts to 0.
-            IO.UserAccountControl = CType(Ellerix.TORRADORCommon.EllerixADHelperClass.GetProp(selected, "userAccountControl", False), Integer)
+            adObject.UserAccountControl = CType(Ellerix.TORRADORCommon.EllerixADHelperClass.GetProp(selected, "userAccountControl", False), Integer)
 
-            IO.DN = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "distinguishedName", vbCr)
-            IO.Department = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "department", vbCr)
+            adObject.DN = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "distinguishedName", vbCr)
+            adObject.Department = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "department", vbCr)
 
-            IO.SamAccountName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "sAMAccountName", vbCr)
-            IO.SourceMailboxDN = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "homeMDB", vbCr)
-            IO.LegacyExchangeDN = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "legacyExchangeDN", vbCr)
+            adObject.SamAccountName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "sAMAccountName", vbCr)
+            adObject.SourceMailboxDN = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "homeMDB", vbCr)
+            adObject.LegacyExchangeDN = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "legacyExchangeDN", vbCr)
             Dim tempstring As String
             Dim strarray() As String
 
@@ -607,11 +607,11 @@ Public Class AdBrowser
                 For Each memb In strarray
                     Try
                         If Not memb = String.Empty Then
-                            IO.EmailAddresses.Add(memb)
+                            adObject.EmailAddresses.Add(memb)
                             ' The ordinal comparison matches only the uppercase SMTP prefix, which
                             ' marks the primary address. Lowercase smtp entries stay secondary. If
                             ' several match, the last one wins.
-                            If memb.StartsWith("SMTP", System.StringComparison.Ordinal) Then IO.PrimarySMTP = memb
+                            If memb.StartsWith("SMTP", System.StringComparison.Ordinal) Then adObject.PrimarySMTP = memb
                         End If
                     Catch ex As Exception
 
@@ -620,36 +620,36 @@ Public Class AdBrowser
             End If
         End If
 
-        IO.HasDelegates = False
+        adObject.HasDelegates = False
 
         Dim oDelegateObject As Object = Ellerix.TORRADORCommon.EllerixADHelperClass.GetProp(selected, "publicDelegates", False)
         If Not oDelegateObject Is Nothing Then
 
             Try
-                IO.HasDelegates = True
-                If IO.Delegates Is Nothing Then
-                    IO.Delegates = New ArrayList()
+                adObject.HasDelegates = True
+                If adObject.Delegates Is Nothing Then
+                    adObject.Delegates = New ArrayList()
                 End If
 
                 ' A single delegate comes back as a String and several come back as an array, so
                 ' both shapes are handled.
                 If TypeOf oDelegateObject Is String Then
-                    IO.Delegates.Add(oDelegateObject)
+                    adObject.Delegates.Add(oDelegateObject)
                 ElseIf TypeOf oDelegateObject Is System.Array Then
                     For Each s As String In CType(oDelegateObject, IEnumerable)
 
-                        IO.Delegates.Add(s)
+                        adObject.Delegates.Add(s)
                     Next
                 End If
             Catch ex As Exception
 
             End Try
         End If
-        IO.Manager = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "manager", vbCr)
-        IO.HomeServer = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "msExchHomeServerName", vbCr)
+        adObject.Manager = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "manager", vbCr)
+        adObject.HomeServer = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(selected, "msExchHomeServerName", vbCr)
 
         ' Set even when some reads returned nothing, so this object is not read again.
-        IO.HasFilled = True
+        adObject.HasFilled = True
         If Not selected Is Nothing Then
             Try : selected.Close() : Catch ex As Exception : End Try
         End If
