@@ -70,7 +70,7 @@ Public Class AdBrowser
 
 
         Dim rootDSE As DirectoryEntry
-        Dim _DomainName As String = String.Empty
+        Dim domainName As String = String.Empty
 
 
         Try
@@ -95,13 +95,13 @@ Public Class AdBrowser
             End If
 
 
-            _DomainName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(rootDSE, "defaultNamingContext", vbCr)
+            domainName = Ellerix.TORRADORCommon.EllerixADHelperClass.GetStringProp(rootDSE, "defaultNamingContext", vbCr)
             rootDSE.Close()
 
         Catch e As Exception
 
         End Try
-        Return _DomainName
+        Return domainName
 
     End Function
 
@@ -149,25 +149,25 @@ Public Class AdBrowser
 
         SetupControl(Authpackage, AllowedObjects)
 
-        Dim RootAttrs As New Infragistics.Win.UltraWinTree.UltraTreeNode("ROOT", "Root")
+        Dim rootNode As New Infragistics.Win.UltraWinTree.UltraTreeNode("ROOT", "Root")
         If Not Authpackage Is Nothing Then
-            RootAttrs.Tag = "LDAP://" & Authpackage.ServerName
+            rootNode.Tag = "LDAP://" & Authpackage.ServerName
         Else
-            RootAttrs.Tag = String.Empty
+            rootNode.Tag = String.Empty
         End If
-        RootAttrs.LeftImages.Add(Images("DOMAIN"))
+        rootNode.LeftImages.Add(Images("DOMAIN"))
 
         ' The server name is passed with the LDAP prefix, so GetDomainName only appends the port
         ' and RootDse.
-        Dim _domainnameString As Object = If(Authpackage Is Nothing, String.Empty, GetDomainName("LDAP://" & Authpackage.ServerName, Authpackage))
+        Dim domainName As Object = If(Authpackage Is Nothing, String.Empty, GetDomainName("LDAP://" & Authpackage.ServerName, Authpackage))
 
-        If _domainnameString <> "" Then RootAttrs.Text = CStr(_domainnameString)
-        treeview2.Nodes.Add(RootAttrs)
+        If domainName <> "" Then rootNode.Text = CStr(domainName)
+        treeview2.Nodes.Add(rootNode)
         ' The root is still empty at this point, so the child-count test in AfterExpand cannot
         ' trigger a second load.
         treeview2.Nodes.Item(0).Expanded = True
         Try
-            AddTreeNodes(RootAttrs, alAllowedObjectClasses, Authpackage, False, alExceptions, AllowedObjects)
+            AddTreeNodes(rootNode, alAllowedObjectClasses, Authpackage, False, alExceptions, AllowedObjects)
         Catch ex As Exception
             ' Wraps the inner exception's text when there is one. The root node is already in the
             ' tree, with no children.
@@ -180,7 +180,7 @@ Public Class AdBrowser
             treeview2.Override.SelectionType = Infragistics.Win.UltraWinTree.SelectType.Extended
         End If
 
-        DoDummyNode(RootAttrs)
+        DoDummyNode(rootNode)
 
     End Sub
 
@@ -197,20 +197,20 @@ Public Class AdBrowser
 
         SetupControl(Authpackage, AllowedObjects)
 
-        Dim RootAttrs As New Infragistics.Win.UltraWinTree.UltraTreeNode("ROOT", "Root")
-        Dim _DomainNameAsString As Object
+        Dim rootNode As New Infragistics.Win.UltraWinTree.UltraTreeNode("ROOT", "Root")
+        Dim domainName As Object
 
         If IsDirectoryEntryValid(StartingPath, Authpackage) Then
             ' The root key stays "ROOT", so AddTreeNodes reads the starting path from Tag rather
             ' than Key.
-            RootAttrs.Tag = StartingPath
+            rootNode.Tag = StartingPath
 
-            RootAttrs.LeftImages.Add(Images("DOMAIN"))
-            _DomainNameAsString = GetDomainName("LDAP://" & Authpackage.ServerName, Authpackage)
+            rootNode.LeftImages.Add(Images("DOMAIN"))
+            domainName = GetDomainName("LDAP://" & Authpackage.ServerName, Authpackage)
 
-            If _DomainNameAsString <> "" Then RootAttrs.Text = CStr(_DomainNameAsString)
-            treeview2.Nodes.Add(RootAttrs)
-            AddTreeNodes(RootAttrs, alAllowedObjectClasses, Authpackage, False, alExceptions, AllowedObjects)
+            If domainName <> "" Then rootNode.Text = CStr(domainName)
+            treeview2.Nodes.Add(rootNode)
+            AddTreeNodes(rootNode, alAllowedObjectClasses, Authpackage, False, alExceptions, AllowedObjects)
             ' Expanding after loading is fine. The root's children are tagged with objects, not
             ' the marker, so AfterExpand does not reload them.
             treeview2.Nodes.Item(0).Expanded = True
@@ -220,7 +220,7 @@ Public Class AdBrowser
                 treeview2.Override.SelectionType = Infragistics.Win.UltraWinTree.SelectType.Extended
             End If
 
-            DoDummyNode(RootAttrs)
+            DoDummyNode(rootNode)
 
         Else
             Throw New System.NotSupportedException
