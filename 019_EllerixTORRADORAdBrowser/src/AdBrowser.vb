@@ -17,7 +17,7 @@ Public Class AdBrowser
     Dim alExceptions As ArrayList
     Dim alAllowedObjectClasses As ArrayList
 
-    Private adh As ADHelper
+    Private _adHelper As ADHelper
     Public Event SelectionMade()
     Public Event completedWorkAsync()
     Public Event startingworkasycn()
@@ -351,13 +351,13 @@ Public Class AdBrowser
 
         Cursor.Current = Cursors.WaitCursor
         Me.treeview2.BeginUpdate()
-        adh = New ADHelper
+        _adHelper = New ADHelper
         Try
 
             If node.Key.StartsWith("LDAP://") Then
-                adh.GetChildEntries(node.Key, AllowedObject, AuthPackage, alexceptions, mode)
+                _adHelper.GetChildEntries(node.Key, AllowedObject, AuthPackage, alexceptions, mode)
             Else
-                adh.GetChildEntries(CType(node.Tag, String), AllowedObject, AuthPackage, alexceptions, mode)
+                _adHelper.GetChildEntries(CType(node.Tag, String), AllowedObject, AuthPackage, alexceptions, mode)
             End If
         Catch ex As Exception
             Me.treeview2.EndUpdate()
@@ -365,7 +365,7 @@ Public Class AdBrowser
             Throw New Exception("Error connecting: " & If(ex.InnerException, ex).ToString)
         End Try
 
-        Dim items As IDictionaryEnumerator = adh.Children.GetEnumerator
+        Dim items As IDictionaryEnumerator = _adHelper.Children.GetEnumerator
         Dim newNode As Infragistics.Win.UltraWinTree.UltraTreeNode
         Dim adObject As ADHelper.iObject
         Dim ArrayOfNodes As ArrayList = New ArrayList
