@@ -7,56 +7,56 @@ Public Class NetControlHost
 
 
     Public Function AddHost(HostName As String, Optional OverrideIPAddress As Boolean = False, Optional IPAddress As System.Net.IPAddress = Nothing) As NetControl
-        Dim _hidx As String = HostName
+        Dim hostKey As String = HostName
 
         If Not OverrideIPAddress Then
             If HostName.Contains(".") Then
-                _hidx = Split(HostName, ".")(0)
-                If _hidx.ToLower = "www" Then
-                    _hidx = Split(HostName, ".")(1)
+                hostKey = Split(HostName, ".")(0)
+                If hostKey.ToLower = "www" Then
+                    hostKey = Split(HostName, ".")(1)
                 End If
 
             End If
         End If
 
-        If Not _hosts.ContainsKey(_hidx.ToLower) Then
-            Dim _newhost As New NetControl
+        If Not _hosts.ContainsKey(hostKey.ToLower) Then
+            Dim newHost As New NetControl
             If OverrideIPAddress Then
-                _newhost.UseThisIP = IPAddress
+                newHost.UseThisIP = IPAddress
             End If
 
-            _newhost.Hostname = HostName
-            MainPanel.Controls.Add(_newhost)
-            _newhost.Dock = DockStyle.Top
+            newHost.Hostname = HostName
+            MainPanel.Controls.Add(newHost)
+            newHost.Dock = DockStyle.Top
             ' Docking follows z-order, so this sets where the new monitor sits in the stack.
-            _newhost.SendToBack()
-            _newhost.startICMP()
+            newHost.SendToBack()
+            newHost.startICMP()
 
-            AddHandler _newhost.CollapsedChanged, AddressOf Handle_CollapsedChanged
+            AddHandler newHost.CollapsedChanged, AddressOf Handle_CollapsedChanged
 
-            _hosts.Add(_hidx.ToLower, _newhost)
-            AddHost = _newhost
+            _hosts.Add(hostKey.ToLower, newHost)
+            AddHost = newHost
         Else
-            AddHost = _hosts(_hidx.ToLower)
+            AddHost = _hosts(hostKey.ToLower)
         End If
     End Function
 
     Public Sub RemoveHost(HostName As String)
-        Dim _hidx As String = HostName
+        Dim hostKey As String = HostName
 
         If HostName.Contains(".") AndAlso Not _hosts.ContainsKey(HostName.ToLower) Then
-            _hidx = Split(HostName, ".")(0)
-            If _hidx.ToLower = "www" Then
-                _hidx = Split(HostName, ".")(1)
+            hostKey = Split(HostName, ".")(0)
+            If hostKey.ToLower = "www" Then
+                hostKey = Split(HostName, ".")(1)
             End If
         End If
 
-        If _hosts.ContainsKey(_hidx.ToLower) Then
-            _hosts(_hidx.ToLower).stopICMP()
-            RemoveHandler _hosts(_hidx.ToLower).CollapsedChanged, AddressOf Handle_CollapsedChanged
-            MainPanel.Controls.Remove(_hosts(_hidx.ToLower))
-            _hosts(_hidx.ToLower).Dispose()
-            _hosts.Remove(_hidx.ToLower)
+        If _hosts.ContainsKey(hostKey.ToLower) Then
+            _hosts(hostKey.ToLower).stopICMP()
+            RemoveHandler _hosts(hostKey.ToLower).CollapsedChanged, AddressOf Handle_CollapsedChanged
+            MainPanel.Controls.Remove(_hosts(hostKey.ToLower))
+            _hosts(hostKey.ToLower).Dispose()
+            _hosts.Remove(hostKey.ToLower)
 
         End If
     End Sub
@@ -88,8 +88,8 @@ Public Class NetControlHost
     End Sub
 
     Private Sub Handler_ParentFormClosing(sender As Object, e As System.ComponentModel.CancelEventArgs)
-        For Each _n In _hosts
-            _n.Value.stopICMP()
+        For Each entry In _hosts
+            entry.Value.stopICMP()
         Next
     End Sub
 
