@@ -96,16 +96,16 @@ Public Class NetControl
 		End Get
 	End Property
 
-	Private Sub DoLatencyTests(Bgw As BackgroundWorker)
-		While Bgw.CancellationPending = False
+	Private Sub DoLatencyTests(worker As BackgroundWorker)
+		While worker.CancellationPending = False
 			Try
 				Using pinger = New Ping()
 
-					Dim Ipm As PingReply
+					Dim reply As PingReply
 					If _UseThisIP IsNot Nothing Then
-						Ipm = pinger.Send(_UseThisIP)
+						reply = pinger.Send(_UseThisIP)
 					Else
-						Ipm = pinger.Send(_hostname, 2000)
+						reply = pinger.Send(_hostname, 2000)
 					End If
 
 					SyncLock _DataPoints
@@ -115,7 +115,7 @@ Public Class NetControl
 							_DataPoints.RemoveLast()
 						End If
 
-						If Ipm.Status = IPStatus.Success Then _DataPoints.Add(Date.Now.ToLocalTime.ToLongTimeString, Ipm.RoundtripTime)
+						If reply.Status = IPStatus.Success Then _DataPoints.Add(Date.Now.ToLocalTime.ToLongTimeString, reply.RoundtripTime)
 						' No average exists until 60 samples are held. After that _showAvg stays True.
 						If _DataPoints.Values.Count >= _TotalPointsToTrackForAverage Then
 							' Skip passes over the older samples, so once more than 60 are held
@@ -130,7 +130,7 @@ Public Class NetControl
 					_TotalPingTests += 1
 
 					' The reply travels as UserState and is read late-bound in ProgressChanged.
-					Bgw.ReportProgress(0, Ipm)
+					worker.ReportProgress(0, reply)
 				End Using
 			Catch ex As Exception
 
