@@ -221,8 +221,7 @@ Public Class NetControl
 		Try
 			dd = iValue / iDivide
 		Catch ex As Exception
-			Dim d As Double = 0
-			dd = d
+			dd = 0
 		End Try
 
 		Return dd
