@@ -159,8 +159,8 @@ Public Class frmEndpointEditor
         Try
             ' FileShare.None fails while the executable is running or open elsewhere; the Catch
             ' reports it.
-            Using temp As FileStream = New FileStream(txtProfileManagerExe.Text, FileMode.Open, FileAccess.ReadWrite, FileShare.None, 4096)
-                temp.Position = endpointPos
+            Using exeStream As FileStream = New FileStream(txtProfileManagerExe.Text, FileMode.Open, FileAccess.ReadWrite, FileShare.None, 4096)
+                exeStream.Position = endpointPos
                 Dim dataBlock() As Byte = Encoding.Default.GetBytes(Space(2048))
                 ' The text is padded to 1024 chars before encoding, e.g. a 30-char ASCII URL gives
                 ' 30 bytes plus 994 spaces; MaxLength 1024 keeps the Space count from going
@@ -168,8 +168,8 @@ Public Class frmEndpointEditor
                 Dim newURL() As Byte = Encoding.UTF8.GetBytes(txtURL.Text + Space(1024 - txtURL.Text.Length))
                 Array.Copy(newURL, 0, dataBlock, 0, newURL.Length)
                 ' Always writes exactly 2048 bytes, so the file length is unchanged.
-                temp.Write(dataBlock, 0, dataBlock.Length)
-                temp.Flush()
+                exeStream.Write(dataBlock, 0, dataBlock.Length)
+                exeStream.Flush()
             End Using
 
             lblURL.Text = lblURL.Text.Replace("* ", "")
