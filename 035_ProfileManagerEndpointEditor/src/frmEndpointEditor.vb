@@ -69,11 +69,9 @@ Public Class frmEndpointEditor
             ' The string index of the marker is used as a byte offset: Latin-1 maps each byte to one char.
             Dim s As String = Encoding.GetEncoding(28591).GetString(raw)
 
-            Dim tempPos As Integer = -1
-
             ' IndexOf returns -1 when the marker is absent, which the check below treats as a wrong
             ' file.
-            tempPos = s.IndexOf("//////////-//////////-//////////")
+            Dim tempPos As Integer = s.IndexOf("//////////-//////////-//////////")
             If tempPos > 0 Then
                 tempPos += "//////////-//////////-//////////".Length
             End If
