@@ -273,7 +273,7 @@ Public Class htmlLogger
             Try
                 ' The write happens inside a EllerixMutex named from the log file name without its
                 ' extension.
-                Using smtx As New EllerixMutex(Path.GetFileNameWithoutExtension(logFilePath))
+                Using logMutex As New EllerixMutex(Path.GetFileNameWithoutExtension(logFilePath))
                     ' FileShare.Read lets a browser keep reading the page while a row is written.
                     ' Another writer gets a sharing violation, which the retry below handles.
                     Using fs = New FileStream(logFilePath, FileMode.Open, FileAccess.ReadWrite, FileShare.Read)
