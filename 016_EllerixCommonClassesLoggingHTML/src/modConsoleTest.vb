@@ -143,7 +143,7 @@ function addCommas(nStr) {
         ' parseTable collects.
         Dim Code As String = "parseTable();
 fillHeader();"
-        Dim xl As New Ellerix.CommonClasses.Logging.HTML.htmlLogger("---- ==== ELLERIX MIGRATION MANAGER LOG ==== ----", "LOGTEST", "c:\logtest.html", Css, Script, Code)
+        Dim logger As New Ellerix.CommonClasses.Logging.HTML.htmlLogger("---- ==== ELLERIX MIGRATION MANAGER LOG ==== ----", "LOGTEST", "c:\logtest.html", Css, Script, Code)
         Dim logEntry As List(Of String)
         Dim IsError As Boolean
         If File.Exists("c:\logtest.txt") Then
@@ -156,9 +156,9 @@ fillHeader();"
                 If line.StartsWith("[") AndAlso logEntry.Count > 0 Then
                     ' An entry is an error if any of its lines contained "error" in any case.
                     If IsError Then
-                        xl.LogError(String.Join(vbCrLf, logEntry.ToArray))
+                        logger.LogError(String.Join(vbCrLf, logEntry.ToArray))
                     Else
-                        xl.LogInfo(String.Join(vbCrLf, logEntry.ToArray), False)
+                        logger.LogInfo(String.Join(vbCrLf, logEntry.ToArray), False)
                     End If
                     logEntry.Clear()
                     ' Clears the flag so it applies to one entry only and does not carry into the
