@@ -555,10 +555,10 @@ Partial Public Class frmProfConfig
                 'It's not an exe, but a script.
                 'Determine the handler (VERB).
 
-                Dim f As String = ofd.FileName
+                Dim scriptFile As String = ofd.FileName
 
                 'Get the verbs registered for this file type
-                Dim verbs As Dictionary(Of String, String) = GetVerbsForDocument(f)
+                Dim verbs As Dictionary(Of String, String) = GetVerbsForDocument(scriptFile)
 
                 ' Only verbs whose command line contains ".exe", compared case-insensitively,
                 ' become choices. If none qualify, the dialog opens with no radio buttons.
@@ -592,7 +592,7 @@ Partial Public Class frmProfConfig
                         Dim tmpArgs As String = match.Groups("args").Value
                         ' The script path is substituted without adding quotes. Any quoting comes
                         ' only from the verb's own command text.
-                        tmpArgs = tmpArgs.Replace("%1", f)
+                        tmpArgs = tmpArgs.Replace("%1", scriptFile)
                         tmpArgs = tmpArgs.Replace("%*", "")
                         txtPreScriptParameters.Text = tmpArgs
                         txtPreScriptParameters.Text = Regex.Replace(txtPreScriptParameters.Text, "^\s+", "")
@@ -615,7 +615,7 @@ Partial Public Class frmProfConfig
                     txtPreScript.Text = match.Groups("exe").Value
 
                     Dim tmpArgs As String = match.Groups("args").Value
-                    tmpArgs = tmpArgs.Replace("%1", f)
+                    tmpArgs = tmpArgs.Replace("%1", scriptFile)
                     tmpArgs = tmpArgs.Replace("%*", "")
                     txtPreScriptParameters.Text = tmpArgs
                     txtPreScriptParameters.Text = Regex.Replace(txtPreScriptParameters.Text, "^\s+", "")
