@@ -178,7 +178,7 @@ Partial Public Class frmProfConfig
     End If
   End Sub
 
-  Private Sub chkCheckIfOutlookRunning_Click(sender As Object, e As EventArgs) Handles chkOutlookRunningPage.Click
+  Private Sub chkOutlookRunningPage_Click(sender As Object, e As EventArgs) Handles chkOutlookRunningPage.Click
     Me.tabsMain.SelectedTab = Me.page_OutlookRunning.Tab
   End Sub
 
