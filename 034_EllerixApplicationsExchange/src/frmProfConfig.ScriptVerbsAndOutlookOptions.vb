@@ -66,9 +66,9 @@ Partial Public Class frmProfConfig
           ' This splits a registered command line into an optionally quoted program path and the
           ' rest. For example, "C:\Windows\System32\wscript.exe" "%1" %* gives exe =
           ' C:\Windows\System32\wscript.exe and args = "%1" %*.
-          Dim rxExe As Match = Regex.Match(tdlgVerb.DefaultRadioButton.ExtraText, """?(?<exe>(?:[^!/<>?*""]+\\)?[^:\\!/<>?*""]+\.[^:\\!/<>?*""]+)""?\s*(?<args>.+$)", RegexOptions.Compiled)
-          txtPostScript.Text = rxExe.Groups("exe").Value
-          Dim params As String = rxExe.Groups("args").Value
+          Dim verbMatch As Match = Regex.Match(tdlgVerb.DefaultRadioButton.ExtraText, """?(?<exe>(?:[^!/<>?*""]+\\)?[^:\\!/<>?*""]+\.[^:\\!/<>?*""]+)""?\s*(?<args>.+$)", RegexOptions.Compiled)
+          txtPostScript.Text = verbMatch.Groups("exe").Value
+          Dim params As String = verbMatch.Groups("args").Value
           ' %1 is the shell placeholder for the document, so the selected script path goes there.
           ' %* stands for any further arguments and is dropped. The example above becomes
           ' "C:\scripts\run.vbs" followed by a space.
@@ -83,9 +83,9 @@ Partial Public Class frmProfConfig
         ElseIf dictVerbs.Count = 1 Then
           ' With a single verb, no choice is offered. This pattern only matches when the program
           ' path is in double quotes.
-          Dim rxExe As Match = Regex.Match((New List(Of String)(dictVerbs.Values))(0), """(?<exe>[^!:/<>?*""].+?)""\s*(?<args>.+$)", RegexOptions.Compiled)
-          txtPostScript.Text = rxExe.Groups("exe").Value
-          Dim params As String = rxExe.Groups("args").Value
+          Dim verbMatch As Match = Regex.Match((New List(Of String)(dictVerbs.Values))(0), """(?<exe>[^!:/<>?*""].+?)""\s*(?<args>.+$)", RegexOptions.Compiled)
+          txtPostScript.Text = verbMatch.Groups("exe").Value
+          Dim params As String = verbMatch.Groups("args").Value
           params = params.Replace("%1", scriptFile)
           params = params.Replace("%*", "")
           txtPostScriptParameters.Text = params
