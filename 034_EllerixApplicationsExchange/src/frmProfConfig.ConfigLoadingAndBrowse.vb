@@ -441,8 +441,7 @@ Partial Public Class frmProfConfig
     End Sub
     Private Sub DoOL2016AutoDiscover(configText As String)
         If rxOL2016AutoDiscover.IsMatch(configText) Then
-            Dim autodiscoverValue = rxOL2016AutoDiscover.Match(configText).Groups("val").Value
-            txtOL2016Autodiscover.Text = autodiscoverValue
+            txtOL2016Autodiscover.Text = rxOL2016AutoDiscover.Match(configText).Groups("val").Value
         End If
     End Sub
 
