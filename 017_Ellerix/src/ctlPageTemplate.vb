@@ -364,9 +364,9 @@ Public Class ctlPageTemplate
         ActivityLog.Add(New LogEntry(LogType, Entry))
     End Sub
 
-    Public Shared Sub Log(Message As String, X As Exception)
+    Public Shared Sub Log(Message As String, ex As Exception)
         ' The exception text includes its stack trace, after the message and a line break.
-        Log(EventLogEntryType.Error, Message & vbNewLine & X.ToString)
+        Log(EventLogEntryType.Error, Message & vbNewLine & ex.ToString)
     End Sub
 
 #End Region
