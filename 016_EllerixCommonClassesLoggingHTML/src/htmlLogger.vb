@@ -11,7 +11,6 @@ Public Class htmlLogger
     ''' distance stays valid as the file grows.
     ''' </summary>
     Private _detailInsertPos As Integer = 1
-    Private _headerInsertPos As Integer = 1
     ''' <summary>
     ''' Used only when the constructor cannot find the marker in the file; otherwise it is replaced
     ''' with the file's own tail.
@@ -21,7 +20,6 @@ Public Class htmlLogger
                                              "runAfterLoad();" & vbCrLf &
                                             "</script></html>"
     Private logFilePath As String = ""
-    Private details As New List(Of XElement)
     Private logTitle As String = ""
     Private summary As XElement
     Private detail As XElement = New XElement("table",
