@@ -14,7 +14,7 @@ Public Class pageSourceOffice365_02_EnvironmentCredentials
         InitializeComponent()
     End Sub
 
-    Private Sub pageOffice365Environment_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
+    Private Sub pageSourceOffice365_02_EnvironmentCredentials_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
         If Me.DesignMode Then Exit Sub
         If Not credsOffice365.Account.Contains("@") Then
             ValidatorError.SetError(credsOffice365, "The account field must be in the format of 'user@domain.com'.")

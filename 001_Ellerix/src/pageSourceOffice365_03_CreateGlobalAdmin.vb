@@ -6,7 +6,7 @@ Imports Ellerix.Components
 Public Class pageSourceOffice365_03_CreateGlobalAdmin
 
     Private _validated As Boolean
-    Private Sub pageSourceCreateGlobalAdmin_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
+    Private Sub pageSourceOffice365_03_CreateGlobalAdmin_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
         If Not Me.DesignMode AndAlso Not _validated Then
             e.Cancel = True
         End If

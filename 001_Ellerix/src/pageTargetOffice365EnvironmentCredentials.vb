@@ -9,7 +9,7 @@ Public Class pageTargetOffice365EnvironmentCredentials
     ''' Validation runs on a worker thread so the page stays responsive. The result comes back only
     ''' through e.Cancel, which the worker sets.
     ''' </summary>
-    Private Sub pageOffice365Environment_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
+    Private Sub pageTargetOffice365EnvironmentCredentials_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
         If Me.DesignMode Then Exit Sub
         ' Any account without "@", including an empty one, is rejected here before any proxy call
         ' is made.

@@ -1,6 +1,6 @@
 Public Class pageTargetOffice365EnvironmentType
 
-    Private Sub pageTargetEnvironmentType_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
+    Private Sub pageTargetOffice365EnvironmentType_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
         '   Reset validation errors
         ValidatorError.SetError(optNO, Nothing)
         ValidatorError.SetError(optYES, Nothing)

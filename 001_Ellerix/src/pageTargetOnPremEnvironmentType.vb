@@ -13,7 +13,7 @@ Public Class pageTargetOnPremEnvironmentType
 
     End Sub
 
-    Private Sub pageTargetEnvironmentType_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
+    Private Sub pageTargetOnPremEnvironmentType_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
 
         ' Clear errors left by an earlier failed check.
         ValidatorError.SetError(optNO, Nothing)
