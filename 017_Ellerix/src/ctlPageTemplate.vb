@@ -573,7 +573,7 @@ Public Class ctlPageTemplate
     End Sub
 
 #Region "Sliding ProgressPanel Methods"
-    Private Sub timerSlide_Tick(sender As Object, e As EventArgs) Handles timerSlide_In.Tick
+    Private Sub timerSlideIn_Tick(sender As Object, e As EventArgs) Handles timerSlide_In.Tick
         ' Slides left 40 px per tick and clamps at 265. For example, from 650 it moves through
         ' 610, 570 … 290, then clamps to 265 and stops on the tenth tick.
         If pnlProgress.Left <= 265 Then Exit Sub
