@@ -28,13 +28,13 @@ Public Class frmLicenseChooser
     End Function
 
     Private Shared Sub GetLicenseUsage(proxy As ProxyClient, frm As frmLicenseChooser)
-        Dim licsRtrn = proxy.CallMSOLPowershellScript(frm._msolID, "Get-MgSubscribedSku", True)
+        Dim skusResult = proxy.CallMSOLPowershellScript(frm._msolID, "Get-MgSubscribedSku", True)
         ' Rows are cleared before the result is checked, so a non-OK response leaves the grid
         ' empty and drops any selection.
         frm.gridLicenses.Rows.Clear()
-        If licsRtrn.Code = HttpStatusCode.OK Then
-            If TypeOf licsRtrn.Value Is ComplexList Then
-                For Each lic As ComplexType In CType(licsRtrn.Value, ComplexList)
+        If skusResult.Code = HttpStatusCode.OK Then
+            If TypeOf skusResult.Value Is ComplexList Then
+                For Each lic As ComplexType In CType(skusResult.Value, ComplexList)
                     Dim servicePlans As ComplexEnumerable = lic.PropValue("ServicePlans")
                     ' Keeps only enabled licences with at least one successfully provisioned plan
                     ' whose name starts with "exchange" and does not contain archive, foundation
@@ -44,9 +44,9 @@ Public Class frmLicenseChooser
                         Dim name As String = lic.PropValue("SkuPartNumber")
 
                         Dim used As Integer = lic.PropValue("ConsumedUnits")
-                        Dim pu As ComplexType = lic.PropValue("PrepaidUnits")
-                        Dim total As Integer = pu.PropValue("Enabled")
-                        Dim locked As Integer = pu.PropValue("LockedOut")
+                        Dim prepaidUnits As ComplexType = lic.PropValue("PrepaidUnits")
+                        Dim total As Integer = prepaidUnits.PropValue("Enabled")
+                        Dim locked As Integer = prepaidUnits.PropValue("LockedOut")
                         Dim r As DataGridViewRow = frm.gridLicenses.Rows(frm.gridLicenses.Rows.Add())
                         r.Cells("colLicenseName").Value = name
                         ' Free seats are enabled minus consumed minus locked out. For example, 25
@@ -57,16 +57,16 @@ Public Class frmLicenseChooser
                         End If
                     End If
                 Next
-            ElseIf TypeOf licsRtrn.Value Is ComplexType Then
-                Dim lic As ComplexType = licsRtrn.Value.ToComplexType()
+            ElseIf TypeOf skusResult.Value Is ComplexType Then
+                Dim lic As ComplexType = skusResult.Value.ToComplexType()
                 Dim servicePlans As ComplexEnumerable = lic.PropValue("ServicePlans")
                 If lic.PropValue("CapabilityStatus") = "Enabled" AndAlso servicePlans.Any(Function(__) __.ToComplexType.PropValue("ProvisioningStatus") = "Success" AndAlso Regex.IsMatch(__.ToComplexType.PropValue("ServicePlanName"), "^exchange(?:.(?!archive|foundation|analytics))+$", RegexOptions.IgnoreCase)) Then
                     Dim name As String = lic.PropValue("SkuPartNumber")
 
                     Dim used As Integer = lic.PropValue("ConsumedUnits")
-                    Dim pu As ComplexType = lic.PropValue("PrepaidUnits")
-                    Dim total As Integer = pu.PropValue("Enabled")
-                    Dim locked As Integer = pu.PropValue("LockedOut")
+                    Dim prepaidUnits As ComplexType = lic.PropValue("PrepaidUnits")
+                    Dim total As Integer = prepaidUnits.PropValue("Enabled")
+                    Dim locked As Integer = prepaidUnits.PropValue("LockedOut")
                     Dim r As DataGridViewRow = frm.gridLicenses.Rows(frm.gridLicenses.Rows.Add())
                     r.Cells("colLicenseName").Value = name
                     r.Cells("colAvailable").Value = (total - used - locked)
