@@ -32,7 +32,7 @@ Public Class pageSourceOffice365_04_CreateServiceAccounts
             Dim res = proxy.CallMSOLPowershellScript(msolID, $"Set-MgUserLicense -UserId '{account.EscapePSSingleQuotes}' -AddLicenses @(@{{SkuId=(Get-MgSubscribedSku|?{{$_.SkuPartNumber -eq '{sku.EscapePSSingleQuotes}'}}).SkuId}}) -RemoveLicenses @()", False)
             _validated = res.Code = Net.HttpStatusCode.OK
             lblLicensing.Text = $"{account}: {sku}"
-            If Not _validated Then ValidatorError.SetError(lblLicensing, If(TypeOf res.Value Is Proxies.TypelessException, res.Value.ToSimplifiedException.Message, CStr(res.Value?.ToString)))
+            If Not _validated Then ValidatorError.SetError(lblLicensing, If(TypeOf res.Value Is Proxies.TypelessException, res.Value.ToSimplifiedException.Message, res.Value?.ToString))
         Finally
             lblLicensing.Image = If(_validated, My.Resources.GreenCheck, My.Resources.warning)
             OnPageFree(Me)
