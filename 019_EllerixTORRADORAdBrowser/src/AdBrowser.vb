@@ -406,11 +406,7 @@ Public Class AdBrowser
         End While
         Try
             If ArrayOfNodes.Count <> 0 Then
-                Dim NodeArray As Infragistics.Win.UltraWinTree.UltraTreeNode()
-
-                NodeArray = CType(ArrayOfNodes.ToArray(GetType(Infragistics.Win.UltraWinTree.UltraTreeNode)), Infragistics.Win.UltraWinTree.UltraTreeNode())
-
-                node.Nodes.AddRange(NodeArray)
+                node.Nodes.AddRange(CType(ArrayOfNodes.ToArray(GetType(Infragistics.Win.UltraWinTree.UltraTreeNode)), Infragistics.Win.UltraWinTree.UltraTreeNode()))
             End If
         Catch ex As Exception
 
