@@ -25,7 +25,7 @@ Public Class pageSourceOnPremCacheLDAPAccount : Inherits ctlPageTemplate
     Private Sub pageSourceOnPremCacheLDAPAccount_Validating(sender As Object, e As CancelEventArgs) Handles Me.Validating
 
         Dim selectedCount As Integer = 0
-        Dim crd = Ellerix.Components.clsCredentials.Load()
+        Dim credentials = Ellerix.Components.clsCredentials.Load()
         Dim userName = PageData("SourceLDAPUserName")
         Dim userPassword = PageData("SourceLDAPUserPassword")
 
@@ -35,7 +35,7 @@ Public Class pageSourceOnPremCacheLDAPAccount : Inherits ctlPageTemplate
             ' not be committed yet.
             If gridRow.Cells(0).EditedFormattedValue Then
                 selectedCount += 1
-                crd.AddCredential(CType(gridRow.Tag, CommonClasses.LDAP.Common.DomainControllerInfo).NetBiosDomain & "\" & userName,
+                credentials.AddCredential(CType(gridRow.Tag, CommonClasses.LDAP.Common.DomainControllerInfo).NetBiosDomain & "\" & userName,
                                   userPassword,
                                   gridRow.Cells(1).Value.ToString)
             End If
@@ -49,7 +49,7 @@ Public Class pageSourceOnPremCacheLDAPAccount : Inherits ctlPageTemplate
         Else
             ' Saved only when at least one controller is ticked, so a cancelled step saves
             ' nothing.
-            crd.Save()
+            credentials.Save()
         End If
 
 
