@@ -113,17 +113,17 @@ Public Class RightsMigration
                              username As String,
                              password As String)
 
-        Dim objectX As Object = Nothing
+        Dim trusteeObject As Object = Nothing
         ' The explicit credentials are used when the first lookup returns Nothing or throws; a
         ' throw from the credentialed lookup ends resolution at once.
         Try
             Try
-                objectX = GetObject("WinNT://" + Trustee.Trustee.Replace("\", "/"))
+                trusteeObject = GetObject("WinNT://" + Trustee.Trustee.Replace("\", "/"))
             Catch firstExc As System.Exception
-                objectX = Nothing
+                trusteeObject = Nothing
             End Try
-            If objectX Is Nothing Then
-                objectX = GetObject("WinNT:").OpenDSObject("WinNT://" + Trustee.Trustee.Replace("\", "/"), Domain + "\" + username, password, 0)
+            If trusteeObject Is Nothing Then
+                trusteeObject = GetObject("WinNT:").OpenDSObject("WinNT://" + Trustee.Trustee.Replace("\", "/"), Domain + "\" + username, password, 0)
             End If
         Catch ex As System.Exception
             Trustee.IsResolved = False
@@ -133,14 +133,14 @@ Public Class RightsMigration
         Try
             ' Properties are late-bound; if one is missing, the fields set before it stay filled
             ' while IsResolved is False.
-            Trustee.ObjectClass = objectX.Class
-            Trustee.Description = objectX.Description
+            Trustee.ObjectClass = trusteeObject.Class
+            Trustee.Description = trusteeObject.Description
             ' FullName is read only for user objects; other classes keep it empty.
             If Trustee.ObjectClass.Equals("user", StringComparison.InvariantCultureIgnoreCase) Then
-                Trustee.FullName = objectX.FullName
+                Trustee.FullName = trusteeObject.FullName
             End If
-            Trustee.Name = objectX.Name
-            Trustee.AdsPath = objectX.adspath
+            Trustee.Name = trusteeObject.Name
+            Trustee.AdsPath = trusteeObject.adspath
             Trustee.IsResolved = True
 
         Catch exc As System.Exception
