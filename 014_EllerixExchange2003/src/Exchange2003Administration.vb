@@ -398,17 +398,17 @@ L0:
     ) As Boolean
 
         Try
-            Dim prop1 As Object = De.Properties("userAccountControl").Value
+            Dim accountControl As Object = De.Properties("userAccountControl").Value
 
             ' Xor runs only when the disabled bit is clear, so it sets it, turning 512 into 514.
             ' DontDisable True clears it instead, turning 514 into 512.
-            If (prop1 And ADS_UF_ACCOUNTDISABLE) <> ADS_UF_ACCOUNTDISABLE Then
+            If (accountControl And ADS_UF_ACCOUNTDISABLE) <> ADS_UF_ACCOUNTDISABLE Then
                 If Not DontDisable Then
-                    De.Properties("userAccountControl").Value = prop1 Xor ADS_UF_ACCOUNTDISABLE
+                    De.Properties("userAccountControl").Value = accountControl Xor ADS_UF_ACCOUNTDISABLE
                 End If
             Else
                 If DontDisable Then
-                    De.Properties("userAccountControl").Value = prop1 And Not ADS_UF_ACCOUNTDISABLE
+                    De.Properties("userAccountControl").Value = accountControl And Not ADS_UF_ACCOUNTDISABLE
                 End If
             End If
 
