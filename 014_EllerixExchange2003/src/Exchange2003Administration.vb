@@ -660,11 +660,11 @@ L0:
         End Try
     End Function
 
-    Public Sub SetGroupManagerACLOnGroup(ByVal De As System.DirectoryServices.DirectoryEntry, ByVal Strustee As String)
+    Public Sub SetGroupManagerACLOnGroup(ByVal De As System.DirectoryServices.DirectoryEntry, ByVal sTrustee As String)
         If De Is Nothing Then
             Throw New NotSupportedException("A valid directory Entry is required")
         End If
-        If Strustee = "" Then
+        If sTrustee = "" Then
             Throw New NotSupportedException("A valid Trustee value must be provided")
 
         End If
@@ -680,7 +680,7 @@ L0:
             If Not objSD Is Nothing Then
                 newdacl = CType(objSD.DiscretionaryAcl, ActiveDs.AccessControlList)
 
-                ace.Trustee = Strustee
+                ace.Trustee = sTrustee
                 ' AceFlags 0 keeps the right on the group itself, and Flags 1 limits it to the
                 ' single property named by ObjectType.
                 ace.AccessMask = 32 'ADS_RIGHT_DS_WRITE_PROP
