@@ -875,7 +875,6 @@ L0:
             ' write the msExchangeMasterAccountSid
             De.Properties("msExchMasterAccountSID").Value = bPropSid
 
-            'Added per IT development 2459
             De.Properties("msExchUserAccountControl").Value = 2
             ' Master account SID and msExchUserAccountControl are committed together. On failure
             ' RefreshCache drops both pending values, and MasterAccountSIDException stops the ACE
