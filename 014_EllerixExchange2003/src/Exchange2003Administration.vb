@@ -225,7 +225,7 @@ L0:
                         ' Assoc-NT-Account holds the SID as hex text, two characters per byte, so
                         ' bytes 48,49,48,53 ("0105") parse to 1 and 5. An odd length makes xSid(i
                         ' + 1) fall outside the array and throws.
-                        tmpSid.Add(Byte.Parse(CChar(Chr(xSid(i))) & CChar(Chr(xSid(i + 1))), Globalization.NumberStyles.HexNumber))
+                        tmpSid.Add(Byte.Parse(Chr(xSid(i)) & Chr(xSid(i + 1)), Globalization.NumberStyles.HexNumber))
                     Next
                 End If
             Else
