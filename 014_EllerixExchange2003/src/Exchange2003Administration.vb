@@ -213,7 +213,6 @@ L0:
     ''' </remarks>
     Function GetSidFromDirectoryEntry(ByVal entry As System.DirectoryServices.DirectoryEntry, Optional ByVal is55Source As Boolean = False) As System.Security.Principal.SecurityIdentifier
 
-        Dim TmpSecurityIdentifier As System.Security.Principal.SecurityIdentifier = Nothing
         Dim sid As System.Security.Principal.SecurityIdentifier = Nothing
 
         If Not entry Is Nothing Then
@@ -236,9 +235,8 @@ L0:
             End If
             ' An entry without SID bytes yields Nothing rather than an exception.
             If tmpSid.Count > 0 Then
-                TmpSecurityIdentifier = New System.Security.Principal.SecurityIdentifier(tmpSid.ToArray, 0)
+                sid = New System.Security.Principal.SecurityIdentifier(tmpSid.ToArray, 0)
             End If
-            sid = TmpSecurityIdentifier
         End If
         Return sid
 
