@@ -25,7 +25,6 @@ Public Class ActiveDirectory
     ''' domain specified in the entry passed to the Entry paramter.
     ''' </returns>
     Public Shared Function GetGCsInDomain(ByVal SortSameSiteAtTopOfList As Boolean, ByVal Entry As DirectoryEntry) As DirectoryEntry()
-        Dim gcs As New List(Of DirectoryEntry)
         ' Key order decides the returned order. With ordinal, case-insensitive comparison,
         ' every "preferred..." key sorts before "samesite:" keys, and those sort before
         ' "unordered:" keys. Within each group, hosts sort by name. A value such as
@@ -169,7 +168,6 @@ Public Class ActiveDirectory
     ''' at the top of the list.
     ''' </param>
     Public Shared Function GetGCsInDomain(ByVal DomainControlerName As String, ByVal cred As NetworkCredential, Optional ByVal port As Integer = 389, Optional ByVal authtype As AuthenticationTypes = AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind, Optional ByVal SortSameSiteAtTopOfList As Boolean = True) As DirectoryEntry()
-        Dim gcs As New List(Of DirectoryEntry)
         Dim usr As String = ""
         If cred.UserName.IndexOfAny("@\".ToCharArray) > 0 Then
             usr = cred.UserName
@@ -363,7 +361,6 @@ Public Class ActiveDirectory
     ''' parameter's default naming context.
     ''' </summary>
     Public Shared Function GetAllDCsInDomain(ByVal SortSameSiteToTopOfList As Boolean, ByVal Entry As DirectoryEntry) As DirectoryEntry()
-        Dim gcs As New List(Of DirectoryEntry)
         Dim dcHash As New SortedDictionary(Of String, DirectoryEntry)(StringComparer.OrdinalIgnoreCase)
         Dim ServerRelSitePath As String = ""
         Dim domainDN As String = ""
@@ -462,7 +459,6 @@ Public Class ActiveDirectory
     ''' The authentication type to use for the bind operation.
     ''' </param>
     Public Shared Function GetAllGCs(ByVal DomainControlerName As String, ByVal cred As NetworkCredential, Optional ByVal port As Integer = 389, Optional ByVal authtype As AuthenticationTypes = AuthenticationTypes.Secure Or AuthenticationTypes.ServerBind) As DirectoryEntry()
-        Dim gcs As New List(Of DirectoryEntry)
         Dim usr As String = ""
         If cred.UserName.IndexOfAny("@\".ToCharArray) > 0 Then
             usr = cred.UserName
