@@ -572,11 +572,9 @@ Public Class ActiveDirectory
             ' arguments are ignored.
             dc = New DirectoryContext(DirectoryContextType.Forest)
         End If
-        Dim ff As Forest = Nothing
         Try
             ' Any failure to locate or bind returns Nothing instead of throwing.
-            ff = Forest.GetForest(dc)
-            f = ff
+            f = Forest.GetForest(dc)
         Catch ex As Exception
         End Try
 
