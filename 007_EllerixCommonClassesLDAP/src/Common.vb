@@ -1107,7 +1107,7 @@ Public Class Common
         ' before any search runs.
         If Not String.IsNullOrEmpty(OnlyFromThisDomainDN) Then OnlyFromThisDomainDN = OnlyFromThisDomainDN.Substring(OnlyFromThisDomainDN.IndexOf("DC=", StringComparison.OrdinalIgnoreCase))
 
-        Dim Partitions As New List(Of DomainControllerInfo)
+        Dim DomainControllers As New List(Of DomainControllerInfo)
         Dim Domains As New Dictionary(Of String, DomainPartitionInfo)(StringComparer.OrdinalIgnoreCase)
 
         Dim partitionsEntry = GetConfigContainer(dir, "cn=Partitions")
@@ -1166,7 +1166,7 @@ Public Class Common
                         Catch ex As Exception
                             OSString = "<Unable to get version: " & ex.Message & ">"
                         End Try
-                        Partitions.Add(New DomainControllerInfo(Domains(domainStr), siteDE, entry, fqdn, netBiosDomain, Domains(domainStr).DnsName, GetStringProp(siteDE, "name"), isGC, isReadonly, OSString))
+                        DomainControllers.Add(New DomainControllerInfo(Domains(domainStr), siteDE, entry, fqdn, netBiosDomain, Domains(domainStr).DnsName, GetStringProp(siteDE, "name"), isGC, isReadonly, OSString))
                     Catch ex As Exception
                         IO.File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & Process.GetCurrentProcess().ProcessName & " - Current Method: Common.GetDomainControllersInfo" & ControlChars.CrLf & ControlChars.Tab & ex.Message & ControlChars.CrLf & ControlChars.CrLf & ControlChars.CrLf)
                     End Try
@@ -1174,7 +1174,7 @@ Public Class Common
             End Using
         End Using
 
-        Return Partitions.ToArray()
+        Return DomainControllers.ToArray()
     End Function
 
     Public Shared Function GetRootEntries(ByVal server As String, ByVal User As String, ByVal Password As String) As DirectoryEntry()
