@@ -1249,8 +1249,7 @@ Public Class Common
                 Try
                     S.Connect(TargetHostName, TCP_Port)
                     SW.Stop()
-                    Dim pingTime = SW.Elapsed.TotalMilliseconds
-                    Results.Add(pingTime)
+                    Results.Add(SW.Elapsed.TotalMilliseconds)
                     S.Close()
                 Catch ex As Exception
                     Try
