@@ -1821,7 +1821,7 @@ Public Class Common
 
         Dim commonAttributes As [String] = "DC|CN|OU|O|STREET|L|ST|C|UID"
         ' Create regex to find common attributes and value up to an unescaped , preceded  by ,
-        Dim isFind As String = String.Format("(?<=(?:,|^)(?<precede>{0})=).+?(?:(?=,(?:{0})=)|$)", commonAttributes)
+        Dim rdnPattern As String = String.Format("(?<=(?:,|^)(?<precede>{0})=).+?(?:(?=,(?:{0})=)|$)", commonAttributes)
         Dim token As String = ""
         Dim server As String = ""
         Dim port As String = ""
@@ -1846,7 +1846,7 @@ Public Class Common
         Dim sb As StringBuilder
         Try
 
-            Dim r As New Regex(isFind, RegexOptions.Compiled Or RegexOptions.Singleline Or RegexOptions.IgnoreCase)
+            Dim r As New Regex(rdnPattern, RegexOptions.Compiled Or RegexOptions.Singleline Or RegexOptions.IgnoreCase)
 
             Dim m As MatchCollection = r.Matches(TargetDN)
             sb = New StringBuilder("")
