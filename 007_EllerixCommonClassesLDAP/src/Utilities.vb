@@ -170,7 +170,6 @@ Public Class Utilities
             ConfigExchangeContainer = Common.GetConfigContainer(config, "cn=Microsoft Exchange,cn=Services")
         End If
 
-        Dim ExchangeWithMapiHttpUrls As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         For Each child As DirectoryEntry In ConfigExchangeContainer.Children
             If child.SchemaClassName = "msExchOrganizationContainer" Then
                 Dim MapiConfiguration As Integer = Common.GetInt32Prop(child, "msExchOrganizationFlags2")
