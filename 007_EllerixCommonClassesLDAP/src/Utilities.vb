@@ -321,7 +321,7 @@ Public Class Utilities
 
         Dim ExchangeHostNames As New Dictionary(Of String, Byte)(StringComparer.OrdinalIgnoreCase)
         Dim AuthModes As New List(Of OutlookAnywhereSettings.IISAuthenticationMode)
-        Dim ExternalHostNameNullCount As Integer = 0
+        Dim InternalHostNameNullCount As Integer = 0
 
         Dim CASServers() As DirectoryEntry = {}
         Select Case ExchangeVersion
@@ -339,7 +339,7 @@ Public Class Utilities
                 Dim AuthMode As OutlookAnywhereSettings.IISAuthenticationMode = OutlookAnywhereSettings.IISAuthenticationMode.Unknown
                 If GetExchange2013InternalHostName(CAS, InternalHostName, AuthMode) Then
                     If String.IsNullOrEmpty(InternalHostName) Then
-                        ExternalHostNameNullCount += 1
+                        InternalHostNameNullCount += 1
                     End If
                     ExchangeHostNames(InternalHostName) = 0
                     AuthModes.Add(AuthMode)
@@ -351,9 +351,9 @@ Public Class Utilities
             Throw New KeyNotFoundException("Could not find ANY CASs with an Outlook Anywhere Internal Host Name configured.")
         End If
         If ExchangeHostNames.Count > 1 Then
-            Throw New OutlookAnywhereSettings.MultipleNamesException(New List(Of String)(ExchangeHostNames.Keys).ToArray(), ExternalHostNameNullCount)
+            Throw New OutlookAnywhereSettings.MultipleNamesException(New List(Of String)(ExchangeHostNames.Keys).ToArray(), InternalHostNameNullCount)
         End If
-        If ExchangeHostNames.Count = ExternalHostNameNullCount Then
+        If ExchangeHostNames.Count = InternalHostNameNullCount Then
             Throw New MissingFieldException("All CAS role servers have a null value configured for 'InternalHostname'.")
         End If
 
