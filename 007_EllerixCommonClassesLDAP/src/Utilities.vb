@@ -688,8 +688,7 @@ Public Class Utilities
             Return ReturnObject
         Catch ex As Exception
             File.AppendAllText($"{My.Application.Info.DirectoryPath}\UnhandledExceptions.txt", $"{Now:s}:: {Process.GetCurrentProcess.ProcessName} - {ex.Message}{Environment.NewLine}{Replace(ex.StackTrace, "Ellerix", "Application", Compare:=CompareMethod.Text)}{Environment.NewLine}{Environment.NewLine}")
-            Dim ReturnObject As New SystemMailboxDetails With {._Lasterror = ex}
-            Return ReturnObject
+            Return New SystemMailboxDetails With {._Lasterror = ex}
         End Try
     End Function
 
