@@ -701,10 +701,10 @@ Public Class Utilities
         ' [ -ÿ] covers U+0020 through U+00FF; any other character in these parts prevents a match.
         ' Matching starts at the leftmost "ou=" whose remainder reaches ",o=<org>" at the end, so
         ' "ou=A,ou=B,o=Org" puts "a,ou=b" in the site group.
-        Dim Regex2 As String = "ou=(?<Site>[ -ÿ]+?),o=(?<org>[ -ÿ]+)$"
+        Dim SitePattern As String = "ou=(?<Site>[ -ÿ]+?),o=(?<org>[ -ÿ]+)$"
         Dim RO As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
         Dim ReturnString As New StringBuilder
-        Dim RXMatch As Match = Regex.Match(dn, Regex2, RO)
+        Dim RXMatch As Match = Regex.Match(dn, SitePattern, RO)
         If RXMatch.Success Then
             ReturnString.Append("ou=")
             ReturnString.Append(RXMatch.Groups.Item("Site").Value.ToLower.Trim)
