@@ -1211,8 +1211,8 @@ Public Class Utilities
             ' An existing 16-byte GUID is kept, so reruns don't change msExchMailboxGuid. The
             ' AutoDiscover rewrite writes this GUID into server names and URLs, so a new GUID
             ' would change those values.
-            Dim existingMalilboxGuid As Byte() = Common.GetBinaryProp(ResultDirEntry, "msExchMailboxGuid", True)
-            If Not existingMalilboxGuid.Length = 16 Then
+            Dim existingMailboxGuid As Byte() = Common.GetBinaryProp(ResultDirEntry, "msExchMailboxGuid", True)
+            If Not existingMailboxGuid.Length = 16 Then
                 Common.SetProp(ResultDirEntry, "msExchMailboxGuid", Guid.NewGuid.ToByteArray, True)
             End If
 
