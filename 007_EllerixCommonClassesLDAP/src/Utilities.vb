@@ -1038,7 +1038,7 @@ Public Class Utilities
         Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ServerIsUnwillingToProcessRequest
             Throw New Exception(CStr(ServerUnwillingToProcessRequest))
         Catch ex As Exception
-            Throw New Exception(ex.Message.ToString, ex)
+            Throw New Exception(ex.Message, ex)
         End Try
         Try
             Dim initPwd As String = "Initial-Password-Placeholder1"
@@ -1052,7 +1052,7 @@ Public Class Utilities
         Catch ex As DirectoryServices.DirectoryServicesCOMException When ex.ErrorCode = ErrorCode.ServerIsUnwillingToProcessRequest
             Throw New Exception(CStr(ServerUnwillingToProcessRequest))
         Catch ex As Exception
-            Throw New Exception(ex.Message.ToString, ex)
+            Throw New Exception(ex.Message, ex)
         End Try
         Return NewDirEntry
     End Function
