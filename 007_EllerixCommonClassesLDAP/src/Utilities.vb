@@ -453,9 +453,9 @@ Public Class Utilities
     ''' </summary>
     Public Shared Function GetADSite(DCFQDN As String, hostName As String) As String
         For Each IPAddress As IPAddress In Dns.GetHostAddresses(hostName)
-            Dim data As String = GetADSite(DCFQDN, IPAddress)
-            If Not String.IsNullOrEmpty(data) Then
-                Return data
+            Dim siteName As String = GetADSite(DCFQDN, IPAddress)
+            If Not String.IsNullOrEmpty(siteName) Then
+                Return siteName
             End If
         Next
         Return ""
