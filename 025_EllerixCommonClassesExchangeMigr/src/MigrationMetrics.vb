@@ -220,8 +220,8 @@ Public Class MigrationMetrics
                                 ' A missing pass counts as deleted if the folder had data in
                                 ' any earlier pass. It counts as added in a following pass
                                 ' only if every earlier slot is empty too.
-                                For hb As Integer = i - 1 To 0 Step -1
-                                    If Item(hb) IsNot Nothing Then
+                                For earlierPass As Integer = i - 1 To 0 Step -1
+                                    If Item(earlierPass) IsNot Nothing Then
                                         deleted = True
                                         Exit For
                                     End If
