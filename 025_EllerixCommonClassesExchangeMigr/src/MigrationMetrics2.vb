@@ -76,15 +76,15 @@ Public Class MigrationMetrics2
 
         'Loop through all of the folders & generate their HTML
         For Each f As FolderMetric In folders.Values
-            Dim fn() = f.Path.Split(ChrW(1))
+            Dim pathSegments() = f.Path.Split(ChrW(1))
             ' The root folder has the empty path, which splits into one empty segment and is shown
             ' as "Top of Mailbox". Other folders are indented by five &nbsp; per path segment and
             ' show only the last segment. For example, "Inbox" + ChrW(1) + "Work" has 2 segments,
             ' giving 10 &nbsp; followed by "Work".
             sbFolders.AppendFormat(My.Resources.FolderRow,
-                                   If((fn.Length = 1) AndAlso (fn(0) = ""),
+                                   If((pathSegments.Length = 1) AndAlso (pathSegments(0) = ""),
                                      "Top of Mailbox",
-                                     (New String(ChrW(&HA0), fn.Length * 5)).Replace(ChrW(&HA0), "&nbsp;") & fn(fn.Length - 1)),
+                                     (New String(ChrW(&HA0), pathSegments.Length * 5)).Replace(ChrW(&HA0), "&nbsp;") & pathSegments(pathSegments.Length - 1)),
                                    f.SourceMetrics.ItemsBefore.ToString("n0"),
                                    f.SourceMetrics.ItemsAfter.ToString("N0"),
                                    f.ItemsCopied.ToString("N0"),
