@@ -124,8 +124,6 @@ Partial Public Class MailboxMigration
     Public TargetIsOffice365 As Boolean = False
     Public TargetMailboxEntryID As Mapi.NET.EIDs.MailboxStoreEntryID
 
-    Dim z As SoapFormatter
-
     Public Event CreatedSourceMailboxFolderHash As CreatedSourceMailboxFolderHashEventHandler
     Public Event OperationException As OperationExceptionEventHandler
     Public Event StatusEvent As StatusEventEventHandler
