@@ -302,8 +302,7 @@ Partial Public Class MailboxMigration
                 Try
                     ' Names that do not parse are skipped silently. Enum.Parse also accepts
                     ' numeric strings, and the HashSet drops repeats.
-                    Dim parsedFolderType As Object = [Enum].Parse(GetType(Mapi.NET.Store.WellKnownFolderTypes), folderName)
-                    foldersToSkip.Add(CType(parsedFolderType, Mapi.NET.Store.WellKnownFolderTypes))
+                    foldersToSkip.Add(CType([Enum].Parse(GetType(Mapi.NET.Store.WellKnownFolderTypes), folderName), Mapi.NET.Store.WellKnownFolderTypes))
                 Catch ex As Exception
                 End Try
             Next
