@@ -133,9 +133,9 @@ Public Class DelegateMigration
             sb.Append("PS: ")
             If LogonInfo.targetExchangeServer.Contains(".") Then
                 If LogonInfo.targetExchangeServer.Contains("@") Then
-                    Dim tmpStr As String = LogonInfo.targetExchangeServer.Substring(LogonInfo.targetExchangeServer.IndexOf("@") + 1)
-                    tmpStr = tmpStr.Substring(0, tmpStr.IndexOf("."))
-                    sb.Append(tmpStr)
+                    Dim domainLabel As String = LogonInfo.targetExchangeServer.Substring(LogonInfo.targetExchangeServer.IndexOf("@") + 1)
+                    domainLabel = domainLabel.Substring(0, domainLabel.IndexOf("."))
+                    sb.Append(domainLabel)
                 Else
                     sb.Append(LogonInfo.targetExchangeServer.Substring(0, LogonInfo.targetExchangeServer.IndexOf(".")))
                 End If
@@ -1876,9 +1876,9 @@ Public Class DelegateMigration
             sb.Append("PS: ")
             If ExchServerName.Contains(".") Then
                 If ExchServerName.Contains("@") Then
-                    Dim tmpStr As String = ExchServerName.Substring(ExchServerName.IndexOf("@") + 1)
-                    tmpStr = tmpStr.Substring(0, tmpStr.IndexOf("."))
-                    sb.Append(tmpStr)
+                    Dim domainLabel As String = ExchServerName.Substring(ExchServerName.IndexOf("@") + 1)
+                    domainLabel = domainLabel.Substring(0, domainLabel.IndexOf("."))
+                    sb.Append(domainLabel)
                 Else
                     sb.Append(ExchServerName.Substring(0, ExchServerName.IndexOf(".")))
                 End If
