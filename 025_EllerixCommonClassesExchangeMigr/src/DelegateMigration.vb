@@ -755,11 +755,11 @@ Public Class DelegateMigration
                             'bool - isgroup - to indicate whether the delegate was a group
                             If vipmsubtreeFolder.HasProp(CType(&H100101E, Mapi.NET.Tags), False) Then
                                 Using xchgDel As New BinaryWriter(New MemoryStream())
-                                    Dim tmpBinary As String() = vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi))
+                                    Dim publishedValues As String() = vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi))
                                     Dim outputval As String = ""
-                                    If tmpBinary IsNot Nothing AndAlso tmpBinary.Length > 1 Then
-                                        If Not String.IsNullOrEmpty(tmpBinary(1)) Then
-                                            outputval = tmpBinary(1)
+                                    If publishedValues IsNot Nothing AndAlso publishedValues.Length > 1 Then
+                                        If Not String.IsNullOrEmpty(publishedValues(1)) Then
+                                            outputval = publishedValues(1)
                                         End If
                                     End If
                                     If Not String.IsNullOrEmpty(outputval) Then
@@ -821,9 +821,9 @@ Public Class DelegateMigration
                                             Next
 
                                             outputval = Convert.ToBase64String(CType(xchgDel.BaseStream, MemoryStream).ToArray())
-                                            If tmpBinary.Length >= 2 Then
-                                                tmpBinary(1) = outputval
-                                                vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi)) = tmpBinary
+                                            If publishedValues.Length >= 2 Then
+                                                publishedValues(1) = outputval
+                                                vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi)) = publishedValues
                                             Else
                                                 vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi)) = {"", outputval}
                                             End If
@@ -843,11 +843,11 @@ Public Class DelegateMigration
                             ' we are only concerned with the SID portion here
                             If vipmsubtreeFolder.HasProp(CType(&H100101E, Mapi.NET.Tags), False) Then
                                 Using xchgDel As New BinaryWriter(New MemoryStream())
-                                    Dim tmpBinary As String() = vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi))
+                                    Dim publishedValues As String() = vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi))
                                     Dim outputval As String = ""
-                                    If tmpBinary IsNot Nothing AndAlso tmpBinary.Length > 0 Then
-                                        If Not String.IsNullOrEmpty(tmpBinary(0)) Then
-                                            outputval = tmpBinary(0)
+                                    If publishedValues IsNot Nothing AndAlso publishedValues.Length > 0 Then
+                                        If Not String.IsNullOrEmpty(publishedValues(0)) Then
+                                            outputval = publishedValues(0)
                                         End If
                                     End If
 
@@ -905,9 +905,9 @@ Public Class DelegateMigration
                                             Next
 
                                             outputval = Convert.ToBase64String(CType(xchgDel.BaseStream, MemoryStream).ToArray)
-                                            If tmpBinary.Length >= 2 Then
-                                                tmpBinary(0) = outputval
-                                                vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi)) = tmpBinary
+                                            If publishedValues.Length >= 2 Then
+                                                publishedValues(0) = outputval
+                                                vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi)) = publishedValues
                                             Else
                                                 vipmsubtreeFolder.AnsiArrayProp(CType(&H100101E, Mapi.NET.TagTypes.MV_Ansi)) = {outputval, ""}
                                             End If
