@@ -151,8 +151,8 @@ Partial Public Class MailboxMigration
             ' source store runs.
             If OperationResult Then
 
-                Using temp = sourceStore.WellKnonwFolder(Mapi.NET.Store.WellKnownFolderTypes.ipm_subtree)
-                    DoStatusEvent(MailboxMigration.EventTypes.SourceMailboxOpened, OperationResult.ResultMessage, CancelOperations, New System.Collections.DictionaryEntry("mailboxsize", temp.SubtreeSize), New System.Collections.DictionaryEntry("messagecount", temp.ExpandedContentCount), New System.Collections.DictionaryEntry("createddate", temp.CreationTime))
+                Using ipmSubtree = sourceStore.WellKnonwFolder(Mapi.NET.Store.WellKnownFolderTypes.ipm_subtree)
+                    DoStatusEvent(MailboxMigration.EventTypes.SourceMailboxOpened, OperationResult.ResultMessage, CancelOperations, New System.Collections.DictionaryEntry("mailboxsize", ipmSubtree.SubtreeSize), New System.Collections.DictionaryEntry("messagecount", ipmSubtree.ExpandedContentCount), New System.Collections.DictionaryEntry("createddate", ipmSubtree.CreationTime))
                 End Using
 
             Else
