@@ -221,9 +221,9 @@ Partial Public Class MailboxMigration
 
                 If Not String.IsNullOrEmpty(sysMbx) Then
                     If logConnectionDetails Then ConnectionTestLog.AppendLine(String.Format("SystemMailbox DN found: {0}...connecting to the object...", sysMbx))
-                    Using tmpsysmbxde = Common.CloneDirEntry(homeMdb, sysMbx, "")
+                    Using sysMbxEntry = Common.CloneDirEntry(homeMdb, sysMbx, "")
                         If logConnectionDetails Then ConnectionTestLog.AppendLine("Retrieved the SystemMailbox object from LDAP...getting legacyExchangeDN...")
-                        Dim legDn As String = Common.GetStringProp(tmpsysmbxde, "legacyExchangeDN", vbCr)
+                        Dim legDn As String = Common.GetStringProp(sysMbxEntry, "legacyExchangeDN", vbCr)
                         If logConnectionDetails Then ConnectionTestLog.AppendLine(String.Format("LegacyExchangeDN of SystemMailbox is : {0}...building mapi profile...", legDn))
                         Dim pid As Integer = Process.GetCurrentProcess.Id
                         ' Initialize is paired with Uninitialize in the Finally below. Because it
@@ -376,9 +376,9 @@ Partial Public Class MailboxMigration
                 Loop
 
                 If Not String.IsNullOrEmpty(sysMbx) Then
-                    Using tmpsysmbxde = Common.CloneDirEntry(homeMdb, sysMbx, "")
-                        Dim legDn As String = Common.GetStringProp(tmpsysmbxde, "legacyExchangeDN", vbCr)
-                        Dim mail As String = Common.GetStringProp(tmpsysmbxde, "mail", vbCr)
+                    Using sysMbxEntry = Common.CloneDirEntry(homeMdb, sysMbx, "")
+                        Dim legDn As String = Common.GetStringProp(sysMbxEntry, "legacyExchangeDN", vbCr)
+                        Dim mail As String = Common.GetStringProp(sysMbxEntry, "mail", vbCr)
                         Dim pid As Integer = Process.GetCurrentProcess.Id
                         Mapi.NET.Utils.Utils.Initialize(True, False)
                         Dim profName As String = String.Format("EllerixTestProfile-{0}-{1:X}", pid, Date.Now.Ticks)
