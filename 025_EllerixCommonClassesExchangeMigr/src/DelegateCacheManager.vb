@@ -140,7 +140,7 @@ Public Class DelegateCacheManager
         'First check to verify whether the delegation cache folder exists in the target database.
         'Begin by attempting to open the folder and if it doesn't exist create it using the iterate eidsContents flag if possible
         Dim CacheMessage As Message = Nothing
-        Dim error1 As Exception = Nothing
+        Dim openError As Exception = Nothing
         Try
             Using Subtree As Folder = _store.GetIPMSubtreeFolder(Flags.StoreOpenEntryFlags.IpmEntry Or Flags.StoreOpenEntryFlags.LoadHintedObjects Or Flags.StoreOpenEntryFlags.Modify)
                 ' If several associated messages carry the cache class, the last one that
@@ -152,7 +152,7 @@ Public Class DelegateCacheManager
                             If CacheMessage IsNot Nothing Then CacheMessage.Dispose()
                             CacheMessage = opened
                         Catch ex As Exception
-                            error1 = ex
+                            openError = ex
                         End Try
                     End If
                 Next
@@ -162,7 +162,7 @@ Public Class DelegateCacheManager
                     ' An open failure is rethrown only when no matching message could be
                     ' opened, so a new cache message is not created beside one that exists but
                     ' failed to open.
-                    If error1 IsNot Nothing Then Throw error1
+                    If openError IsNot Nothing Then Throw openError
                     ' Created as an associated item so it stays out of the subtree's normal
                     ' contents.
                     CacheMessage = Subtree.NewItem(Flags.CreateMessageFlags.Associated, Flags.PR_MESSAGE_FLAGS.MSGFLAG_UNMODIFIED, "IPM.Note")
