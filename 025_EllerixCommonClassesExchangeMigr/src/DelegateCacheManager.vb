@@ -183,19 +183,19 @@ Public Class DelegateCacheManager
                     _isNew = True
                     Return
                 End If
-                Dim DelegateCount As Integer = reader.ReadInt32()
-                If DelegateCount = 0 Then
+                Dim FolderCount As Integer = reader.ReadInt32()
+                If FolderCount = 0 Then
                     _isNew = True
                     Return
                 End If
                 ' The layout must mirror SaveChanges: an Int32 folder count, then per folder a
                 ' length-prefixed string key and an Int32 delegate count, then per delegate an
                 ' Int32 byte length followed by that many bytes.
-                For Entry As Integer = 0 To DelegateCount - 1
+                For Entry As Integer = 0 To FolderCount - 1
                     Dim FolderDN As String = reader.ReadString()
                     Dim DelegateDict As New Dictionary(Of String, DelegateCacheItem)(System.StringComparer.OrdinalIgnoreCase)
-                    Dim Count2 As Integer = reader.ReadInt32()
-                    For delegs As Integer = 0 To Count2 - 1
+                    Dim DelegateCount As Integer = reader.ReadInt32()
+                    For delegs As Integer = 0 To DelegateCount - 1
                         Dim length As Integer = reader.ReadInt32
                         ' Relies on a conversion from Byte() defined by DelegateCacheItem,
                         ' read back from the bytes ToBytes produced.
