@@ -427,12 +427,12 @@ Public Module RulesMigration
             external.RuleUpdateOperation = RuleUpdateOperation.CreateNewRule
             external.ID = Nothing
             external.InstanceKey = Nothing
-            Dim OutOfOffice2 As OOFReplyAction = external.RuleActions.FirstOrDefault(Function(__) (__.ActionType = ActionType.OofReply))
-            If OutOfOffice2 IsNot Nothing Then
-                Using in_msg As Message = _srcMailboxStore.ItemFromID(OutOfOffice2.ReplyID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
+            Dim ExternalOutOfOffice As OOFReplyAction = external.RuleActions.FirstOrDefault(Function(__) (__.ActionType = ActionType.OofReply))
+            If ExternalOutOfOffice IsNot Nothing Then
+                Using in_msg As Message = _srcMailboxStore.ItemFromID(ExternalOutOfOffice.ReplyID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                     If in_msg IsNot Nothing Then
                         Using out_msg As Message = in_msg.CopyToFolder(_dstInbox, True)
-                            out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = OutOfOffice2.ReplyTemplateID.ToByteArray
+                            out_msg.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = ExternalOutOfOffice.ReplyTemplateID.ToByteArray
                             out_msg.SaveChanges(False)
                         End Using
                     End If
