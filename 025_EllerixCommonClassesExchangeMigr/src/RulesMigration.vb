@@ -455,18 +455,18 @@ Public Module RulesMigration
             ' not an error.
             Dim srcEID As EntryID = _srcMailboxStore.Prop(Tags.PR_FREEBUSY_ENTRYIDS)?.AsEntryID
             Dim dstEID As EntryID = _dstMailboxStore.Prop(Tags.PR_FREEBUSY_ENTRYIDS)?.AsEntryID
-            Dim strEID2 As String = ""
+            Dim oofSettingsXml As String = ""
             If srcEID IsNot Nothing Then
                 Using msg As Message = _srcMailboxStore.ItemFromID(srcEID, StoreOpenEntryFlags.BestAccess)
                     If msg IsNot Nothing Then
                         ' The source settings body is copied as it is, with no parsing.
-                        strEID2 = msg.Body
+                        oofSettingsXml = msg.Body
                     End If
                 End Using
             End If
             ' Fallback when the source has no settings. OOF is enabled for one day starting now,
             ' for all external senders, with a plain "Out of the office." reply.
-            If String.IsNullOrWhiteSpace(strEID2) Then
+            If String.IsNullOrWhiteSpace(oofSettingsXml) Then
                 ' t is UTC. The "s" format has no offset, so "Z" is added as a second text node.
                 Dim t As Date = Date.UtcNow
                 Dim userOOFSettings As New Xml.Linq.XDocument(New Xml.Linq.XDeclaration("1.0", "utf-16", Nothing))
@@ -512,20 +512,20 @@ Public Module RulesMigration
                                                                              )
                     )
                 )
-                strEID2 = userOOFSettings.ToString
+                oofSettingsXml = userOOFSettings.ToString
             End If
-            Dim nonIpmEID2 As Message = Nothing
+            Dim oofSettingsMessage As Message = Nothing
             ' The existing settings message in the target is reused when the store points at one.
             ' Otherwise a new message is created below.
             If dstEID IsNot Nothing Then
-                nonIpmEID2 = _dstMailboxStore.ItemFromID(dstEID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.DeferredErrors Or StoreOpenEntryFlags.BestAccess Or StoreOpenEntryFlags.NoCache)
+                oofSettingsMessage = _dstMailboxStore.ItemFromID(dstEID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.DeferredErrors Or StoreOpenEntryFlags.BestAccess Or StoreOpenEntryFlags.NoCache)
             End If
             Try
-                If nonIpmEID2 Is Nothing Then nonIpmEID2 = nonIpm.NewItem(0, PR_MESSAGE_FLAGS.MSGFLAG_READ Or PR_MESSAGE_FLAGS.MSGFLAG_UNSENT Or PR_MESSAGE_FLAGS.MSGFLAG_EVERREAD, "IPM.Microsoft.OOF.UserOofSettings", "")
-                If nonIpmEID2 IsNot Nothing Then
-                    nonIpmEID2.Body = strEID2
-                    nonIpmEID2.SaveChanges(False)
-                    dstEID = nonIpmEID2.EntryID
+                If oofSettingsMessage Is Nothing Then oofSettingsMessage = nonIpm.NewItem(0, PR_MESSAGE_FLAGS.MSGFLAG_READ Or PR_MESSAGE_FLAGS.MSGFLAG_UNSENT Or PR_MESSAGE_FLAGS.MSGFLAG_EVERREAD, "IPM.Microsoft.OOF.UserOofSettings", "")
+                If oofSettingsMessage IsNot Nothing Then
+                    oofSettingsMessage.Body = oofSettingsXml
+                    oofSettingsMessage.SaveChanges(False)
+                    dstEID = oofSettingsMessage.EntryID
                     Dim nonipmMessages As New List(Of EntryID)
                     ' Other settings messages in the non-IPM subtree are hard-deleted, leaving the
                     ' one just saved.
@@ -542,7 +542,7 @@ Public Module RulesMigration
                     Next
                 End If
             Finally
-                If nonIpmEID2 IsNot Nothing Then nonIpmEID2.Dispose()
+                If oofSettingsMessage IsNot Nothing Then oofSettingsMessage.Dispose()
             End Try
         End Using
     End Sub
@@ -642,7 +642,7 @@ Public Module RulesMigration
                                                                              )
                         )
                     )
-                    Dim strEID2 As String = userOOFSettings.ToString
+                    Dim oofSettingsXml As String = userOOFSettings.ToString
                     Dim OofMsgEid As EntryID = Nothing
                     ' A second copy of the source template acts as the external template. It gets
                     ' its own class and the new GUID.
@@ -656,16 +656,16 @@ Public Module RulesMigration
                         ' The settings message is looked up in the target only. Any other settings
                         ' messages in the non-IPM subtree are hard-deleted after the save.
                         Dim srcEID As EntryID = _dstMailboxStore.Prop(Tags.PR_FREEBUSY_ENTRYIDS)?.AsEntryID
-                        Dim nonIpmEID2 As Message = Nothing
+                        Dim oofSettingsMessage As Message = Nothing
                         If srcEID IsNot Nothing Then
-                            nonIpmEID2 = _dstMailboxStore.ItemFromID(srcEID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
+                            oofSettingsMessage = _dstMailboxStore.ItemFromID(srcEID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                         End If
                         Try
-                            If nonIpmEID2 Is Nothing Then nonIpmEID2 = nonIpm.NewItem(0, PR_MESSAGE_FLAGS.MSGFLAG_READ Or PR_MESSAGE_FLAGS.MSGFLAG_UNSENT Or PR_MESSAGE_FLAGS.MSGFLAG_EVERREAD, "IPM.Microsoft.OOF.UserOofSettings", "")
-                            If nonIpmEID2 IsNot Nothing Then
-                                nonIpmEID2.Body = strEID2
-                                nonIpmEID2.SaveChanges(False)
-                                srcEID = nonIpmEID2.EntryID
+                            If oofSettingsMessage Is Nothing Then oofSettingsMessage = nonIpm.NewItem(0, PR_MESSAGE_FLAGS.MSGFLAG_READ Or PR_MESSAGE_FLAGS.MSGFLAG_UNSENT Or PR_MESSAGE_FLAGS.MSGFLAG_EVERREAD, "IPM.Microsoft.OOF.UserOofSettings", "")
+                            If oofSettingsMessage IsNot Nothing Then
+                                oofSettingsMessage.Body = oofSettingsXml
+                                oofSettingsMessage.SaveChanges(False)
+                                srcEID = oofSettingsMessage.EntryID
                                 Dim nonipmMessages As New List(Of EntryID)
                                 nonIpm.ProcessContents(
                                     Sub(ByVal row As Wrappers.TableRow, ByVal tag As Object, ByRef cancel As Boolean)
@@ -680,7 +680,7 @@ Public Module RulesMigration
                                 Next
                             End If
                         Finally
-                            If nonIpmEID2 IsNot Nothing Then nonIpmEID2.Dispose()
+                            If oofSettingsMessage IsNot Nothing Then oofSettingsMessage.Dispose()
                         End Try
                     End Using
                     ' The legacy rule is turned into the modern internal-senders rule, and its ID
