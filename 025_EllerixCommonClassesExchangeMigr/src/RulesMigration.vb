@@ -596,8 +596,8 @@ Public Module RulesMigration
                     Next
                     ' The HTML body is preferred, with the plain body as fallback. The same text
                     ' is used for both internal and external replies.
-                    Dim strEID As String = in_msg.HTML
-                    If String.IsNullOrEmpty(strEID) Then strEID = in_msg.Body
+                    Dim replyText As String = in_msg.HTML
+                    If String.IsNullOrEmpty(replyText) Then replyText = in_msg.Body
                     Dim t As Date = Date.UtcNow
                     Dim userOOFSettings As New Xml.Linq.XDocument(New Xml.Linq.XDeclaration("1.0", "utf-16", Nothing))
                     userOOFSettings.Add(
@@ -626,12 +626,12 @@ Public Module RulesMigration
                                                                 ),
                                                         New Xml.Linq.XElement(Xml.Linq.XName.Get("InternalReply", ""),
                                                                             New Xml.Linq.XElement(Xml.Linq.XName.Get("Message", ""),
-                                                                                strEID
+                                                                                replyText
                                                                                 )
                                                                 ),
                                                         New Xml.Linq.XElement(Xml.Linq.XName.Get("ExternalReply", ""),
                                                                             New Xml.Linq.XElement(Xml.Linq.XName.Get("Message", ""),
-                                                                                strEID
+                                                                                replyText
                                                                                 )
                                                                 ),
                                                         New Xml.Linq.XElement(Xml.Linq.XName.Get("SetByLegacyClient", ""),
