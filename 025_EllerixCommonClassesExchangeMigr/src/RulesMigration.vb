@@ -646,11 +646,11 @@ Public Module RulesMigration
                     Dim OofMsgEid As EntryID = Nothing
                     ' A second copy of the source template acts as the external template. It gets
                     ' its own class and the new GUID.
-                    Using x = in_msg.CopyToFolder(_dstInbox, True)
-                        x.MessageClass = "IPM.Note.Rules.ExternalOofTemplate.Microsoft"
-                        x.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = TemplatePerSenders.ToByteArray
-                        OofMsgEid = x.EntryID
-                        x.SaveChanges(False)
+                    Using externalTemplate = in_msg.CopyToFolder(_dstInbox, True)
+                        externalTemplate.MessageClass = "IPM.Note.Rules.ExternalOofTemplate.Microsoft"
+                        externalTemplate.BinaryProp(TagTypes.Binaries.PR_OOF_TEMPLATE) = TemplatePerSenders.ToByteArray
+                        OofMsgEid = externalTemplate.EntryID
+                        externalTemplate.SaveChanges(False)
                     End Using
                     Using nonIpm As Folder = _dstMailboxStore.GetNonIPMSubTreeFolder(StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                         ' The settings message is looked up in the target only. Any other settings
