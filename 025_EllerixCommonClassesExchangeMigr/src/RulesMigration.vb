@@ -655,21 +655,21 @@ Public Module RulesMigration
                     Using nonIpm As Folder = _dstMailboxStore.GetNonIPMSubTreeFolder(StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                         ' The settings message is looked up in the target only. Any other settings
                         ' messages in the non-IPM subtree are hard-deleted after the save.
-                        Dim srcEID As EntryID = _dstMailboxStore.Prop(Tags.PR_FREEBUSY_ENTRYIDS)?.AsEntryID
+                        Dim dstEID As EntryID = _dstMailboxStore.Prop(Tags.PR_FREEBUSY_ENTRYIDS)?.AsEntryID
                         Dim oofSettingsMessage As Message = Nothing
-                        If srcEID IsNot Nothing Then
-                            oofSettingsMessage = _dstMailboxStore.ItemFromID(srcEID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
+                        If dstEID IsNot Nothing Then
+                            oofSettingsMessage = _dstMailboxStore.ItemFromID(dstEID, StoreOpenEntryFlags.Modify Or StoreOpenEntryFlags.BestAccess)
                         End If
                         Try
                             If oofSettingsMessage Is Nothing Then oofSettingsMessage = nonIpm.NewItem(0, PR_MESSAGE_FLAGS.MSGFLAG_READ Or PR_MESSAGE_FLAGS.MSGFLAG_UNSENT Or PR_MESSAGE_FLAGS.MSGFLAG_EVERREAD, "IPM.Microsoft.OOF.UserOofSettings", "")
                             If oofSettingsMessage IsNot Nothing Then
                                 oofSettingsMessage.Body = oofSettingsXml
                                 oofSettingsMessage.SaveChanges(False)
-                                srcEID = oofSettingsMessage.EntryID
+                                dstEID = oofSettingsMessage.EntryID
                                 Dim nonipmMessages As New List(Of EntryID)
                                 nonIpm.ProcessContents(
                                     Sub(ByVal row As Wrappers.TableRow, ByVal tag As Object, ByRef cancel As Boolean)
-                                        If row.TextProp(TagTypes.Strings.PR_MESSAGE_CLASS).Equals("IPM.Microsoft.OOF.UserOofSettings", StringComparison.OrdinalIgnoreCase) AndAlso row.EntryID <> srcEID Then
+                                        If row.TextProp(TagTypes.Strings.PR_MESSAGE_CLASS).Equals("IPM.Microsoft.OOF.UserOofSettings", StringComparison.OrdinalIgnoreCase) AndAlso row.EntryID <> dstEID Then
                                             nonipmMessages.Add(row.EntryID)
                                         End If
                                     End Sub, 1,
