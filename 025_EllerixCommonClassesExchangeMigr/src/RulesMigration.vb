@@ -697,10 +697,10 @@ Public Module RulesMigration
                     ' anything was created.
                     If InternalOOFRules.Count Then
                         For Each id In InternalOOFRules
-                            Dim rule2 As New Rule
-                            rule2.ID = id
-                            rule2.RuleUpdateOperation = RuleUpdateOperation.DeleteRule
-                            rules.Add(rule2)
+                            Dim obsoleteRule As New Rule
+                            obsoleteRule.ID = id
+                            obsoleteRule.RuleUpdateOperation = RuleUpdateOperation.DeleteRule
+                            rules.Add(obsoleteRule)
                         Next
                     End If
                     Dim otherRule As New Rule
@@ -726,10 +726,10 @@ Public Module RulesMigration
                     otherRule.RuleUpdateOperation = RuleUpdateOperation.CreateNewRule
                     If ExternalOOFRules.Count Then
                         For Each id In ExternalOOFRules
-                            Dim rule2 As New Rule
-                            rule2.ID = id
-                            rule2.RuleUpdateOperation = RuleUpdateOperation.DeleteRule
-                            rules.Add(rule2)
+                            Dim obsoleteRule As New Rule
+                            obsoleteRule.ID = id
+                            obsoleteRule.RuleUpdateOperation = RuleUpdateOperation.DeleteRule
+                            rules.Add(obsoleteRule)
                         Next
                     End If
                     ' Added last, so it is saved after the delete entries above.
