@@ -113,22 +113,22 @@ Partial Public Class MailboxMigration
 			AppDomain.CurrentDomain.AppendPrivatePath("Processors")
 			For Each assy In Directory.GetFiles(String.Format("{0}\Processors", My.Application.Info.DirectoryPath), "*.dll")
 				Try
-					Dim o = Assembly.LoadFile(assy)
+					Dim processorAssembly = Assembly.LoadFile(assy)
 
 					'look for a valid type 
-					Dim t() = o.GetExportedTypes
-					For Each Type In t
+					Dim exportedTypes() = processorAssembly.GetExportedTypes
+					For Each Type In exportedTypes
 						' Types are matched by interface name alone. A failed cast or create
 						' throws, and the catch below skips the remaining types in that DLL.
-						Dim itf = Type.GetInterface("IMessageProcessor")
-						If itf IsNot Nothing Then
-							Dim obj = DirectCast(o.CreateInstance(Type.FullName), global.Migration.IMessageProcessor)
+						Dim processorInterface = Type.GetInterface("IMessageProcessor")
+						If processorInterface IsNot Nothing Then
+							Dim processor = DirectCast(processorAssembly.CreateInstance(Type.FullName), global.Migration.IMessageProcessor)
 							' The SortedList orders processors by SequenceNumber. A duplicate
 							' number throws on Add, so that processor is not loaded.
-							MessageProcessors.Add(obj.SequenceNumber, obj)
+							MessageProcessors.Add(processor.SequenceNumber, processor)
 						End If
 					Next
-					o = Nothing
+					processorAssembly = Nothing
 				Catch ex As Exception
 					File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.LoadProcessors{2}{3}Failed to load message processors from: {4}; ERROR: {5}{6}{7}", Now, Process.GetCurrentProcess.ProcessName, vbCrLf, vbTab, assy, ex.Message, vbCrLf, vbCrLf))
 				End Try
