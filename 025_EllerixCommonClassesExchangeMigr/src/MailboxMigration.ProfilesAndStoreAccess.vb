@@ -201,10 +201,10 @@ Partial Public Class MailboxMigration
 				_hasDelegates = True
 			End If
 
-			Dim k = FolderWithDelegates.FolderPathName
+			Dim folderPath = FolderWithDelegates.FolderPathName
 			' Records are keyed by folder path, so a later call for the same path replaces the
 			' earlier record.
-			_delegateDetail(k) = New DelegateDetailRecord(k, FolderWithDelegates.EntryID.ToString, allDelegates)
+			_delegateDetail(folderPath) = New DelegateDetailRecord(folderPath, FolderWithDelegates.EntryID.ToString, allDelegates)
 			Return True
 		Catch ex As Exception
 			File.AppendAllText(String.Format("{0}\UnhandledExceptions.txt", My.Application.Info.DirectoryPath), String.Format("{0:s}:: {1} - Current Method: MailboxMigration.PersistDelegatesOnFolder{2}{3}{4}{5}{6}{7}",
