@@ -305,9 +305,9 @@ Partial Public Class MailboxMigration
 			profilename.Append("PS: ")
 			If ExchServerName.Contains(".") Then
 				If ExchServerName.Contains("@") Then
-					Dim svr As String = ExchServerName.Substring(ExchServerName.IndexOf("@") + 1)
-					svr = svr.Substring(0, svr.IndexOf("."))
-					profilename.Append(svr)
+					Dim domainLabel As String = ExchServerName.Substring(ExchServerName.IndexOf("@") + 1)
+					domainLabel = domainLabel.Substring(0, domainLabel.IndexOf("."))
+					profilename.Append(domainLabel)
 				Else
 					profilename.Append(ExchServerName.Substring(0, ExchServerName.IndexOf(".")))
 				End If
