@@ -550,8 +550,7 @@ Partial Public Class MailboxMigration
 	''' </summary>
 	Public Function CreateProfile(ByVal Focus As Focus, ByVal AutoDiscoverHostOrURL As String, ByVal SmtpAddress As String, ByVal AutoDiscoverCreds As Net.NetworkCredential) As OperationResult
 		Dim ADXml As String = AutoDiscoverUtils.GetAutoDiscoverXML(SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds, AutoDiscoverUtils.OutlookSupportsMapiHttp(), "", False, False, Nothing)
-		Dim OP = CreateProfile(Focus, ADXml, SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds)
-		Return OP
+		Return CreateProfile(Focus, ADXml, SmtpAddress, AutoDiscoverHostOrURL, AutoDiscoverCreds)
 	End Function
 	' IDisposable
 	Protected Overridable Sub Dispose(ByVal disposing As Boolean)
