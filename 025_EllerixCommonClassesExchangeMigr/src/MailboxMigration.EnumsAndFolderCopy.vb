@@ -67,8 +67,8 @@ Partial Public Class MailboxMigration
     ''' (Date.MinValue leaves that end open). Filters, dupe table and processors decide per message.
     ''' </summary>
     Private Function CopyMessages(ByVal SourceFolder As Folder, ByVal TargetFolder As Folder, ByVal LowerDate As Date, ByVal UpperDate As Date, Optional ByVal RecentOnly As Boolean = False) As OperationResult
-        Dim sm = Metrics.Current.AddSource(SourceFolder.EntryID.ToString, SourceFolder.DisplayName)
-        Dim tm = Metrics.Current.AddTarget(TargetFolder.EntryID.ToString, TargetFolder.DisplayName)
+        Dim sourceFolderMetrics = Metrics.Current.AddSource(SourceFolder.EntryID.ToString, SourceFolder.DisplayName)
+        Dim targetFolderMetrics = Metrics.Current.AddTarget(TargetFolder.EntryID.ToString, TargetFolder.DisplayName)
         Dim restriction As FolderRestriction = Nothing
         customFolderRestrictions.TryGetValue(SourceFolder.DisplayName.ToLower(), restriction)
         DoStatusEvent(EventTypes.FolderOpened, "Current Folder is: " & SourceFolder.DisplayName, CancelOperations, New DictionaryEntry("messagecount", SourceFolder.ContentCount), New DictionaryEntry("foldersize", SourceFolder.Size))
@@ -89,12 +89,12 @@ Partial Public Class MailboxMigration
                         If allowed AndAlso Array.IndexOf(p.MethodsToCall, Global.Migration.CallableMethods.AllowCopy) >= 0 Then allowed = p.AllowCopy(SourceFolder, msg)
                     Next
                     If Not allowed Then
-                        sm.IncrementFilterSkipCount()
+                        sourceFolderMetrics.IncrementFilterSkipCount()
                         msgCopySkipCounter += 1
                         Continue For
                     End If
                     If Not DupeCheckAllowCopy(dupes, msg, TargetFolder) Then
-                        sm.IncrementPreviousCopyCount()
+                        sourceFolderMetrics.IncrementPreviousCopyCount()
                         msgCopySkipCounter += 1
                         Continue For
                     End If
@@ -107,15 +107,15 @@ Partial Public Class MailboxMigration
                         If newID Is Nothing Then Throw New MapiException("The copied message was not found in the target folder", Enums.Mapi_Error.MAPI_E_NOT_FOUND)
                         dupes(msg.EntryID.ToString) = New DupeTableItem(modified, msg.Subject, SourceFolder.EntryID.ToString, msg.EntryID.ToString, newID)
                         msgCopySuccessCounter += 1
-                        sm.IncrementCopyCount()
-                        sm.IncrementCopySize(msg.MessageSize)
+                        sourceFolderMetrics.IncrementCopyCount()
+                        sourceFolderMetrics.IncrementCopySize(msg.MessageSize)
                         TotalBytesCopied += CULng(msg.MessageSize)
                         bpsTotalBytesCopied += CULng(msg.MessageSize)
                         bpsTicks += (Now - started).Ticks
                         DoStatusEvent(EventTypes.MessageCopied, String.Format("Copied: {0}", msg.Subject), CancelOperations, New DictionaryEntry("messagesize", msg.MessageSize), New DictionaryEntry("messageclass", cls))
                     Catch ex As Exception
                         msgCopyFailedCounter += 1
-                        sm.IncrementFailCount()
+                        sourceFolderMetrics.IncrementFailCount()
                         DoStatusEvent(EventTypes.ItemCopyError, String.Format("Failed to copy the message '{0}' in folder {1}: {2}", msg.Subject, SourceFolder.DisplayName, ex.Message), CancelOperations, New DictionaryEntry("messagesubject", msg.Subject), New DictionaryEntry("messageclass", cls))
                         If numMsgFailedBeforeMailboxFailure > 0 AndAlso msgCopyFailedCounter >= numMsgFailedBeforeMailboxFailure Then
                             Return New OperationResult(False, "CopyMessages", String.Format("CopyMessages: {0} messages failed to copy", msgCopyFailedCounter), ex)
@@ -124,9 +124,9 @@ Partial Public Class MailboxMigration
                 End Using
             Next
         End Using
-        sm.FinalMetrics(SourceFolder.ContentCount, SourceFolder.Size)
-        tm.FinalMetrics(TargetFolder.ContentCount, TargetFolder.Size)
-        WriteFolderDetailLog(String.Format("{0}: {1} copied, {2} skipped, {3} failed", SourceFolder.DisplayName, sm.CopyCount, sm.FilterSkipCount + sm.PreviouslyCopiedCount, sm.FailCount))
+        sourceFolderMetrics.FinalMetrics(SourceFolder.ContentCount, SourceFolder.Size)
+        targetFolderMetrics.FinalMetrics(TargetFolder.ContentCount, TargetFolder.Size)
+        WriteFolderDetailLog(String.Format("{0}: {1} copied, {2} skipped, {3} failed", SourceFolder.DisplayName, sourceFolderMetrics.CopyCount, sourceFolderMetrics.FilterSkipCount + sourceFolderMetrics.PreviouslyCopiedCount, sourceFolderMetrics.FailCount))
         Return New OperationResult(True, "CopyMessages", String.Format("Copied the messages of {0}", SourceFolder.DisplayName))
     End Function
 
