@@ -241,12 +241,12 @@ Partial Public Class MailboxMigration
             Dim FreeBusyFolder As Mapi.NET.Folder = Nothing
 
             Using LocalFreeBusyFolder As Folder = sourceStore.WellKnownFolder(Store.WellKnownFolderTypes.FreeBusy, Flags.StoreOpenEntryFlags.BestAccess)
-                Dim x As Byte()() = LocalFreeBusyFolder.BinaryArrayProp(Tags.PR_FREEBUSY_ENTRYIDS)
-                If x IsNot Nothing Then
+                Dim freeBusyEntryIDs As Byte()() = LocalFreeBusyFolder.BinaryArrayProp(Tags.PR_FREEBUSY_ENTRYIDS)
+                If freeBusyEntryIDs IsNot Nothing Then
                     ' Entry 1 of the source free/busy folder's list is read as the free/busy data
                     ' message. A list shorter than two entries throws and is logged by the outer
                     ' Catch.
-                    FreeBusyLocationEntryID = x(1)
+                    FreeBusyLocationEntryID = freeBusyEntryIDs(1)
 
                 End If
 
@@ -259,11 +259,11 @@ Partial Public Class MailboxMigration
                             Try
                                 Using TargetInbox As Folder = targetStore.GetInboxFolder(Flags.StoreOpenEntryFlags.BestAccess Or Flags.StoreOpenEntryFlags.Modify)
                                     If TargetInbox.HasProp(Tags.PR_FREEBUSY_ENTRYIDS) Then
-                                        Dim x As Byte()() = TargetInbox.BinaryArrayProp(Tags.PR_FREEBUSY_ENTRYIDS)
+                                        Dim freeBusyEntryIDs As Byte()() = TargetInbox.BinaryArrayProp(Tags.PR_FREEBUSY_ENTRYIDS)
 
                                         ' Entry 3 is read only when at least four entries exist.
-                                        If Not x Is Nothing AndAlso x.Length >= 4 Then
-                                            FreeBusyMessageEntryID = x(3)
+                                        If Not freeBusyEntryIDs Is Nothing AndAlso freeBusyEntryIDs.Length >= 4 Then
+                                            FreeBusyMessageEntryID = freeBusyEntryIDs(3)
                                         End If
                                     End If
 
