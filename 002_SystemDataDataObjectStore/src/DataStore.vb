@@ -93,13 +93,11 @@ Partial Public Class DataStore(Of ObjectType)
         _objectCache.Clear()
     End Sub
     Public Function CreateMemoryCopy(ByVal Filter As Condition(Of ObjectType).__.EndCondition, Optional Name As String = "") As DataStore(Of ObjectType)
-        Dim r As New DataStore(Of ObjectType)(Me, Filter, Name)
-        Return r
+        Return New DataStore(Of ObjectType)(Me, Filter, Name)
     End Function
 
     Public Function CreateMemoryCopy(Optional Name As String = "") As DataStore(Of ObjectType)
-        Dim r As New DataStore(Of ObjectType)(Me, Nothing, Name)
-        Return r
+        Return New DataStore(Of ObjectType)(Me, Nothing, Name)
     End Function
 
     <Obsolete("Use the 'DropMemoryCopy()' method instead for naming consistency with CreateMemoryCopy()")>
