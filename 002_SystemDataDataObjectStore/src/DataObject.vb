@@ -1339,12 +1339,12 @@ Public Class DataObject
                         Dim currentSize As Integer = (From k As String In cVal Select System.Text.Encoding.UTF8.GetByteCount(k)).Sum
                         Dim ndx As Byte = _rdr.ReadByte
                         Dim readSize As Integer = _rdr.ReadInt32
-                        Dim ExisingSize As Integer = 0
+                        Dim existingSize As Integer = 0
                         For i As Integer = 1 To readSize
-                            ExisingSize += System.Text.Encoding.UTF8.GetByteCount(_rdr.ReadString)
+                            existingSize += System.Text.Encoding.UTF8.GetByteCount(_rdr.ReadString)
                         Next
 
-                        If currentSize <= ExisingSize Then
+                        If currentSize <= existingSize Then
                             _ms.Position = _namePointers(name)
                         Else
                             If Not _isFixedSizeStream Then
@@ -1364,12 +1364,12 @@ Public Class DataObject
                         Dim currentSize As Integer = (From k As Char In cVal Select System.Text.Encoding.UTF8.GetByteCount(k)).Sum
                         Dim ndx As Byte = _rdr.ReadByte
                         Dim readSize As Integer = _rdr.ReadInt32
-                        Dim ExisingSize As Integer = 0
+                        Dim existingSize As Integer = 0
                         For i As Integer = 1 To readSize
-                            ExisingSize += System.Text.Encoding.UTF8.GetByteCount(_rdr.ReadChar)
+                            existingSize += System.Text.Encoding.UTF8.GetByteCount(_rdr.ReadChar)
                         Next
 
-                        If currentSize <= ExisingSize Then
+                        If currentSize <= existingSize Then
                             _ms.Position = _namePointers(name)
                         Else
                             If Not _isFixedSizeStream Then
@@ -1406,12 +1406,12 @@ Public Class DataObject
                         Dim currentSize As Integer = (From k As Byte() In cVal Select k.Length).Sum
                         Dim ndx As Byte = _rdr.ReadByte
                         Dim readSize As Integer = _rdr.ReadInt32
-                        Dim ExisingSize As Integer = 0
+                        Dim existingSize As Integer = 0
                         For i As Integer = 1 To readSize
-                            ExisingSize += _rdr.ReadBytes(ReadLength()).Length
+                            existingSize += _rdr.ReadBytes(ReadLength()).Length
                         Next
 
-                        If currentSize <= ExisingSize Then
+                        If currentSize <= existingSize Then
                             _ms.Position = _namePointers(name)
                         Else
                             If Not _isFixedSizeStream Then
