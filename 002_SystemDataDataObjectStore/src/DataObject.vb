@@ -1057,12 +1057,12 @@ Public Class DataObject
     Default Public Property Prop(name As String) As Object
         Get
             If name.IndexOf(".") >= 1 Then
-                Dim tmp() As String = name.Split(CChar("."))
-                Dim tmpDataObj As DataObject = Me(tmp(0))
-                For i As Integer = 1 To tmp.Length - 2
-                    tmpDataObj = tmpDataObj(tmp(i))
+                Dim pathParts() As String = name.Split(CChar("."))
+                Dim nestedObject As DataObject = Me(pathParts(0))
+                For i As Integer = 1 To pathParts.Length - 2
+                    nestedObject = nestedObject(pathParts(i))
                 Next
-                Return tmpDataObj(tmp.Last)
+                Return nestedObject(pathParts.Last)
 
             Else
                 If _namePointers.ContainsKey(name) Then
