@@ -132,7 +132,7 @@ Partial Public Class Migration
 
 	End Function
 
-	Private Sub _TargetSvrMonitor_ServiceStatusChanged(ByVal ServiceName As String, ByVal OnHost As String, ByVal Status As EllerixADHelperClass.EllerixADHelper.ServiceWatcher.ServiceStatus) Handles _TargetCASSvrMonitor.ServiceStatusChanged
+	Private Sub _TargetCASSvrMonitor_ServiceStatusChanged(ByVal ServiceName As String, ByVal OnHost As String, ByVal Status As EllerixADHelperClass.EllerixADHelper.ServiceWatcher.ServiceStatus) Handles _TargetCASSvrMonitor.ServiceStatusChanged
 
 		' Any state other than Running, including a restart, cancels the migration. The error
 		' is logged against the first selection.
