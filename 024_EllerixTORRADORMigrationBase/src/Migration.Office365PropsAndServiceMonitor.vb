@@ -48,26 +48,26 @@ Partial Public Class Migration
 
 					' Keys are the Office 365 property names. Add throws if a key is listed
 					' twice.
-					Dim DisplayProps1 As Dictionary(Of String, Object) = New Dictionary(Of String, Object) ' Azure Display Props
+					Dim DisplayProps As Dictionary(Of String, Object) = New Dictionary(Of String, Object) ' Azure Display Props
 
-					DisplayProps1.Add("City", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "l", True)) 'City
-					DisplayProps1.Add("Department", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "department", True)) 'Departments
-					DisplayProps1.Add("FaxNumber", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "facsimileTelephoneNumber", True)) 'facsimileTelephoneNumber
-					DisplayProps1.Add("GivenName", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "givenName", True)) 'givenName
-					DisplayProps1.Add("Surname", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "sn", True)) 'LastName
-					DisplayProps1.Add("MobilePhone", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "mobile", True)) 'mobile
-					DisplayProps1.Add("OfficeLocation", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "physicalDeliveryOfficeName", True)) 'physicalDeliveryOfficeName
-					DisplayProps1.Add("BusinessPhone", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "telephoneNumber", True)) 'PhoneNumber
-					DisplayProps1.Add("PostalCode", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "postalCode", True)) 'PostalCode
-					DisplayProps1.Add("State", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "st", True)) 'State
-					DisplayProps1.Add("StreetAddress", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "streetAddress", True)) 'StreetAddress
-					DisplayProps1.Add("JobTitle", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "title", True)) 'Title
-					DisplayProps1.Add("Country", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "co", True)) 'Country
+					DisplayProps.Add("City", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "l", True)) 'City
+					DisplayProps.Add("Department", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "department", True)) 'Departments
+					DisplayProps.Add("FaxNumber", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "facsimileTelephoneNumber", True)) 'facsimileTelephoneNumber
+					DisplayProps.Add("GivenName", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "givenName", True)) 'givenName
+					DisplayProps.Add("Surname", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "sn", True)) 'LastName
+					DisplayProps.Add("MobilePhone", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "mobile", True)) 'mobile
+					DisplayProps.Add("OfficeLocation", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "physicalDeliveryOfficeName", True)) 'physicalDeliveryOfficeName
+					DisplayProps.Add("BusinessPhone", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "telephoneNumber", True)) 'PhoneNumber
+					DisplayProps.Add("PostalCode", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "postalCode", True)) 'PostalCode
+					DisplayProps.Add("State", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "st", True)) 'State
+					DisplayProps.Add("StreetAddress", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "streetAddress", True)) 'StreetAddress
+					DisplayProps.Add("JobTitle", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "title", True)) 'Title
+					DisplayProps.Add("Country", GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "co", True)) 'Country
 
 
 					' The UPN is read from the current MsolUserData before the result of
 					' SetMsolUser replaces it.
-					Selection.TargetRecipient.AdditionalProperties("MsolUserData") = Ellerix365Proxy.SetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, Selection.TargetRecipient.AdditionalProperties("MsolUserData").UserPrincipalName, DisplayProps1, True)
+					Selection.TargetRecipient.AdditionalProperties("MsolUserData") = Ellerix365Proxy.SetMsolUser(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, Selection.TargetRecipient.AdditionalProperties("MsolUserData").UserPrincipalName, DisplayProps, True)
 					StatusEvent(Selection, STR_CompletedMigrationOfActiveDirectroyDisplayAttrib, True, 200, Nothing)
 
 				Catch ex As Exception
