@@ -183,18 +183,18 @@ Partial Public Class Migration
                             If (_MigrationPackage.SourceEnvironment.DomainController.DcInfo.TotalDCs > 1 AndAlso objFilePropHandler.HasProp("BackupUserGUIDSwappedDateTime")) Then
                                 Dim WaitPeriodinSeconds = CInt(HelperClass.ObtainAppSetting("NewMailboxWaitSec", HelperClass.AppSettingType.numerical, "Control", False, ""))
                                 If System.DateTime.Now.Subtract(CDate(objFilePropHandler.GetProp("BackupUserGUIDSwappedDateTime"))).TotalSeconds < WaitPeriodinSeconds Then
-                                    Dim waitTimeinMilliSeconds = WaitPeriodinSeconds - System.DateTime.Now.Subtract(CDate(objFilePropHandler.GetProp("BackupUserGUIDSwappedDateTime"))).TotalSeconds
-                                    StatusEvent(Selection, "Backup co-existence Mailbox has just been provisioned.. Waiting until " & Now.AddSeconds(waitTimeinMilliSeconds).ToString("s") & " for DC/GC replication to complete..", True, 7073, Nothing)
-                                    System.Threading.Thread.Sleep(waitTimeinMilliSeconds * 1000)
+                                    Dim waitTimeInSeconds = WaitPeriodinSeconds - System.DateTime.Now.Subtract(CDate(objFilePropHandler.GetProp("BackupUserGUIDSwappedDateTime"))).TotalSeconds
+                                    StatusEvent(Selection, "Backup co-existence Mailbox has just been provisioned.. Waiting until " & Now.AddSeconds(waitTimeInSeconds).ToString("s") & " for DC/GC replication to complete..", True, 7073, Nothing)
+                                    System.Threading.Thread.Sleep(waitTimeInSeconds * 1000)
                                 End If
                             End If
                         Else
                             If (_MigrationPackage.TargetEnvironment.DomainController.DcInfo.TotalDCs > 1 AndAlso objFilePropHandler.HasProp("BackupUserGUIDSwappedDateTime")) Then
                                 Dim WaitPeriodinSeconds = CInt(HelperClass.ObtainAppSetting("NewMailboxWaitSec", HelperClass.AppSettingType.numerical, "Control", False, ""))
                                 If System.DateTime.Now.Subtract(CDate(objFilePropHandler.GetProp("BackupUserGUIDSwappedDateTime"))).TotalSeconds < WaitPeriodinSeconds Then
-                                    Dim waitTimeinMilliSeconds = WaitPeriodinSeconds - System.DateTime.Now.Subtract(CDate(objFilePropHandler.GetProp("BackupUserGUIDSwappedDateTime"))).TotalSeconds
-                                    StatusEvent(Selection, "Backup co-existence Mailbox has just been provisioned.. Waiting until " & Now.AddSeconds(waitTimeinMilliSeconds).ToString("s") & " for DC/GC replication to complete..", True, 7073, Nothing)
-                                    System.Threading.Thread.Sleep(waitTimeinMilliSeconds * 1000)
+                                    Dim waitTimeInSeconds = WaitPeriodinSeconds - System.DateTime.Now.Subtract(CDate(objFilePropHandler.GetProp("BackupUserGUIDSwappedDateTime"))).TotalSeconds
+                                    StatusEvent(Selection, "Backup co-existence Mailbox has just been provisioned.. Waiting until " & Now.AddSeconds(waitTimeInSeconds).ToString("s") & " for DC/GC replication to complete..", True, 7073, Nothing)
+                                    System.Threading.Thread.Sleep(waitTimeInSeconds * 1000)
                                 End If
                             End If
                         End If
