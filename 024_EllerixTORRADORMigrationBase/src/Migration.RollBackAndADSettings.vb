@@ -139,10 +139,8 @@ Partial Public Class Migration
 
         'Rollback the source if needed beginning with the last first we are poping the top
         If _RollBackProps IsNot Nothing AndAlso _RollBackProps.Count <> 0 Then
-            Dim Sde As DirectoryEntry = Nothing
-            Dim Tde As DirectoryEntry = Nothing
-            Sde = Selection.SourceRecipient.CurrentDirectoryObject
-            Tde = Selection.TargetRecipient.CurrentDirectoryObject
+            Dim Sde As DirectoryEntry = Selection.SourceRecipient.CurrentDirectoryObject
+            Dim Tde As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
             ' Undo needs both entries; if either is missing, the stack is left untouched and
             ' nothing is restored.
             If Tde IsNot Nothing AndAlso Sde IsNot Nothing Then
