@@ -31,7 +31,6 @@ Partial Public Class Migration
     ''' Runs end of plugin tasks such as script executions
     ''' </summary>
     Public Function RunScript(ByVal Selection As DomainObjects.MigrationSelection, ByVal MigOptions As DomainObjects.MigrationOptions, ByVal mode As ScriptMode) As Boolean
-        Dim RC As Boolean = False
         If MigOptions Is Nothing Then Return False
         ' Pre-batch runs before any mailbox is chosen, so it is the only mode allowed without a
         ' selection.
@@ -174,8 +173,7 @@ Partial Public Class Migration
 
         ' True means the script was launched, or nothing was configured to run. It does not mean
         ' the script succeeded.
-        RC = True
-        Return RC
+        Return True
     End Function
 
     ''' <summary>
