@@ -230,7 +230,7 @@ Partial Public Class Migration
                                                 ' indexes are zero-based, so "1" gives "b" and "5"
                                                 ' gives an empty string.
                                                 If param.PropertyIndex = "-1" Then
-                                                    retParamVal = Join(CType(selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter), PropertyValueCollection).Value, EnumAndConstant.JoinDelimiter)
+                                                    retParamVal = Join(selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Value, EnumAndConstant.JoinDelimiter)
                                                     retval = Replace(retval, param.FormattedId, retParamVal, 1, -1, CompareMethod.Text)
                                                 ElseIf CInt(param.PropertyIndex) >= selection.SourceRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count Then
                                                     retval = Replace(retval, param.FormattedId, String.Empty, 1, -1, CompareMethod.Text)
@@ -267,7 +267,7 @@ Partial Public Class Migration
                                         If selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count > 1 Then
                                             Dim trgtParamVal As String
                                             If param.PropertyIndex = "-1" Then
-                                                trgtParamVal = Join(CType(selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter), PropertyValueCollection).Value, EnumAndConstant.JoinDelimiter)
+                                                trgtParamVal = Join(selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Value, EnumAndConstant.JoinDelimiter)
                                                 retval = Replace(retval, param.FormattedId, trgtParamVal, 1, -1, CompareMethod.Text)
                                             ElseIf CInt(param.PropertyIndex) >= selection.TargetRecipient.CurrentDirectoryObject.Properties(param.ReplacementParameter).Count Then
                                                 retval = Replace(retval, param.FormattedId, String.Empty, 1, -1, CompareMethod.Text)
