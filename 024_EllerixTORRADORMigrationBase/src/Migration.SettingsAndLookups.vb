@@ -48,13 +48,8 @@ Partial Public Class Migration
 
         Dim Result As EXStore = Nothing
 
-        '------------------------------------------------------------------------------------
-        'DATE:          07 March, 2013
-        'CHANGE:        1.On the A2O/Upgrade scenario, the target database list can be empty.  
-        '               Therefore, this change added a check if the Exchange Target Databases
-        '               list object in redemption is empty, then the Result target stays empty
-        '               or none.
-        '------------------------------------------------------------------------------------
+        'On the A2O/Upgrade scenario, the target database list can be missing. If the Exchange
+        'Target Databases list is Nothing, the Result stays Nothing.
         If _MigrationPackage.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases IsNot Nothing Then
 
             For Each MBStore In _MigrationPackage.TargetEnvironment.ExchangeOrgInfo.ExchangeTargetDatabases
@@ -67,13 +62,6 @@ Partial Public Class Migration
             Next
 
         End If
-        '------------------------------------------------------------------------------------
-        'DATE:          07 March, 2013
-        'CHANGE:        1.On the A2O/Upgrade scenario, the target database list can be empty.  
-        '               Therefore, this change added a check if the Exchange Target Databases
-        '               list object in redemption is empty, then the Result target stays empty
-        '               or none.
-        '------------------------------------------------------------------------------------
 
 
         Return Result
