@@ -24,7 +24,6 @@ Partial Public Class Migration
         ' With no selection or no directory object, nothing is changed and nothing is pushed for
         ' rollback.
         If Selection IsNot Nothing AndAlso Selection.SourceRecipient.CurrentDirectoryObject IsNot Nothing Then
-            sourceADEntry = Nothing
             sourceADEntry = Selection.SourceRecipient.CurrentDirectoryObject
 
 
