@@ -175,15 +175,15 @@ Partial Public Class Migration
                 ' Any showInAddressBook values are copied into otherMailbox as "RBSIAB:" plus the
                 ' vbCr-joined list. Then the attribute is cleared, and a failure to clear is
                 ' ignored.
-                Dim mailTip As String = Ellerix.CommonClasses.LDAP.Common.GetStringProp(sourceADEntry, "showInAddressBook", vbCr)
-                If String.IsNullOrEmpty(mailTip) = False Then
+                Dim showInAddressBookValues As String = Ellerix.CommonClasses.LDAP.Common.GetStringProp(sourceADEntry, "showInAddressBook", vbCr)
+                If String.IsNullOrEmpty(showInAddressBookValues) = False Then
                     Dim RollBackProp As New RollBackProp
                     RollBackProp.Owner = FocusObject.Source
                     RollBackProp.PropName = "showInAddressBook"
                     RollBackProp.Value = EllerixADHelperClass.GetProp(sourceADEntry, "showInAddressBook", False)
                     _RollBackProps.Push(RollBackProp)
                     Try
-                        Ellerix.CommonClasses.LDAP.Common.AddToProp(sourceADEntry, "otherMailbox", "RBSIAB:" & mailTip, True)
+                        Ellerix.CommonClasses.LDAP.Common.AddToProp(sourceADEntry, "otherMailbox", "RBSIAB:" & showInAddressBookValues, True)
                     Catch ex As Exception
                         WarningEvent(Selection, "Could not preserve the existing 'showInAddressBook' value", 200)
                     End Try
