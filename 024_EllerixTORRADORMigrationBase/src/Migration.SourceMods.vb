@@ -37,8 +37,8 @@ Partial Public Class Migration
             End Try
 
             Dim modifiedEMailAddresses As New List(Of String)
-            Dim omailid As String
-            Dim somailid As String = String.Empty
+            Dim oldPrimaryDomain As String
+            Dim sourceMailAddress As String = String.Empty
             If EllerixADHelperClass.GetStringProp(sourceADEntry, "proxyAddresses", vbCr) <> "" Then
                 Dim RollBackProp As New RollBackProp
                 RollBackProp.Owner = FocusObject.Source
@@ -49,10 +49,10 @@ Partial Public Class Migration
                 _RollBackProps.Push(RollBackProp)
 
                 Dim proxyAl As String = EllerixADHelperClass.GetStringProp(sourceADEntry, "proxyAddresses", vbCr)
-                If String.IsNullOrEmpty(omailid) Then
+                If String.IsNullOrEmpty(oldPrimaryDomain) Then
                     For Each eMailAddress As String In proxyAl.Split(vbCr.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
                         ' The domain is the text between the first and second "@".
-                        If eMailAddress.StartsWith("SMTP:") Then omailid = eMailAddress.Split("@"c)(1)
+                        If eMailAddress.StartsWith("SMTP:") Then oldPrimaryDomain = eMailAddress.Split("@"c)(1)
                         modifiedEMailAddresses.Add("$" & eMailAddress)
                     Next
                 End If
@@ -63,23 +63,23 @@ Partial Public Class Migration
                     If HelperClass.ObtainAppSetting("UseAltSMTPConventionOnSourceMod", HelperClass.AppSettingType.Control, "Control", False, "") = True AndAlso Selection.SourceRecipient.PrimarySmtp(False).Contains("@") Then
                         ' With this setting on, the address keeps the parsed source domain,
                         ' ParsedSMTP(1), and drops the version suffix.
-                        somailid = Selection.SourceRecipient.ParsedSMTPforSourceMods & "@" & Selection.SourceRecipient.ParsedSMTP(1)
+                        sourceMailAddress = Selection.SourceRecipient.ParsedSMTPforSourceMods & "@" & Selection.SourceRecipient.ParsedSMTP(1)
                     Else
-                        somailid = Selection.SourceRecipient.ParsedSMTPforSourceMods & ".HasBeenMigratedTo." & [Enum].GetName(GetType(MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString() & "@" & omailid
+                        sourceMailAddress = Selection.SourceRecipient.ParsedSMTPforSourceMods & ".HasBeenMigratedTo." & [Enum].GetName(GetType(MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString() & "@" & oldPrimaryDomain
                     End If
                 Else
 
                     ' With no primary SMTP, the hex tick count after SamAccountName makes each
                     ' generated address differ from the ones before it.
-                    somailid = Selection.SourceRecipient.SamAccountName & DateTime.Now.Ticks.ToString("X") & ".HasBeenMigratedTo." & [Enum].GetName(GetType(MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString() & "@" & omailid
+                    sourceMailAddress = Selection.SourceRecipient.SamAccountName & DateTime.Now.Ticks.ToString("X") & ".HasBeenMigratedTo." & [Enum].GetName(GetType(MigrationType.ExchangeVersion), _MigrationPackage.MigrationType.TargetExchangeVersion).ToString() & "@" & oldPrimaryDomain
                 End If
 
-                modifiedEMailAddresses.Add("SMTP:" & somailid)
+                modifiedEMailAddresses.Add("SMTP:" & sourceMailAddress)
 
                 ' proxyAddresses and mail are written in one commit, so the primary proxy and mail
                 ' stay the same. The rollback entry is already pushed, even if the commit fails.
                 sourceADEntry.Properties("proxyAddresses").Value = modifiedEMailAddresses.ToArray
-                sourceADEntry.Properties("mail").Value = somailid
+                sourceADEntry.Properties("mail").Value = sourceMailAddress
                 Try
                     sourceADEntry.CommitChanges()
                     StatusEvent(Selection, "Source's Email Addresses have been modified as follows:" & vbNewLine & String.Join(vbNewLine, modifiedEMailAddresses.ToArray), False, 3784, Nothing)
