@@ -23,8 +23,7 @@ Partial Public Class Migration
         Else
             StatusEvent(Selection, "There are no mailboxes that this mailbox has Send-On-Behalf permissions.", True, 3063, Nothing)
         End If
-        ' Despite its name, this variable holds the target recipient's directory object.
-        Dim SourceMbBlObj = Selection.TargetRecipient.CurrentDirectoryObject
+        Dim TargetMbBlObj = Selection.TargetRecipient.CurrentDirectoryObject
         ' The search is rooted at a target global catalog with subtree scope, so it spans the
         ' whole target forest. Only distinguishedName is loaded, because just the match count is
         ' used.
@@ -50,11 +49,11 @@ Partial Public Class Migration
                         StatusEvent(Selection, TargetBlSob, True, 3066, Nothing)
                         Continue For
                     End If
-                    ' Despite its name, SourceMbBlObj is the target recipient's object. The
+                    ' TargetMbBlObj is the target recipient's object. The
                     ' "SOBDBL:" plus legacyExchangeDN format must stay identical to the string
                     ' that ApplyMigratedDelegates removes, or those entries are never cleared.
-                    SourceMbBlObj.Properties(EnumAndConstant.SobdBlCacheProp).Add(String.Format("SOBDBL:{0}", SourceDnLegacy))
-                    SourceMbBlObj.CommitChanges()
+                    TargetMbBlObj.Properties(EnumAndConstant.SobdBlCacheProp).Add(String.Format("SOBDBL:{0}", SourceDnLegacy))
+                    TargetMbBlObj.CommitChanges()
                     TargetBlSob = String.Format("Backlinked mailbox in source, {0}, is preserved.", SourceDnLegacy)
                     StatusEvent(Selection, TargetBlSob, True, 3064, Nothing)
                 Catch ex As Exception
@@ -63,7 +62,7 @@ Partial Public Class Migration
                 End Try
             Next
         End Using
-        SourceMbBlObj = Nothing
+        TargetMbBlObj = Nothing
     End Sub
     Private Sub ApplyMigratedDelegates(ByVal Selection As DomainObjects.MigrationSelection)
         Dim alreadyMigraredSob As List(Of String) = FindMigratedDelegates(Selection)
