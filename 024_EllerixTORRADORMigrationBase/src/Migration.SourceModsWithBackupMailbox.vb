@@ -71,13 +71,13 @@ Partial Public Class Migration
         Else
             StatusEvent(Selection, "There are no Send-On-Behalf delegates of this mailbox that already been migrated.", True, 3073, Nothing)
         End If
-        Dim sourceMb = Selection.TargetRecipient.CurrentDirectoryObject
+        Dim targetMb = Selection.TargetRecipient.CurrentDirectoryObject
         For Each mbxTarget As String In alreadyMigraredSob
             Try
                 ' Each delegate is committed on its own, so a failure on one delegate leaves the
                 ' ones already added in place, and the loop moves on to the next.
-                sourceMb.Properties("publicDelegates").Add(mbxTarget)
-                sourceMb.CommitChanges()
+                targetMb.Properties("publicDelegates").Add(mbxTarget)
+                targetMb.CommitChanges()
                 StatusEvent(Selection, "Adding " & mbxTarget & " to the target mailbox.", True, 3074, Nothing)
                 Dim targetMbxPre = EllerixADHelperClass.EllerixADHelper.GetAdObject(mbxTarget, _MigrationPackage.TargetEnvironment.DomainController.Domain, _MigrationPackage.TargetEnvironment.DomainController.UserName, _MigrationPackage.TargetEnvironment.DomainController.Password, False, False)
                 Dim SourceMbBl As String = EllerixADHelperClass.GetStringProp(Selection.SourceRecipient.CurrentDirectoryObject, "legacyExchangeDN", vbCr)
@@ -90,7 +90,7 @@ Partial Public Class Migration
                 WarningEvent(Selection, String.Format("Could not apply {0} to {1}: ", mbxTarget, Selection.TargetRecipient.TargetDN), 3075)
             End Try
         Next
-        sourceMb = Nothing
+        targetMb = Nothing
     End Sub
 #End Region
 
