@@ -65,14 +65,14 @@ Partial Public Class Migration
         TargetMbBlObj = Nothing
     End Sub
     Private Sub ApplyMigratedDelegates(ByVal Selection As DomainObjects.MigrationSelection)
-        Dim alreadyMigraredSob As List(Of String) = FindMigratedDelegates(Selection)
-        If alreadyMigraredSob.Count > 0 Then
-            StatusEvent(Selection, "Obtained Send-On-Behalf " & alreadyMigraredSob.Count & "delegates that already been migrated.", True, 3073, Nothing)
+        Dim alreadyMigratedSob As List(Of String) = FindMigratedDelegates(Selection)
+        If alreadyMigratedSob.Count > 0 Then
+            StatusEvent(Selection, "Obtained Send-On-Behalf " & alreadyMigratedSob.Count & "delegates that already been migrated.", True, 3073, Nothing)
         Else
             StatusEvent(Selection, "There are no Send-On-Behalf delegates of this mailbox that already been migrated.", True, 3073, Nothing)
         End If
         Dim targetMb = Selection.TargetRecipient.CurrentDirectoryObject
-        For Each mbxTarget As String In alreadyMigraredSob
+        For Each mbxTarget As String In alreadyMigratedSob
             Try
                 ' Each delegate is committed on its own, so a failure on one delegate leaves the
                 ' ones already added in place, and the loop moves on to the next.
