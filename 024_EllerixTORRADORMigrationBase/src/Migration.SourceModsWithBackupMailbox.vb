@@ -352,8 +352,8 @@ Partial Public Class Migration
 
                 Dim AllAddressBookLists As New List(Of String)
                 'search all address lists to get proper distinguished names for the target container
-                Using configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, ""), newSearcher = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}), newColletcion = newSearcher.FindAll()
-                    For Each resultSearch As SearchResult In newColletcion
+                Using configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, ""), newSearcher = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}), addressBookResults = newSearcher.FindAll()
+                    For Each resultSearch As SearchResult In addressBookResults
                         Dim resultEntry As String = LDAP.Common.GetSRStringProp(resultSearch, "cn", vbCr, False)
                         If resultEntry.Equals("All Mail Users(VLV)", StringComparison.OrdinalIgnoreCase) Then
                             dnAllMailUsers = LDAP.Common.GetSRStringProp(resultSearch, "distinguishedName", vbCr, False)
@@ -392,8 +392,8 @@ Partial Public Class Migration
                 Dim dnAllMailUsers As String = ""
                 Dim dnDefaulGAL As String = ""
                 'search all address lists to get proper distinguished names for the target container
-                Using configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, ""), newSearcher = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}), newColletcion = newSearcher.FindAll()
-                    For Each resultSearch As SearchResult In newColletcion
+                Using configCont = LDAP.Common.GetConfigContainer(selection.SourceRecipient.CurrentDirectoryObject, ""), newSearcher = LDAP.Common.CreateDirectorySearcher(True, configCont, SearchScope.Subtree, "(&(objectcategory=AddressBookContainer))", {"distinguishedName", "cn", "objectGuid"}), addressBookResults = newSearcher.FindAll()
+                    For Each resultSearch As SearchResult In addressBookResults
                         Dim resultEntry As String = LDAP.Common.GetSRStringProp(resultSearch, "cn", vbCr, False)
                         If resultEntry.Equals("All users", StringComparison.OrdinalIgnoreCase) Then
                             dnAllMailUsers = LDAP.Common.GetSRStringProp(resultSearch, "distinguishedName", vbCr, False)
