@@ -16,7 +16,7 @@ Partial Public Class Migration
 
     Private Sub MigrateSobdBl(ByVal Selection As DomainObjects.MigrationSelection)
         Dim SourceDnLegacy As String = String.Empty
-        Dim TargetBlSob As String = String.Empty
+        Dim statusMessage As String = String.Empty
         Dim SourceSobObj = CType(EllerixADHelperClass.GetProp(Selection.SourceRecipient.CurrentDirectoryObject, "publicDelegatesBl", True), Object())
         If SourceSobObj.Length > 0 Then
             StatusEvent(Selection, "Obtained " & SourceSobObj.Length & " target mailboxes that this mailbox has Send-on-Behalf permissions.", True, 3063, Nothing)
@@ -45,8 +45,8 @@ Partial Public Class Migration
                         AlreadyMigrated = Results.Count > 0
                     End Using
                     If AlreadyMigrated Then
-                        TargetBlSob = String.Format("Mailbox with legacyexchangeDn, {0}, is already migrated", SourceDnLegacy)
-                        StatusEvent(Selection, TargetBlSob, True, 3066, Nothing)
+                        statusMessage = String.Format("Mailbox with legacyexchangeDn, {0}, is already migrated", SourceDnLegacy)
+                        StatusEvent(Selection, statusMessage, True, 3066, Nothing)
                         Continue For
                     End If
                     ' TargetMbBlObj is the target recipient's object. The
@@ -54,8 +54,8 @@ Partial Public Class Migration
                     ' that ApplyMigratedDelegates removes, or those entries are never cleared.
                     TargetMbBlObj.Properties(EnumAndConstant.SobdBlCacheProp).Add(String.Format("SOBDBL:{0}", SourceDnLegacy))
                     TargetMbBlObj.CommitChanges()
-                    TargetBlSob = String.Format("Backlinked mailbox in source, {0}, is preserved.", SourceDnLegacy)
-                    StatusEvent(Selection, TargetBlSob, True, 3064, Nothing)
+                    statusMessage = String.Format("Backlinked mailbox in source, {0}, is preserved.", SourceDnLegacy)
+                    StatusEvent(Selection, statusMessage, True, 3064, Nothing)
                 Catch ex As Exception
                     WarningEvent(Selection, "Could not add send-on-behalf backlinked mailbox: " & SobdTarget & " with LegacyExchangeDn " & SourceDnLegacy & vbNewLine &
                                             ex.Message & vbNewLine & ex.StackTrace, 3065)
