@@ -330,7 +330,6 @@ Partial Public Class Migration : Implements IDisposable
             If PerformanceCounterCategory.Exists(PerfCategory_General(IsOem)) Then
                 ' The named mutex is held while every counter is created.
                 Using mtx As New EllerixMutex("Ellerix.Install.PerfCounters")
-                    Dim pc As New PerformanceCounter
                     '//queue size
                     FetchConsoleCounter(AllCounters, IsOem, PerfCounter_TotalUsers, AsReadOnly, HostName)
                     '//failed users
