@@ -475,12 +475,11 @@ Partial Public Class Migration : Implements IDisposable
                 ' LogFreeDiskSpacePC is never assigned here.
                 If HelperClass.ObtainAppSetting("SkipDataBaseChecks", HelperClass.AppSettingType.Boolean, "Control", False, "") = False Then
                     Try
-                        Dim pc As New PerformanceCounter()
                         ' The first two characters of the log path name the LogicalDisk
                         ' instance, so "D:\Logs" reads "D:" on the owning server. A path
                         ' shorter than two characters throws, and the counter is left as
                         ' Nothing.
-                        pc = New PerformanceCounter("LogicalDisk", "% Free Space", OExaStorageGroup.msExchESEParamLogFilePath.Substring(0, 2).ToString, EllerixADHelperClass.GetStringProp(OExStoreDb.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
+                        Dim pc As New PerformanceCounter("LogicalDisk", "% Free Space", OExaStorageGroup.msExchESEParamLogFilePath.Substring(0, 2).ToString, EllerixADHelperClass.GetStringProp(OExStoreDb.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
                         OExaStorageGroup.LogFreeDiskSpacePC = pc
                     Catch ex As Exception
                         OExaStorageGroup.LogFreeDiskSpacePC = Nothing
