@@ -49,7 +49,7 @@ Partial Public Class Migration
         Dim Exception As Exception = Nothing
         Dim ADSPath As String = String.Empty
         If SelectionToUse = FocusObject.Source Then
-            'Ellerix v3.0.0.2 - Modified for choosing the correct server for LDAP search.
+            'Chooses the correct server for the LDAP search.
             If _MigrationPackage.MigrationType.SourceExchangeVersion = ExchangeVersion.Exchange5_5 Then
                 ' For an Exchange 5.5 source, the domain controller is used only when its name
                 ' contains the recipient's server name (compared in lower case). Otherwise the
@@ -65,7 +65,7 @@ Partial Public Class Migration
             End If
         Else
             StatusEvent(Selection, "Target objects Native GUID is : " & Selection.TargetRecipient.TargetUserNativeADGuid, True, 4543, Nothing)
-            'Ellerix v3.0.0.2 - Modified for choosing the correct server for LDAP search.
+            'Chooses the correct server for the LDAP search.
             If _MigrationPackage.TargetEnvironment.DomainController.DomainControllerFQDN <> String.Empty Then
                 ADSPath = STR_LDAP & _MigrationPackage.TargetEnvironment.DomainController.DomainControllerFQDN & ":" & _MigrationPackage.TargetEnvironment.DomainController.LdapPort & STR_LDAPPathSeperator & Selection.TargetRecipient.TargetDN
             Else
