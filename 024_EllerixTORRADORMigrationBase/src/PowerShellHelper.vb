@@ -313,9 +313,9 @@ Public Class PowerShellHelper
                 Byte())
             regAppSetting?.Close()
             If (binSpecialLinkedCredential IsNot Nothing) Then
-                Dim binSpecialLinkedCredentialsSerialised As New Encryption.Symmetric(Encryption.Symmetric.Provider.DES, True)
+                Dim linkedCredentialCipher As New Encryption.Symmetric(Encryption.Symmetric.Provider.DES, True)
                 Dim specialLinkedCredentialsEncrypted As New Encryption.Data(binSpecialLinkedCredential)
-                Dim SpecialLinkedCredentialsDecrypted As String() = binSpecialLinkedCredentialsSerialised.Decrypt(
+                Dim SpecialLinkedCredentialsDecrypted As String() = linkedCredentialCipher.Decrypt(
                     specialLinkedCredentialsEncrypted,
                     New Encryption.Data("SpecificLinkedCredential" & ChrW(&HA0), False)).Text.Split(ControlChars.Cr)
 
