@@ -107,17 +107,17 @@ Partial Public Class Migration
             If If(_MigrationPackage.TargetEnvironment?.DomainController?.DcInfo.TotalDCs > 1, False) Then
                 ' The state file sits beside the package file, e.g. "C:\pkg\job.xml" becomes
                 ' "C:\pkg\job.dat".
-                Using srcFileProps As New FileProps(System.IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
-                    srcFileProps.GetDatafromFile(False)
-                    If srcFileProps IsNot Nothing AndAlso srcFileProps.HasProp("MailBoxIsNew") AndAlso srcFileProps.GetProp("MailBoxIsNew") = True AndAlso srcFileProps.HasProp("MailBoxCreated") Then
+                Using packageDataProps As New FileProps(System.IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
+                    packageDataProps.GetDatafromFile(False)
+                    If packageDataProps IsNot Nothing AndAlso packageDataProps.HasProp("MailBoxIsNew") AndAlso packageDataProps.GetProp("MailBoxIsNew") = True AndAlso packageDataProps.HasProp("MailBoxCreated") Then
                         Dim appSettingNewMailboxWaitSec As Integer = HelperClass.ObtainAppSetting("NewMailboxWaitSec", HelperClass.AppSettingType.Int, "Control", False, "")
                         ' If the setting is 0, or the mailbox is already older than the setting,
                         ' there is no wait.
-                        If Date.Now.Subtract(srcFileProps.GetProp("MailBoxCreated")).TotalSeconds < appSettingNewMailboxWaitSec Then
+                        If Date.Now.Subtract(packageDataProps.GetProp("MailBoxCreated")).TotalSeconds < appSettingNewMailboxWaitSec Then
                             ' Only the remaining time is waited. For example, a setting of 300
                             ' with the mailbox created 120 seconds ago gives a wait of 180
                             ' seconds.
-                            Dim newWait As Double = (appSettingNewMailboxWaitSec - Date.Now.Subtract(srcFileProps.GetProp("MailBoxCreated")).TotalSeconds)
+                            Dim newWait As Double = (appSettingNewMailboxWaitSec - Date.Now.Subtract(packageDataProps.GetProp("MailBoxCreated")).TotalSeconds)
                             StatusEvent(Selection, "Mailbox has just been provisioned.. Waiting until " & Now.AddSeconds(newWait).ToString("s") & " for DC/GC replication to complete..", True, 7073, Nothing)
                             ' Any exception here, including a wait too long for CInt in
                             ' milliseconds (over about 24 days), ends in the empty Catch. The
@@ -136,14 +136,14 @@ Partial Public Class Migration
         If _MigrationPackage.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.ExchangeO365 Then
             Try
                 If _MigrationPackage.MigrationType.TargetExchangeVersion = DomainObjects.MigrationType.ExchangeVersion.ExchangeO365 Then
-                    Using srcFileProps As New FileProps(System.IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
-                        srcFileProps.GetDatafromFile(False)
-                        If srcFileProps IsNot Nothing AndAlso srcFileProps.HasProp("MailBoxIsNew") AndAlso srcFileProps.GetProp("MailBoxIsNew") = True AndAlso srcFileProps.HasProp("MailBoxCreated") Then
+                    Using packageDataProps As New FileProps(System.IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
+                        packageDataProps.GetDatafromFile(False)
+                        If packageDataProps IsNot Nothing AndAlso packageDataProps.HasProp("MailBoxIsNew") AndAlso packageDataProps.GetProp("MailBoxIsNew") = True AndAlso packageDataProps.HasProp("MailBoxCreated") Then
                             ' This uses its own setting name, so the Office 365 wait is tuned
                             ' apart from the on-premises DC/GC wait.
                             Dim appSettingNewMailboxWaitSec As Integer = HelperClass.ObtainAppSetting("NewO365MailboxWaitSec", HelperClass.AppSettingType.Int, "Control", False, "")
-                            If Date.Now.Subtract(srcFileProps.GetProp("MailBoxCreated")).TotalSeconds < appSettingNewMailboxWaitSec Then
-                                Dim newWait As Double = (appSettingNewMailboxWaitSec - Date.Now.Subtract(srcFileProps.GetProp("MailBoxCreated")).TotalSeconds)
+                            If Date.Now.Subtract(packageDataProps.GetProp("MailBoxCreated")).TotalSeconds < appSettingNewMailboxWaitSec Then
+                                Dim newWait As Double = (appSettingNewMailboxWaitSec - Date.Now.Subtract(packageDataProps.GetProp("MailBoxCreated")).TotalSeconds)
                                 StatusEvent(Selection, "Mailbox has just been provisioned in Office 365.. Waiting until " & Now.AddSeconds(newWait).ToString("s") & " for replication to complete..", True, 7073, Nothing)
                                 Threading.Thread.Sleep(CInt(newWait * 1000))
                             End If
@@ -160,13 +160,13 @@ Partial Public Class Migration
     Private Sub DoObjectAgeTestFromRightsAssignment(ByVal Selection As DomainObjects.MigrationSelection)
         Try
             If If(_MigrationPackage.TargetEnvironment?.DomainController?.DcInfo.TotalDCs > 1, False) Then
-                Using srcFileProps As New FileProps(System.IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
-                    srcFileProps.GetDatafromFile(False)
-                    If srcFileProps IsNot Nothing AndAlso srcFileProps.HasProp("MailBoxIsNew") AndAlso srcFileProps.GetProp("MailBoxIsNew") = True AndAlso srcFileProps.HasProp("MailBoxCreated") Then
+                Using packageDataProps As New FileProps(System.IO.Path.ChangeExtension(_MigPackageFileLocation, ".dat"), False)
+                    packageDataProps.GetDatafromFile(False)
+                    If packageDataProps IsNot Nothing AndAlso packageDataProps.HasProp("MailBoxIsNew") AndAlso packageDataProps.GetProp("MailBoxIsNew") = True AndAlso packageDataProps.HasProp("MailBoxCreated") Then
                         ' The window here is a fixed 120 seconds rather than an app setting. For
                         ' example, a mailbox created 45 seconds ago waits 75 seconds.
-                        If Date.Now.Subtract(srcFileProps.GetProp("MailBoxCreated")).TotalSeconds < 120 Then
-                            Dim waitTimeSec As Double = (120 - Date.Now.Subtract(srcFileProps.GetProp("MailBoxCreated")).TotalSeconds)
+                        If Date.Now.Subtract(packageDataProps.GetProp("MailBoxCreated")).TotalSeconds < 120 Then
+                            Dim waitTimeSec As Double = (120 - Date.Now.Subtract(packageDataProps.GetProp("MailBoxCreated")).TotalSeconds)
                             ' waitTimeSec is a Double, so the message can show fractional seconds.
                             StatusEvent(Selection, "Mailbox has recently been created.. Waiting " & waitTimeSec.ToString & " Sec. for DC/GC replication to complete before applying source to target access permissions..", True, 7073, Nothing)
                             Threading.Thread.Sleep(CInt(waitTimeSec * 1000))
