@@ -50,8 +50,7 @@ Partial Public Class Migration
             attributeNames.Add("PROXYADDRESSES")
         End If
 
-        Dim psArray() As String
-        psArray = attributeNames.ToArray
+        Dim psArray() As String = attributeNames.ToArray
         ' Sorting gives a fixed attribute order whatever order the directory returns them in.
         Array.Sort(psArray)
         Dim ps As String
