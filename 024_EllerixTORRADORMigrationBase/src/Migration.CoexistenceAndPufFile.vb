@@ -444,15 +444,15 @@ Partial Public Class Migration
     Private Sub DoAltRecipient(ByVal selection As DomainObjectsNS.MigrationSelection)
         Dim sourceObject As DirectoryEntry = selection.SourceRecipient.CurrentDirectoryObject
         If _MigrationPackage.MigrationType.SourceExchangeVersion <> ExchSchemaVersion.Contact2Contact Then
-            Dim aliasValue As String = Ellerix.CommonClasses.LDAP.Common.GetStringProp(sourceObject, "altRecipient", vbCr)
+            Dim altRecipientDN As String = Ellerix.CommonClasses.LDAP.Common.GetStringProp(sourceObject, "altRecipient", vbCr)
             Dim legDN As String = ""
             'do not overwrite existing value
 
-            Dim NewObj As DirectoryEntry = Ellerix.CommonClasses.LDAP.Common.CloneDirEntry(sourceObject, aliasValue, "")
+            Dim altRecipientEntry As DirectoryEntry = Ellerix.CommonClasses.LDAP.Common.CloneDirEntry(sourceObject, altRecipientDN, "")
 
             ' Only the legacyExchangeDN of the object returned by CloneDirEntry is carried to
             ' the target, prefixed "ALTRECIP:". If it has none, nothing is written.
-            legDN = Ellerix.CommonClasses.LDAP.Common.GetStringProp(NewObj, "legacyExchangeDN", vbCr)
+            legDN = Ellerix.CommonClasses.LDAP.Common.GetStringProp(altRecipientEntry, "legacyExchangeDN", vbCr)
 
             If Not String.IsNullOrEmpty(legDN) Then
                 Dim destObject As DirectoryEntry = selection.TargetRecipient.CurrentDirectoryObject
