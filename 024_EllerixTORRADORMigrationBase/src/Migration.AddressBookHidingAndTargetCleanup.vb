@@ -330,11 +330,11 @@ Partial Public Class Migration : Implements IDisposable
     ''' cleared account is therefore not treated as a mailbox user.
     ''' </summary>
     Private Function IsMailBoxUser(ByVal DE As DirectoryEntry) As Boolean
-        Dim Yes As Boolean = False
+        Dim IsMailboxUserObject As Boolean = False
         If Common.GetStringProp(DE, "homeMDB") <> String.Empty AndAlso Common.GetStringProp(DE, "msExchHomeServerName") <> String.Empty AndAlso Common.GetStringProp(DE, "mailNickname") <> String.Empty Then
-            Yes = True
+            IsMailboxUserObject = True
         End If
-        Return Yes
+        Return IsMailboxUserObject
     End Function
 
     ''' <summary>
