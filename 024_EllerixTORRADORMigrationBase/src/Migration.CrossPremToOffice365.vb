@@ -23,7 +23,7 @@ Partial Public Class Migration
     ''' </summary>
     Private Function DoMigration_CrossPremToO365(ByVal Selection As MigrationSelection, ByRef sMbx As Ellerix.CommonClasses.Exchange.Migration.Mailbox, ByRef tMbx As Ellerix.CommonClasses.Exchange.Migration.Mailbox, Optional ByVal RestartingMapi As Boolean = False) As RunState
 
-        Dim bln As Boolean
+        Dim shouldReturn As Boolean
         Dim positiveIdentification As Boolean
         Dim Abort = RunState.OK
 
@@ -31,9 +31,9 @@ Partial Public Class Migration
 
         'determine if this is first run
         Dim IsBackUpMailbox As Boolean = False
-        Dim trashObj1 As String = ""
-        Dim trashObj3 As String = ""
-        Dim destDBLegDN As ExStoreDB = Nothing
+        Dim srcObjectGuid As String = ""
+        Dim tgtObjectGuid As String = ""
+        Dim targetMailStore As ExStoreDB = Nothing
 
         Dim rightsMigration As Ellerix.Exchange2003.RightsMigration = Nothing
 
@@ -56,12 +56,12 @@ Partial Public Class Migration
         If positiveIdentification Then Return Abort
 
         '1 ==================================Coexistance checks =====================================
-        Dim AbortCoex As RunState = DoCoexistanceContactTest(Selection, bln)
-        If bln Then Return AbortCoex
+        Dim AbortCoex As RunState = DoCoexistanceContactTest(Selection, shouldReturn)
+        If shouldReturn Then Return AbortCoex
 
         '2 ==================================Check for a backup mailbox =====================================
-        Dim AbortBackup As RunState = DoCheckForBackupMailbox(Selection, IsBackUpMailbox, bln)
-        If bln Then Return AbortBackup
+        Dim AbortBackup As RunState = DoCheckForBackupMailbox(Selection, IsBackUpMailbox, shouldReturn)
+        If shouldReturn Then Return AbortBackup
 
         '3 =========================Spin up the remote powershell instance=============
 
@@ -85,9 +85,9 @@ Partial Public Class Migration
 
 
         '6 ============================Connect to target O365 or Mail platform ===========================================
-        Dim Abort3 As RunState = DoOffice365MSOLUserTest_Target(Selection, RestartFlag, positiveIdentification, False)
+        Dim stepResult As RunState = DoOffice365MSOLUserTest_Target(Selection, RestartFlag, positiveIdentification, False)
         If positiveIdentification Then
-            Return Abort3
+            Return stepResult
 
         ElseIf Not IsBackUpMailbox Then
             ' First pass, with no backup mailbox yet. This branch parks the mailbox on a new
@@ -605,7 +605,7 @@ Step99Mailbox:
             If positiveIdentification Then Return AbortMailboxReady
 
             '4. Confirm that origin and target Email address and Legacy DN attributes exist
-            Dim AbortLinkValidate As RunState = DoOffice365LinkAttributeChecks(Selection, trashObj1, trashObj3, positiveIdentification)
+            Dim AbortLinkValidate As RunState = DoOffice365LinkAttributeChecks(Selection, srcObjectGuid, tgtObjectGuid, positiveIdentification)
             If positiveIdentification Then Return AbortLinkValidate
 
             DoOffice365HideFromAddressbook(Selection)
@@ -617,12 +617,12 @@ Step99Mailbox:
             ' When an intra-org migration has flipped the mailbox GUIDs, the target mailstore is
             ' checked. Otherwise the source mailstore is checked.
             If _MigrationPackage.MigrationType.IntraOrgMigration AndAlso IntraOrgMailboxGUIDsFlipped Then
-                Abort3 = DoMigration_CheckTargetMailstore(Selection, destDB, positiveIdentification)
+                stepResult = DoMigration_CheckTargetMailstore(Selection, destDB, positiveIdentification)
             Else
-                Abort3 = DoMigration_CheckSourceMailstore(Selection, destDB, positiveIdentification)
+                stepResult = DoMigration_CheckSourceMailstore(Selection, destDB, positiveIdentification)
             End If
 
-            If positiveIdentification Then Return Abort3
+            If positiveIdentification Then Return stepResult
 
             '10 - do address transfer
 
@@ -644,9 +644,9 @@ Step99Mailbox:
 
             DoMapiMailboxNewWaitTest(Selection)
 
-            Abort3 = DoMigration_DoMAPI(Selection, sMbx, tMbx, destDB, destDBLegDN, positiveIdentification)
+            stepResult = DoMigration_DoMAPI(Selection, sMbx, tMbx, destDB, targetMailStore, positiveIdentification)
             If positiveIdentification Then
-                Return Abort3
+                Return stepResult
             End If
 
             ' These states end the pass with OK right after the data copy. The address,
@@ -931,7 +931,7 @@ Step99Mailbox:
             End If
 
             If Not MigrationPackage.IsOffice365BasedTarget Then
-                DoPufFile(Selection, destDBLegDN, CStr(GetProp(Selection.TargetRecipient.CurrentDirectoryObject, "legacyexchangeDN", True)))
+                DoPufFile(Selection, targetMailStore, CStr(GetProp(Selection.TargetRecipient.CurrentDirectoryObject, "legacyexchangeDN", True)))
 
             Else
                 DoPufFileO365(Selection)
@@ -999,17 +999,17 @@ Step5TargetPropsLog:
                     Dim type As Type = GetType(Office365Mailbox)
                     Try
                         Dim fields() As FieldInfo = type.GetFields(BindingFlags.Public Or BindingFlags.Instance)
-                        Dim BuildHash As New StringBuilder
+                        Dim fieldReport As New StringBuilder
 
-                        For fieldspot = 0 To fields.Length - 1
-                            If fields(fieldspot).Name = "EmailAddresses" Then
-                                BuildHash.AppendLine(String.Format("The value of the field {0} is: {1}", fields(fieldspot).Name, String.Join(",", CType(fields(fieldspot).GetValue(mbx), IEnumerable).Cast(Of Object)())))
+                        For fieldIndex = 0 To fields.Length - 1
+                            If fields(fieldIndex).Name = "EmailAddresses" Then
+                                fieldReport.AppendLine(String.Format("The value of the field {0} is: {1}", fields(fieldIndex).Name, String.Join(",", CType(fields(fieldIndex).GetValue(mbx), IEnumerable).Cast(Of Object)())))
                             Else
-                                BuildHash.AppendLine(String.Format("The value of the field {0} is: {1}", fields(fieldspot).Name, fields(fieldspot).GetValue(mbx)))
+                                fieldReport.AppendLine(String.Format("The value of the field {0} is: {1}", fields(fieldIndex).Name, fields(fieldIndex).GetValue(mbx)))
                             End If
                         Next
 
-                        StatusEvent(Selection, "Target Account properties after migration are as follows..." & vbCrLf & BuildHash.ToString, True, 5, Nothing)
+                        StatusEvent(Selection, "Target Account properties after migration are as follows..." & vbCrLf & fieldReport.ToString, True, 5, Nothing)
                     Catch ex As Exception
                     End Try
                 End If
