@@ -92,10 +92,10 @@ Partial Public Class Migration
         Dim SourceLegacyDN As String = String.Empty
 
 
-        Dim migrationType As UICOExistence = _MigrationPackage.UISettings.UICOExistenceSettings
+        Dim coexistenceSettings As UICOExistence = _MigrationPackage.UISettings.UICOExistenceSettings
 
-        If (migrationType.IsCoexistence = True) Then
-            With migrationType.ContactCreationOptions
+        If (coexistenceSettings.IsCoexistence = True) Then
+            With coexistenceSettings.ContactCreationOptions
                 Dim parentContainer As DirectoryEntry = Nothing
                 'Get source mailbox parent OU
                 If (.SameLocationAsSource = True) Then
@@ -424,7 +424,7 @@ Partial Public Class Migration
     ''' added successfully are listed in the final event.
     ''' </summary>
     Public Sub Add55ContactToAllDls(ByVal selection As MigrationSelection, ByVal sourceMbx As DirectoryEntry, ByVal customRecipient As DirectoryEntry)
-        Dim strServer As String = Nothing
+        Dim strPassword As String = Nothing
         Dim strAccount As String = Nothing
         Dim StrGroupSiteDn As String = Nothing
         Dim StrTargetSiteDn As String = Nothing
@@ -448,7 +448,7 @@ Partial Public Class Migration
             StrTargetSiteDn = EllerixADHelperClass.GetSiteDn(StrTargetDn)
 
             strAccount = _MigrationPackage.SourceEnvironment.DomainController.UserName
-            strServer = _MigrationPackage.SourceEnvironment.DomainController.Password
+            strPassword = _MigrationPackage.SourceEnvironment.DomainController.Password
             strDomain = _MigrationPackage.SourceEnvironment.DomainController.Domain
             For Each groupDn As String In membership
 
@@ -459,10 +459,10 @@ Partial Public Class Migration
                 Dim targetDc As Object = _MigrationPackage.SourceEnvironment.DomainController.DomainControllerName
                 ' The group's site DN is compared with the contact's, ignoring case.
                 If Not StrTargetSiteDn.Equals(StrGroupSiteDn, StringComparison.InvariantCultureIgnoreCase) Then
-                    targetDc = EllerixADHelperClass.ObtainDCfromSiteDn(StrGroupSiteDn, strAccount, strServer, strDomain, CType(targetDc, String))
+                    targetDc = EllerixADHelperClass.ObtainDCfromSiteDn(StrGroupSiteDn, strAccount, strPassword, strDomain, CType(targetDc, String))
                 End If
                 'targetDc is empty when the function exits w/o a DC! Each function that calls it must check
-                If EllerixADHelperClass.AddDnToGroup(groupDn, StrTargetDn, CType(targetDc, String), strDomain, strAccount, strServer) Then
+                If EllerixADHelperClass.AddDnToGroup(groupDn, StrTargetDn, CType(targetDc, String), strDomain, strAccount, strPassword) Then
                     StrAddedGroups = StrAddedGroups & groupDn & Enums.EvtLogSpace
 
                 End If
