@@ -527,7 +527,7 @@ Partial Public Class Migration
                     WarningEvent("Could not add the new contact object to the following group " & memberList(i) & ". This could be caused by the group being in an untrusted domain, not having the required directory permissions, or the group was created in a remote site that has not replicated the group locally.", 988)
                     ' Each failure is written as one line: the group DN, a tab, the contact DN,
                     ' then CRLF.
-                    strFailedGroups.Append(memberList(i)).Append(Chr(9)).Append(StrTargetDn).Append(ChrW(13) & ChrW(10))
+                    strFailedGroups.Append(memberList(i)).Append(vbTab).Append(StrTargetDn).Append(vbCrLf)
                 End If
             Next
             ' A non-zero Length converts to True, so the file is written only when at least one
