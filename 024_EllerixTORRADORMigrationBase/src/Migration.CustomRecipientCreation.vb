@@ -211,11 +211,9 @@ Partial Public Class Migration
                     End If
                 End If
                 'Add the email address of the source mailbox to the info attribute of the contact
-                Dim StrInfoString As String
                 ' Records when the contact was made and the ADsPath of the source object it stands
                 ' for.
-                StrInfoString = ("This contact created on " & DateTime.Now & " in support of migrated Exchange object " & SourceDirectoryEntry.Path.ToString())
-                TargetDirectoryEntry.Properties("info").Value = StrInfoString
+                TargetDirectoryEntry.Properties("info").Value = "This contact created on " & DateTime.Now & " in support of migrated Exchange object " & SourceDirectoryEntry.Path.ToString()
                 If Selection.SourceRecipient.Ellerix_SourceMailboxStore IsNot Nothing Then
                     SourceLegacyDN = Selection.SourceRecipient.Ellerix_SourceMailboxStore.GetLegacyExchangeDNFormat
                     If (SourceLegacyDN <> String.Empty) Then
