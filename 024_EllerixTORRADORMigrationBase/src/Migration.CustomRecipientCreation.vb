@@ -210,7 +210,6 @@ Partial Public Class Migration
                         TargetDirectoryEntry.Properties("proxyAddresses").Add("x500:" & GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "legacyExchangeDN", vbCr))
                     End If
                 End If
-                'Add the email address of the source mailbox to the info attribute of the contact
                 ' Records when the contact was made and the ADsPath of the source object it stands
                 ' for.
                 TargetDirectoryEntry.Properties("info").Value = "This contact created on " & DateTime.Now & " in support of migrated Exchange object " & SourceDirectoryEntry.Path.ToString()
