@@ -103,7 +103,6 @@ Partial Public Class Migration
                     Dim targetOffice365User As MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties.Item("MsolUserData")
                     mailboxidentity.Add("Identity", targetOffice365User.ID)
                     Selection.TargetRecipient.AdditionalProperties.Add("MsolUserMailboxData", Ellerix365Proxy.GetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, mailboxidentity))
-                    Dim sourceO365Data As MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties.Item("MsolUserData")
                     If Not Selection.TargetRecipient.AdditionalProperties.ContainsKey("GUIDasGUID") Then
                         ' New Guid throws on an ID that is not a GUID string. The catch below
                         ' turns that into RunState.Failed.
