@@ -293,16 +293,16 @@ Partial Public Class Migration
                                             h(o365Field.Name) = fieldValue
                                         Next
                                     Else
-                                        Dim enum1 As IDictionaryEnumerator = Selection.SourceRecipient.CurrentDirectoryObject.Properties.GetEnumerator
+                                        Dim propertyEnumerator As IDictionaryEnumerator = Selection.SourceRecipient.CurrentDirectoryObject.Properties.GetEnumerator
 
                                         Dim pval As PropertyValueCollection
-                                        While enum1.MoveNext
+                                        While propertyEnumerator.MoveNext
                                             ' PropertyValueCollection.Value is an Object() for
                                             ' multi-valued attributes, so those fail every type
                                             ' test below and are left out. Values of any other
                                             ' type, such as COM large-integer objects, are
                                             ' skipped too.
-                                            pval = CType(enum1.Current, PropertyValueCollection)
+                                            pval = CType(propertyEnumerator.Current, PropertyValueCollection)
 
                                             ' only copy values that are native AD types
                                             If TypeOf pval.Value Is String _
@@ -333,11 +333,11 @@ Partial Public Class Migration
                                             Next
                                         End If
                                     Else
-                                        Dim enum1 As IDictionaryEnumerator = Selection.TargetRecipient.CurrentDirectoryObject.Properties.GetEnumerator
+                                        Dim propertyEnumerator As IDictionaryEnumerator = Selection.TargetRecipient.CurrentDirectoryObject.Properties.GetEnumerator
 
                                         Dim pval As PropertyValueCollection
-                                        While enum1.MoveNext
-                                            pval = CType(enum1.Current, PropertyValueCollection)
+                                        While propertyEnumerator.MoveNext
+                                            pval = CType(propertyEnumerator.Current, PropertyValueCollection)
 
                                             ' only copy values that are native AD types
                                             If TypeOf pval.Value Is String _
@@ -621,10 +621,10 @@ Partial Public Class Migration
                 ' becomes "cn=Accepted Domains,cn=Transport Settings,CN=Org,CN=Microsoft
                 ' Exchange,CN=Services,CN=Configuration,DC=corp,DC=local". The match is
                 ' case-insensitive.
-                Dim domscontainer As String = "cn=Accepted Domains,cn=Transport Settings" & Regex.Match(Selection.TargetRecipient.TargetMailStoreDN, ",cn=[^=]+,cn=Microsoft Exchange,cn=.+", RegexOptions.IgnoreCase).Value
+                Dim acceptedDomainsPath As String = "cn=Accepted Domains,cn=Transport Settings" & Regex.Match(Selection.TargetRecipient.TargetMailStoreDN, ",cn=[^=]+,cn=Microsoft Exchange,cn=.+", RegexOptions.IgnoreCase).Value
 
                 Try
-                    Using adom As DirectoryEntry = CommonClasses.LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, domscontainer, "")
+                    Using acceptedDomainsContainer As DirectoryEntry = CommonClasses.LDAP.Common.CloneDirEntry(Selection.TargetRecipient.CurrentDirectoryObject, acceptedDomainsPath, "")
                         Dim acceptedDomainName As String = ""
 
                         ' acceptedDomainName always holds the name of the last domain read. The loop stops at
@@ -632,7 +632,7 @@ Partial Public Class Migration
                         ' = 4), flags 1 goes on. If no domain has bit 4, the name of the last
                         ' child is kept anyway. So acceptedDomainName is empty only when there are no children
                         ' or the last name read was empty.
-                        For Each de As DirectoryEntry In adom.Children
+                        For Each de As DirectoryEntry In acceptedDomainsContainer.Children
                             acceptedDomainName = CommonClasses.LDAP.Common.GetStringProp(de, "msExchAcceptedDomainName", vbCr)
                             ' 2013 CAS requires 4 flag skip non authoritive domains 
                             If (CommonClasses.LDAP.Common.GetInt32Prop(de, "msExchAcceptedDomainFlags") And 4) = 4 Then
@@ -674,8 +674,8 @@ Partial Public Class Migration
                 ' failed association rolls the mailbox back.
                 Dim TargetExternal As String = String.Empty
                 DoLocateAssocExternalFromSource(TargetRightsMig, TargetExternal, True)
-                Dim bAss As Boolean = DoAssocExternal(Selection, TargetExternal)
-                If Not bAss Then
+                Dim externalAssociated As Boolean = DoAssocExternal(Selection, TargetExternal)
+                If Not externalAssociated Then
                     Return RunState.Failed_RollBack
                 End If
 
@@ -695,11 +695,11 @@ Partial Public Class Migration
             DoHideFromAddressBook(Selection)
 
             ' Handle target mailbox and coexistence contact creation, if necessary.  coexistence contact creation is handled at 100% MBX copy.
-            Dim cocre As RunState = DoCoexistCreate(Selection)
+            Dim coexistResult As RunState = DoCoexistCreate(Selection)
             ' Any state other than OK from coexistence creation is returned unchanged, so
             ' callers see the exact reason.
-            If cocre <> RunState.OK Then
-                Return cocre
+            If coexistResult <> RunState.OK Then
+                Return coexistResult
             End If
 
             If _MigrationPackage.UISettings.UICOExistenceSettings.IsCoexistence AndAlso Not Selection.TargetRecipient.CurrentCoexistanceObject Is Nothing Then
@@ -829,10 +829,10 @@ Partial Public Class Migration
                         Catch
                         End Try
                     Else
-                        Dim ostat As Ellerix.MSOL.Office365Mailbox = Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData")
-                        Dim gt As Type = GetType(Ellerix.MSOL.Office365Mailbox)
+                        Dim targetO365Mailbox As Ellerix.MSOL.Office365Mailbox = Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData")
+                        Dim mailboxType As Type = GetType(Ellerix.MSOL.Office365Mailbox)
                         Try
-                            Dim o365fields() As FieldInfo = gt.GetFields(BindingFlags.Instance Or BindingFlags.Public)
+                            Dim o365fields() As FieldInfo = mailboxType.GetFields(BindingFlags.Instance Or BindingFlags.Public)
 
                             Dim sb As New Text.StringBuilder
 
@@ -840,9 +840,9 @@ Partial Public Class Migration
                                 ' EmailAddresses is a collection, so it is joined with commas.
                                 ' Formatting it directly would print only its type name.
                                 If o365fields(i).Name = "EmailAddresses" Then
-                                    sb.AppendLine(String.Format("The value of the field {0} is: {1}", o365fields(i).Name, String.Join(",", CType(o365fields(i).GetValue(ostat).ToArray, Object()))))
+                                    sb.AppendLine(String.Format("The value of the field {0} is: {1}", o365fields(i).Name, String.Join(",", CType(o365fields(i).GetValue(targetO365Mailbox).ToArray, Object()))))
                                 Else
-                                    sb.AppendLine(String.Format("The value of the field {0} is: {1}", o365fields(i).Name, o365fields(i).GetValue(ostat)))
+                                    sb.AppendLine(String.Format("The value of the field {0} is: {1}", o365fields(i).Name, o365fields(i).GetValue(targetO365Mailbox)))
                                 End If
                             Next
 
@@ -939,11 +939,11 @@ Partial Public Class Migration
                                     Next
 
                                 Else
-                                    Dim enum1 As IDictionaryEnumerator = Selection.SourceRecipient.CurrentDirectoryObject.Properties.GetEnumerator
+                                    Dim propertyEnumerator As IDictionaryEnumerator = Selection.SourceRecipient.CurrentDirectoryObject.Properties.GetEnumerator
 
                                     Dim pval As PropertyValueCollection
-                                    While enum1.MoveNext
-                                        pval = CType(enum1.Current, PropertyValueCollection)
+                                    While propertyEnumerator.MoveNext
+                                        pval = CType(propertyEnumerator.Current, PropertyValueCollection)
 
                                         ' only copy values that are native AD types
                                         If TypeOf pval.Value Is String _
@@ -975,11 +975,11 @@ Partial Public Class Migration
                                         Next
                                     End If
                                 Else
-                                    Dim enum1 As IDictionaryEnumerator = Selection.TargetRecipient.CurrentDirectoryObject.Properties.GetEnumerator
+                                    Dim propertyEnumerator As IDictionaryEnumerator = Selection.TargetRecipient.CurrentDirectoryObject.Properties.GetEnumerator
 
                                     Dim pval As PropertyValueCollection
-                                    While enum1.MoveNext
-                                        pval = CType(enum1.Current, PropertyValueCollection)
+                                    While propertyEnumerator.MoveNext
+                                        pval = CType(propertyEnumerator.Current, PropertyValueCollection)
 
                                         ' only copy values that are native AD types
                                         If TypeOf pval.Value Is String _
