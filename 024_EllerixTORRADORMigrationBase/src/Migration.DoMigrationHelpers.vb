@@ -55,11 +55,11 @@ Partial Public Class Migration
       End If
 
 
-      Dim ex As String = Nothing
-      Dim sAm As String = GetAlias(Selection, ex)
+      Dim aliasError As String = Nothing
+      Dim mailboxAlias As String = GetAlias(Selection, aliasError)
 
-      If sAm Is Nothing Then
-        ErrorEvent(Selection, ex, Nothing, False)
+      If mailboxAlias Is Nothing Then
+        ErrorEvent(Selection, aliasError, Nothing, False)
         shouldReturn = True
         Return RunState.Failed
       Else
@@ -67,11 +67,11 @@ Partial Public Class Migration
         ' targets the alias is stripped of spaces before it is used as the mail nickname.
         If _
             Regex.IsMatch(_MigrationPackage.MigrationType.TargetExchangeVersion.ToString, "201[0369]$|2007$|365$") _
-            AndAlso sAm.Contains(" ") Then
-          StatusEvent(Selection, "The mailnickname value " & sAm & " contains one of more spaces and needs to be corrected. Removing all spaces from the mailnickname property",
+            AndAlso mailboxAlias.Contains(" ") Then
+          StatusEvent(Selection, "The mailnickname value " & mailboxAlias & " contains one of more spaces and needs to be corrected. Removing all spaces from the mailnickname property",
             True, InformationalEventID.AdditionalInspection)
 
-          sAm = sAm.Replace(" ", "")
+          mailboxAlias = mailboxAlias.Replace(" ", "")
         End If
 
         ' This replaces the alias from GetAlias entirely. The space stripping above is then
@@ -80,22 +80,22 @@ Partial Public Class Migration
             MigrationPackage.MigrationType.IntraOrgMigration Then
           '' When Intraorg is enabled current objects sAMAccountName is out of sync with objects
           '' mailnickname value, We need to set these same.
-          sAm = EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", vbCr)
-          If String.IsNullOrEmpty(sAm) Then
+          mailboxAlias = EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "sAMAccountName", vbCr)
+          If String.IsNullOrEmpty(mailboxAlias) Then
             ErrorEvent(Selection, "Could not read the sAMAccountName value from the target object.", Nothing, False)
             shouldReturn = True
             Return RunState.Failed
           End If
-          If sAm.Contains(" ") Then
-            StatusEvent(Selection, "The mailnickname value " & sAm & " contains one of more spaces and needs to be corrected. Removing all spaces from the mailnickname property",
+          If mailboxAlias.Contains(" ") Then
+            StatusEvent(Selection, "The mailnickname value " & mailboxAlias & " contains one of more spaces and needs to be corrected. Removing all spaces from the mailnickname property",
               True, InformationalEventID.AdditionalInspection)
 
-            sAm = sAm.Replace(" ", "")
+            mailboxAlias = mailboxAlias.Replace(" ", "")
           End If
         End If
 
         Try
-          DoCreateMailbox(Selection, sAm)
+          DoCreateMailbox(Selection, mailboxAlias)
 
           StatusEvent(Selection, STR_MailboxEnablingTargetWindowsAccountComplete, True, InformationalEventID.Inspection)
           ' The flag goes into the .dat file beside the package, for example "pkg.xml" becomes
@@ -407,7 +407,7 @@ Partial Public Class Migration
         'Work-around for SPLAT targets object GUID not being updated immediately after creation (2011-03-09),
         'Here we check to see the SMTP address in proxyAddresses has updated.....if not SLEEP waiting for replication to complete
         Dim de As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
-        Dim m As String = GetStringProp(de, "proxyAddresses", ",")
+        Dim proxyAddressText As String = GetStringProp(de, "proxyAddresses", ",")
         ' A setting of 0 (or missing) falls back to a 30 second wait.
         Dim pWait = ObtainAppSetting("PostProvisioningWaitTimeSeconds", AppSettingType.Integer, "Control",
           False, "")
@@ -415,13 +415,13 @@ Partial Public Class Migration
           pWait = 30
         End If
 
-        Dim st As Date = Now
+        Dim waitStart As Date = Now
         ' The match is case sensitive, so only an upper-case "SMTP:" entry (the primary address)
         ' ends the wait.
-        While Not Regex.IsMatch(m, "SMTP:")
+        While Not Regex.IsMatch(proxyAddressText, "SMTP:")
           ' The timeout is checked before each 1 second sleep, so the total wait is at most about
           ' pWait + 1 seconds.
-          If Now.Subtract(st).TotalSeconds > pWait Then
+          If Now.Subtract(waitStart).TotalSeconds > pWait Then
             'Timeout error if SPLAT object didn't update
             FailedVerifyExceptionMessage =
               "Validation of the target mailbox has failed after waiting for " & pWait &
@@ -435,7 +435,7 @@ Partial Public Class Migration
           ' RefreshCache re-reads the entry from the directory. Without it the cached
           ' proxyAddresses would never change.
           de.RefreshCache()
-          m = GetStringProp(de, "proxyAddresses", ",")
+          proxyAddressText = GetStringProp(de, "proxyAddresses", ",")
         End While
       End If
     End If
