@@ -82,8 +82,8 @@ Partial Public Class Migration : Implements IDisposable
             If Not MigrationPackage.IsOffice365BasedTarget Then
                 TargetSMTPAddresses = GetProxyAddressesFromDirEntry(_TargetEntry)
             Else
-                Dim tmpMsolMAilboxObject As Ellerix.MSOL.Office365Mailbox = DirectCast(Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxData"), Ellerix.MSOL.Office365Mailbox)
-                TargetSMTPAddresses = tmpMsolMAilboxObject.EmailAddresses.ToArray
+                Dim targetMailbox As Ellerix.MSOL.Office365Mailbox = DirectCast(Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxData"), Ellerix.MSOL.Office365Mailbox)
+                TargetSMTPAddresses = targetMailbox.EmailAddresses.ToArray
             End If
 
             If AdditionalAddresses IsNot Nothing AndAlso AdditionalAddresses.Length > 0 Then
@@ -287,14 +287,14 @@ Partial Public Class Migration : Implements IDisposable
                     End Try
                     Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxProxys") = UpdatedProxyAddressTobeSet
                 Else
-                    Dim PreExistingData As MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties.Item("MsolUserData")
+                    Dim targetMsolUser As MSOL.MsolUser = Selection.TargetRecipient.AdditionalProperties.Item("MsolUserData")
                     Dim ValueToSet As New Dictionary(Of String, Object)
                     ValueToSet.Add("EmailAddresses", UpdatedProxyAddressTobeSet.ToArray)
                     Try
                         StatusEvent(Selection, "Setting the following proxy addresses on the Office 365 user." & vbCrLf & vbTab & String.Join(vbCrLf & vbTab, UpdatedProxyAddressTobeSet.ToArray), True, 4544, Nothing)
                         ' The cached mailbox data is replaced with the result of SetMailbox, so
                         ' later reads see the new addresses.
-                        Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, PreExistingData.ID,
+                        Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, targetMsolUser.ID,
                                                                                                               ValueToSet)
                         StatusEvent(Selection, "Set proxy addresses for Office 365 user.", True, 4544, Nothing)
                         Selection.TargetRecipient.AdditionalProperties.Item("MsolUserMailboxProxys") = UpdatedProxyAddressTobeSet
@@ -360,9 +360,9 @@ Partial Public Class Migration : Implements IDisposable
                         returnobject.Add(PRoxyAddress)
                     Next
                 Else
-                    Dim tmp As String = EllerixADHelperClass.GetStringProp(DirEntry, "otherMailbox", vbCr)
-                    If tmp <> "" Then
-                        For Each item In tmp.Split(vbCr.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
+                    Dim otherMailboxText As String = EllerixADHelperClass.GetStringProp(DirEntry, "otherMailbox", vbCr)
+                    If otherMailboxText <> "" Then
+                        For Each item In otherMailboxText.Split(vbCr.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
                             ' An otherMailbox value of the form "type$address" becomes
                             ' "type:address", and any later "$" parts are joined back on. For
                             ' example, "MS$ORG/SITE$JO" becomes "MS:ORG/SITE$JO". Values without
@@ -415,8 +415,8 @@ Partial Public Class Migration : Implements IDisposable
         Dim SourceAndTarget As New Dictionary(Of String, Dictionary(Of Int32, String))
 
         Try
-            Dim ClassCount As Int32 = SourceProxyAddresses.Length
-            For i As Int32 = 0 To ClassCount
+            Dim addressCount As Int32 = SourceProxyAddresses.Length
+            For i As Int32 = 0 To addressCount
                 Dim SplitAddress() As String = SourceProxyAddresses(i).Split(":".ToCharArray, 2)
                 If SplitAddress.Length < 2 Then Continue For
                 If Char.IsUpper(SourceProxyAddresses(i).Chars(0)) Then
@@ -440,8 +440,8 @@ Partial Public Class Migration : Implements IDisposable
         End Try
 
         Try
-            Dim ClassCount As Int32 = TargetProxyAddresses.Length
-            For i As Int32 = 0 To ClassCount
+            Dim addressCount As Int32 = TargetProxyAddresses.Length
+            For i As Int32 = 0 To addressCount
                 Dim SplitAddress() As String = TargetProxyAddresses(i).Split(":".ToCharArray, 2)
                 If SplitAddress.Length < 2 Then Continue For
 
