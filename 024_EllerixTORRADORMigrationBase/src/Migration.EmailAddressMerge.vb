@@ -97,7 +97,7 @@ Partial Public Class Migration : Implements IDisposable
             End If
 
             If Not MigrationPackage.IsOffice365BasedTarget Then
-                If HelperClass.ObtainAppSetting("PreserveExistingTargetProxyAddresses", 0, "Control", False, "") = 0 Then
+                If HelperClass.ObtainAppSetting("PreserveExistingTargetProxyAddresses", HelperClass.AppSettingType.Control, "Control", False, "") = 0 Then
                 Else
                     If Selection.TargetRecipient.TargetProxyAddresses IsNot Nothing Then
                         Dim FromParentRunDRConversion As String = ""
