@@ -75,9 +75,8 @@ Partial Public Class Migration
             If CustRecOptions.SameLocationAsSource Then
                 contactContainer = Selection.SourceRecipient.CurrentDirectoryObject.Parent
             Else
-                Dim ContactContainerPath As String = String.Empty
+                Dim ContactContainerPath As String = _MigrationPackage.UISettings.UICOExistenceSettings.ContactCreationOptions.ContactLocationInSource
                 Dim sourceDC As EllerixDomainController = _MigrationPackage.SourceEnvironment.DomainController
-                ContactContainerPath = _MigrationPackage.UISettings.UICOExistenceSettings.ContactCreationOptions.ContactLocationInSource
                 Try
                     contactContainer = EllerixADHelper.GetAdObject( _
                                     ContactContainerPath, sourceDC.Domain, sourceDC.UserName, sourceDC.Password, True)
