@@ -156,12 +156,12 @@ Partial Public Class Migration
                 End Try
             End Try
 
-            Dim De As DirectoryEntry = Selection.SourceRecipient.CurrentDirectoryObject
-            Dim Da As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
+            Dim SourceEntry As DirectoryEntry = Selection.SourceRecipient.CurrentDirectoryObject
+            Dim TargetEntry As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
 
             Try
                 ' A failed refresh is recorded but does not stop the copy.
-                De.RefreshCache() 'because two instances of de were created
+                SourceEntry.RefreshCache() 'because two instances of de were created
             Catch ex As Exception
                 _Exceptions.Add(ex)
             End Try
@@ -174,10 +174,10 @@ Partial Public Class Migration
 
                         ' Only attributes that have a source value are copied. An existing
                         ' target value is kept when the source is empty.
-                        If Not GetProp(De, dp.SourceProp, False) Is Nothing Then
+                        If Not GetProp(SourceEntry, dp.SourceProp, False) Is Nothing Then
 
                             'roll back props on Da itself
-                            If Not GetProp(Da, dp.TargetProp, False) Is Nothing Then
+                            If Not GetProp(TargetEntry, dp.TargetProp, False) Is Nothing Then
                                 ' Old target values go on a stack, so rollback restores them
                                 ' newest first. Nothing is pushed when the target was empty.
                                 ' The entry is pushed before the write, so it stays even if
@@ -185,11 +185,11 @@ Partial Public Class Migration
                                 Dim Rbp As New Migration.RollBackProp
                                 Rbp.Owner = FocusObject.Target
                                 Rbp.PropName = dp.TargetProp
-                                Rbp.Value = GetProp(Da, dp.TargetProp, False)
+                                Rbp.Value = GetProp(TargetEntry, dp.TargetProp, False)
                                 _RollBackProps.Push(Rbp)
                             End If
 
-                            Dim OValue = GetProp(De, dp.SourceProp, False)
+                            Dim OValue = GetProp(SourceEntry, dp.SourceProp, False)
 
                             'check uid exchange value - cleanmailalias if greater than 64 chars
 
@@ -203,10 +203,10 @@ Partial Public Class Migration
                                 If OValue = "" Then Throw New Exception("uid/mailNickname is larger than 64 characters")
                             End If
 
-                            Da.Properties(dp.TargetProp).Value = OValue
+                            TargetEntry.Properties(dp.TargetProp).Value = OValue
                             ' Each property is committed on its own, so one rejected attribute
                             ' does not block the rest.
-                            Da.CommitChanges()
+                            TargetEntry.CommitChanges()
 
                         End If
 
@@ -275,11 +275,11 @@ Partial Public Class Migration
             End Try
             Dim IsDryBuild As Boolean = _MigrationPackage.IsDryRunMode
 
-            Dim De As DirectoryEntry = Selection.SourceRecipient.CurrentDirectoryObject
-            Dim Da As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
+            Dim SourceEntry As DirectoryEntry = Selection.SourceRecipient.CurrentDirectoryObject
+            Dim TargetEntry As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
 
             Try
-                De.RefreshCache() 'because two instances of de were created
+                SourceEntry.RefreshCache() 'because two instances of de were created
             Catch ex As Exception
                 _Exceptions.Add(ex)
             End Try
@@ -291,11 +291,11 @@ Partial Public Class Migration
                     Try
 
                         'roll back props on Da itself
-                        If Not GetProp(Da, dp.TargetProp, False) Is Nothing Then
+                        If Not GetProp(TargetEntry, dp.TargetProp, False) Is Nothing Then
                             Dim Rbp As New Migration.RollBackProp
                             Rbp.Owner = FocusObject.Target
                             Rbp.PropName = dp.TargetProp
-                            Rbp.Value = GetProp(Da, dp.TargetProp, False)
+                            Rbp.Value = GetProp(TargetEntry, dp.TargetProp, False)
                             _RollBackProps.Push(Rbp)
                         End If
 
@@ -306,8 +306,8 @@ Partial Public Class Migration
                                 ' There is no source value check here, unlike DoExchangeProps.
                                 ' A source without a value writes Nothing, which clears the
                                 ' target attribute.
-                                Da.Properties(dp.TargetProp).Value = GetProp(De, dp.SourceProp, False)
-                                Da.CommitChanges()
+                                TargetEntry.Properties(dp.TargetProp).Value = GetProp(SourceEntry, dp.SourceProp, False)
+                                TargetEntry.CommitChanges()
                             End If
                         End If
 
