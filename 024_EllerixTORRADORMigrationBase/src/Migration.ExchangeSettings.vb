@@ -180,22 +180,22 @@ Partial Public Class Migration
             If _MigrationPackage.MigrationType.TargetExchangeVersion <> TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V2007 Then
                 'GET THE SECURITY PROTOCOLS VALUE FROM BOTH
                 Dim source55Attribute As String = "security-Protocol"
-                Dim targ As String = "securityProtocol"
+                Dim targetAttribute As String = "securityProtocol"
                 ' The source value is copied whole, not only the bit that the Enable and Disable
                 ' branches change. A 5.5 source is read through the hyphenated name, and the
                 ' target always gets the undashed one.
                 If generalSettings.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Use_Source_Setting Then
                     If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
-                        SetProp(de, targ, GetProp(sde, source55Attribute, True), True) 'PREVIOUSLY WAS FALSE, BUT THIS IS A LISTBINDING
+                        SetProp(de, targetAttribute, GetProp(sde, source55Attribute, True), True) 'PREVIOUSLY WAS FALSE, BUT THIS IS A LISTBINDING
                     Else
-                        SetProp(de, targ, GetProp(sde, targ, True), True)
+                        SetProp(de, targetAttribute, GetProp(sde, targetAttribute, True), True)
                     End If
 
                 ElseIf generalSettings.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Enable_on_target Then
                     ' CType throws InvalidCastException if the value read is not an array. The
                     ' Catch below records that under DowngradeX400.
                     Dim exist As System.Array
-                    exist = CType(GetProp(de, targ, True), System.Array)
+                    exist = CType(GetProp(de, targetAttribute, True), System.Array)
 
                     ' Only the fourth element of the existing target value is touched, and 128 is
                     ' its high bit. Example: exist(3) = 5 becomes 133 when enabling, and 133 goes
@@ -203,16 +203,16 @@ Partial Public Class Migration
                     ' elements, nothing is written, so Enable never creates the value.
                     If exist IsNot Nothing AndAlso exist.Length > 3 Then
                         exist(3) = exist(3) Or 128
-                        SetProp(de, targ, exist, True)
+                        SetProp(de, targetAttribute, exist, True)
                     End If
                 ElseIf generalSettings.DowngradeHighPriorityMailBound = TORRADORCommon.DomainObjects.UIOptionsSet.Disable_on_target Then
                     ' SET THE PROPERTY VALUE TO OFF IF IT CURRENTLY IS ON ON THE TARGET
                     'UNLESS THERE ISN'T VALUE PRESENT ON THE TARGET. 
                     Dim exist As System.Array
-                    exist = CType(GetProp(de, targ, True), System.Array)
+                    exist = CType(GetProp(de, targetAttribute, True), System.Array)
                     If exist IsNot Nothing AndAlso exist.Length > 3 Then
                         exist(3) = exist(3) And Not 128
-                        SetProp(de, targ, exist, True)
+                        SetProp(de, targetAttribute, exist, True)
                     End If
                 End If
             End If
