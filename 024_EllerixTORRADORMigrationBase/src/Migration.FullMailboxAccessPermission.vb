@@ -38,26 +38,26 @@ RetrySetPermission:
 
             End If
             _total_attempts += 1
-            Dim Target As String = ""
-            Dim tr As String = _Ex2003Helper.GetTrusteFromDirectoryEntry(Selection.SourceRecipient.CurrentDirectoryObject, False)
+            Dim errMessage As String = ""
+            Dim sourceTrustee As String = _Ex2003Helper.GetTrusteFromDirectoryEntry(Selection.SourceRecipient.CurrentDirectoryObject, False)
             ' An empty trustee is thrown to the outer Catch, which fails at once without retrying
             ' and ignores IgnorePermissionFailure.
-            If tr = String.Empty Then
+            If sourceTrustee = String.Empty Then
                 Throw New Exception("Error, could not resolve source windows account to a trustee value")
 
             End If
-            StatusEvent(Selection, "Attempting to Grant source user " & tr & " Full Access permissions to the backup user object.", True, 3522, Nothing)
+            StatusEvent(Selection, "Attempting to Grant source user " & sourceTrustee & " Full Access permissions to the backup user object.", True, 3522, Nothing)
 
             If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2003 Then
 
 
                 If _Ex2003Helper.SetMsExchangeSecurityDescriptor_FullMailboxRights(Selection.TargetRecipient.CurrentCoexistanceObject,
-                                                                                  tr, False, Target) Then
+                                                                                  sourceTrustee, False, errMessage) Then
 
                 Else
-                    ' On failure, the text left in Target is reported and the whole
+                    ' On failure, the text left in errMessage is reported and the whole
                     ' wait-and-attempt cycle repeats.
-                    ErrorEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & Target, Nothing, True)
+                    ErrorEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & errMessage, Nothing, True)
                     GoTo RetrySetPermission
 
                 End If
@@ -73,7 +73,7 @@ RetrySetPermission:
                     _Exceptions.Add(ex)
 
                 End Try
-                If _Exchange10SourceHelper.SetMailboxRight_FullAccess(GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "distinguishedname", vbCr), tr, MigrationPackage.SourceEnvironment.DomainController.DomainControllerFQDN) = False Then
+                If _Exchange10SourceHelper.SetMailboxRight_FullAccess(GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "distinguishedname", vbCr), sourceTrustee, MigrationPackage.SourceEnvironment.DomainController.DomainControllerFQDN) = False Then
                     Try
                         If savedCountry IsNot Nothing Then SetProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", savedCountry, True)
 
@@ -82,7 +82,7 @@ RetrySetPermission:
 
                     End Try
                     If _total_attempts >= _totalPermissionAttempts Then
-                        WarningEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & Target, 354354)
+                        WarningEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & errMessage, 354354)
                     End If
 
                     GoTo RetrySetPermission
@@ -112,7 +112,7 @@ RetrySetPermission:
                 End Try
                 ' The grant goes through the source domain controller, so this is where the wait
                 ' for replication matters.
-                If _Exchange10SourceHelper.SetMailboxRight_FullAccess(GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "distinguishedname", vbCr), tr, MigrationPackage.SourceEnvironment.DomainController.DomainControllerFQDN) = False Then
+                If _Exchange10SourceHelper.SetMailboxRight_FullAccess(GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "distinguishedname", vbCr), sourceTrustee, MigrationPackage.SourceEnvironment.DomainController.DomainControllerFQDN) = False Then
                     Try
                         ' Restore before retrying so that the next pass reads the original "c"
                         ' value again. Restore errors are only collected, so they never stop the
@@ -127,12 +127,12 @@ RetrySetPermission:
                     ' This fires only after the last allowed attempt, so the warning
                     ' appears once, just before the final stop.
                     If _total_attempts >= _totalPermissionAttempts Then
-                        WarningEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & Target, 1354)
+                        WarningEvent(Selection, "Error setting full mailbox rights on backup user object. The error was " & errMessage, 1354)
                     End If
 
                     ' Each failed pass appends a line to UnhandledExceptions.txt in the
                     ' application folder.
-                    System.IO.File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & System.Diagnostics.Process.GetCurrentProcess.ProcessName & " - Current Method: Migration.DoSetFullMailboxAccessPermission" & vbCrLf & vbTab & Target & vbCrLf & vbCrLf & vbCrLf)
+                    System.IO.File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & System.Diagnostics.Process.GetCurrentProcess.ProcessName & " - Current Method: Migration.DoSetFullMailboxAccessPermission" & vbCrLf & vbTab & errMessage & vbCrLf & vbCrLf & vbCrLf)
 
                     GoTo RetrySetPermission
                 Else
