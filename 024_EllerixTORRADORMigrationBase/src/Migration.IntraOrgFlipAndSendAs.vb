@@ -262,10 +262,10 @@ Partial Public Class Migration
                                 ' values or as a plain string when it has one; both shapes are
                                 ' handled.
                                 If TypeOf (msExchDelegateListLink) Is Array Then
-                                    For Each dObj In msExchDelegateListLink
+                                    For Each delegateLinkDn In msExchDelegateListLink
                                         ' Drops empty entries and the object's own DN and
                                         ' keeps every other delegate.
-                                        If dObj <> String.Empty AndAlso dObj <> SourceDN Then NewDelegateList.Add(dObj)
+                                        If delegateLinkDn <> String.Empty AndAlso delegateLinkDn <> SourceDN Then NewDelegateList.Add(delegateLinkDn)
                                     Next
                                 ElseIf TypeOf (msExchDelegateListLink) Is String Then
                                     If msExchDelegateListLink <> String.Empty AndAlso msExchDelegateListLink <> SourceDN Then NewDelegateList.Add(CStr(msExchDelegateListLink))
@@ -460,10 +460,10 @@ Partial Public Class Migration
                     tgtMailBoxEmailAddresses.Add("HASDELEG:TRUE@" & selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
                     Dim tgtUserData As MsolUser = selection.TargetRecipient.AdditionalProperties("MsolUserData")
 
-                    Dim UpdatePoperty As New Dictionary(Of String, Object)
-                    UpdatePoperty.Add("EmailAddresses", tgtMailBoxEmailAddresses.ToArray)
+                    Dim mailboxUpdate As New Dictionary(Of String, Object)
+                    mailboxUpdate.Add("EmailAddresses", tgtMailBoxEmailAddresses.ToArray)
                     Try
-                        selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, tgtUserData.ID, UpdatePoperty)
+                        selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData") = Ellerix365Proxy.SetMailbox(_MigrationPackage.TargetOffice365Info.Office365UserName, _MigrationPackage.TargetOffice365Info.Office365Password, tgtUserData.ID, mailboxUpdate)
                         selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys") = tgtMailBoxEmailAddresses
                     Catch ex As Exception
                         tgtMailBoxEmailAddresses.Remove("HASDELEG:TRUE@" & selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
