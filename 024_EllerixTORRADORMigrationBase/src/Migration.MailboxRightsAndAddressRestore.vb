@@ -149,8 +149,8 @@ Partial Public Class Migration
         ' count once the loop ends. Each entry is then written as Trustee, AccessMask,
         ' AccessDenied and InheritanceTypeForEx2007, in that order, and any reader must read them
         ' in the same order.
-        Dim objArray As System.IO.BinaryWriter = New BinaryWriter(New System.IO.MemoryStream)
-        objArray.Write(0)
+        Dim aceCacheWriter As System.IO.BinaryWriter = New BinaryWriter(New System.IO.MemoryStream)
+        aceCacheWriter.Write(0)
 
         Dim intWriteCount As Integer = 0
 
@@ -165,10 +165,10 @@ Partial Public Class Migration
                 ' cached nor applied, and they are left out of the count.
                 If (objSourceEmbeddedACE.AccessMask <> "65541") Then
 
-                    objArray.Write(objSourceEmbeddedACE.Trustee)
-                    objArray.Write(objSourceEmbeddedACE.AccessMask)
-                    objArray.Write(objSourceEmbeddedACE.AccessDenied)
-                    objArray.Write(objSourceEmbeddedACE.InheritanceTypeForEx2007)
+                    aceCacheWriter.Write(objSourceEmbeddedACE.Trustee)
+                    aceCacheWriter.Write(objSourceEmbeddedACE.AccessMask)
+                    aceCacheWriter.Write(objSourceEmbeddedACE.AccessDenied)
+                    aceCacheWriter.Write(objSourceEmbeddedACE.InheritanceTypeForEx2007)
                     intWriteCount = intWriteCount + 1
 
                     If MigrationPackage.MigrationType.TargetExchangeVersion <> MigrationType.ExchangeVersion.Microsoft365 Then
@@ -224,15 +224,15 @@ Partial Public Class Migration
 
 
         'Write the length prop into the datastream.
-        objArray.Seek(0, SeekOrigin.Begin)
+        aceCacheWriter.Seek(0, SeekOrigin.Begin)
         ' Write(Integer) writes the same four bytes as the placeholder, so only the count changes.
         ' For example, three cached entries leave 3 in the first four bytes.
-        objArray.Write(intWriteCount)
+        aceCacheWriter.Write(intWriteCount)
 
         ' Without the MAPI class the cached rights are not kept for this mailbox; only a warning
         ' is raised.
         If Not _MapiClass Is Nothing Then
-            _MapiClass.SetTargetMailboxFullAccessPermissionsCache(CType(objArray.BaseStream, MemoryStream).ToArray)
+            _MapiClass.SetTargetMailboxFullAccessPermissionsCache(CType(aceCacheWriter.BaseStream, MemoryStream).ToArray)
         Else
             WarningEvent(Selection, "Could not save the SendAs permissions to the target mailbox for further processing as the option to not do MAPI data was enabled for this batch.", 344343)
         End If
