@@ -294,10 +294,10 @@ Partial Public Class Migration
             ' Replaces only the last "/" segment of the server legacy DN with "cn=" plus the array
             ' name, so ".../cn=Servers/cn=EX01" becomes ".../cn=Servers/cn=ARRAY1". The array name
             ' also fills both host name columns below.
-            Dim ARDN As New List(Of String)(targetsvrLDNCAS.Split(CChar("/")))
-            ARDN(ARDN.Count - 1) = "cn=" & key
+            Dim serverDnParts As New List(Of String)(targetsvrLDNCAS.Split(CChar("/")))
+            serverDnParts(serverDnParts.Count - 1) = "cn=" & key
 
-            targetsvrLDNCAS = String.Join("/", ARDN.ToArray()).Trim
+            targetsvrLDNCAS = String.Join("/", serverDnParts.ToArray()).Trim
             PUFLine = SourceLDN & "|" & SourceSvrHostName & "|" & targetLDN & "|" & key & "|" & targetsvrLDNCAS & "|" & DisplayName & _
                   "|" & SourcePrimarySmtp & "|" & key
         End If
@@ -317,11 +317,11 @@ Partial Public Class Migration
             fwAddr = Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "mail", vbCr)
         End If
 
-        Dim gettrgsmtp As String = ""
+        Dim targetPrimarySmtp As String = ""
         If Selection.TargetRecipient.TargetProxyAddresses IsNot Nothing AndAlso Selection.TargetRecipient.TargetProxyAddresses.Length <> 0 Then
             ' Only an uppercase "SMTP:" prefix matches, so just the primary address is taken.
             ' Substring(5) below strips that prefix.
-            gettrgsmtp = Selection.TargetRecipient.TargetProxyAddresses.FirstOrDefault(Function(proxyAddress) proxyAddress.StartsWith("SMTP:"))
+            targetPrimarySmtp = Selection.TargetRecipient.TargetProxyAddresses.FirstOrDefault(Function(proxyAddress) proxyAddress.StartsWith("SMTP:"))
         End If
 
         If Not String.IsNullOrEmpty(fwAddr) Then
@@ -333,8 +333,8 @@ Partial Public Class Migration
             ' tenth. The tenth is written only when a ninth exists.
             PUFLine += "|" & fwAddr
 
-            If Not String.IsNullOrEmpty(gettrgsmtp) Then
-                PUFLine += "|" & gettrgsmtp.Substring(5)
+            If Not String.IsNullOrEmpty(targetPrimarySmtp) Then
+                PUFLine += "|" & targetPrimarySmtp.Substring(5)
             End If
         End If
 
@@ -389,43 +389,43 @@ Partial Public Class Migration
 		' Any failure is swallowed, including the missing file on the very first write. The caller
 		' then goes on to append.
 		Try
-			Dim objlist As New List(Of String)
+			Dim pufLines As New List(Of String)
 			Dim Fileedited As Boolean = False
-			Dim objdupelist As New List(Of String)
+			Dim duplicateLines As New List(Of String)
 
-			objlist.AddRange(File.ReadAllLines(filePath))
-			If (objlist Is Nothing) Then
+			pufLines.AddRange(File.ReadAllLines(filePath))
+			If (pufLines Is Nothing) Then
 				Exit Sub
 			End If
-			If (objlist.Count = 0) Then
+			If (pufLines.Count = 0) Then
 				Exit Sub
 			End If
 
-			For Each strline As String In objlist
+			For Each strline As String In pufLines
 				' A line counts as a duplicate only if it starts with the source DN plus "|" and
 				' contains the SMTP address enclosed in pipes, both compared case-insensitively.
 				' The SMTP address is the seventh column of each line, so it always has a pipe on
 				' each side.
 				If (strline.ToLower.StartsWith(SourceUserDN.ToLower + "|")) Then
 					If (strline.ToLower.Contains(("|" & targetSmtp & "|").ToLower)) Then
-						objdupelist.Add(strline)
+						duplicateLines.Add(strline)
 					End If
 				End If
 			Next
 
-			If (Not objdupelist.Count = 0) Then
+			If (Not duplicateLines.Count = 0) Then
 				Fileedited = True
-				For Each strline As String In objdupelist
-					objlist.Remove(strline)
+				For Each strline As String In duplicateLines
+					pufLines.Remove(strline)
 				Next
 			End If
 
 			If (Fileedited = True) Then
-				File.WriteAllLines(filePath, objlist.ToArray)
+				File.WriteAllLines(filePath, pufLines.ToArray)
 			End If
 
-			objlist.Clear()
-			objdupelist.Clear()
+			pufLines.Clear()
+			duplicateLines.Clear()
 		Catch ex As Exception
 		End Try
 
