@@ -95,9 +95,9 @@ Partial Public Class Migration
                 If (_MigrationPackage.MigrationType.IntraOrgMigration AndAlso IntraOrgMailboxGUIDsFlipped) Then
                     targetX500 = DoMAPI_GetSourceMailboxX500(Selection)
                 ElseIf _MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
-                    Dim o As Office365Mailbox
-                    o = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
-                    targetX500 = o.LegacyExchangeDN
+                    Dim targetMailboxData As Office365Mailbox
+                    targetMailboxData = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
+                    targetX500 = targetMailboxData.LegacyExchangeDN
                 Else
                     targetX500 = DoMAPI_GetTargetMailboxX500(Selection)
 
@@ -133,9 +133,9 @@ Partial Public Class Migration
             If (_MigrationPackage.MigrationType.IntraOrgMigration AndAlso IntraOrgMailboxGUIDsFlipped) Then
                 targetMailStore = SrcMailStore.LegacyExchangeDn
             ElseIf (_MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365) Then
-                Dim o As Office365Mailbox
-                o = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
-                Dim targetServerLegacyExchangeDN As String = o.ServerLegacyDN
+                Dim targetMailboxData As Office365Mailbox
+                targetMailboxData = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
+                Dim targetServerLegacyExchangeDN As String = targetMailboxData.ServerLegacyDN
                 targetMailStore = targetServerLegacyExchangeDN & "/cn=Microsoft Private MDB"
             Else
                 targetMailStore = TrgMailStore.LegacyExchangeDn
@@ -214,11 +214,11 @@ Partial Public Class Migration
                 ' whose legacyExchangeDN equals msExchHomeServerName. Any directory error leaves
                 ' the addresses unset.
                 If String.IsNullOrEmpty(Selection.TargetRecipient.TargetServerFQDN) Then
-                    Dim a As Object = Selection.TargetRecipient.AdditionalProperties("TargetSysMbxServer")
-                    If Not String.IsNullOrEmpty(CStr(a)) Then
+                    Dim sysMbxServer As Object = Selection.TargetRecipient.AdditionalProperties("TargetSysMbxServer")
+                    If Not String.IsNullOrEmpty(CStr(sysMbxServer)) Then
                         ' RPC over TCP binding string, for example
                         ' "ncacn_ip_tcp:mbx01.corp.example".
-                        Selection.TargetRecipient.TargetServeraddresses = New String() {String.Format("ncacn_ip_tcp:{0}", a)}
+                        Selection.TargetRecipient.TargetServeraddresses = New String() {String.Format("ncacn_ip_tcp:{0}", sysMbxServer)}
                     Else
                         Dim targetSysMbxServerName As String = LDAP.Common.GetStringProp(Selection.TargetRecipient.CurrentDirectoryObject, "msExchHomeServerName", vbCr)
 
@@ -232,12 +232,12 @@ Partial Public Class Migration
                                             Using targetSysMbxSvrObj As DirectoryEntry = LDAP.Common.CloneDirEntry(dbObj, owningSvrDN, "")
                                                 Dim netAddress As String = LDAP.Common.GetStringProp(targetSysMbxSvrObj, "msExchHostServerLink", vbCr)
                                                 If Not String.IsNullOrEmpty(netAddress) Then
-                                                    Using templink As DirectoryEntry = LDAP.Common.CloneDirEntry(targetSysMbxSvrObj, netAddress, "")
-                                                        Using templink2 As DirectoryEntry = templink.Parent
-                                                            Using templink3 As DirectoryEntry = LDAP.Common.CloneDirEntry(templink, templink2.Path, "")
-                                                                For Each e As DirectoryEntry In templink3.Children
+                                                    Using hostServerEntry As DirectoryEntry = LDAP.Common.CloneDirEntry(targetSysMbxSvrObj, netAddress, "")
+                                                        Using hostServerParent As DirectoryEntry = hostServerEntry.Parent
+                                                            Using hostServerContainer As DirectoryEntry = LDAP.Common.CloneDirEntry(hostServerEntry, hostServerParent.Path, "")
+                                                                For Each e As DirectoryEntry In hostServerContainer.Children
                                                                     If LDAP.Common.GetStringProp(e, "legacyExchangeDN", vbCr).Equals(targetSysMbxServerName, StringComparison.InvariantCulture) Then
-                                                                        Dim casFQDN As String = LDAP.Common.GetFQDNFromNetworkAddress(templink)
+                                                                        Dim casFQDN As String = LDAP.Common.GetFQDNFromNetworkAddress(hostServerEntry)
                                                                         Selection.TargetRecipient.TargetServeraddresses = New String() {String.Format("ncacn_ip_tcp:{0}", casFQDN)}
                                                                         Exit For 'break out of for/next loop
                                                                     End If
@@ -318,9 +318,9 @@ Partial Public Class Migration
 
                     'Check the source Mailboxes domain name against the proxy addresses.  If there are any onmicrosoft.com proxy addresses, prefer to use them for autodiscover resolution of the mailboxes.
                     If targetOffice365Mailbox.PrimarySmtpAddress.Split("@")(1).Equals(sMbx.SMTP.Split("@")(1), StringComparison.OrdinalIgnoreCase) Then
-                        For Each a As String In targetOffice365Mailbox.EmailAddresses
-                            If a.EndsWith("onmicrosoft.com") Then
-                                tMbx.SMTP = a
+                        For Each emailAddress As String In targetOffice365Mailbox.EmailAddresses
+                            If emailAddress.EndsWith("onmicrosoft.com") Then
+                                tMbx.SMTP = emailAddress
                                 Exit For
                             End If
                         Next
@@ -445,12 +445,12 @@ Partial Public Class Migration
                 Selection.SourceRecipient.AdditionalProperties("TargetExProxy") = ""
                 Selection.SourceRecipient.AdditionalProperties("SourceMsstd") = ""
 
-                Using etset As New SolutionSettings(_MigrationPackage.SourceEnvironment.DomainController.DomainControllerName,
+                Using productSettings As New SolutionSettings(_MigrationPackage.SourceEnvironment.DomainController.DomainControllerName,
                 CInt(_MigrationPackage.SourceEnvironment.DomainController.LdapPort),
                 _MigrationPackage.SourceEnvironment.DomainController.UserName,
                 _MigrationPackage.SourceEnvironment.DomainController.Domain,
                 _MigrationPackage.SourceEnvironment.DomainController.Password)
-                    Using pDetails As SolutionSettings.ProductContainer = etset.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName)
+                    Using pDetails As SolutionSettings.ProductContainer = productSettings.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName)
                         Using hostObj As SolutionSettings.WorkstationContainer = pDetails.ThisHost
                             Dim targetSvrSiteX500 As String = CType(Selection.SourceRecipient.AdditionalProperties("SourceSysMbxServerSite"), String)
                             targetSvrSiteX500 = targetSvrSiteX500.Substring(3, targetSvrSiteX500.IndexOf(",cn=", StringComparison.OrdinalIgnoreCase) - 3)
@@ -1031,8 +1031,8 @@ Partial Public Class Migration
                     Else
                         Using gcEntry As DirectoryEntry = LDAP.ActiveDirectory.GetFirstGCInDomain(Selection.TargetRecipient.CurrentDirectoryObject, True, Nothing)
                             Using targetMbxSearcher As DirectorySearcher = LDAP.Common.CreateDirectorySearcher(False, gcEntry, SearchScope.Subtree, "legacyExchangeDN=" & EscapeLdapFilterValue(targetExchangeServerDN), {"mail"})
-                                Dim srr As SearchResult = targetMbxSearcher.FindOne
-                                If Not srr Is Nothing Then
+                                Dim targetMbxResult As SearchResult = targetMbxSearcher.FindOne
+                                If Not targetMbxResult Is Nothing Then
                                     ' A non-empty CustomTargetADXMLUser setting makes the target
                                     ' autodiscover XML come from that user instead of from the
                                     ' system mailbox found here.
@@ -1041,7 +1041,7 @@ Partial Public Class Migration
                                     If Not String.IsNullOrEmpty(CStr(customTargetObject)) Then
                                         xmlurl = Mapi.NET.AutoDiscoverUtils.GetAutodiscoverXML(CStr(customTargetObject), TargetCASEntry.FQDN, MigrationPackage.TargetEnvironment.DomainController.Credentials, Mapi.NET.AutoDiscoverUtils.OutlookSupportsMapiHttp(), "", False, False, Nothing)
                                     Else
-                                        xmlurl = LDAP.Utilities.GetSystemMailboxAutoDisoverXml(srr.GetDirectoryEntry, TargetCASEntry.FQDN, MigrationPackage.TargetEnvironment.DomainController.Credentials)
+                                        xmlurl = LDAP.Utilities.GetSystemMailboxAutoDisoverXml(targetMbxResult.GetDirectoryEntry, TargetCASEntry.FQDN, MigrationPackage.TargetEnvironment.DomainController.Credentials)
                                     End If
 
                                     ' Same opt-in capture as on the source side, using
@@ -1052,12 +1052,12 @@ Partial Public Class Migration
 
                                     If Not TargetCASEntry Is Nothing Then
                                         If TargetCASEntry.MustUseCertificateName Then
-                                            res = _MapiClass.CreateProfile(MailboxMigration.Focus.target, xmlurl, LDAP.Common.GetSRStringProp(srr, "mail", vbCr, False), TargetCASEntry.CertificateNameToUse, _targetMapiCreds)
+                                            res = _MapiClass.CreateProfile(MailboxMigration.Focus.target, xmlurl, LDAP.Common.GetSRStringProp(targetMbxResult, "mail", vbCr, False), TargetCASEntry.CertificateNameToUse, _targetMapiCreds)
                                         Else
-                                            res = _MapiClass.CreateProfile(MailboxMigration.Focus.target, xmlurl, LDAP.Common.GetSRStringProp(srr, "mail", vbCr, False), TargetCASEntry.FQDN, _targetMapiCreds)
+                                            res = _MapiClass.CreateProfile(MailboxMigration.Focus.target, xmlurl, LDAP.Common.GetSRStringProp(targetMbxResult, "mail", vbCr, False), TargetCASEntry.FQDN, _targetMapiCreds)
                                         End If
                                     Else
-                                        res = _MapiClass.CreateProfile(MailboxMigration.Focus.target, xmlurl, LDAP.Common.GetSRStringProp(srr, "mail", vbCr, False), targetExchangeServer, _targetMapiCreds)
+                                        res = _MapiClass.CreateProfile(MailboxMigration.Focus.target, xmlurl, LDAP.Common.GetSRStringProp(targetMbxResult, "mail", vbCr, False), targetExchangeServer, _targetMapiCreds)
                                     End If
 
 
@@ -1515,7 +1515,7 @@ Partial Public Class Migration
                                             End Try
                                         End With
                                     ElseIf MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365 Then
-                                        Dim o As Office365Mailbox = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
+                                        Dim targetMailboxData As Office365Mailbox = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
                                         Dim curEmails As List(Of String)
                                         ' The cached proxy list from an earlier update is
                                         ' preferred over the mailbox snapshot, so tags already
@@ -1523,7 +1523,7 @@ Partial Public Class Migration
                                         If Selection.TargetRecipient.AdditionalProperties.ContainsKey("MsolUserMailboxProxys") Then
                                             curEmails = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys"), List(Of String))
                                         Else
-                                            curEmails = o.EmailAddresses
+                                            curEmails = targetMailboxData.EmailAddresses
                                         End If
 
                                         ' Contains performs an exact, case-sensitive match against
@@ -1538,15 +1538,15 @@ Partial Public Class Migration
                                                     Try
                                                         Dim pAddresses As String() = GetProxyAddressesFromDirEntry(Selection.TargetRecipient.CurrentCoexistanceObject, False)
                                                         If Not pAddresses Is Nothing Then
-                                                            For Each a As String In pAddresses
-                                                                If a.Contains("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid) Then
+                                                            For Each proxyAddress As String In pAddresses
+                                                                If proxyAddress.Contains("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid) Then
                                                                     Exit Try
                                                                 End If
                                                             Next
                                                         End If
                                                         Selection.TargetRecipient.CurrentCoexistanceObject.Properties("proxyAddresses").Add("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
-                                                        Selection.TargetRecipient.CurrentCoexistanceObject.Properties("proxyAddresses").Add("365LEGDN:" & o.LegacyExchangeDN)
-                                                        curEmails.Add("365LEGDN:" & o.LegacyExchangeDN)
+                                                        Selection.TargetRecipient.CurrentCoexistanceObject.Properties("proxyAddresses").Add("365LEGDN:" & targetMailboxData.LegacyExchangeDN)
+                                                        curEmails.Add("365LEGDN:" & targetMailboxData.LegacyExchangeDN)
                                                         Selection.TargetRecipient.CurrentCoexistanceObject.CommitChanges()
                                                         curEmails.Add("HASDELEG:TRUE@" & Selection.SourceRecipient.CurrentDirectoryObject.NativeGuid)
                                                         Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxProxys") = curEmails
