@@ -151,9 +151,9 @@ Partial Public Class Migration
                             ' >= 60 and fails the mailbox.
                             If fp.HasProp("LASTNOTREADYDATETIME") Then
                                 lastNotReady = CDate(fp.GetProp("LASTNOTREADYDATETIME"))
-                                Dim ttf As TimeSpan = Date.Now.Subtract(lastNotReady)
+                                Dim notReadyTime As TimeSpan = Date.Now.Subtract(lastNotReady)
                                 ' The setting value is compared as a number against TotalMinutes.
-                                If ttf.TotalMinutes >= ObtainAppSetting("NotReadyTimeToFailInMinutes", AppSettingType.General, "Control", False, "") Then FailMailbox = True
+                                If notReadyTime.TotalMinutes >= ObtainAppSetting("NotReadyTimeToFailInMinutes", AppSettingType.General, "Control", False, "") Then FailMailbox = True
                             Else
                                 fp.SetProp("LASTNOTREADYDATETIME", Date.Now)
                                 fp.WriteDataToFIle()
@@ -474,15 +474,15 @@ Partial Public Class Migration
                 ' Exceptions go to AllExceptions.txt beside the executable. Write failures are
                 ' ignored so the NotSupportedException below is still thrown.
                 If ObtainAppSetting("DumpAllExceptionsToDisk", AppSettingType.Control, "Control", False, "") Then
-                    Dim str As New StringBuilder
+                    Dim exceptionText As New StringBuilder
                     If _Exceptions IsNot Nothing Then
                         For Each excep As Exception In _Exceptions
-                            str.AppendLine(Date.Now.ToString)
-                            str.AppendLine(excep.ToString)
-                            str.AppendLine("End Of Exception")
+                            exceptionText.AppendLine(Date.Now.ToString)
+                            exceptionText.AppendLine(excep.ToString)
+                            exceptionText.AppendLine("End Of Exception")
                         Next
                         ' Nothing is written when no exceptions were collected.
-                        If str.Length <> 0 Then File.AppendAllText(My.Application.Info.DirectoryPath & "\AllExceptions.txt", str.ToString)
+                        If exceptionText.Length <> 0 Then File.AppendAllText(My.Application.Info.DirectoryPath & "\AllExceptions.txt", exceptionText.ToString)
                     End If
                 End If
             Catch ex As Exception
@@ -570,21 +570,21 @@ Partial Public Class Migration
             ' Migration Logs\Production\InternalExceptions\<DisplayName> (<primary SMTP>).IEX.txt,
             ' with DryRun in place of Production for dry-run batches.
             If ObtainAppSetting("DumpAllExceptionsToDisk", AppSettingType.Control, "Control", False, "") Then
-                Dim str As New StringBuilder
+                Dim exceptionText As New StringBuilder
                 ' An empty exception list creates no file and no folder.
                 If _Exceptions IsNot Nothing AndAlso Not _Exceptions.Count = 0 Then
                     For Each excep As Exception In _Exceptions
-                        str.AppendLine("=====================================================")
-                        str.AppendLine(excep.ToString)
-                        str.AppendLine("=====================================================")
-                        str.AppendLine()
+                        exceptionText.AppendLine("=====================================================")
+                        exceptionText.AppendLine(excep.ToString)
+                        exceptionText.AppendLine("=====================================================")
+                        exceptionText.AppendLine()
                     Next
 
                     Dim strDocsFolderPath As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
                     Dim strFileName As String = String.Format("{0} ({1}).IEX.txt", CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName, CType(Selection.SourceRecipient(), DomainObjects.Recipient).PrimarySmtp(False))
                     If strFileName.Length + 5 + strDocsFolderPath.Length > 260 Then
-                        Dim int As Integer = CType(strFileName.Length + 5 + strDocsFolderPath - 260, Int32)
-                        If CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName > int Then
+                        Dim excessLength As Integer = CType(strFileName.Length + 5 + strDocsFolderPath - 260, Int32)
+                        If CType(Selection.SourceRecipient(), DomainObjects.Recipient).DisplayName > excessLength Then
 
                         End If
                     End If
@@ -607,7 +607,7 @@ Partial Public Class Migration
                             File.AppendAllText(My.Application.Info.DirectoryPath & "\UnhandledExceptions.txt", Now.ToString("s") & ":: " & Process.GetCurrentProcess.ProcessName & " - Current Method: Migration.MigrateObject" & vbCrLf & vbTab & ex.Message & vbCrLf & Replace(ex.StackTrace, "Ellerix", "Application", , , CompareMethod.Text) & vbCrLf & vbCrLf)
                         End Try
                     End If
-                    File.AppendAllText(ExceptionFile, str.ToString)
+                    File.AppendAllText(ExceptionFile, exceptionText.ToString)
                 End If
             End If
         Catch
