@@ -19,7 +19,7 @@ Partial Public Class Migration
     Private Function DoExchangeSettings(ByVal Selection As MigrationSelection) As Hashtable
 
         'HANDLE EXCHANGE GENERAL SETTINGS
-        Dim mtable As New Hashtable
+        Dim failedSettings As New Hashtable
         Dim de As DirectoryEntry = Selection.TargetRecipient.CurrentDirectoryObject
         Dim sde As DirectoryEntry = Selection.SourceRecipient.CurrentDirectoryObject
 
@@ -46,7 +46,7 @@ Partial Public Class Migration
             _Exceptions.Add(ex)
             ' Each limit step records its failure in both _Exceptions and the returned table, and
             ' the next step still runs.
-            mtable("StorageLimits") = ex
+            failedSettings("StorageLimits") = ex
         End Try
 
         ' These settings come from the package's UI choices, so every selection processed gets the
@@ -97,7 +97,7 @@ Partial Public Class Migration
             SL = Nothing
         Catch ex As Exception
             _Exceptions.Add(ex)
-            mtable("SendingMessageSizeLimit") = ex
+            failedSettings("SendingMessageSizeLimit") = ex
         End Try
 
         Try
@@ -137,7 +137,7 @@ Partial Public Class Migration
             SL = Nothing
         Catch ex As Exception
             _Exceptions.Add(ex)
-            mtable("ReceivingMessageSizeLimit") = ex
+            failedSettings("ReceivingMessageSizeLimit") = ex
         End Try
 
 
@@ -166,7 +166,7 @@ Partial Public Class Migration
                 SL = Nothing
             Catch ex As Exception
                 _Exceptions.Add(ex)
-                mtable("RecipientLimit") = ex
+                failedSettings("RecipientLimit") = ex
             End Try
         End If
 
@@ -219,7 +219,7 @@ Partial Public Class Migration
 
         Catch ex As Exception
             _Exceptions.Add(ex)
-            mtable("DowngradeX400") = ex
+            failedSettings("DowngradeX400") = ex
         End Try
 
 
@@ -834,7 +834,7 @@ Partial Public Class Migration
                         Catch ex As Exception
                             ' Hashtable.Add throws ArgumentException if the key is already
                             ' present, unlike the indexer assignments used for the limit settings.
-                            mtable.Add("Outlook Anywhere", New Exception(CouldNotSetProp, ex))
+                            failedSettings.Add("Outlook Anywhere", New Exception(CouldNotSetProp, ex))
                         End Try
 
                     End If
@@ -946,7 +946,7 @@ Partial Public Class Migration
                                 StatusEvent(Selection, "Source object does not contain a value for ActiveSync...nothing to copy.", True, 200, Nothing)
                             End If
                         Catch ex As Exception
-                            mtable.Add("ActiveSync", New Exception(CouldNotSetProp, ex))
+                            failedSettings.Add("ActiveSync", New Exception(CouldNotSetProp, ex))
                         End Try
                     End If
 
@@ -1128,7 +1128,7 @@ Partial Public Class Migration
                                 StatusEvent(Selection, "Source object does not contain a value for Outlook Web Access...nothing to copy.", True, 200, Nothing)
                             End If
                         Catch ex As Exception
-                            mtable.Add("Outlook Anywhere", New Exception(CouldNotSetProp, ex))
+                            failedSettings.Add("Outlook Anywhere", New Exception(CouldNotSetProp, ex))
                         End Try
                     End If
 
@@ -1231,13 +1231,13 @@ Partial Public Class Migration
 
         Catch ex As Exception
             _Exceptions.Add(ex)
-            mtable.Add(STR_OutlookWebAccess, ex)
+            failedSettings.Add(STR_OutlookWebAccess, ex)
         End Try
 
         ' Only the local reference is dropped; the package's settings are untouched.
         generalSettings = Nothing
 
-        Return mtable
+        Return failedSettings
 
     End Function
 
