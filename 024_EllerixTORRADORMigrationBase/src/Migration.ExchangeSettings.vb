@@ -960,7 +960,7 @@ Partial Public Class Migration
                         ' Only the bit with value 4 is cleared, and other bits are kept. Example:
                         ' 7 becomes 3. A value without that bit, such as 3, is rewritten
                         ' unchanged.
-                        Dim dwValue As Integer = 0
+                        Dim dwValue As Integer
                         'get the current value from target
                         dwValue = Ellerix.CommonClasses.LDAP.Common.GetInt32Prop(de, "msExchOmaAdminWirelessEnable")
                         'Turn off the bit
@@ -986,7 +986,7 @@ Partial Public Class Migration
                     Else
                         ' Only the bit with value 4 is set. Example: 3 becomes 7, and 7 stays 7
                         ' but is still written.
-                        Dim dwValue As Integer = 0
+                        Dim dwValue As Integer
                         'get the current value from target
                         dwValue = Ellerix.CommonClasses.LDAP.Common.GetInt32Prop(de, "msExchOmaAdminWirelessEnable")
                         'Turn on the bit
