@@ -328,14 +328,10 @@ Partial Class Migration
                     File.Exists(ExStoreDB.ResolvedDBLocation) Then
 
                     Try
-                        Dim DBDiskFreeSpacePCTCounter As New System.Diagnostics.PerformanceCounter()
-
                         ' The instance is the drive from the database location, e.g. "F:", on
                         ' the machine named by the owning server's "name" attribute.
-                        DBDiskFreeSpacePCTCounter = New System.Diagnostics.PerformanceCounter _
+                        ExStoreDB.DBDiskFreeSpacePCTCounter = New System.Diagnostics.PerformanceCounter _
                               ("LogicalDisk", "% Free Space", ExStoreDB.DataBaseLocation.Substring(0, 2).ToString, EllerixADHelperClass.GetStringProp(ExStoreDB.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
-
-                        ExStoreDB.DBDiskFreeSpacePCTCounter = DBDiskFreeSpacePCTCounter
 
                     Catch ex As Exception
                         ' A counter failure leaves that counter Nothing and logs a warning.
@@ -349,12 +345,8 @@ Partial Class Migration
 
 
                     Try
-                        Dim DBDiskFreeSpaceMegsCounter As New System.Diagnostics.PerformanceCounter()
-
-                        DBDiskFreeSpaceMegsCounter = New System.Diagnostics.PerformanceCounter _
+                        ExStoreDB.DBDiskFreeSpaceMegsCounter = New System.Diagnostics.PerformanceCounter _
                               ("LogicalDisk", "Free Megabytes", ExStoreDB.DataBaseLocation.Substring(0, 2).ToString, EllerixADHelperClass.GetStringProp(ExStoreDB.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
-
-                        ExStoreDB.DBDiskFreeSpaceMegsCounter = DBDiskFreeSpaceMegsCounter
 
                     Catch ex As Exception
                         ExStoreDB.DBDiskFreeSpaceMegsCounter = Nothing
