@@ -331,7 +331,7 @@ Partial Class Migration
                         ' The instance is the drive from the database location, e.g. "F:", on
                         ' the machine named by the owning server's "name" attribute.
                         ExStoreDB.DBDiskFreeSpacePCTCounter = New System.Diagnostics.PerformanceCounter _
-                              ("LogicalDisk", "% Free Space", ExStoreDB.DataBaseLocation.Substring(0, 2).ToString, EllerixADHelperClass.GetStringProp(ExStoreDB.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
+                              ("LogicalDisk", "% Free Space", ExStoreDB.DataBaseLocation.Substring(0, 2), EllerixADHelperClass.GetStringProp(ExStoreDB.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
 
                     Catch ex As Exception
                         ' A counter failure leaves that counter Nothing and logs a warning.
@@ -346,7 +346,7 @@ Partial Class Migration
 
                     Try
                         ExStoreDB.DBDiskFreeSpaceMegsCounter = New System.Diagnostics.PerformanceCounter _
-                              ("LogicalDisk", "Free Megabytes", ExStoreDB.DataBaseLocation.Substring(0, 2).ToString, EllerixADHelperClass.GetStringProp(ExStoreDB.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
+                              ("LogicalDisk", "Free Megabytes", ExStoreDB.DataBaseLocation.Substring(0, 2), EllerixADHelperClass.GetStringProp(ExStoreDB.GetStoreOwningServer_DirectoryEntry(), "name", vbCr))
 
                     Catch ex As Exception
                         ExStoreDB.DBDiskFreeSpaceMegsCounter = Nothing
