@@ -65,7 +65,7 @@ RetrySetPermission:
 
             ElseIf _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.Exchange2010 Then
                 Dim savedCountry As Object = Nothing
-                'Copy the city prop value so we can restore it to the backup source user at the end of this process
+                'Copy the country (c) prop value so we can restore it to the backup source user at the end of this process
                 'This prevents the migrated object from being hidden from the GAL by this process.
                 Try
                     If EllerixADHelperClass.GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) <> "" Then savedCountry = GetStringProp(Selection.TargetRecipient.CurrentCoexistanceObject, "c", vbCr) : Selection.TargetRecipient.CurrentCoexistanceObject.Properties("c").Clear() : Selection.TargetRecipient.CurrentCoexistanceObject.CommitChanges()
@@ -100,7 +100,7 @@ RetrySetPermission:
             Else
 
                 Dim savedCountry As Object = Nothing
-                'Copy the city prop value so we can restore it to the backup source user at the end of this process
+                'Copy the country (c) prop value so we can restore it to the backup source user at the end of this process
                 'This prevents the migrated object from being hidden from the GAL by this process.
                 Try
                     ' The "c" value is cleared and committed before the grant, and it is put back
