@@ -353,7 +353,7 @@ Partial Public Class Migration
 
                             'Attempt to translate the user name to SAM Account Name
                             'if possible (this is more useful to the user)
-                            Dim UserName As String = accessRule.IdentityReference.Value
+                            Dim UserName As String
                             ' Falls back to the raw SID string when translation to an account
                             ' name throws.
                             Try
