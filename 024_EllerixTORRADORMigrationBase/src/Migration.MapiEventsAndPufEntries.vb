@@ -212,7 +212,7 @@ Partial Public Class Migration
 
 			' These are the first short time ("t") and short date ("d") patterns of the culture.
 			' GetCultureInfo throws for a name it does not know, and nothing here catches that.
-			Dim twelvehourTime As String = CultureInfo.GetCultureInfo(folderLanguage).DateTimeFormat.GetAllDateTimePatterns("t"c)(0)
+			Dim shortTime As String = CultureInfo.GetCultureInfo(folderLanguage).DateTimeFormat.GetAllDateTimePatterns("t"c)(0)
 			Dim shortDate As String = CultureInfo.GetCultureInfo(folderLanguage).DateTimeFormat.GetAllDateTimePatterns("d"c)(0)
 			' update the target mailbox folder names to reflect the culture found in the source store
 			' set-MailboxRegionalConfiguration <mailbox> -LocalizeDefaultFolderName:$true -Language:"es-HN" -DateFormat:"yyyy-MM-dd" -TimeFormat:"HH:mm"
@@ -220,18 +220,18 @@ Partial Public Class Migration
 			'  since we are temporarily changing the msExchUserCulture property, save it for restoration later.
 			Dim currentMSEXUserCulture As String = Common.GetStringProp(selection.TargetRecipient.CurrentDirectoryObject, "msExchUserCulture", vbCr)
 
-			StatusEvent(selection, "Attempting to use powershell to set the target mailbox's folder names: " & " set-MailboxRegionalConfiguration " & selection.TargetRecipient.TargetLegacyExchangeDN & " -LocalizeDefaultFolderName:$true -Language:'" & folderLanguage & "' -DateFormat:'" & shortDate & "' -TimeFormat:'" & twelvehourTime & "'", True, 200, Nothing)
+			StatusEvent(selection, "Attempting to use powershell to set the target mailbox's folder names: " & " set-MailboxRegionalConfiguration " & selection.TargetRecipient.TargetLegacyExchangeDN & " -LocalizeDefaultFolderName:$true -Language:'" & folderLanguage & "' -DateFormat:'" & shortDate & "' -TimeFormat:'" & shortTime & "'", True, 200, Nothing)
 
 			Dim pserror As String = String.Empty
 			If MigrationPackage.IsOffice365BasedTarget Then
 				Try
-					Ellerix365Proxy.SetMailboxRegionalConfiguration(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, selection.TargetRecipient.TargetLegacyExchangeDN, True, folderLanguage, shortDate, twelvehourTime)
+					Ellerix365Proxy.SetMailboxRegionalConfiguration(MigrationPackage.TargetOffice365Info.Office365UserName, MigrationPackage.TargetOffice365Info.Office365Password, selection.TargetRecipient.TargetLegacyExchangeDN, True, folderLanguage, shortDate, shortTime)
 				Catch ex As Exception
 					pserror = ex.ToString
 				End Try
 			Else
 				Try
-					_Exchange10Helper.SetMailboxRegionalConfiguration(selection.TargetRecipient.TargetLegacyExchangeDN, True, folderLanguage, shortDate, twelvehourTime)
+					_Exchange10Helper.SetMailboxRegionalConfiguration(selection.TargetRecipient.TargetLegacyExchangeDN, True, folderLanguage, shortDate, shortTime)
 				Catch ex As Exception
 					pserror = ex.ToString
 				End Try
@@ -274,32 +274,32 @@ Partial Public Class Migration
         Dim writer As StreamWriter 'used to write profile update control information to server file.
         Dim PUFLine As String ' line in profile update control file.
         PUFLine = ""
-        Dim key As String = CStr(HelperClass.ObtainAppSetting("ClientAccessArrayName", HelperClass.AppSettingType.WorkingRegistry, "Control", False, ""))
+        Dim casArrayName As String = CStr(HelperClass.ObtainAppSetting("ClientAccessArrayName", HelperClass.AppSettingType.WorkingRegistry, "Control", False, ""))
         ' The CAS array setting is honoured only for Exchange 2010 and 2013 targets. For any other
         ' target it is ignored.
         If _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2010 AndAlso _MigrationPackage.MigrationType.TargetExchangeVersion <> DomainObjects.MigrationType.ExchangeVersion.Exchange2013 Then
-            key = String.Empty
+            casArrayName = String.Empty
         End If
 
-        If String.IsNullOrEmpty(key) Then
+        If String.IsNullOrEmpty(casArrayName) Then
             ' Column order: source legacy DN, source host, target legacy DN, target FQDN, target
             ' server legacy DN, display name, source primary SMTP, target host.
             PUFLine = SourceLDN & "|" & SourceSvrHostName & "|" & targetLDN & "|" & targetSvrHostnameFQDN & "|" & targetsvrLDN & "|" & DisplayName & "|" & SourcePrimarySmtp & "|" & targetSvrHostname
         Else
             Dim targetsvrLDNCAS As String
 
-            StatusEvent(Selection, "Registry key ClientAccessArrayName is in use. Mailbox CAS servers will be replaced with the following CAS Array value (" & key & ") within the PUF (Profile Update File).", True, 2395, Nothing)
+            StatusEvent(Selection, "Registry key ClientAccessArrayName is in use. Mailbox CAS servers will be replaced with the following CAS Array value (" & casArrayName & ") within the PUF (Profile Update File).", True, 2395, Nothing)
 
             targetsvrLDNCAS = targetsvrLDN
             ' Replaces only the last "/" segment of the server legacy DN with "cn=" plus the array
             ' name, so ".../cn=Servers/cn=EX01" becomes ".../cn=Servers/cn=ARRAY1". The array name
             ' also fills both host name columns below.
             Dim serverDnParts As New List(Of String)(targetsvrLDNCAS.Split(CChar("/")))
-            serverDnParts(serverDnParts.Count - 1) = "cn=" & key
+            serverDnParts(serverDnParts.Count - 1) = "cn=" & casArrayName
 
             targetsvrLDNCAS = String.Join("/", serverDnParts.ToArray()).Trim
-            PUFLine = SourceLDN & "|" & SourceSvrHostName & "|" & targetLDN & "|" & key & "|" & targetsvrLDNCAS & "|" & DisplayName & _
-                  "|" & SourcePrimarySmtp & "|" & key
+            PUFLine = SourceLDN & "|" & SourceSvrHostName & "|" & targetLDN & "|" & casArrayName & "|" & targetsvrLDNCAS & "|" & DisplayName & _
+                  "|" & SourcePrimarySmtp & "|" & casArrayName
         End If
 
         Dim fwAddr As String = String.Empty
