@@ -164,10 +164,9 @@ Partial Public Class Migration
 				StatusEvent(_CurrentSelection, EventMessage, True, 9000 + EventType, Nothing)
 
             Case MailboxMigration.EventTypes.FolderCopyCompletionInformationEvent
-				Dim mapistopDate As System.DateTime = Date.Now
 				' The stop time is always written to the first selection of the package, not to
 				' the current selection.
-				_MigrationPackage.MigrationSelections(0).MigratedState.MapiStop = mapistopDate
+				_MigrationPackage.MigrationSelections(0).MigratedState.MapiStop = Date.Now
 
                 StatusEvent(_CurrentSelection, EventMessage, True, 9900 + EventType, EventData)
             Case Else
