@@ -122,8 +122,7 @@ Partial Public Class Migration
                 ' uses the server DN unchanged.
                 sourceMailStore = SrcMailStore.LegacyExchangeDn & "/cn=microsoft private mdb"
             ElseIf _MigrationPackage.MigrationType.SourceExchangeVersion = ExchangeVersion.Office365 Then
-                Dim sourceServerLegacyExchangeDN As String = CType(Selection.SourceRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox).ServerLegacyDN
-                sourceMailStore = sourceServerLegacyExchangeDN
+                sourceMailStore = CType(Selection.SourceRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox).ServerLegacyDN
             ElseIf _MigrationPackage.MigrationType.IntraOrgMigration AndAlso IntraOrgMailboxGUIDsFlipped Then
                 sourceMailStore = TrgMailStore.LegacyExchangeDn
             Else
@@ -135,8 +134,7 @@ Partial Public Class Migration
             ElseIf (_MigrationPackage.MigrationType.TargetExchangeVersion = ExchangeVersion.Office365) Then
                 Dim targetMailboxData As Office365Mailbox
                 targetMailboxData = CType(Selection.TargetRecipient.AdditionalProperties("MsolUserMailboxData"), Office365Mailbox)
-                Dim targetServerLegacyExchangeDN As String = targetMailboxData.ServerLegacyDN
-                targetMailStore = targetServerLegacyExchangeDN & "/cn=Microsoft Private MDB"
+                targetMailStore = targetMailboxData.ServerLegacyDN & "/cn=Microsoft Private MDB"
             Else
                 targetMailStore = TrgMailStore.LegacyExchangeDn
             End If
@@ -290,12 +288,10 @@ Partial Public Class Migration
             'Source logon
             If System.Text.RegularExpressions.Regex.IsMatch(trgExchangeVersion.ToString, "201[369]$") Then
                 If Mapi.NET.AutoDiscoverUtils.OutlookSupportsMapiHttp() Then
-                    Dim targetAutoDiscoverServerName As String = CType(Selection.SourceRecipient.AdditionalProperties("SourceSysMbxServer"), String)
-                    sMbx.AutoDiscoverHostOrURL = targetAutoDiscoverServerName
+                    sMbx.AutoDiscoverHostOrURL = CType(Selection.SourceRecipient.AdditionalProperties("SourceSysMbxServer"), String)
                 End If
             ElseIf trgExchangeVersion = ExchangeVersion.Office365 Then
-                Dim targetAutoDiscoverServerName As String = CType(HelperClass.ObtainAppSetting("SourceO365AutoDiscoverUrl", AppSettingType.Str, "Control", False, ""), String)
-                sMbx.AutoDiscoverHostOrURL = targetAutoDiscoverServerName
+                sMbx.AutoDiscoverHostOrURL = CType(HelperClass.ObtainAppSetting("SourceO365AutoDiscoverUrl", AppSettingType.Str, "Control", False, ""), String)
             End If
 
             ' The "usingpwf" flag decides whether the shared profile is skipped for this side.
@@ -349,12 +345,10 @@ Partial Public Class Migration
             'Target logon
             If System.Text.RegularExpressions.Regex.IsMatch(trgExchangeVersion.ToString, "201[369]$") Then
                 If Mapi.NET.AutoDiscoverUtils.OutlookSupportsMapiHttp() Then
-                    Dim targetAutoDiscoverServerName As String = CType(Selection.TargetRecipient.AdditionalProperties("TargetSysMbxServer"), String)
-                    tMbx.AutoDiscoverHostOrURL = targetAutoDiscoverServerName
+                    tMbx.AutoDiscoverHostOrURL = CType(Selection.TargetRecipient.AdditionalProperties("TargetSysMbxServer"), String)
                 End If
             ElseIf trgExchangeVersion = ExchangeVersion.Office365 Then
-                Dim targetAutoDiscoverServerName As String = CType(HelperClass.ObtainAppSetting("TargetO365AutoDiscoverUrl", AppSettingType.Str, "Control", False, ""), String)
-                tMbx.AutoDiscoverHostOrURL = targetAutoDiscoverServerName
+                tMbx.AutoDiscoverHostOrURL = CType(HelperClass.ObtainAppSetting("TargetO365AutoDiscoverUrl", AppSettingType.Str, "Control", False, ""), String)
             End If
 
 
