@@ -446,10 +446,10 @@ Partial Public Class Migration
                 _MigrationPackage.SourceEnvironment.DomainController.Password)
                     Using pDetails As SolutionSettings.ProductContainer = productSettings.Products.Product(Process.GetCurrentProcess.MainModule.FileVersionInfo.ProductName)
                         Using hostObj As SolutionSettings.WorkstationContainer = pDetails.ThisHost
-                            Dim targetSvrSiteX500 As String = CType(Selection.SourceRecipient.AdditionalProperties("SourceSysMbxServerSite"), String)
-                            targetSvrSiteX500 = targetSvrSiteX500.Substring(3, targetSvrSiteX500.IndexOf(",cn=", StringComparison.OrdinalIgnoreCase) - 3)
+                            Dim srcMbxServerSite As String = CType(Selection.SourceRecipient.AdditionalProperties("SourceSysMbxServerSite"), String)
+                            srcMbxServerSite = srcMbxServerSite.Substring(3, srcMbxServerSite.IndexOf(",cn=", StringComparison.OrdinalIgnoreCase) - 3)
                             Using casLoadBalancer As SolutionSettings.CASLoadBalancingContainer = hostObj.CASContainer
-                                Using lbSiteEntry As SolutionSettings.CASLoadBalancedSite = casLoadBalancer.GetChildObject(targetSvrSiteX500)
+                                Using lbSiteEntry As SolutionSettings.CASLoadBalancedSite = casLoadBalancer.GetChildObject(srcMbxServerSite)
 
                                     ' Maps the mailbox server version to the CAS version passed to
                                     ' GetLeastUsedCAS: Exchange2013 becomes
@@ -483,7 +483,7 @@ Partial Public Class Migration
 
                                         End Try
 
-                                        ErrorEvent(Selection, "Unable to get a Source Environment CAS for migration.  Either all CASs for the site '" & targetSvrSiteX500 & "' have been excluded, or have previously failed connection attempts.  Migration of this mailbox cannot continue." & vbNewLine + sb.ToString, Nothing, True)
+                                        ErrorEvent(Selection, "Unable to get a Source Environment CAS for migration.  Either all CASs for the site '" & srcMbxServerSite & "' have been excluded, or have previously failed connection attempts.  Migration of this mailbox cannot continue." & vbNewLine + sb.ToString, Nothing, True)
                                         shouldReturn = True
                                         Return RunState.Failed
                                     End If
