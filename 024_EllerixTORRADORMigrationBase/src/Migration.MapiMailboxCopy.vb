@@ -158,7 +158,7 @@ Partial Public Class Migration
                         ' one account, such as a malformed org GUID, is swallowed and the next
                         ' account is tried. If no account can be claimed, _sourceMapiCreds ends as
                         ' Nothing.
-                        Dim m As New Mutex(True, "Ellerix.Office365.Source.SALogon." & sa.Username, locksuccess)
+                        Dim accountClaimMutex As New Mutex(True, "Ellerix.Office365.Source.SALogon." & sa.Username, locksuccess)
                         If locksuccess Then
                             _sourceMapiCreds = New NetworkCredential(
                             sa.UPN,
@@ -186,7 +186,7 @@ Partial Public Class Migration
                         ' Same claim scheme for target accounts, under a "Target" mutex name. When
                         ' no account is free, _targetMapiCreds stays Nothing and the Office 365
                         ' target setup below returns TargetMailboxNotReady.
-                        Dim m As New Mutex(True, "Ellerix.Office365.Target.SALogon." & sa.Username, locksuccess)
+                        Dim accountClaimMutex As New Mutex(True, "Ellerix.Office365.Target.SALogon." & sa.Username, locksuccess)
                         If locksuccess Then
                             _targetMapiCreds = New NetworkCredential(
                             sa.UPN,
