@@ -1203,7 +1203,7 @@ Partial Public Class Migration
                             End If
 
                             'Do not need to migrate Secondary, JIT migration will make sure that everything is up to date
-                            Dim folderLocation As String = String.Empty
+                            Dim folderLocation As String
                             ' Logs are written under the Documents folder of the account running
                             ' this process, split into DryRun and Production subfolders.
                             folderLocation = My.Computer.FileSystem.SpecialDirectories.MyDocuments
@@ -1346,7 +1346,6 @@ Partial Public Class Migration
                                 ' which leaves an empty table body.
                                 sb.Replace("==FOLDERINFO==", "")
 
-                                tFileName = String.Empty
                                 tFileName = $"{Selection.SourceRecipient.DisplayName} ({Selection.SourceRecipient.PrimarySmtp(False)}).delegatePersistance.html"
                                 ' Characters that are not valid in file names become spaces, so a
                                 ' display name of "R&D/Ops" gives "R&D Ops (...)".
