@@ -510,21 +510,19 @@ Partial Public Class Condition(Of ObjectType)
                     ' Only the pattern text is read, from the Regex object's non-public instance
                     ' field named "pattern". This works only while that field exists on the
                     ' runtime's Regex type. If GetField finds nothing it returns Nothing, and the
-                    ' GetValue call then throws. Any RegexOptions the caller set on rx, such as
-                    ' IgnoreCase or Multiline, are not carried into the SQL. Case rules for
-                    ' PropMatch therefore come only from inline options written in the pattern
-                    ' itself.
+                    ' GetValue call then throws. The RegexOptions the caller set on rx, such as
+                    ' IgnoreCase or Multiline, reach the SQL as a leading inline group
+                    ' (InlineOptions).
                     Dim s = rx.GetType().GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
 
                     ' Single quotes in the pattern are doubled to keep it one SQL string literal.
                     ' For example, the pattern it's becomes 'it''s'. The test is written as "!=
                     ' false" rather than "= true". If Regex ever yields NULL, SQLite treats NULL
                     ' != false as NULL, so the row is not matched.
-                    _cond.sql.Add("Regex(GetValue([obj], '" & name.Body.AsMemberExpression.Member.Name & "'), '" & CStr(s).Replace("'", "''") & "') != false")
+                    _cond.sql.Add("Regex(GetValue([obj], '" & name.Body.AsMemberExpression.Member.Name & "'), '" & CStr(InlineOptions(rx) & s).Replace("'", "''") & "') != false")
 
-                    ' Unlike Match and CaseMatch, no "(?i:" or "(?-i:" wrapper is added here. The
-                    ' pattern is sent as written, so its case rules come only from options written
-                    ' inline in it.
+                    ' Unlike Match and CaseMatch, no "(?i:" or "(?-i:" wrapper is added here, so
+                    ' the case rules come from rx's options and the pattern.
                     Return New __.ContinueOrEnd(_cond)
                 End Get
             End Property
@@ -565,10 +563,10 @@ Partial Public Class Condition(Of ObjectType)
             ''' <remarks>Includes the 'i' ignore case modifier, allowing the pattern to be always tested and filtered without case regard.</remarks>
             Default Public ReadOnly Property Match(rx As Regex, Optional EscapeChar As Char = "`"c) As __.ContinueOrEnd
                 Get
-                    ' This reads the pattern the same way as PropMatch, so options set on the rx
-                    ' object are dropped here too. Case behavior comes only from the wrapper added
-                    ' next. If rx is Nothing, this line fails, because there is no null check in
-                    ' this class.
+                    ' This reads the pattern the same way as PropMatch. Case behavior comes from
+                    ' the wrapper added next, which overrides rx's IgnoreCase; its other options
+                    ' are put in front. If rx is Nothing, this line fails, because there is no null
+                    ' check in this class.
                     Dim s = rx.GetType().GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
                     ' The whole pattern is wrapped in a scoped inline group instead of only
                     ' getting an "(?i)" prefix. The group closes after the original text, so
@@ -580,7 +578,7 @@ Partial Public Class Condition(Of ObjectType)
                     ' Each rule adds one finished predicate to the shared sql list and then
                     ' returns ContinueOrEnd. Calling two rules in a row on the same instance adds
                     ' two predicates.
-                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(s).Replace("'", "''") & "') != false")
+                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(InlineOptions(rx) & s).Replace("'", "''") & "') != false")
                     Return New __.ContinueOrEnd(_cond)
                 End Get
             End Property
@@ -593,16 +591,15 @@ Partial Public Class Condition(Of ObjectType)
             ''' <returns>0 or more output columns and/or a join type (if any)</returns>
             Public ReadOnly Property NotMatch(rx As Regex, Optional EscapeChar As Char = "`"c) As __.ContinueOrEnd
                 Get
-                    ' This reads the same private pattern field; options set on rx itself are
-                    ' ignored. The "(?i:" wrapper added next makes the negated test ignore case
-                    ' too.
+                    ' This reads the same private pattern field. The "(?i:" wrapper added next
+                    ' makes the negated test ignore case too.
                     Dim s = rx.GetType().GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
                     s = "(?i:" & s & ")"
 
                     ' This is the negated form of Match: the same wrapped pattern, compared with
                     ' "= false". A row where Regex yields NULL satisfies neither "= false" nor "!=
                     ' false" in SQLite. So Match and NotMatch together need not cover every row.
-                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(s).Replace("'", "''") & "') = false")
+                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(InlineOptions(rx) & s).Replace("'", "''") & "') = false")
                     Return New __.ContinueOrEnd(_cond)
                 End Get
             End Property
@@ -616,8 +613,8 @@ Partial Public Class Condition(Of ObjectType)
             ''' <remarks>Turns off the 'i' ignore case modifier, allowing the pattern to be tested for exact property case and always filtered using exact case.</remarks>
             Public ReadOnly Property CaseMatch(rx As Regex, Optional EscapeChar As Char = "`"c) As __.ContinueOrEnd
                 Get
-                    ' This reads the same private pattern field. Options set on the rx object are
-                    ' not used, so exact-case matching comes only from the wrapper added next.
+                    ' This reads the same private pattern field. Exact-case matching comes from
+                    ' the wrapper added next, whatever rx's IgnoreCase option says.
                     Dim s = rx.GetType().GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
                     ' "(?-i:" turns case-insensitive matching off for the whole pattern, so "Abc"
                     ' only matches that exact case. For example, "x|y" becomes "(?-i:x|y)". An
@@ -625,7 +622,7 @@ Partial Public Class Condition(Of ObjectType)
                     ' part it covers.
                     s = "(?-i:" & s & ")"
 
-                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(s).Replace("'", "''") & "') != false")
+                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(InlineOptions(rx) & s).Replace("'", "''") & "') != false")
                     Return New __.ContinueOrEnd(_cond)
                 End Get
             End Property
@@ -646,11 +643,20 @@ Partial Public Class Condition(Of ObjectType)
                     ' This is the negated form of CaseMatch. The pattern is wrapped the same way
                     ' and the result is compared with "= false". In SQLite, a NULL result from
                     ' Regex fails both this test and the CaseMatch test.
-                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(s).Replace("'", "''") & "') = false")
+                    _cond.sql.Add("Regex(GetValue([obj], '" & _name & "'), '" & CStr(InlineOptions(rx) & s).Replace("'", "''") & "') = false")
                     Return New __.ContinueOrEnd(_cond)
                 End Get
             End Property
         End Class
+
+        ''' <summary>
+        ''' The options of rx that have an inline form (i, m, n, s, x), as a leading "(?imnsx)" group, so
+        ''' a pattern sent to the query keeps them. Empty when rx has none of them.
+        ''' </summary>
+        Friend Shared Function InlineOptions(rx As Regex) As String
+            Dim flags = String.Concat(From f In {(RegexOptions.IgnoreCase, "i"), (RegexOptions.Multiline, "m"), (RegexOptions.ExplicitCapture, "n"), (RegexOptions.Singleline, "s"), (RegexOptions.IgnorePatternWhitespace, "x")} Where rx.Options.HasFlag(f.Item1) Select f.Item2)
+            Return If(flags = "", "", "(?" & flags & ")")
+        End Function
 
     End Class
 

@@ -457,15 +457,14 @@ Partial Public Class Condition(Of ObjectType)
                     If name.NodeType = Lambda Then
                         If name.Body.NodeType = MemberAccess Then
                             ' The pattern is read by reflection from a non-public instance field
-                            ' of Regex. Only the pattern text is taken. Options passed to the
-                            ' Regex constructor, such as RegexOptions.IgnoreCase, do not reach the
-                            ' query. The IgnoreCase binding flag only affects how the field name
-                            ' "pattern" is matched.
+                            ' of Regex; InlineOptions puts rx's options, such as
+                            ' RegexOptions.IgnoreCase, in front of it. The IgnoreCase binding flag
+                            ' only affects how the field name "pattern" is matched.
                             Dim s = rx.GetType.GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
                             ' The pattern is quoted the same way as names, so the pattern don't
                             ' becomes 'don''t'. Comparing the Regex(...) result with false makes
                             ' this fragment a full test on its own.
-                            _cond.sql.Add($"Regex(GetValue([obj], '{name.body.AsMemberExpression.Member.Name}'), '{QuoteSqlText(s)}') != false")
+                            _cond.sql.Add($"Regex(GetValue([obj], '{name.body.AsMemberExpression.Member.Name}'), '{QuoteSqlText(InlineOptions(rx) & s)}') != false")
                         Else
                             Throw New FormatException("The 'name' expression must only select the property name of an object.")
                         End If
@@ -487,7 +486,7 @@ Partial Public Class Condition(Of ObjectType)
                     Dim s = rx.GetType.GetField("pattern", Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(rx)
                     ' Unlike the typed PropMatch, both the name and the pattern pass through
                     ' QuoteSqlText here.
-                    _cond.sql.Add($"Regex(GetValue([obj], '{QuoteSqlText(name)}'), '{QuoteSqlText(s)}') != false")
+                    _cond.sql.Add($"Regex(GetValue([obj], '{QuoteSqlText(name)}'), '{QuoteSqlText(InlineOptions(rx) & s)}') != false")
                     Return New ContinueOrEnd(_cond)
                 End Get
             End Property

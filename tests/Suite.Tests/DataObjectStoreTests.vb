@@ -63,6 +63,8 @@ Public Class DataObjectStoreTests
         Assert.Equal({"Re: it's done"}, find(table.Where(Function(x) x.Subject)("Re: it's done").EndCondition))
         Assert.Equal({"a_b"}, find(table.Where(Function(x) x.Subject)("a_b").EndCondition))
         Assert.Equal({"50% off"}, find(table.Where(Function(x) x.Subject).Contains("0% o").EndCondition))
+        ' A regex keeps its options in the query: IgnoreCase finds "Re:" by "^RE:".
+        Assert.Equal({"Re: it's done"}, find(table.Where.PropMatch(Function(x) x.Subject, New Text.RegularExpressions.Regex("^RE: IT'S", Text.RegularExpressions.RegexOptions.IgnoreCase)).EndCondition))
         store.Dispose()
     End Sub
 End Class
