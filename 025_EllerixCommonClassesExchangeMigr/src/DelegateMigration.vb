@@ -423,7 +423,7 @@ Public Class DelegateMigration
                                                                         If AutoMapping.HasValue Then
                                                                             DoStatusEvent(EventTypes.ProcessingDelegate, "AutoMapping feature was enabled in the registry and has a value of: " & AutoMapping.ToString, cancelOperations)
 
-                                                                            Dim callStr As String = "Add-MailboxPermission -Identity '" & store.EntryID.Converters.AsMailboxStoreEntryID.MailboxX500 & "' -User '" & O365OID & "' -AccessRights 0x" & (FMA_Rights And &HF0007).ToString("X8") & " -InheritanceType " & FMA_InheritanceType & " -Confirm:$false -AutoMapping " & AutoMapping?.ToString()
+                                                                            Dim callStr As String = "Add-MailboxPermission -Identity '" & MiscExtensions.EscapePSSingleQuotes(store.EntryID.Converters.AsMailboxStoreEntryID.MailboxX500) & "' -User '" & MiscExtensions.EscapePSSingleQuotes(O365OID) & "' -AccessRights 0x" & (FMA_Rights And &HF0007).ToString("X8") & " -InheritanceType " & FMA_InheritanceType & " -Confirm:$false -AutoMapping " & AutoMapping?.ToString()
                                                                             Ellerix.MSOL.PowershellProxyInstance.CheckReturnForErrors(_msProxy.ProxyClient.CallExchangePowershellScript(_msProxy.ExchSessionID, callStr, False), callStr)
 
                                                                             DoStatusEvent(EventTypes.ProcessingDelegate, "Script called: " & callStr, cancelOperations)
