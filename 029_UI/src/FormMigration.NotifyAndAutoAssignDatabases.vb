@@ -67,7 +67,7 @@ Partial Public Class FormMigration
     ''' </summary>
     Private Sub CheckForUpdates(ByVal Bgw As BackgroundWorker)
         Try
-            Dim UpdateData As Hashtable = HelperClass.CheckForUpdates("http://downloads.example/products/updates/CurrentPMSEVersion.txt", CStr(Me.Invoke(New Func(Of String)(Function() lblFileVersion.Text))))
+            Dim UpdateData As Hashtable = HelperClass.CheckForUpdates("https://downloads.example/products/updates/CurrentPMSEVersion.txt", CStr(Me.Invoke(New Func(Of String)(Function() lblFileVersion.Text))))
             If UpdateData IsNot Nothing AndAlso UpdateData.ContainsKey("Version") Then
                 Bgw.ReportProgress(12, UpdateData)
             End If

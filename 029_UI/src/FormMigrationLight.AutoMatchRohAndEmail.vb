@@ -423,7 +423,7 @@ Partial Public Class FormMigrationLight
   ''' </summary>
   Private Sub CheckForUpdates(Bgw As BackgroundWorker)
     Try
-      Dim currentVersionInfo As Hashtable = HelperClass.CheckForUpdates("http://download.example/products/updates/CurrentExpressVersion.txt", lblFileVersion.Text)
+      Dim currentVersionInfo As Hashtable = HelperClass.CheckForUpdates("https://download.example/products/updates/CurrentExpressVersion.txt", lblFileVersion.Text)
       If Not currentVersionInfo Is Nothing Then
         If currentVersionInfo.ContainsKey("Version") Then
           Bgw.ReportProgress(12, currentVersionInfo)
