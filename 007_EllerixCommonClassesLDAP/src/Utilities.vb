@@ -1041,7 +1041,8 @@ Public Class Utilities
             Throw New Exception(ex.Message, ex)
         End Try
         Try
-            Dim initPwd As String = "Initial-Password-Placeholder1"
+            ' Each account gets its own random initial password, so none is known from the code.
+            Dim initPwd As String = "Aa1-" & Guid.NewGuid.ToString("N")
             ' The password can only be set on an object that already exists, which is why there is
             ' a second commit.
             NewDirEntry.Invoke("setPassword", New Object() {initPwd})

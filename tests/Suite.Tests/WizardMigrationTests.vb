@@ -51,6 +51,10 @@ msExchRecipientTypeDetails: 1
                                                                      End Sub)
                     Invoke(f, "butCreateADAccountForSelected_Click", Nothing, EventArgs.Empty)
                 End Using
+                ' Hana's new account starts with a password of its own, not one written in the code.
+                Using hana = Common.GetAdObject("LDAP://127.0.0.3/CN=Hana Hill,OU=Staff,DC=target,DC=local", "TARGET", "Administrator", "P@ssw0rd")
+                    Assert.NotEqual("Initial-Password-Placeholder1", Text.Encoding.UTF8.GetString(CType(hana.Properties("userPassword").Value, Byte())))
+                End Using
                 NextPage(f)
                 SelectRows(ListView(f, "lstvMailStoreAssigments"), "Hana Hill")
                 Invoke(f, "ButAutoAssignExchangeDatabase_Click", Nothing, EventArgs.Empty)
