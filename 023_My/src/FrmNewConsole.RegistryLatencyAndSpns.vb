@@ -203,7 +203,7 @@ Partial Public Class FrmNewConsole
             Next
         Next
         'now select so many of the hosts
-        Dim CulledHosts As Double = outputHosts.Keys(0) * HelperClass.ObtainAppSetting("Office365FastHostsNotExceed", HelperClass.AppSettingType.Control, "Control", False, "") + outputHosts.Keys(0)
+        Dim CulledHosts As Double = outputHosts.Keys.FirstOrDefault * HelperClass.ObtainAppSetting("Office365FastHostsNotExceed", HelperClass.AppSettingType.Control, "Control", False, "") + outputHosts.Keys.FirstOrDefault
         ' SortedList enumerates keys in ascending order, so Take returns the lowest-latency hosts
         ' first. The count comes from the Office365FastHostsToUse setting, and CInt throws if that
         ' setting is not numeric.

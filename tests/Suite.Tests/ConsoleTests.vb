@@ -329,4 +329,36 @@ Public Class ConsoleTests
                              End Sub)
         End Using
     End Sub
+
+    ' An Office 365 batch opened where no Office 365 endpoint answers (no DNS here) exports the endpoint tests' log, as the
+    ' ExportEndPointLogs setting asks, and asks whether to test the endpoints again; No goes on with GEO DNS.
+    <Fact>
+    Sub AnOffice365BatchWithNoReachableEndpointExportsTheTestLogAndAsksWhetherToRetry()
+        Dim logs = Path.Combine(Path.GetDirectoryName(GetType(FrmNewConsole).Assembly.Location), "EndpointLogs.txt")
+        File.Delete(logs)
+        HelperClass.PersistAppSetting("Office365FastHostsToUse", 2)
+        HelperClass.PersistAppSetting("ExportEndPointLogs", True)
+        Dim proxy = ProxyFixture.StartProxy(), caller As Guid
+        Try
+            ConsoleBatch.Run(Sub()
+                Using b As New ConsoleBatch(True), answer As New DialogAnswerer("No")
+                    Dim master = Path.Combine(b.Folder, "Master.dat"), mp = MigrationPackage.LoadFromFile(master)
+                    mp.MigrationType.TargetExchangeVersion = MigrationType.ExchangeVersion.Office365
+                    mp.TargetOffice365Info.Office365UserName = "administrator@tenant.local"
+                    mp.TargetOffice365Info.SetOffice365Password("P@ssw0rd")
+                    mp.SaveToFile(master)
+                    b.Open()
+                    caller = Field(Of Ellerix.MSOL.PowershellProxyInstance)(b.Console, "Ellerix365Proxy").ProxyClient.CallerID
+                    Assert.Contains(answer.Seen, Function(s) s.Contains("problem collecting the fastest Office 365 endpoints"))
+                    Assert.True(File.Exists(logs))
+                End Using
+                             End Sub)
+        Finally
+            If proxy IsNot Nothing Then ProxyFixture.StopProxy(proxy, caller)
+            Using key = HelperClass.GetAppSettingContainerFromRegistry("Control")
+                key.DeleteValue("Office365FastHostsToUse", False)
+                key.DeleteValue("ExportEndPointLogs", False)
+            End Using
+        End Try
+    End Sub
 End Class
