@@ -89,7 +89,7 @@ Partial Public Class FormMigration
             Try
                 If openDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Dim selectionsStream As Stream = openDialog.OpenFile()
-                    Dim formatter As New BinaryFormatter
+                    Dim formatter As New BinaryFormatter With {.Binder = New ExpectedTypesBinder}
                     Dim loadedSelections As MigrationSelections = Nothing
                     Dim listItems As Infragistics.Win.UltraWinListView.UltraListViewItem()
                     Try

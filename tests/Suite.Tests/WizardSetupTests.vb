@@ -320,6 +320,24 @@ Public Class WizardSourceSelectionsTests
         End Using
     End Sub
 
+    ' A selections file holding a type the wizard never writes there (a Uri as a selection's tag) is an invalid PMSM file.
+    <Fact>
+    Sub ASelectionsFileWithAnUnexpectedTypeIsRefused()
+        Using f = Open(lastPage:="pageSourceSelections"), fd = OnFileDialog(ForeignSelections()), ok As New DialogAnswerer("OK"), yes As New DialogAnswerer("Yes")
+            Invoke(f, "CmdLoadSourceObjectsFromSavedSelections_Click", Nothing, EventArgs.Empty)
+            Assert.Contains(ok.Seen, Function(m) m.StartsWith("Invalid PMSM file"))
+            Assert.Empty(Selected(f))
+        End Using
+    End Sub
+
+    Friend Shared Function ForeignSelections() As String
+        Dim pmsm = Path.GetTempFileName() & ".PMSM"
+        Using fs = File.Create(pmsm)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(fs, New MigrationSelections From {New MigrationSelection With {.Tag = New Uri("http://example.invalid/")}})
+        End Using
+        Return pmsm
+    End Function
+
     <Fact>
     Sub RemoveSelectedDropsOnlyTheChosenUsers()
         Using f = Open(lastPage:="pageSourceSelections")
