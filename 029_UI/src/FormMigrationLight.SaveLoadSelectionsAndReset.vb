@@ -304,7 +304,7 @@ Partial Public Class FormMigrationLight
             Try
                 If myOpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Dim myStream As Stream = myOpenFileDialog.OpenFile()
-                    Dim myformatter As New BinaryFormatter()
+                    Dim myformatter As New BinaryFormatter() With {.Binder = New ExpectedTypesBinder}
                     MYNewSelections = Nothing
                     Try
                         MYNewSelections = CType(myformatter.Deserialize(myStream), MigrationSelections)

@@ -477,6 +477,27 @@ Public Class WizardLightTests
         Next
     End Sub
 
+    ' Saved selections load into a new light wizard; a file holding a type the wizard never writes there is an invalid PMSM file.
+    <Fact>
+    Sub SavedSelectionsLoadAndAFileWithAnUnexpectedTypeIsRefused()
+        Dim pmsm = Path.GetTempFileName() & ".PMSM"
+        Using f = OpenLight()
+            Import(f, "Carol Cole")
+            Using fd = OnFileDialog(pmsm)
+                Invoke(f, "CmdSaveSourceAndTargetSelections_Click", Nothing, EventArgs.Empty)
+            End Using
+        End Using
+        Using f = OpenLight(), ok As New DialogAnswerer("OK"), yes As New DialogAnswerer("Yes")
+            For Each file In {WizardSourceSelectionsTests.ForeignSelections(), pmsm}
+                Using fd = OnFileDialog(file)
+                    Invoke(f, "CmdLoadSourceObjectsFromSavedSelections_Click", Nothing, EventArgs.Empty)
+                End Using
+            Next
+            Assert.Contains(ok.Seen, Function(m) m.StartsWith("Invalid PMSM file"))
+            Assert.Equal({"carol"}, Pack(f).MigrationSelections.Cast(Of MigrationSelection).Select(Function(m) m.SourceRecipient.SamAccountName))
+        End Using
+    End Sub
+
     ' Migration Options' pre-batch script: a script file whose name has no extension is taken.
     <Fact>
     Sub APreBatchScriptWithoutAnExtensionIsTaken()
