@@ -777,7 +777,7 @@ Public Class ConfigSettingsManager
 #Region "Serialization Stuff"
 
     Private Function DeserializeIt() As ConfigFile
-        Dim binaryFormat As New BinaryFormatter
+        Dim binaryFormat As New BinaryFormatter With {.Binder = New ExpectedTypesBinder}
         Using SerialStream As New FileStream(_configFile, FileMode.Open)
             SerialStream.Position = 0
             Try
@@ -800,7 +800,7 @@ Public Class ConfigSettingsManager
     End Function
 
     Private Function DeserializeIt(ByVal ConfigStream As MemoryStream) As ConfigFile
-        Dim binaryFormat As New BinaryFormatter
+        Dim binaryFormat As New BinaryFormatter With {.Binder = New ExpectedTypesBinder}
         Try
             ConfigStream.Seek(0, SeekOrigin.Begin)
             Return CType(binaryFormat.Deserialize(ConfigStream), ConfigFile)

@@ -36,4 +36,14 @@ Public Class ConfigSettingsTests
         contacts.RestoreValues()
         Assert.Equal("OU=Contacts", ou.Text)
     End Sub
+
+    ' A settings file holding a type the manager never writes (a Uri as its other values) fails to load as any bad file does.
+    <Fact>
+    Sub ASettingsFileWithAnUnexpectedTypeIsRefused()
+        Dim file = Path.GetTempFileName.Replace(".tmp", ".mmp")
+        Dim m = Manager(New Form)
+        m.OtherValues = New Uri("http://example.invalid/")
+        Assert.True(m.SaveConfig(file))
+        Assert.Equal("Could not deserialize the configuration file.", Assert.Throws(Of Exception)(Sub() m.LoadConfig()).Message)
+    End Sub
 End Class
