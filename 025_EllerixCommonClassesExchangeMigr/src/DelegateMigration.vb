@@ -82,7 +82,7 @@ Public Class DelegateMigration
         dStatusEventDelegate = New StatusEventDelegate(AddressOf StatusEventDelegateHandler)
         System.Threading.ThreadPool.SetMaxThreads(25, 4)
         _collExclusionDelegates = collExclusions
-        _soapFormatter = New SoapFormatter()
+        _soapFormatter = New SoapFormatter() With {.Binder = New ExpectedTypesBinder}
         _ambiguousDelegates = New DataTable("ambiguousDelegates")
         _ambiguousDelegates.Columns.Add("windowsdn", GetType(String))
         _ambiguousDelegates.Columns.Add("legacyexchangden", GetType(String))
