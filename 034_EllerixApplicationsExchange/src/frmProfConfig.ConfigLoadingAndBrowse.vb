@@ -7,6 +7,7 @@ Partial Public Class frmProfConfig
     Inherits KryptonForm
 #Region "File IO Funcs"
     Private Sub DoPUFFile(configText As String)
+        txtPUFFile.Text = ""
         If rxPUF.IsMatch(configText) Then
             txtPUFFile.Text = rxPUF.Match(configText).Groups("val").Value
         End If
@@ -178,7 +179,7 @@ Partial Public Class frmProfConfig
         End If
     End Sub
     Private Sub DoRPCEncryption(configText As String)
-
+        chkMapiAuthAnon.Checked = False
         ' Anonymous MAPI auth takes precedence, and the RPC encryption options are then left as
         ' they were. Any value starting with y counts.
         If rxMapiAuthAnon.IsMatch(configText) AndAlso rxMapiAuthAnon.Match(configText).Groups("val").Value.StartsWith("y", StringComparison.OrdinalIgnoreCase) Then
@@ -259,7 +260,7 @@ Partial Public Class frmProfConfig
         End If
 
 
-        ' When the key is absent the checkbox is not reset and keeps its previous state.
+        chkCopyPSTLocallyBeforeReconnect.Checked = False
         If rxpstReconnectCopyLocal.IsMatch(configText) Then   ' by default do not copy pst files to local machine before reconnecting
             chkCopyPSTLocallyBeforeReconnect.Checked = rxpstReconnectCopyLocal.Match(configText).Groups("val").Value.Equals("yes", StringComparison.OrdinalIgnoreCase)
         End If
@@ -436,10 +437,11 @@ Partial Public Class frmProfConfig
 
 
     Private Sub DoSourceEnvironmentGuid(configText As String)
-        ' The label keeps its previous text when the key is absent.
+        lblSourceOrgGuid.Text = ""
         If rxSourceEnvironmentGuid.IsMatch(configText) Then lblSourceOrgGuid.Text = rxSourceEnvironmentGuid.Match(configText).Groups("val").Value
     End Sub
     Private Sub DoOL2016AutoDiscover(configText As String)
+        txtOL2016Autodiscover.Text = ""
         If rxOL2016AutoDiscover.IsMatch(configText) Then
             txtOL2016Autodiscover.Text = rxOL2016AutoDiscover.Match(configText).Groups("val").Value
         End If

@@ -45,6 +45,29 @@ Public Class ProfConfigTests
         Assert.Contains("ReopenOutlookAfterClose=True", File.ReadAllText(path))
     End Sub
 
+    ' A config opened after another keeps none of the other's settings that its own file leaves out.
+    <Fact>
+    Sub AConfigOpenedAfterAnotherKeepsNoneOfTheOthersSettings()
+        Dim first = IO.Path.GetTempFileName(), second = IO.Path.GetTempFileName()
+        File.WriteAllText(first, "[Profile Update Manager]" & vbCrLf & "puffile=a.puf" & vbCrLf & "mapiAuthAnon=YES" & vbCrLf & "pstReconnectLoc=\\srv\a" & vbCrLf & "pstReconnectCopyLocal=YES" & vbCrLf & "TargetAutoDiscoverURL=https://autodiscover.a.example" & vbCrLf & "SourceEnvironmentGuid=11111111-2222-3333-4444-555555555555" & vbCrLf)
+        File.WriteAllText(second, "[Profile Update Manager]" & vbCrLf & "enableRPCEncryption=YES" & vbCrLf & "pstReconnectLoc=\\srv\b" & vbCrLf)
+        Using f = Open(first)
+            ' As the browse button loads a file.
+            Dim text = File.ReadAllText(second)
+            f.txtConfigFile.Text = text
+            f.txtConfigFilePath.Text = second
+            f.LoadConfig(text)
+            Using New DialogAnswerer("Yes")
+                Invoke(f, "btnSaveConfig_Click", Nothing, EventArgs.Empty)
+            End Using
+        End Using
+        Dim saved = File.ReadAllText(second)
+        Assert.Contains("enableRPCEncryption=YES", saved)
+        For Each setting In {"puffile", "mapiAuthAnon", "pstReconnectCopyLocal", "TargetAutoDiscoverURL", "11111111-2222"}
+            Assert.DoesNotContain(setting, saved)
+        Next
+    End Sub
+
     ' Turning anonymous MAPI authentication off again goes back to leaving RPC encryption as it is.
     <Fact>
     Sub UncheckingAnonymousAuthenticationLeavesRpcEncryptionAlone()
