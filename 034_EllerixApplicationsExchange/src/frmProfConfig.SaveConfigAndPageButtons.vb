@@ -274,8 +274,9 @@ Partial Public Class frmProfConfig
                         ' The preview text is refreshed only after the write succeeds.
                         txtConfigFile.Text = strBuilder.ToString
                     Catch ex As Exception
-                        ' After this message the method still continues on to close the form.
+                        ' The form then stays open, so the edits are not lost.
                         MsgBox("Could not overwrite the existing file, " & txtConfigFilePath.Text & vbCr & "Exception: " & ex.Message, MsgBoxStyle.Information, "Overwrite Failed")
+                        Exit Sub
                     End Try
                 Else
                     Dim sfd As New SaveFileDialog
@@ -298,7 +299,10 @@ Partial Public Class frmProfConfig
                             txtConfigFile.Text = strBuilder.ToString
                         Catch ex As Exception
                             MsgBox("The selected file name existed but could not be overwritten, " & txtConfigFilePath.Text & vbCr & "Exception: " & ex.Message, MsgBoxStyle.Information, "Overwrite Failed")
+                            Exit Sub
                         End Try
+                    Else
+                        Exit Sub
                     End If
                     sfd = Nothing
 
@@ -324,7 +328,10 @@ Partial Public Class frmProfConfig
                         txtConfigFile.Text = strBuilder.ToString
                     Catch ex As Exception
                         MsgBox("The selected file name existed but could not be overwritten, " & txtConfigFilePath.Text & vbCr & "Exception: " & ex.Message, MsgBoxStyle.Information, "Overwrite Failed")
+                        Exit Sub
                     End Try
+                Else
+                    Exit Sub
                 End If
                 sfd = Nothing
             End If
@@ -349,13 +356,16 @@ Partial Public Class frmProfConfig
                     txtConfigFile.Text = strBuilder.ToString
                 Catch ex As Exception
                     MsgBox("The selected file name existed but could not be overwritten, " & txtConfigFilePath.Text & vbCr & "Exception: " & ex.Message, MsgBoxStyle.Information, "Overwrite Failed")
+                    Exit Sub
                 End Try
+            Else
+                Exit Sub
             End If
             sfd = Nothing
         End If
 
-        ' This runs whether or not a file was written, including after a cancelled save dialog or
-        ' a caught write failure. The form then closes without the unsaved-changes prompt.
+        ' This runs only once a file was written. The form then closes without the unsaved-changes
+        ' prompt.
         _DontPromptClose = True
         frmParams.Close()
         Me.Close()

@@ -68,6 +68,18 @@ Public Class ProfConfigTests
         Next
     End Sub
 
+    ' Cancelling the save's file dialog leaves the editor open with its changes.
+    <Fact>
+    Sub CancellingTheSaveDialogKeepsTheEditorOpen()
+        Using f As New frmProfConfig()
+            f.Show()
+            Using New DialogAnswerer("Cancel")
+                Invoke(f, "btnSaveConfig_Click", Nothing, EventArgs.Empty)
+            End Using
+            Assert.True(f.Visible)
+        End Using
+    End Sub
+
     ' Turning anonymous MAPI authentication off again goes back to leaving RPC encryption as it is.
     <Fact>
     Sub UncheckingAnonymousAuthenticationLeavesRpcEncryptionAlone()
