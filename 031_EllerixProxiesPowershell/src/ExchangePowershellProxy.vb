@@ -88,15 +88,14 @@ Public Class ExchangePowershellProxy
                 _sessionReactivationEvent.Set()
             End If
         End If
-        _refCount += 1
+        Threading.Interlocked.Increment(_refCount)
 
     End Sub
 
     Public Sub ReleaseRef()
         ' Clamped at zero so extra releases cannot leave the count negative.
-        _refCount -= 1
-        If _refCount < 0 Then
-            _refCount = 0
+        If Threading.Interlocked.Decrement(_refCount) < 0 Then
+            Threading.Interlocked.Increment(_refCount)
         End If
 
     End Sub

@@ -119,6 +119,17 @@ Public Class ProxyTests
         Assert.EndsWith("Reference count is now: 1.", CStr(again.Value?.Value))
     End Sub
 
+    ' The proxy's callers share a session from their own threads: references they add and release at once all count.
+    <Fact>
+    Sub ReferencesAddedAndReleasedOnManyThreadsAllCount()
+        Using ps As New ExchangePowershellProxy("SOURCE\Administrator", "P@ssw0rd")
+            Tasks.Parallel.For(0, 4, Sub(i) Enumerable.Range(0, 200000).ToList().ForEach(Sub(j) ps.AddRef()))
+            Assert.Equal(800001, ps.ReferenceCount)
+            Tasks.Parallel.For(0, 4, Sub(i) Enumerable.Range(0, 200000).ToList().ForEach(Sub(j) ps.ReleaseRef()))
+            Assert.Equal(1, ps.ReferenceCount)
+        End Using
+    End Sub
+
     <Fact>
     Sub AGraphSessionInTheWorkerListsUsersAndEndsWithTheSession()
         F.Instance.DoConnectExch = False
