@@ -198,6 +198,8 @@ Public Class DelegateMigration
         If Not cancelOperations Then
             opResult = CreateSession(profile, session)
             RaiseErrorEvent(opResult)
+        Else
+            Return New OperationResult(False, "Logon@CreateSession", "Operation was canceled.", Nothing)
         End If
 
         If opResult.Success Then
@@ -208,6 +210,8 @@ Public Class DelegateMigration
         If Not cancelOperations Then
             opResult = SessionLogon(session, False, InlineCreds)
             RaiseErrorEvent(opResult)
+        Else
+            Return New OperationResult(False, "Logon@SessionLogon", "Operation was canceled.", Nothing)
         End If
 
         If opResult.Success Then
@@ -1910,6 +1914,8 @@ Public Class DelegateMigration
                 result = CreateSession(profile, session)
 
                 RaiseErrorEvent(result)
+            Else
+                Return New OperationResult(False, "LogonMailbox@CreateSession", "Operation was canceled.", Nothing)
             End If
 
             If Not cancelOperations Then
@@ -1917,6 +1923,8 @@ Public Class DelegateMigration
                 result = SessionLogon(session, False, creds)
 
                 RaiseErrorEvent(result)
+            Else
+                Return New OperationResult(False, "LogonMailbox@SessionLogon", "Operation was canceled.", Nothing)
             End If
         End Using
         Return result

@@ -120,6 +120,25 @@ proxyAddresses: X500:{Src}shared
         End Try
     End Sub
 
+    ' A caller that cancels on the first error: a later logon is skipped and says so, rather than reporting the logon it skipped.
+    <Fact>
+    Sub ALogonAfterACancelIsNotReportedAsDone()
+        Dim stores = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dlg-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim oldStores = Environment.GetEnvironmentVariable("MAPI_STORES_ROOT")
+        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", stores)
+        Try
+            Dim serverDN = Tgt & "/cn=Configuration/cn=Servers/cn=EX9"
+            Dim dm As New DelegateMigration(serverDN, New List(Of String))
+            AddHandler dm.OperationException, Sub(res, ByRef cancel) cancel = True
+            Dim info As New DelegateMigration.MapiLogonInfo(serverDN & "/cn=Microsoft System Attendant", "EX9", serverDN)
+            Assert.False(dm.Logon(info).Success)
+            Assert.False(dm.Logon(info).Success)
+        Finally
+            Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", oldStores)
+            Directory.Delete(stores, True)
+        End Try
+    End Sub
+
     ' The start dialog saves the package its fields hold now, also when they were edited after an earlier save,
     ' with the root DN in the directory path.
     <Fact>
