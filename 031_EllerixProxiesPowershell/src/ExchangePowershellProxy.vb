@@ -353,7 +353,7 @@ Public Class ExchangePowershellProxy
             '     the session.
             _sessionRestartEvent.Reset()
             ' Polls every 100 ms until all calls that passed the restart gate have finished.
-            While Threading.Interlocked.Read(_activeCallCount)
+            While Threading.Interlocked.CompareExchange(_activeCallCount, 0, 0)
                 Threading.Thread.Sleep(100)
             End While
 
