@@ -1741,6 +1741,8 @@ Public Class DelegateMigration
                         newProfile = Profiles.Profiles.CreateProfile(ProfileName)
 
                         newProfile.AddExchangeMailbox(SystemAttendantMailboxName, ExchangeServerDN, ExchangeServerDN & "/cn=Microsoft System Attendant", Nothing, True, Nothing, True, False, True, "", "")
+
+                        Return New OperationResult(True, "CreateProfile", "Created a new SystemAttendant Profile using the supplied ExchangeServerDN", Nothing)
                     Catch ex As Exception
                         Return New OperationResult(False, "CreateProfile", "Could not create the SystemAttendant Profile using the supplied ExchangeServerDN. " & ex.Message, ex)
                     End Try
