@@ -853,7 +853,7 @@ Partial Public Class Migration
                                 TargetMAPIFound = True
                                 Dim Props() As String
                                 Props = tpsettings(z).Split("§")
-                                Props(5) = "0"
+                                Props(5) = "1"
                                 tpsettings(z) = String.Join("§", Props)
                                 Exit For
                             End If
@@ -862,7 +862,7 @@ Partial Public Class Migration
                         If Not TargetMAPIFound Then
                             Dim Props(8) As String
                             Props(0) = "MAPI" '2005 or greater
-                            Props(5) = "0"
+                            Props(5) = "1"
                             tpsettings.Add(String.Join("§", Props))
                         End If
                         'CONFIGURED, SET THE VALUE
@@ -893,7 +893,7 @@ Partial Public Class Migration
                                 TargetMAPIFound = True
                                 Dim Props() As String
                                 Props = tpsettings(z).Split("§")
-                                Props(5) = "1"
+                                Props(5) = "0"
                                 tpsettings(z) = String.Join("§", Props)
                                 Exit For
                             End If
@@ -902,7 +902,7 @@ Partial Public Class Migration
                         If Not TargetMAPIFound Then
                             Dim Props(8) As String
                             Props(0) = "MAPI" '2005 or greater
-                            Props(5) = "1"
+                            Props(5) = "0"
                             tpsettings.Add(String.Join("§", Props))
                         End If
                         'CONFIGURED, SET THE VALUE

@@ -180,6 +180,20 @@ Public Class EngineTests
         Assert.Equal("fr-FR", Common.GetStringProp(Entry(TgtDN), "msExchUserCulture"))
     End Sub
 
+    ' The wizard's "Enable on target" choice for Outlook Anywhere: the data pass gives the target mailbox's MAPI protocol setting
+    ' field 5 = 1, the value that "copy from source" reads as enabled.
+    <Fact>
+    Sub OutlookAnywhereEnabledOnTheTargetIsWrittenAsEnabled()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        Dim package = Path.Combine(Batch, "ALICE.mp"), mp = DomainObjects.MigrationPackage.LoadFromFile(package)
+        mp.UISettings.UITargetProperties.ExchangeSettings.GeneralSettings.SetOutlookAnywhere = DomainObjects.UIOptionsSet.Enable_on_target
+        mp.SaveToFile(package)
+
+        Assert.Equal(".Provisioned", Outcome(Claim("mp")))
+        Assert.Equal(".MigrationCompleted", Outcome(Claim("Provisioned")))
+        Assert.Equal("1", Common.GetStringArray(Entry(TgtDN), "protocolSettings").Single(Function(p) p.StartsWith("MAPI")).Split("§"c)(5))
+    End Sub
+
     ' Provisions alice, adds `count` bulk messages to her source inbox, and drops a .Cancel file beside the package once ten
     ' messages reached the target (past the engine's one-message write test); gives the target's message count once the worker stopped.
     Private Function CopyAndCancel(count As Integer) As Integer
