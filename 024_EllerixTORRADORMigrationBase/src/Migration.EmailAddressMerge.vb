@@ -306,6 +306,7 @@ Partial Public Class Migration : Implements IDisposable
 
                         End If
                         WarningEvent("A problem occurred when attempting to set the Target office 365 Object's addresses." & vbCrLf & ex.Message, 200)
+                        Return New ArrayList(DoEmailAddressesReturnValueObject)
                     End Try
 
                 End If
