@@ -171,9 +171,11 @@ Module modMainMigrationManagerProcess
                             ' If a .Processing file with the same name is already there, the claim
                             ' gets a hex tick suffix so the move does not fail on an existing
                             ' target, e.g. "pkg.NextItem" becomes
-                            ' "pkg(8D9C1A2B3E4F5A6).Processing".
+                            ' "pkg(8D9C1A2B3E4F5A6).Processing", and the MP path follows it.
                             If System.IO.File.Exists(Filepath.Replace(".NextItem", ".Processing")) Then
-                                System.IO.File.Move(Filepath, Filepath.Replace(".NextItem", String.Format("({0:X}).Processing", Now.Ticks)))
+                                Dim claimedPath As String = Filepath.Replace(".NextItem", String.Format("({0:X}).Processing", Now.Ticks))
+                                System.IO.File.Move(Filepath, claimedPath)
+                                Filepath = claimedPath
 
                             Else
                                 System.IO.File.Move(Filepath, Filepath.Replace(".NextItem", ".Processing"))

@@ -160,6 +160,19 @@ Public Class EngineTests
         Assert.StartsWith("Failed to connect to the source Windows account. Please make sure it exists", CStr(Dat("LastErrorMessage")))
     End Sub
 
+    ' A package still claimed (ALICE.Processing, left by a worker that went) beside the new claim: the worker claims its package under
+    ' a tick-suffixed name and gives that file its outcome, leaving the other one alone.
+    <Fact>
+    Sub AClaimBesideAnOlderProcessingFileGetsItsOwnOutcome()
+        Run("bash", $"stubs/directory/mkbatch.sh {Batch} alice")
+        File.Copy(Path.Combine(Batch, "ALICE.mp"), Path.Combine(Batch, "ALICE.Processing"))
+
+        Assert.True(Claim("mp").WaitForExit(120000))
+        Dim names = Directory.GetFiles(Batch, "ALICE*").Select(Function(f) Path.GetFileName(f)).ToArray()
+        Assert.Contains("ALICE.Processing", names)
+        Assert.Single(names, Function(n) n.StartsWith("ALICE(") AndAlso n.EndsWith(").Provisioned"))
+    End Sub
+
     ' The batch takes its language from a mapping file (the wizard's language mapping option): a line on an attribute alice lacks
     ' (department) and a blank line come before the line on her address, which still gives the new target mailbox its culture.
     <Fact>
