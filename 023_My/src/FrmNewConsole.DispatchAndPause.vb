@@ -429,11 +429,12 @@ Partial Public Class FrmNewConsole
 
 
     ''' <summary>
-    ''' The remote flag stays set until the next resume clears it.
+    ''' The remote flag stays set until the next resume clears it. A console already paused stays
+    ''' paused: PauseMigration toggles.
     ''' </summary>
     Public Sub PauseMigrationFromRemoteHost()
         _MigPaused_Remotely = True
-        PauseMigration()
+        If PauseMigrationToolStripMenuItem.Text = "&Pause Migration" OrElse UltraToolbarsManager1.Tools("Pause").SharedProps.Caption = "&Pause" Then PauseMigration()
 
     End Sub
     Private Sub PauseMigration()

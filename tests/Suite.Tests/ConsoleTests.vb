@@ -124,6 +124,9 @@ Public Class ConsoleTests
                 Dim menu = Field(Of ToolStripMenuItem)(b.Console, "_PauseMigrationToolStripMenuItem")
                 Dim timer = Field(Of Timer)(b.Console, "_DispatchTimer")
                 Assert.Equal("&Resume Migration", menu.Text)
+                b.Console.PauseMigrationFromRemoteHost() ' a remote host's pause (ConsoleManager.PauseMigration) leaves a paused console paused
+                Assert.Equal("&Resume Migration", menu.Text)
+                Assert.False(timer.Enabled)
                 menu.PerformClick()
                 Assert.True(timer.Enabled)
                 Assert.Equal("&Pause Migration", menu.Text)
