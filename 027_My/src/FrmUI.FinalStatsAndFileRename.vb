@@ -351,7 +351,7 @@ Partial Public Class FrmUI
             ' Completion is not queued here; DoSummary queues that record.
             Select Case Status
                 Case MigrationEventStatus.StatusEventType.MigrationFailed
-                    stats.MigrationState = EnumAndConstant.MigrationState.UserMigrationFailed
+                    stats.MigrationState = [Enum].GetName(GetType(MigrationState), EnumAndConstant.MigrationState.UserMigrationFailed)
                     If New CloundStatsQueue().SaveMetricsToQueue(stats) = False Then
                         Dim msg As Object = "Warning: Could not write stats record to the local disk for further processing.."
                         If Me._UsePlainTextLogging Then
@@ -364,12 +364,12 @@ Partial Public Class FrmUI
 
                     End If
                 Case MigrationEventStatus.StatusEventType.MigrationFailed_WithRollBack
-                    stats.MigrationState = EnumAndConstant.MigrationState.UserMigrationFailedWithRollBack
+                    stats.MigrationState = [Enum].GetName(GetType(MigrationState), EnumAndConstant.MigrationState.UserMigrationFailedWithRollBack)
                     If New CloundStatsQueue().SaveMetricsToQueue(stats) = False Then
                         WriteToLog("Warning: Could not write stats record to the local disk for further processing..")
                     End If
                 Case MigrationEventStatus.StatusEventType.ProvisioningPassComplete, MigrationEventStatus.StatusEventType.ProvisionedandReady
-                    stats.MigrationState = EnumAndConstant.MigrationState.UserMigrationReady
+                    stats.MigrationState = [Enum].GetName(GetType(MigrationState), EnumAndConstant.MigrationState.UserMigrationReady)
 
                     If New CloundStatsQueue().SaveMetricsToQueue(stats) = False Then
                         WriteToLog("Warning: Could not write stats record to the local disk for further processing..")
