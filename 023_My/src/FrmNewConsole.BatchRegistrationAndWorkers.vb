@@ -336,7 +336,7 @@ Partial Public Class FrmNewConsole
             Try
                 endPoint = Office365EndPoints(NextHostIndex)
                 If Not endPoint.IsValid Then
-                    If endPoint.DateTimeNextCheckIfInvalid > Date.Now Then
+                    If endPoint.DateTimeNextCheckIfInvalid <= Date.Now Then
                         endPoint.DateTimeNextCheckIfInvalid = Nothing
                         Return endPoint
                     Else
