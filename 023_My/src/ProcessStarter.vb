@@ -42,9 +42,12 @@ Class ProcessStarter
         ' The caller must quote paths containing spaces.
         Me._pid = Shell(Me._exe & " " & Me._args, Me._style)
         Try
-            ' If the process has already exited, this throws: no watcher starts and StartTime
-            ' stays MinValue.
-            System.Diagnostics.Process.GetProcessById(Me._pid).PriorityClass = Priority
+            ' If the process has already exited, or its priority cannot be set, this throws; the
+            ' watcher still starts (and raises HasExited) and StartTime is still set.
+            Try
+                System.Diagnostics.Process.GetProcessById(Me._pid).PriorityClass = Priority
+            Catch
+            End Try
             If Me._withEvents Then
                 Dim th As Thread = New Thread(AddressOf thPidExists)
                 th.Name = Path.GetFileNameWithoutExtension(Me._exe) & " Existence Checker"
