@@ -304,7 +304,7 @@ Public Class FormImportUserBar
                                             If item.SourceRecipient.Delegates Is Nothing Then
                                                 item.SourceRecipient.Delegates = New ArrayList()
                                             End If
-                                            If (TypeOf (Values) Is String) OrElse TypeOf (Values) Is Object Then
+                                            If (TypeOf (Values) Is String) OrElse Not TypeOf (Values) Is Array Then
                                                 item.SourceRecipient.Delegates.Add(Values)
                                             ElseIf TypeOf (Values) Is Array Then
                                                 For Each Attribute As Object In Values

@@ -294,6 +294,19 @@ Public Class WizardSourceSelectionsTests
         End Using
     End Sub
 
+    ' A user whose publicDelegates holds several values keeps each as a delegate of its own.
+    <Fact>
+    Sub ATabImportKeepsEachOfAUsersDelegates()
+        Dim delegates = {"CN=Bob Baker,OU=Staff,DC=source,DC=local", "CN=Carol Cole,OU=Staff,DC=source,DC=local"}
+        Dim alice = Ellerix.CommonClasses.LDAP.Common.GetAdObject("LDAP://dc1.source.local/CN=Alice Able,OU=Staff,DC=source,DC=local", "SOURCE", "Administrator", "P@ssw0rd")
+        alice.Properties("publicDelegates").Value = delegates
+        alice.CommitChanges()
+        Using f = Open(lastPage:="pageSourceSelections")
+            Import(f, "Alice Able")
+            Assert.Equal(delegates, Pack(f).MigrationSelections.Cast(Of MigrationSelection).Single.SourceRecipient.Delegates.Cast(Of String).OrderBy(Function(d) d))
+        End Using
+    End Sub
+
     <Fact>
     Sub ATabFileWithoutItsHeaderRowIsRefusedAndTheWizardStaysUsable()
         Dim tab = Path.GetTempFileName() & ".TAB"
