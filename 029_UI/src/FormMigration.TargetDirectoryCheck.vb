@@ -246,7 +246,7 @@ Partial Public Class FormMigration
                                 ' pass until synchronization is turned off on the tenant.
                                 Return False
                             End If
-                        ElseIf cInfo.Item(0).OnPremisesSyncEnabled Then
+                        ElseIf cInfo.Item(0).OnPremisesLastSyncDateTime.HasValue Then
                             'old DirSync method appears to have been disabled on this tenant
                             If HelperClass.ObtainAppSetting("NewO365DirSynchScenerioStillInBeta", HelperClass.AppSettingType.Control, "Control", False, "") = False Then
                                 'Preference will likely be to use new pattern but warn them if old setting was detected, and show when that was last used
