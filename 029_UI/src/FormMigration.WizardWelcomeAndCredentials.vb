@@ -443,7 +443,7 @@ Partial Public Class FormMigration
             sourceBrowser._PublicItems.AvailableObjectTypes = sourceBrowser._PublicItems.AvailableObjectTypes Or Ellerix.Classes.ADObjectBrowser.frmObjectTypes.DefaultType.SiteUbox Or Ellerix.Classes.ADObjectBrowser.frmObjectTypes.DefaultType.BuiltInPFContainer Or Ellerix.Classes.ADObjectBrowser.frmObjectTypes.DefaultType.PublicFolder Or Ellerix.Classes.ADObjectBrowser.frmObjectTypes.DefaultType.Folder
         End If
         ' This excludes directory objects whose mailnickname or uid starts with MIG$.
-        sourceBrowser._PublicItems.AdditionalFilter = "(!mailnickname=MIG$*)(!uid=MIG$*)"
+        sourceBrowser._PublicItems.AdditionalFilter = "(!(mailnickname=MIG$*))(!(uid=MIG$*))"
         sourceBrowser.ShowInTaskbar = True
         lblSourceValidate.Hide()
         Cursor.Current = Cursors.Default
