@@ -328,7 +328,7 @@ Partial Public Class FormMigrationLight
             ' Groups and contacts appear in the picker, but only users can be selected.
             sourceBrowser._PublicItems.AvailableObjectTypes = sourceBrowser._PublicItems.AvailableObjectTypes Or ADObjectBrowser.frmObjectTypes.DefaultType.GROUP_UNIVERSAL Or ADObjectBrowser.frmObjectTypes.DefaultType.GROUP_GLOBAL Or ADObjectBrowser.frmObjectTypes.DefaultType.GROUP_DOMAIN_LOCAL Or ADObjectBrowser.frmObjectTypes.DefaultType.CONTACT
             ' Hides objects whose mailnickname or uid starts with MIG$.
-            sourceBrowser._PublicItems.AdditionalFilter = "(!mailnickname=MIG$*)(!uid=MIG$*)"
+            sourceBrowser._PublicItems.AdditionalFilter = "(!(mailnickname=MIG$*))(!(uid=MIG$*))"
             sourceBrowser.ShowInTaskbar = True
         End If
 
