@@ -30,9 +30,22 @@ End Module
 
 ' 020: the delegates processor resolves the folder delegates the engine left in the target stores.
 Public Class DelegatesTests
+    Implements IDisposable
     Const Domain = "DC=target,DC=local", Ou = "OU=DelegatesTest," & Domain
     Const Tgt = "/o=TargetOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)"
     Const Src = "/o=SourceOrg/ou=Exchange Administrative Group (FYDIBOHF23SPDLT)/cn=Recipients/cn="
+    ' Each case keeps its mail stores in a folder of its own.
+    ReadOnly Stores As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dlg-" & Guid.NewGuid().ToString("N"))).FullName
+    ReadOnly OldStores As String = Environment.GetEnvironmentVariable("MAPI_STORES_ROOT")
+
+    Sub New()
+        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", Stores)
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", OldStores)
+        Directory.Delete(Stores, True)
+    End Sub
 
     Private Shared Function Mailbox(cn As String, nick As String, Optional extra As String = "") As String
         Return $"dn: CN={cn},{Ou}
@@ -64,9 +77,6 @@ proxyAddresses: X500:{Src}{nick}
     ' "zed" has no target object and "shared" is carried by two; the second is also marked for send-on-behalf.
     <Fact>
     Sub APackagesMailboxesGetTheirDelegatesResolvedInTheTargetStores()
-        Dim stores = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dlg-" & Guid.NewGuid().ToString("N"))).FullName
-        Dim oldStores = Environment.GetEnvironmentVariable("MAPI_STORES_ROOT")
-        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", stores)
         Try
             Ldif.Add("127.0.0.3", Domain, $"dn: {Ou}
 objectClass: organizationalUnit
@@ -113,8 +123,6 @@ proxyAddresses: X500:{Src}shared
             Assert.Equal("CN=Dee One," & Ou, Common.GetStringProp(two, "publicDelegates"))
         Finally
             Ldif.DeleteTree("127.0.0.3", Domain, Ou)
-            Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", oldStores)
-            Directory.Delete(stores, True)
             Dim logs = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Migration Logs", "Production", "Delegates")
             If Directory.Exists(logs) Then Array.ForEach(Directory.GetFiles(logs, "Dee *"), AddressOf File.Delete)
         End Try
@@ -123,20 +131,12 @@ proxyAddresses: X500:{Src}shared
     ' A caller that cancels on the first error: a later logon is skipped and says so, rather than reporting the logon it skipped.
     <Fact>
     Sub ALogonAfterACancelIsNotReportedAsDone()
-        Dim stores = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dlg-" & Guid.NewGuid().ToString("N"))).FullName
-        Dim oldStores = Environment.GetEnvironmentVariable("MAPI_STORES_ROOT")
-        Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", stores)
-        Try
-            Dim serverDN = Tgt & "/cn=Configuration/cn=Servers/cn=EX9"
-            Dim dm As New DelegateMigration(serverDN, New List(Of String))
-            AddHandler dm.OperationException, Sub(res, ByRef cancel) cancel = True
-            Dim info As New DelegateMigration.MapiLogonInfo(serverDN & "/cn=Microsoft System Attendant", "EX9", serverDN)
-            Assert.False(dm.Logon(info).Success)
-            Assert.False(dm.Logon(info).Success)
-        Finally
-            Environment.SetEnvironmentVariable("MAPI_STORES_ROOT", oldStores)
-            Directory.Delete(stores, True)
-        End Try
+        Dim serverDN = Tgt & "/cn=Configuration/cn=Servers/cn=EX9"
+        Dim dm As New DelegateMigration(serverDN, New List(Of String))
+        AddHandler dm.OperationException, Sub(res, ByRef cancel) cancel = True
+        Dim info As New DelegateMigration.MapiLogonInfo(serverDN & "/cn=Microsoft System Attendant", "EX9", serverDN)
+        Assert.False(dm.Logon(info).Success)
+        Assert.False(dm.Logon(info).Success)
     End Sub
 
     ' The start dialog saves the package its fields hold now, also when they were edited after an earlier save,
