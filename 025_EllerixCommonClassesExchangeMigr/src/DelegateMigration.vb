@@ -1033,8 +1033,6 @@ Public Class DelegateMigration
         End If
         If _ace.Result = Mapi.NET.Enums.ABResolveResults.SingleMatch Then
             If _ace.Recepient.ObjectType = Mapi.NET.Flags.PR_OBJECT_TYPE.MAPI_MAILUSER Then
-                Using _ace.Recepient
-                End Using
                 Using sRecipient = sess.GetRecipient(gal, _ace.Recepient.EntryID)
                     If Not sRecipient.IsMailbox Then
                         _ace = (Nothing, 0)
