@@ -1404,7 +1404,7 @@ Public Class DelegateMigration
                             'save info to file
                             SaveDelegateInfoToFile(Log, FolderToEnumerate.EntryID.ToString, FolderName, item.X500, CStr(CType(item.Rights, UInteger)), item.Rights.ToString())
                         Catch ex As Exception
-                            RaiseErrorEvent(New OperationResult(True, "AddACE", "Error when trying to add the permission to the folder [" & ex.Message & "]", ex))
+                            RaiseErrorEvent(New OperationResult(False, "AddACE", "Error when trying to add the permission to the folder [" & ex.Message & "]", ex))
                         End Try
                     Next
                 End If
