@@ -223,7 +223,7 @@ Partial Public Class Migration
             ' Ex2010. BkuFMAHasBeenSet is written on both branches, so the later-pass check finds
             ' it and does not repeat this step.
             If Not MigrationPackage.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Office365 AndAlso Not MigrationPackage.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Ex2010 Then
-                DoSetFullMailboxAccessPermission(Selection, positiveIdentification, True)
+                AbortCoex = DoSetFullMailboxAccessPermission(Selection, positiveIdentification, True)
 
                 If positiveIdentification Then Return AbortCoex
 
@@ -269,7 +269,7 @@ Partial Public Class Migration
             If BKuFMA = False Then
 
                 If Not MigrationPackage.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Office365 AndAlso Not MigrationPackage.MigrationType.SourceExchangeVersion = MigrationType.ExchangeVersion.Ex2010 Then
-                    DoSetFullMailboxAccessPermission(Selection, positiveIdentification, True)
+                    AbortCoex = DoSetFullMailboxAccessPermission(Selection, positiveIdentification, True)
 
                     If positiveIdentification Then Return AbortCoex
 
