@@ -64,7 +64,7 @@ Partial Public Class Migration
 
                 If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
                     'DOES THIS ATTRIBUTE EXIST ON 5.5?
-                    If EllerixADHelperClass.GetProp(sde, Prop_SubmissionContLength, False) IsNot Nothing Then
+                    If EllerixADHelperClass.GetProp(sde, Prop_SubmissionContLength55, False) IsNot Nothing Then
                         SetProp(de, Prop_SubmissionContLength, GetProp(sde, Prop_SubmissionContLength55, True), False)
                     Else
                         'CLEAR BECAUSE NOT PRESENT
