@@ -207,8 +207,11 @@ Partial Public Class Migration
                     Exit Function
                 ElseIf (Selection.MigratedState.CurrentState = MigrationState.StageTwoCompleted) Then
                     ' Reached outside the coexistence scenario with no backup flags. A
-                    ' StageTwoCompleted state implies a backup exists, so the suffix is added.
-                    CType(Selection.SourceRecipient, Recipient).LegacyExchangeDN = CType(Selection.SourceRecipient, Recipient).LegacyExchangeDN & "MIGRATED"
+                    ' StageTwoCompleted state implies a backup exists, so the suffix is added
+                    ' unless the DN already ends with it.
+                    If Not CType(Selection.SourceRecipient, Recipient).LegacyExchangeDN.EndsWith("MIGRATED") Then
+                        CType(Selection.SourceRecipient, Recipient).LegacyExchangeDN = CType(Selection.SourceRecipient, Recipient).LegacyExchangeDN & "MIGRATED"
+                    End If
                     StatusEvent(Selection, "Source Object should have a backup co-existence object, therefore, the source legacyexchangeDN to be used will be " & CType(Selection.SourceRecipient, Recipient).LegacyExchangeDN, True, 6722, Nothing)
                     NewMailBoxBackupAlreadyCreated = True
                 ElseIf (Selection.MigratedState.CurrentState = MigrationState.StageTwoFailed) AndAlso objFilePropHandler.HasProp("BRUGUID") Then
