@@ -104,14 +104,14 @@ Partial Public Class Migration
             StatusEvent(Selection, STR_CheckingReceivingMessageSizeLimits, True, 200, Nothing)
             Dim SL As TORRADORCommon.DomainObjects.SizeLimit = generalSettings.ReceivingMessageSizeLimit
             Dim attr As String = "delivContLength"
-            Dim attrs55 As String = "delivContLength"
+            Dim attrs55 As String = "Deliv-Cont-Length"
 
             ' Same three-way choice as the sending limit, applied to delivContLength.
             If SL.UISetting = 0 Then
 
                 If _MigrationPackage.MigrationType.SourceExchangeVersion = TORRADORCommon.DomainObjects.MigrationType.ExchangeVersion.V55 Then
                     'DOES THIS ATTRIBUTE EXIST ON 5.5?
-                    If EllerixADHelperClass.GetProp(sde, attr, False) IsNot Nothing Then
+                    If EllerixADHelperClass.GetProp(sde, attrs55, False) IsNot Nothing Then
                         SetProp(de, attr, GetProp(sde, attrs55, True), False)
                     Else
                         'CLEAR BECAUSE NOT PRESENT
