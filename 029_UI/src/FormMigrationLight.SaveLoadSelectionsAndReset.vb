@@ -408,7 +408,7 @@ Partial Public Class FormMigrationLight
         Dim formatterS As New BinaryFormatter
         Dim myFilestreamPMSM As FileStream
 
-        myFilestreamPMSM = File.Open(migrationPackageFilePath, FileMode.Append)
+        myFilestreamPMSM = File.Open(migrationPackageFilePath, FileMode.Create)
         formatterS.Serialize(myFilestreamPMSM, migrationPack)
 
         myFilestreamPMSM.Flush()
