@@ -224,7 +224,7 @@ Partial Public Class FormMigration
 
         Dim xmlDoc As New XmlDocument
         Dim binFormatter As New BinaryFormatter
-        Dim fs As FileStream = System.IO.File.Open(migrationPackageFilePath, System.IO.FileMode.Append)
+        Dim fs As FileStream = System.IO.File.Open(migrationPackageFilePath, System.IO.FileMode.Create)
         If migrationPack.BatchGUID = Guid.Empty Then
             migrationPack.BatchGUID = Guid.NewGuid
         End If
