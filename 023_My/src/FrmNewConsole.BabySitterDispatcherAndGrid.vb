@@ -582,7 +582,11 @@ Partial Public Class FrmNewConsole
                 ShowDetailStatusToolStripMenuItem.Enabled = False
             Else
                 Using fp As New FileProps(_propsfile, True)
-                    fp.GetDatafromFile(False)
+                    ' A file that cannot be read (a worker writing it) reads as one without a window.
+                    Try
+                        fp.GetDatafromFile(False)
+                    Catch ex As Exception
+                    End Try
                     If fp.HasProp("WinHandle") Then
                         ShowDetailStatusToolStripMenuItem.Enabled = True
                     Else
