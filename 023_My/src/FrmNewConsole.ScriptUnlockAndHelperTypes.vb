@@ -60,7 +60,12 @@ Partial Public Class FrmNewConsole
                         Continue For
                     End If
                     Using Propsonfile As New Ellerix.TORRADORCommon.FileProps(DatFile, False)
-                        Propsonfile.GetDatafromFile(False)
+                        Try
+                            Propsonfile.GetDatafromFile(False)
+                        Catch ex As Exception
+                            Errors.Add(New Exception("Could not restore the object due to an error: " & ex.ToString))
+                            Continue For
+                        End Try
                         ' Both markers are needed. A row that lacks either is counted as failed
                         ' and its file is left unchanged.
                         If Propsonfile.HasProp("RemovedFromMigration") Then

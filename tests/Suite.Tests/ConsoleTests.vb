@@ -190,6 +190,16 @@ Public Class ConsoleTests
                 b.ContextClick("Restore Removed")
                 Assert.Contains("ALICE.mp", b.Files)
                 Assert.Equal("Pending", b.States("alice"))
+                ' A removed mailbox whose .dat cannot be read is counted as not restored; the others go on.
+                b.SelectRow("alice")
+                b.ContextClick("Remove from migration")
+                File.WriteAllText(Path.Combine(b.Folder, "ALICE.dat"), "not a property file")
+                b.SelectRow("alice")
+                Using answer As New DialogAnswerer("OK")
+                    b.ContextClick("Restore Removed")
+                    Assert.Contains(answer.Seen, Function(s) s.Contains("1 removed object(s) could not be restored"))
+                End Using
+                Assert.Contains("ALICE.RemovedFromMigration", b.Files)
             End Using
                          End Sub)
     End Sub
