@@ -385,40 +385,42 @@ Public Class PSBridge
     ''' Internal worker routine for PS.CallScript(string)
     ''' </summary>
     Private Sub CallScriptInternal(ps As System.Management.Automation.PowerShell, script As String, Optional params As Hashtable = Nothing)
-        CleanPS(ps)
-        ' The unique name keeps concurrent or nested calls from sharing a splat variable. For
-        ' cmdName "Get-Item" and parameters {Path="C:\"} the script becomes "Get-Item @__<32
-        ' hex digits>__". The splat attaches only to the last command in the text, so a
-        ' multi-statement script passes the parameters to its final command alone.
-        Dim paramsName As String = $"__{Guid.NewGuid.ToString("n")}__"
-        If params IsNot Nothing Then
-            ' Me.Variable writes to the current thread's shell, not to ps. This only reaches
-            ' the shell being invoked because every caller that passes params also passes
-            ' _shells.Value. The name is also recorded in _variableNames until the Finally
-            ' block removes it.
-            Me.Variable(paramsName) = params
-            ps.AddScript(script & " @" & paramsName)
-        Else
-            ps.AddScript(script)
-        End If
-
-        Try
-            ps.Invoke()
-            ' CaptureStreams sits inside the Try so a thrown error record passes through the
-            ' same catch and ThrowInvocationErrors handling as an Invoke failure.
-            CaptureStreams(ps)
-        Catch ex As Exception
-            Me.LastInvocationErrors.Add(ex)
-            If Me.ThrowInvocationErrors Then
-                ' The Finally block still removes the splat variable when the exception is
-                ' rethrown.
-                Throw
-            End If
-        Finally
+        SyncLock ps
+            CleanPS(ps)
+            ' The unique name keeps concurrent or nested calls from sharing a splat variable. For
+            ' cmdName "Get-Item" and parameters {Path="C:\"} the script becomes "Get-Item @__<32
+            ' hex digits>__". The splat attaches only to the last command in the text, so a
+            ' multi-statement script passes the parameters to its final command alone.
+            Dim paramsName As String = $"__{Guid.NewGuid.ToString("n")}__"
             If params IsNot Nothing Then
-                Me.Variable(paramsName) = Nothing
+                ' Me.Variable writes to the current thread's shell, not to ps. This only reaches
+                ' the shell being invoked because every caller that passes params also passes
+                ' _shells.Value. The name is also recorded in _variableNames until the Finally
+                ' block removes it.
+                Me.Variable(paramsName) = params
+                ps.AddScript(script & " @" & paramsName)
+            Else
+                ps.AddScript(script)
             End If
-        End Try
+
+            Try
+                ps.Invoke()
+                ' CaptureStreams sits inside the Try so a thrown error record passes through the
+                ' same catch and ThrowInvocationErrors handling as an Invoke failure.
+                CaptureStreams(ps)
+            Catch ex As Exception
+                Me.LastInvocationErrors.Add(ex)
+                If Me.ThrowInvocationErrors Then
+                    ' The Finally block still removes the splat variable when the exception is
+                    ' rethrown.
+                    Throw
+                End If
+            Finally
+                If params IsNot Nothing Then
+                    Me.Variable(paramsName) = Nothing
+                End If
+            End Try
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -442,53 +444,55 @@ Public Class PSBridge
     ''' Internal worker routing for PS.GetValuesOfType
     ''' </summary>
     Private Function RunScriptInternalOfType(Of ReturnType)(ps As System.Management.Automation.PowerShell, script As String) As IEnumerable(Of ReturnType)
-        CleanPS(ps)
-        ps.AddScript(script)
-        Dim lst As New List(Of ReturnType)
-        Try
+        SyncLock ps
+            CleanPS(ps)
+            ps.AddScript(script)
+            Dim lst As New List(Of ReturnType)
+            Try
 
-            Dim OutputCollection As Collection(Of PSObject) = ps.Invoke
-            CaptureStreams(ps)
+                Dim OutputCollection As Collection(Of PSObject) = ps.Invoke
+                CaptureStreams(ps)
 
-            If OutputCollection.Count Then
-                For Each OutputItem In OutputCollection
-                    If TypeOf CObj(OutputItem) Is ReturnType Then
-                        lst.Add(CType(CObj(OutputItem), ReturnType))
-                    Else
-                        Dim OutputBaseObject As Object = OutputItem.BaseObject
-                        If TypeOf OutputBaseObject Is ReturnType Then
-                            lst.Add(CType(OutputBaseObject, ReturnType))
+                If OutputCollection.Count Then
+                    For Each OutputItem In OutputCollection
+                        If TypeOf CObj(OutputItem) Is ReturnType Then
+                            lst.Add(CType(CObj(OutputItem), ReturnType))
                         Else
-                            If GetType(ReturnType).IsAssignableFrom(OutputBaseObject.GetType) Then
+                            Dim OutputBaseObject As Object = OutputItem.BaseObject
+                            If TypeOf OutputBaseObject Is ReturnType Then
                                 lst.Add(CType(OutputBaseObject, ReturnType))
-                            ElseIf TypeOf OutputBaseObject Is IEnumerable Then
-                                For Each obj In OutputBaseObject
-                                    If TypeOf obj Is ReturnType Then
-                                        lst.Add(CType(obj, ReturnType))
-                                    End If
-                                Next
+                            Else
+                                If GetType(ReturnType).IsAssignableFrom(OutputBaseObject.GetType) Then
+                                    lst.Add(CType(OutputBaseObject, ReturnType))
+                                ElseIf TypeOf OutputBaseObject Is IEnumerable Then
+                                    For Each obj In OutputBaseObject
+                                        If TypeOf obj Is ReturnType Then
+                                            lst.Add(CType(obj, ReturnType))
+                                        End If
+                                    Next
+                                End If
                             End If
                         End If
+                    Next
+                End If
+            Catch ex As Exception
+                If Me.LastInvocationErrors.Count Then
+                    ' The identity check keeps one exception from being listed twice when it was
+                    ' already collected earlier in this call.
+                    If Not Me.LastInvocationErrors.Any(Function(__) __ Is ex) Then
+                        Me.LastInvocationErrors.Add(ex)
                     End If
-                Next
-            End If
-        Catch ex As Exception
-            If Me.LastInvocationErrors.Count Then
-                ' The identity check keeps one exception from being listed twice when it was
-                ' already collected earlier in this call.
-                If Not Me.LastInvocationErrors.Any(Function(__) __ Is ex) Then
+                Else
                     Me.LastInvocationErrors.Add(ex)
                 End If
-            Else
-                Me.LastInvocationErrors.Add(ex)
-            End If
-            If Me.ThrowInvocationErrors Then
-                Throw
-            End If
-        End Try
-        ' On a swallowed failure this returns the list built so far, which is empty when
-        ' Invoke or CaptureStreams failed. It never returns Nothing.
-        Return lst
+                If Me.ThrowInvocationErrors Then
+                    Throw
+                End If
+            End Try
+            ' On a swallowed failure this returns the list built so far, which is empty when
+            ' Invoke or CaptureStreams failed. It never returns Nothing.
+            Return lst
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -510,70 +514,72 @@ Public Class PSBridge
     ''' Internal worker routine for PS.GetFirstValueOfType
     ''' </summary>
     Private Function RunScriptInternal(Of ReturnType)(ps As System.Management.Automation.PowerShell, script As String) As ReturnType
-        CleanPS(ps)
-        ps.AddScript(script)
-        Try
-            Dim OutputCollection As Collection(Of PSObject) = ps.Invoke
-            CaptureStreams(ps)
-            If OutputCollection.Count Then
-                ' Return Nothing yields the default of ReturnType. For Integer that is 0, so
-                ' null output, empty output and unconvertible output all look the same as a
-                ' real 0.
-                If OutputCollection(0) Is Nothing Then Return Nothing
-                If OutputCollection(0).IsNull Then Return Nothing
-                If TypeOf CObj(OutputCollection(0)) Is ReturnType Then
-                    Return CType(CObj(OutputCollection(0)), ReturnType)
-                End If
-                Dim OutputBaseObject As Object = OutputCollection(0).BaseObject
-                If OutputBaseObject Is Nothing Then Return Nothing
-                If TypeOf OutputBaseObject Is ReturnType Then
-                    Return CType(OutputBaseObject, ReturnType)
-                End If
-                If GetType(ReturnType).IsAssignableFrom(OutputBaseObject.GetType) Then
-                    Return CType(OutputBaseObject, ReturnType)
-                End If
-                If TypeOf OutputBaseObject Is IEnumerable Then
-                    ' Only the first element is tested. Exit For stops after one pass, so
-                    ' @(1,"a") read as String skips this path and the String fallback below
-                    ' returns "1".
-                    For Each obj In OutputBaseObject
-                        If TypeOf obj Is ReturnType Then
-                            Return CType(obj, ReturnType)
-                        End If
-                        Exit For
-                    Next
-                    ' For String, the first element of an enumerable is turned into text, and
-                    ' a null first element gives "". An empty enumerable falls through to
-                    ' Return Nothing. A plain string output was already returned above, before
-                    ' this branch.
-                    If GetType(ReturnType) Is GetType(String) Then
-                        For Each item In OutputBaseObject
-                            If item IsNot Nothing Then
-                                Return CType(CObj(item.ToString), ReturnType)
-                            Else
-                                Return CType(CObj(String.Empty), ReturnType)
-                            End If
-                        Next
+        SyncLock ps
+            CleanPS(ps)
+            ps.AddScript(script)
+            Try
+                Dim OutputCollection As Collection(Of PSObject) = ps.Invoke
+                CaptureStreams(ps)
+                If OutputCollection.Count Then
+                    ' Return Nothing yields the default of ReturnType. For Integer that is 0, so
+                    ' null output, empty output and unconvertible output all look the same as a
+                    ' real 0.
+                    If OutputCollection(0) Is Nothing Then Return Nothing
+                    If OutputCollection(0).IsNull Then Return Nothing
+                    If TypeOf CObj(OutputCollection(0)) Is ReturnType Then
+                        Return CType(CObj(OutputCollection(0)), ReturnType)
                     End If
-                ElseIf GetType(ReturnType) Is GetType(String) Then
-                    ' A non-enumerable output is converted for String with ToString, so 42
-                    ' becomes "42". Other mismatched types return Nothing.
-                    Return CType(CObj(OutputBaseObject.ToString), ReturnType)
+                    Dim OutputBaseObject As Object = OutputCollection(0).BaseObject
+                    If OutputBaseObject Is Nothing Then Return Nothing
+                    If TypeOf OutputBaseObject Is ReturnType Then
+                        Return CType(OutputBaseObject, ReturnType)
+                    End If
+                    If GetType(ReturnType).IsAssignableFrom(OutputBaseObject.GetType) Then
+                        Return CType(OutputBaseObject, ReturnType)
+                    End If
+                    If TypeOf OutputBaseObject Is IEnumerable Then
+                        ' Only the first element is tested. Exit For stops after one pass, so
+                        ' @(1,"a") read as String skips this path and the String fallback below
+                        ' returns "1".
+                        For Each obj In OutputBaseObject
+                            If TypeOf obj Is ReturnType Then
+                                Return CType(obj, ReturnType)
+                            End If
+                            Exit For
+                        Next
+                        ' For String, the first element of an enumerable is turned into text, and
+                        ' a null first element gives "". An empty enumerable falls through to
+                        ' Return Nothing. A plain string output was already returned above, before
+                        ' this branch.
+                        If GetType(ReturnType) Is GetType(String) Then
+                            For Each item In OutputBaseObject
+                                If item IsNot Nothing Then
+                                    Return CType(CObj(item.ToString), ReturnType)
+                                Else
+                                    Return CType(CObj(String.Empty), ReturnType)
+                                End If
+                            Next
+                        End If
+                    ElseIf GetType(ReturnType) Is GetType(String) Then
+                        ' A non-enumerable output is converted for String with ToString, so 42
+                        ' becomes "42". Other mismatched types return Nothing.
+                        Return CType(CObj(OutputBaseObject.ToString), ReturnType)
+                    End If
                 End If
-            End If
-            Return Nothing
-        Catch ex As Exception
-            If Me.LastInvocationErrors.Count Then
-                If Not Me.LastInvocationErrors.Any(Function(__) __ Is ex) Then
+                Return Nothing
+            Catch ex As Exception
+                If Me.LastInvocationErrors.Count Then
+                    If Not Me.LastInvocationErrors.Any(Function(__) __ Is ex) Then
+                        Me.LastInvocationErrors.Add(ex)
+                    End If
+                Else
                     Me.LastInvocationErrors.Add(ex)
                 End If
-            Else
-                Me.LastInvocationErrors.Add(ex)
-            End If
-            If Me.ThrowInvocationErrors Then
-                Throw
-            End If
-        End Try
+                If Me.ThrowInvocationErrors Then
+                    Throw
+                End If
+            End Try
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -632,37 +638,39 @@ Public Class PSBridge
     ''' Internal worker routine for PS.RunScript(string, Hashtable)
     ''' </summary>
     Private Function RunScriptInternal(ps As System.Management.Automation.PowerShell, script As String, Optional params As Hashtable = Nothing) As Collection(Of PSObject)
-        CleanPS(ps)
-        Dim paramsName As String = $"__{Guid.NewGuid.ToString("n")}__"
-        If params IsNot Nothing Then
-            Me.Variable(paramsName) = params
-            ps.AddScript(script & " @" & paramsName)
-        Else
-            ps.AddScript(script)
-        End If
-        Try
-            ' The result is returned before Finally removes the splat variable. On a swallowed
-            ' failure the function falls through and returns Nothing, so callers must check
-            ' for null.
-            Dim result = ps.Invoke
-            CaptureStreams(ps)
-            Return result
-        Catch ex As Exception
-            If Me.LastInvocationErrors.Count Then
-                If Not Me.LastInvocationErrors.Any(Function(__) __ Is ex) Then
+        SyncLock ps
+            CleanPS(ps)
+            Dim paramsName As String = $"__{Guid.NewGuid.ToString("n")}__"
+            If params IsNot Nothing Then
+                Me.Variable(paramsName) = params
+                ps.AddScript(script & " @" & paramsName)
+            Else
+                ps.AddScript(script)
+            End If
+            Try
+                ' The result is returned before Finally removes the splat variable. On a swallowed
+                ' failure the function falls through and returns Nothing, so callers must check
+                ' for null.
+                Dim result = ps.Invoke
+                CaptureStreams(ps)
+                Return result
+            Catch ex As Exception
+                If Me.LastInvocationErrors.Count Then
+                    If Not Me.LastInvocationErrors.Any(Function(__) __ Is ex) Then
+                        Me.LastInvocationErrors.Add(ex)
+                    End If
+                Else
                     Me.LastInvocationErrors.Add(ex)
                 End If
-            Else
-                Me.LastInvocationErrors.Add(ex)
-            End If
-            If Me.ThrowInvocationErrors Then
-                Throw
-            End If
-        Finally
-            If params IsNot Nothing Then
-                Me.Variable(paramsName) = Nothing
-            End If
-        End Try
+                If Me.ThrowInvocationErrors Then
+                    Throw
+                End If
+            Finally
+                If params IsNot Nothing Then
+                    Me.Variable(paramsName) = Nothing
+                End If
+            End Try
+        End SyncLock
     End Function
 
     ''' <summary>

@@ -130,6 +130,21 @@ Public Class ProxyTests
         End Using
     End Sub
 
+    ' A caller's first call on a new queue thread, while another caller's script runs on the session, waits for that
+    ' script instead of clearing its commands under it.
+    <Fact>
+    Sub AFirstCallOnANewThreadLeavesARunningScriptAlone()
+        Using ps As New ExchangePowershellProxy("SOURCE\Administrator", "P@ssw0rd")
+            ps.ConnectExchangePowershell("127.0.0.2", False, Management.Automation.Runspaces.AuthenticationMechanism.Kerberos)
+            Dim slow = Tasks.Task.Run(Function() ps.CallScript("[System.Threading.Thread]::Sleep(1500); 'done'"))
+            Thread.Sleep(500)
+            Dim other As New Thread(Sub() ps.GetVariable("who", Nothing))
+            other.Start()
+            other.Join()
+            Assert.Equal("done", CStr(slow.Result.Single.BaseObject))
+        End Using
+    End Sub
+
     <Fact>
     Sub AGraphSessionInTheWorkerListsUsersAndEndsWithTheSession()
         F.Instance.DoConnectExch = False
