@@ -180,10 +180,6 @@ Public Class PSBridge
                                                                                   If Not String.IsNullOrEmpty(_startupScript) Then
                                                                                       CallScriptInternal(ps, _startupScript)
                                                                                   End If
-                                                                                  ' ShellStartup runs inside the ThreadLocal value
-                                                                                  ' factory, before ps is returned and stored as this
-                                                                                  ' thread's value.
-                                                                                  Me.ShellStartup()
                                                                                   Return ps
                                                                               End Function, True)
 
@@ -203,12 +199,24 @@ Public Class PSBridge
     End Sub
 
     ''' <summary>
-    ''' This is called by the threadlocal instance after the current powershell instance is fully loaded, and it is now safe to call methods on it.
+    ''' This is called after the current powershell instance is fully loaded and stored as the thread's shell, and it is now safe to call methods on it.
     ''' Overriding classes can use this as an indication that the current thread's shell instance has been fully loaded and is safe to call functions from.
     ''' </summary>
     Protected Overridable Sub ShellStartup()
         'override in classes
     End Sub
+
+    ''' <summary>
+    ''' The current thread's shell. A thread's first access builds it and then calls ShellStartup.
+    ''' </summary>
+    Private ReadOnly Property CurrentShell As System.Management.Automation.PowerShell
+        Get
+            If _shells.IsValueCreated Then Return _shells.Value
+            Dim ps = _shells.Value
+            Me.ShellStartup()
+            Return ps
+        End Get
+    End Property
 
     ''' <summary>
     ''' The SessionState of the current thread, exposing an object model similar to a host's internal variable store.
@@ -217,7 +225,7 @@ Public Class PSBridge
         Get
             ' The first access on a thread without a shell builds one through the factory,
             ' including the startup script.
-            Return _shells.Value.Runspace.SessionStateProxy
+            Return CurrentShell.Runspace.SessionStateProxy
         End Get
     End Property
 
@@ -226,7 +234,7 @@ Public Class PSBridge
     ''' </summary>
     Public ReadOnly Property ConnectionState As RunspaceState
         Get
-            Return _shells.Value.Runspace.RunspaceStateInfo.State
+            Return CurrentShell.Runspace.RunspaceStateInfo.State
         End Get
     End Property
 
@@ -235,7 +243,7 @@ Public Class PSBridge
     ''' </summary>
     Public ReadOnly Property ConnectionInfo As RunspaceConnectionInfo
         Get
-            Return _shells.Value.Runspace.ConnectionInfo
+            Return CurrentShell.Runspace.ConnectionInfo
         End Get
     End Property
 
@@ -341,9 +349,9 @@ Public Class PSBridge
             ' Only the type and method name are logged, never the script or its parameters.
             Trace.TraceInformation($"[{Me.GetType.Name}.{System.Reflection.MethodBase.GetCurrentMethod.Name}]: ")
         End If
-        ' Reading _shells.Value here builds this thread's shell, if it has none yet, before
+        ' Reading CurrentShell here builds this thread's shell, if it has none yet, before
         ' the script runs.
-        CallScriptInternal(_shells.Value, script, Nothing)
+        CallScriptInternal(CurrentShell, script, Nothing)
     End Sub
 
     ''' <summary>
@@ -355,7 +363,7 @@ Public Class PSBridge
         If Me.LogScriptCalls Then
             Trace.TraceInformation($"[{Me.GetType.Name}.{System.Reflection.MethodBase.GetCurrentMethod.Name}]: ")
         End If
-        CallScriptInternal(_shells.Value, cmdName, parameters)
+        CallScriptInternal(CurrentShell, cmdName, parameters)
     End Sub
 
     ''' <summary>
@@ -374,9 +382,9 @@ Public Class PSBridge
             For Each p In params
                 ptable(p.name) = p.value
             Next
-            CallScriptInternal(_shells.Value, cmdName, ptable)
+            CallScriptInternal(CurrentShell, cmdName, ptable)
         Else
-            CallScriptInternal(_shells.Value, cmdName, Nothing)
+            CallScriptInternal(CurrentShell, cmdName, Nothing)
         End If
 
     End Sub
@@ -395,7 +403,7 @@ Public Class PSBridge
             If params IsNot Nothing Then
                 ' Me.Variable writes to the current thread's shell, not to ps. This only reaches
                 ' the shell being invoked because every caller that passes params also passes
-                ' _shells.Value. The name is also recorded in _variableNames until the Finally
+                ' CurrentShell. The name is also recorded in _variableNames until the Finally
                 ' block removes it.
                 Me.Variable(paramsName) = params
                 ps.AddScript(script & " @" & paramsName)
@@ -437,7 +445,7 @@ Public Class PSBridge
         If Me.LogScriptCalls Then
             Trace.TraceInformation($"[{Me.GetType.Name}.{System.Reflection.MethodBase.GetCurrentMethod.Name}]: ")
         End If
-        Return RunScriptInternalOfType(Of ReturnType)(_shells.Value, script)
+        Return RunScriptInternalOfType(Of ReturnType)(CurrentShell, script)
     End Function
 
     ''' <summary>
@@ -507,7 +515,7 @@ Public Class PSBridge
         If Me.LogScriptCalls Then
             Trace.TraceInformation($"[{Me.GetType.Name}.{System.Reflection.MethodBase.GetCurrentMethod.Name}]: ")
         End If
-        Return RunScriptInternal(Of ReturnType)(_shells.Value, script)
+        Return RunScriptInternal(Of ReturnType)(CurrentShell, script)
     End Function
 
     ''' <summary>
@@ -593,7 +601,7 @@ Public Class PSBridge
         If Me.LogScriptCalls Then
             Trace.TraceInformation($"[{Me.GetType.Name}.{System.Reflection.MethodBase.GetCurrentMethod.Name}]: ")
         End If
-        Return RunScriptInternal(_shells.Value, script)
+        Return RunScriptInternal(CurrentShell, script)
     End Function
 
     ''' <summary>
@@ -608,7 +616,7 @@ Public Class PSBridge
         If Me.LogScriptCalls Then
             Trace.TraceInformation($"[{Me.GetType.Name}.{System.Reflection.MethodBase.GetCurrentMethod.Name}]: ")
         End If
-        Return RunScriptInternal(_shells.Value, cmdName, parameters)
+        Return RunScriptInternal(CurrentShell, cmdName, parameters)
     End Function
 
     ''' <summary>
@@ -628,9 +636,9 @@ Public Class PSBridge
             For Each p In params
                 ptable(p.name) = p.value
             Next
-            Return RunScriptInternal(_shells.Value, cmdName, ptable)
+            Return RunScriptInternal(CurrentShell, cmdName, ptable)
         Else
-            Return RunScriptInternal(_shells.Value, cmdName)
+            Return RunScriptInternal(CurrentShell, cmdName)
         End If
     End Function
 
@@ -765,7 +773,7 @@ Public Class PSBridge
     ''' <param name="name">Variable name to set</param>
     Public Property Variable(name As String) As Object
         Get
-            Dim result = _shells.Value.Runspace.SessionStateProxy.GetVariable(name)
+            Dim result = CurrentShell.Runspace.SessionStateProxy.GetVariable(name)
             ' An empty wrapper, whether it holds nothing or a property-less PSCustomObject,
             ' reads as Nothing. A wrapper around a plain value returns that value, and a
             ' PSObject with properties is returned as is.
@@ -790,10 +798,10 @@ Public Class PSBridge
                 ' created by scripts stay in the shell.
                 If _variableNames.Contains(name) Then
                     _variableNames.Remove(name)
-                    _shells.Value.Runspace.SessionStateProxy.PSVariable.Remove(name)
+                    CurrentShell.Runspace.SessionStateProxy.PSVariable.Remove(name)
                 End If
             Else
-                _shells.Value.Runspace.SessionStateProxy.SetVariable(name, value)
+                CurrentShell.Runspace.SessionStateProxy.SetVariable(name, value)
                 ' _variableNames is one set for the whole instance, while the values live in
                 ' each thread's shell. A name set on one thread is therefore listed for all of
                 ' them.
@@ -808,7 +816,7 @@ Public Class PSBridge
     ''' <param name="name">Variable name to set</param>
     Public Property CredentialVariable(name As String) As NetworkCredential
         Get
-            Dim result = _shells.Value.Runspace.SessionStateProxy.GetVariable(name)
+            Dim result = CurrentShell.Runspace.SessionStateProxy.GetVariable(name)
             If TypeOf result Is PSCredential Then Return DirectCast(result, PSCredential).GetNetworkCredential()
             Return result
         End Get
@@ -816,11 +824,11 @@ Public Class PSBridge
             If value Is Nothing Then
                 If _variableNames.Contains(name) Then
                     _variableNames.Remove(name)
-                    _shells.Value.Runspace.SessionStateProxy.PSVariable.Remove(name)
+                    CurrentShell.Runspace.SessionStateProxy.PSVariable.Remove(name)
                 End If
             Else
                 Dim powershell_credential As New PSCredential(value.UserName, value.SecurePassword)
-                _shells.Value.Runspace.SessionStateProxy.SetVariable(name, powershell_credential)
+                CurrentShell.Runspace.SessionStateProxy.SetVariable(name, powershell_credential)
                 _variableNames.Add(name)
             End If
         End Set
@@ -868,7 +876,7 @@ Public Class PSBridge
     ''' Clears all variables on the current instance.
     ''' </summary>
     Public Sub ClearVariables()
-        ClearVariablesInternal(_shells.Value)
+        ClearVariablesInternal(CurrentShell)
     End Sub
 
     ''' <summary>
