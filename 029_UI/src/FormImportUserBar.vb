@@ -387,11 +387,14 @@ Public Class FormImportUserBar
     End Sub
 
     ''' <summary>
-    ''' Shows a message only when at least one entry failed. The form stays open until OK is
-    ''' pressed.
+    ''' Shows a message when an error stopped the import, and when at least one entry failed. The
+    ''' form stays open until OK is pressed.
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        Me.Text = "Importing from TAB completed"
+        Me.Text = If(e.Error Is Nothing, "Importing from TAB completed", "Importing from TAB failed")
+        If e.Error IsNot Nothing Then
+            MsgBox("The import stopped on an error; the remaining users were not imported." & vbCrLf & vbCrLf & e.Error.Message, MsgBoxStyle.Critical, "Import failed")
+        End If
         'Gather the unmatched
         If Not lblFailure.Tag Is Nothing Then
             Try
