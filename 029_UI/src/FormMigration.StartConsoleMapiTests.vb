@@ -44,6 +44,7 @@ Partial Public Class FormMigration
     Private Sub StartConsole_MapiTests()
         Dim needToCancel As Boolean = False
         Dim sourceDatabaseFailed As Boolean = False
+        Dim siteFailed As Boolean = False
         Dim sourceResults As MapiConnectionResults
         Try
             ' Every control access in this method goes through Me.Invoke, so the UI thread
@@ -102,14 +103,15 @@ Partial Public Class FormMigration
                               End Sub)
                 End If
                 ' The servers are ordered by site before grouping, so the sites are checked in
-                ' site order. Each site sets the labels again, so the last site with a failure
-                ' decides which label is shown.
+                ' site order. A site whose servers all failed hides the start button; a site with
+                ' some failures shows it with the warning only while no site has failed fully.
                 For Each byServer In sourceResults.ServerList.OrderBy(Function(__) __.Site).GroupBy(Function(__) __.Site)
                     If cancelMapiTests Then
                         GoTo skipout
                     End If
                     If byServer.All(Function(__) Not __.Success) Then
                         needToCancel = True
+                        siteFailed = True
 
                         Me.Invoke(Sub()
                                       Me.btnStartMigration.Hide()
@@ -117,7 +119,7 @@ Partial Public Class FormMigration
                                       Me.lblFailedServersWarning.Hide()
                                   End Sub)
 
-                    ElseIf byServer.Any(Function(__) Not __.Success) Then
+                    ElseIf Not siteFailed AndAlso byServer.Any(Function(__) Not __.Success) Then
                         needToCancel = True
                         Me.Invoke(Sub()
                                       Me.btnStartMigration.Show()
@@ -291,13 +293,14 @@ Partial Public Class FormMigration
                 End If
                 ' This uses the same per-site rules as for the source servers. Because the
                 ' labels are shared, the target outcome overwrites the label state left by the
-                ' source tests.
+                ' source tests, except that a fully failed source site keeps the start button hidden.
                 For Each byServer In destResults.ServerList.OrderBy(Function(__) __.Site).GroupBy(Function(__) __.Site)
                     If cancelMapiTests Then
                         GoTo skipout
                     End If
                     If byServer.All(Function(__) Not __.Success) Then
                         needToCancel = True
+                        siteFailed = True
 
                         Me.Invoke(Sub()
                                       Me.btnStartMigration.Hide()
@@ -305,7 +308,7 @@ Partial Public Class FormMigration
                                       Me.lblFailedServersWarning.Hide()
                                   End Sub)
 
-                    ElseIf byServer.Any(Function(__) Not __.Success) Then
+                    ElseIf Not siteFailed AndAlso byServer.Any(Function(__) Not __.Success) Then
                         needToCancel = True
                         Me.Invoke(Sub()
                                       If Not sourceDatabaseFailed Then
