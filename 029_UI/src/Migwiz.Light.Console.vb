@@ -30,6 +30,7 @@ Partial Public Class FormMigrationLight
         ' migration from starting automatically.
         Dim hasErrors As Boolean = False
         Dim sourceDatabaseFailed As Boolean = False
+        Dim siteFailed As Boolean = False
 
         If Not migrationPack.IsOffice365BasedSource Then
             Try
@@ -117,14 +118,15 @@ Partial Public Class FormMigrationLight
                         ' server in a site failed, the blocking label is shown. If only some
                         ' failed, the warning and the start button are shown so the user can go on
                         ' by hand, but hasErrors still stops the automatic start. A site with no
-                        ' failures changes nothing. Labels are toggled in site order, so the last
-                        ' site with failures decides which label stays visible.
+                        ' failures changes nothing, and once a site has failed fully a partly
+                        ' failed one changes nothing either, so the start button stays hidden.
                         For Each r In result.ServerList.OrderBy(Function(s) s.Site).GroupBy(Function(s) s.Site)
                             If cancelMapiTests Then
                                 GoTo leave
                             End If
                             If (Aggregate sr In r Into All(sr.Success = False)) Then
                                 hasErrors = True
+                                siteFailed = True
                                 Me.Invoke(New EmptyDelegate(Sub()
                                                                 'All servers of a site have failed
                                                                 btnStartMigration.Hide()
@@ -135,7 +137,7 @@ Partial Public Class FormMigrationLight
                             ElseIf Not (From sr In r
                             Where sr.Success = False).Any Then
 
-                            Else
+                            ElseIf Not siteFailed Then
                                 hasErrors = True
                                 Me.Invoke(New EmptyDelegate(Sub()
                                                                 'One or more servers of a site have failed.
@@ -365,14 +367,15 @@ Partial Public Class FormMigrationLight
 
                     Else
 
-                        ' Sites are judged one by one, as in the non-Office 365 branch; the last
-                        ' site with failures decides which label stays visible.
+                        ' Sites are judged one by one, as in the non-Office 365 branch; after a
+                        ' fully failed site a partly failed one changes nothing.
                         For Each r In result.ServerList.OrderBy(Function(s) s.Site).GroupBy(Function(s) s.Site)
                             If cancelMapiTests Then
                                 GoTo leave
                             End If
                             If (Aggregate sr In r Into All(sr.Success = False)) Then
                                 hasErrors = True
+                                siteFailed = True
                                 Me.Invoke(New EmptyDelegate(Sub()
                                                                 'All servers of a site have failed
                                                                 btnStartMigration.Hide()
@@ -383,7 +386,7 @@ Partial Public Class FormMigrationLight
                             ElseIf Not (From sr In r
                             Where sr.Success = False).Any Then
 
-                            Else
+                            ElseIf Not siteFailed Then
                                 hasErrors = True
                                 Me.Invoke(New EmptyDelegate(Sub()
                                                                 'One or more servers of a site have failed.
@@ -616,13 +619,14 @@ Partial Public Class FormMigrationLight
                 Else
 
                     ' Per-site evaluation as on the source side; a partial failure shows the start
-                    ' button but keeps hasErrors set.
+                    ' button, unless a site failed fully, but keeps hasErrors set.
                     For Each r In result.ServerList.OrderBy(Function(s) s.Site).GroupBy(Function(s) s.Site)
                         If cancelMapiTests Then
                             GoTo leave
                         End If
                         If (Aggregate sr In r Into All(sr.Success = False)) Then
                             hasErrors = True
+                            siteFailed = True
                             Me.Invoke(New EmptyDelegate(Sub()
                                                             'All servers of a site have failed
                                                             btnStartMigration.Hide()
@@ -633,7 +637,7 @@ Partial Public Class FormMigrationLight
                         ElseIf Not (From sr In r
                       Where sr.Success = False).Any Then
 
-                        Else
+                        ElseIf Not siteFailed Then
                             hasErrors = True
                             Me.Invoke(New EmptyDelegate(Sub()
                                                             'One or more servers of a site have failed.
