@@ -217,12 +217,13 @@ Public Class MigWizard
 End Class
 
 Public Class NativeMethods
+    ' An engine path ends with the terminating NUL of the native result buffer; callers drop it.
     Public Shared Function FindExecutable(FilePath As String) As String
         Select Case Path.GetExtension(FilePath).ToLowerInvariant
-            Case ".ps1" : Return If(File.Exists("/usr/bin/pwsh"), "/usr/bin/pwsh", "powershell.exe")
-            Case ".vbs", ".js" : Return "cscript.exe"
-            Case ".bat", ".cmd" : Return If(Environment.OSVersion.Platform = PlatformID.Win32NT, "cmd.exe", "/bin/sh")
-            Case ".exe" : Return FilePath
+            Case ".ps1" : Return If(File.Exists("/usr/bin/pwsh"), "/usr/bin/pwsh", "powershell.exe") & vbNullChar
+            Case ".vbs", ".js" : Return "cscript.exe" & vbNullChar
+            Case ".bat", ".cmd" : Return If(Environment.OSVersion.Platform = PlatformID.Win32NT, "cmd.exe", "/bin/sh") & vbNullChar
+            Case ".exe" : Return FilePath & vbNullChar
         End Select
         Return ""
     End Function

@@ -511,7 +511,8 @@ Public Class WizardLightTests
         End Using
     End Sub
 
-    ' Migration Options' pre-batch script: a script file whose name has no extension is taken.
+    ' Migration Options' pre-batch script: a script file whose name has no extension is taken, and a shell script gets
+    ' its engine.
     <Fact>
     Sub APreBatchScriptWithoutAnExtensionIsTaken()
         Dim script = Path.Combine(Path.GetTempPath, "prebatch" & Guid.NewGuid.ToString("N"))
@@ -521,7 +522,13 @@ Public Class WizardLightTests
             Invoke(f, "butprebatchscriptfile_Click", Nothing, EventArgs.Empty)
             Assert.Equal(script, Field(Of EllerixOptionsSet)(f, "_txtprebatchscriptScriptFile").OptionValue)
         End Using
-        File.Delete(script)
+        File.Move(script, script & ".cmd")
+        Using f As New FormMigrationLight(), fd = OnFileDialog(script & ".cmd"), ok As New DialogAnswerer("OK")
+            f.Show()
+            Invoke(f, "butprebatchscriptfile_Click", Nothing, EventArgs.Empty)
+            Assert.Equal("/bin/sh", Field(Of EllerixOptionsSet)(f, "_txtprebatchscriptEngine").OptionValue)
+        End Using
+        File.Delete(script & ".cmd")
     End Sub
 End Class
 
