@@ -329,14 +329,14 @@ Partial Public Class FormMigrationLight
         End If
 
         Dim CPUCount As Integer = Environment.ProcessorCount
-        ' Application.Exit returns to this method, so the remaining setup below still runs after
-        ' the single-CPU warning.
+        ' Application.Exit returns to this method, so Exit Sub ends the load there.
         If HelperClass.ObtainAppSetting("SkipCPUMinCheck", HelperClass.AppSettingType.Control, "Control", False, "") = False AndAlso CPUCount <= 1 Then
             MsgBox("The current host has a single CPU and this application requires a minimum CPU, vCPU, or core " & _
                    "count of two in order to execute. Please select another host or if this host is virtual add at " & _
                    "least one more CPU.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "System requirements not met")
             Me.Hide()
             Application.Exit()
+            Exit Sub
         End If
 
         lstvSourceSelectionsLV.ItemSettings.HideSelection = False
