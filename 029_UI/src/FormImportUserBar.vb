@@ -391,8 +391,10 @@ Public Class FormImportUserBar
     ''' form stays open until OK is pressed.
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        Me.Text = If(e.Error Is Nothing, "Importing from TAB completed", "Importing from TAB failed")
-        If e.Error IsNot Nothing Then
+        If e.Error Is Nothing Then
+            Me.Text = "Importing from TAB completed"
+        Else
+            Me.Text = "Importing from TAB failed"
             MsgBox("The import stopped on an error; the remaining users were not imported." & vbCrLf & vbCrLf & e.Error.Message, MsgBoxStyle.Critical, "Import failed")
         End If
         'Gather the unmatched
